@@ -1,0 +1,11 @@
+using Noemi.Activation;
+using Noemi.Utilitaires;
+using Noemi.Utilitaires.Log;
+
+namespace Noemi.Metier
+{
+    /// <summary>
+    /// Output format for an exported plan.
+    /// </summary>
+    public enum PlanType { Dxf, Realiste, Rvt, Skp}
+}

@@ -1,0 +1,11 @@
+using Noemi.Activation;
+using Noemi.Utilitaires;
+using Noemi.Utilitaires.Log;
+
+namespace Noemi.Metier
+{
+    /// <summary>
+    /// Tower family kinds: volume, keyed, rolling.
+    /// </summary>
+    public enum TecType { volume, clavetage, roulant }
+}

@@ -1,0 +1,1111 @@
+// ReSharper disable InconsistentNaming
+using System.Collections.Generic;
+
+namespace Noemi.Presentation.TaldaNor
+{
+	/// <summary>
+	/// Holds the floor-panel direction state for a grid of cells: rows follow heightRangeeList,
+	/// columns follow widthRangeeList, and listInfoMaille[i][j] is the cell at row i, column j.
+	/// </summary>
+	public class ConfigPlancher
+	{
+		/// <summary>
+		/// Set by verifSensPlancher when any cell has a direction conflict; cleared only by
+		/// reinitErreurPlancher.
+		/// </summary>
+		public bool isErreurPlancher;
+
+		/// <summary>
+		/// Set by verifMoise when any linking cell has an overloaded beam; cleared only by
+		/// reinitErreurMoise.
+		/// </summary>
+		public bool isErreurMoise;
+
+		private List<InfoRangee> widthRangeeList = new List<InfoRangee>();
+
+		private List<InfoRangee> heightRangeeList = new List<InfoRangee>();
+
+		private List<List<InfoMaille>> listInfoMaille = new List<List<InfoMaille>>();
+
+		/// <summary>
+		/// The lists are kept by reference, so the grid must have at least heightRangeeList.Count
+		/// rows of widthRangeeList.Count cells, or the loops below go out of range.
+		/// </summary>
+		public ConfigPlancher(List<List<InfoMaille>> _listInfoMaille, List<InfoRangee> _widthRangeeList, List<InfoRangee> _heightRangeeList)
+		{
+			listInfoMaille = _listInfoMaille;
+			widthRangeeList = _widthRangeeList;
+			heightRangeeList = _heightRangeeList;
+		}
+
+		/// <summary>
+		/// Clears the locked flag so later passes may change every cell's direction again.
+		/// </summary>
+		public void reinitValidationRotationPlancher()
+		{
+			for (int i = 0; i < heightRangeeList.Count; i++)
+			{
+				for (int j = 0; j < widthRangeeList.Count; j++)
+				{
+					listInfoMaille[i][j].isRotationPlancherValidée = false;
+				}
+			}
+		}
+
+		public void reinitErreurPlancher()
+		{
+			isErreurPlancher = false;
+			for (int i = 0; i < heightRangeeList.Count; i++)
+			{
+				for (int j = 0; j < widthRangeeList.Count; j++)
+				{
+					listInfoMaille[i][j].isErreurPlancher = false;
+				}
+			}
+		}
+
+		public void reinitErreurMoise()
+		{
+			isErreurMoise = false;
+			for (int i = 0; i < heightRangeeList.Count; i++)
+			{
+				for (int j = 0; j < widthRangeeList.Count; j++)
+				{
+					InfoMaille infoMaille = listInfoMaille[i][j];
+					infoMaille.isErreurMoiseHaut = false;
+					infoMaille.isErreurMoiseBas = false;
+					infoMaille.isErreurMoiseGauche = false;
+					infoMaille.isErreurMoiseDroite = false;
+				}
+			}
+		}
+
+		/// <summary>
+		/// Checks only the right (tMaille[3]) and bottom (tMaille[5]) neighbours, so each shared
+		/// edge between two linking cells is tested once. The first overload found replaces the
+		/// whole layout with the checkerboard and stops the scan.
+		/// </summary>
+		public void verifFinalePlancher()
+		{
+			for (int i = 0; i < heightRangeeList.Count; i++)
+			{
+				for (int j = 0; j < widthRangeeList.Count; j++)
+				{
+					InfoMaille infoMaille = listInfoMaille[i][j];
+					if (infoMaille.isLiaison && infoMaille.isPlancher)
+					{
+						if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[3]) && infoMaille.tMaille[3].isPlancher && !isChargeValide(infoMaille, infoMaille.tMaille[3], maillesVerticales: false, changerMaille: false))
+						{
+							setStructureDamier();
+							return;
+						}
+						if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[5]) && infoMaille.tMaille[5].isPlancher && !isChargeValide(infoMaille, infoMaille.tMaille[5], maillesVerticales: true, changerMaille: false))
+						{
+							setStructureDamier();
+							return;
+						}
+					}
+				}
+			}
+		}
+
+		/// <summary>
+		/// Fallback layout. A bracket cell with no bracket on any side faces away from a tower
+		/// above or below it. Every other cell with a panel alternates by the parity of i + j:
+		/// (0,0) and (1,1) are rotated, (0,1) and (1,0) are not.
+		/// </summary>
+		public void setStructureDamier()
+		{
+			for (int i = 0; i < heightRangeeList.Count; i++)
+			{
+				for (int j = 0; j < widthRangeeList.Count; j++)
+				{
+					InfoMaille infoMaille = listInfoMaille[i][j];
+					if (!infoMaille.isPlancher)
+					{
+						continue;
+					}
+					if (infoMaille.isConsole && InfoMaille.MailleIsNotConsole(infoMaille.tMaille[1]) && InfoMaille.MailleIsNotConsole(infoMaille.tMaille[3]) && InfoMaille.MailleIsNotConsole(infoMaille.tMaille[5]) && InfoMaille.MailleIsNotConsole(infoMaille.tMaille[7]))
+					{
+						if (InfoMaille.MailleIsTec(infoMaille.tMaille[1]) || InfoMaille.MailleIsTec(infoMaille.tMaille[5]))
+						{
+							infoMaille.isRotationPlancher = false;
+						}
+						else
+						{
+							infoMaille.isRotationPlancher = true;
+						}
+					}
+					else
+					{
+						if (i % 2 == 0 && j % 2 == 0 || i % 2 == 1 && j % 2 == 1)
+						{
+							infoMaille.isRotationPlancher = true;
+						}
+						else
+						{
+							infoMaille.isRotationPlancher = false;
+						}
+						// The display is refreshed here and again just below, so checkerboard
+						// cells are redrawn twice.
+						infoMaille.majGraphPlancher();
+					}
+					infoMaille.majGraphPlancher();
+				}
+			}
+		}
+
+		/// <summary>
+		/// Sets the default direction of ordinary cells. Linking, bracket and 4-, 6- and 9-post
+		/// tower cells are skipped and handled by their own passes. The default is rotated.
+		/// </summary>
+		public void majRotationPlancher()
+		{
+			for (int i = 0; i < heightRangeeList.Count; i++)
+			{
+				for (int j = 0; j < widthRangeeList.Count; j++)
+				{
+					InfoMaille infoMaille = listInfoMaille[i][j];
+					if (infoMaille.isLiaison || infoMaille.isConsole || infoMaille.isTour4P || infoMaille.isTour6P || infoMaille.isTour9P)
+					{
+						continue;
+					}
+					bool flag = true;
+					if (infoMaille.isTec)
+					{
+						// An entry on the top or bottom side takes priority over one on the left
+						// or right.
+						if (infoMaille.iSideTop.IsEntreeBas || infoMaille.iSideBottom.IsEntreeBas)
+						{
+							flag = false;
+						}
+						else if (infoMaille.iSideLeft.IsEntreeBas || infoMaille.iSideRight.IsEntreeBas)
+						{
+							flag = true;
+						}
+						else if (InfoMaille.MailleIsTec(infoMaille.tMaille[0]) && InfoMaille.MailleIsTec(infoMaille.tMaille[1]) && InfoMaille.MailleIsTec(infoMaille.tMaille[7]) && InfoMaille.MailleIsNotTec(infoMaille.tMaille[3]))
+						{
+							flag = false;
+						}
+						else
+						{
+							InfoMaille infoMaille2 = infoMaille.tMaille[3];
+							InfoMaille infoMaille3 = infoMaille.tMaille[1];
+							// A 100 cm by 150 cm cell with no tower on its left, where the right
+							// neighbour is absent or not IsMDLeft.
+							if (infoMaille.rWidth.cmDimension == 100 && infoMaille.rHeight.cmDimension == 150 && InfoMaille.MailleIsNotTec(infoMaille.tMaille[7]) && (infoMaille2 == null || !infoMaille2.IsMDLeft))
+							{
+								flag = false;
+							}
+							else if (infoMaille3 != null && infoMaille3.IsMDBottom)
+							{
+								flag = false;
+							}
+						}
+					}
+					else if (infoMaille.isExtension && infoMaille.rHeight.isExtension)
+					{
+						flag = false;
+					}
+					infoMaille.isRotationPlancher = flag;
+					infoMaille.majGraphPlancher();
+				}
+			}
+		}
+
+		/// <summary>
+		/// Fixes directions that follow from geometry alone, and must run before
+		/// majRotationPlancherConsole and majRotationPlancherLiaison, which keep any cell already
+		/// locked. A 300 by 300 linking cell sets a checkerboard over the 5x5 block around it. Each
+		/// diagonal neighbour passes its own grid position and reaches three cells further out, in
+		/// the same direction, with every null checked first.
+		/// </summary>
+		public void setRotationPlancherCasParticulierLiaison()
+		{
+			for (int i = 0; i < heightRangeeList.Count; i++)
+			{
+				for (int j = 0; j < widthRangeeList.Count; j++)
+				{
+					InfoMaille infoMaille = listInfoMaille[i][j];
+					if (infoMaille.isLiaison && infoMaille.rHeight.cmDimension == 300 && infoMaille.rWidth.cmDimension == 300)
+					{
+						infoMaille.setRotationPlancherDamier(i, j);
+						if (infoMaille.tMaille[0] != null)
+						{
+							InfoMaille infoMaille2 = infoMaille.tMaille[0];
+							infoMaille2.setRotationPlancherDamier(i - 1, j - 1);
+							if (infoMaille2.tMaille[0] != null)
+							{
+								infoMaille2.tMaille[0].setRotationPlancherDamier(i - 2, j - 2);
+							}
+							if (infoMaille2.tMaille[1] != null)
+							{
+								infoMaille2.tMaille[1].setRotationPlancherDamier(i - 2, j - 1);
+							}
+							if (infoMaille2.tMaille[7] != null)
+							{
+								infoMaille2.tMaille[7].setRotationPlancherDamier(i - 1, j - 2);
+							}
+						}
+						if (infoMaille.tMaille[2] != null)
+						{
+							InfoMaille infoMaille4 = infoMaille.tMaille[2];
+							infoMaille4.setRotationPlancherDamier(i - 1, j + 1);
+							if (infoMaille4.tMaille[1] != null)
+							{
+								infoMaille4.tMaille[1].setRotationPlancherDamier(i - 2, j + 1);
+							}
+							if (infoMaille4.tMaille[2] != null)
+							{
+								infoMaille4.tMaille[2].setRotationPlancherDamier(i - 2, j + 2);
+							}
+							if (infoMaille4.tMaille[3] != null)
+							{
+								infoMaille4.tMaille[3].setRotationPlancherDamier(i - 1, j + 2);
+							}
+						}
+						if (infoMaille.tMaille[4] != null)
+						{
+							InfoMaille infoMaille6 = infoMaille.tMaille[4];
+							infoMaille6.setRotationPlancherDamier(i + 1, j + 1);
+							if (infoMaille6.tMaille[3] != null)
+							{
+								infoMaille6.tMaille[3].setRotationPlancherDamier(i + 1, j + 2);
+							}
+							if (infoMaille6.tMaille[4] != null)
+							{
+								infoMaille6.tMaille[4].setRotationPlancherDamier(i + 2, j + 2);
+							}
+							if (infoMaille6.tMaille[5] != null)
+							{
+								infoMaille6.tMaille[5].setRotationPlancherDamier(i + 2, j + 1);
+							}
+						}
+						if (infoMaille.tMaille[6] != null)
+						{
+							InfoMaille infoMaille8 = infoMaille.tMaille[6];
+							infoMaille8.setRotationPlancherDamier(i + 1, j - 1);
+							if (infoMaille8.tMaille[5] != null)
+							{
+								infoMaille8.tMaille[5].setRotationPlancherDamier(i + 2, j - 1);
+							}
+							if (infoMaille8.tMaille[6] != null)
+							{
+								infoMaille8.tMaille[6].setRotationPlancherDamier(i + 2, j - 2);
+							}
+							if (infoMaille8.tMaille[7] != null)
+							{
+								infoMaille8.tMaille[7].setRotationPlancherDamier(i + 1, j - 2);
+							}
+						}
+					}
+					else if (infoMaille.rWidth.cmDimension <= 70 && infoMaille.rHeight.cmDimension > 70)
+					{
+						infoMaille.isRotationPlancher = true;
+						infoMaille.isRotationPlancherValidée = true;
+						infoMaille.majGraphPlancher();
+					}
+					else if (infoMaille.rHeight.cmDimension <= 70 && infoMaille.rWidth.cmDimension > 70)
+					{
+						infoMaille.isRotationPlancher = false;
+						infoMaille.isRotationPlancherValidée = true;
+						infoMaille.majGraphPlancher();
+					}
+				}
+			}
+		}
+
+		/// <summary>
+		/// Sets directions for connected groups of bracket cells that can take a panel.
+		/// </summary>
+		public void majRotationPlancherConsole()
+		{
+			List<List<InfoMaille>> list = findAdjacentGroups(findConsole: true);
+			if (list.Count > 0)
+			{
+				majRotationPlancherConsoleLiaison(list, mailleConsole: true);
+			}
+		}
+
+		/// <summary>
+		/// Sets directions for connected groups of linking cells.
+		/// </summary>
+		public void majRotationPlancherLiaison()
+		{
+			List<List<InfoMaille>> list = findAdjacentGroups(findConsole: false);
+			if (list.Count > 0)
+			{
+				majRotationPlancherConsoleLiaison(list, mailleConsole: false);
+			}
+		}
+
+		/// <summary>
+		/// Works one group at a time. It first gives a direction to the cells that can take one
+		/// from a fixed source: a lone bracket, a locked cell, a 300 by 300 linking cell, or a
+		/// tower neighbour. Then it spreads alternating directions through the group from cells
+		/// already settled.
+		/// </summary>
+		private void majRotationPlancherConsoleLiaison(List<List<InfoMaille>> listeListesMaillesAdjacentes, bool mailleConsole)
+		{
+			List<InfoMaille> list = new List<InfoMaille>();
+			foreach (List<InfoMaille> item in listeListesMaillesAdjacentes)
+			{
+				list.Clear();
+				List<InfoMaille> list2 = new List<InfoMaille>();
+				foreach (InfoMaille item2 in item)
+				{
+					// A group of one bracket only faces away from a tower above or below it.
+					if (item.Count == 1 && item2.isConsole)
+					{
+						if (InfoMaille.MailleIsTec(item2.tMaille[1]) || InfoMaille.MailleIsTec(item2.tMaille[5]))
+						{
+							item2.isRotationPlancher = false;
+							list.Add(item2);
+							item2.majGraphPlancher();
+						}
+						else
+						{
+							item2.isRotationPlancher = true;
+							list.Add(item2);
+							item2.majGraphPlancher();
+						}
+					}
+					else if (item2.isRotationPlancherValidée)
+					{
+						list.Add(item2);
+					}
+					else if (item2.isLiaison && item2.rHeight.cmDimension == 300 && item2.rWidth.cmDimension == 300)
+					{
+						list.Add(item2);
+					}
+					else if (InfoMaille.MailleIsTec(item2.tMaille[7]) && !item2.tMaille[7].isRotationPlancher)
+					{
+						item2.isRotationPlancher = true;
+						list.Add(item2);
+						item2.majGraphPlancher();
+					}
+					else if (InfoMaille.MailleIsTec(item2.tMaille[3]) && !item2.tMaille[3].isRotationPlancher)
+					{
+						item2.isRotationPlancher = true;
+						list.Add(item2);
+						item2.majGraphPlancher();
+					}
+					else if (InfoMaille.MailleIsTec(item2.tMaille[1]) && item2.tMaille[1].isRotationPlancher)
+					{
+						item2.isRotationPlancher = false;
+						list.Add(item2);
+						item2.majGraphPlancher();
+					}
+					else if (InfoMaille.MailleIsTec(item2.tMaille[5]) && item2.tMaille[5].isRotationPlancher)
+					{
+						item2.isRotationPlancher = false;
+						list.Add(item2);
+						item2.majGraphPlancher();
+					}
+					else
+					{
+						list2.Add(item2);
+					}
+				}
+				// With no fixed source, the group's first cell is rotated and becomes the seed.
+				if (list.Count == 0)
+				{
+					item[0].isRotationPlancher = true;
+					list.Add(item[0]);
+					list2.Remove(item[0]);
+					item[0].majGraphPlancher();
+				}
+				// Round-robin over the cells still unsettled. Each one takes the opposite of a
+				// settled neighbour of the same kind, checking left, right, top, then bottom. The
+				// loop ends only when every cell is settled, so it relies on each group being
+				// 4-connected through cells of that kind, which findAdjacentGroups builds.
+				int num = 0;
+				while (list2.Count > 0)
+				{
+					InfoMaille infoMaille = list2[num];
+					if (mailleConsole)
+					{
+						if (InfoMaille.MailleIsConsole(infoMaille.tMaille[7]) && list.Contains(infoMaille.tMaille[7]))
+						{
+							infoMaille.isRotationPlancher = !infoMaille.tMaille[7].isRotationPlancher;
+							list.Add(infoMaille);
+							list2.Remove(infoMaille);
+							infoMaille.majGraphPlancher();
+						}
+						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[3]) && list.Contains(infoMaille.tMaille[3]))
+						{
+							infoMaille.isRotationPlancher = !infoMaille.tMaille[3].isRotationPlancher;
+							list.Add(infoMaille);
+							list2.Remove(infoMaille);
+							infoMaille.majGraphPlancher();
+						}
+						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[1]) && list.Contains(infoMaille.tMaille[1]))
+						{
+							infoMaille.isRotationPlancher = !infoMaille.tMaille[1].isRotationPlancher;
+							list.Add(infoMaille);
+							list2.Remove(infoMaille);
+							infoMaille.majGraphPlancher();
+						}
+						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[5]) && list.Contains(infoMaille.tMaille[5]))
+						{
+							infoMaille.isRotationPlancher = !infoMaille.tMaille[5].isRotationPlancher;
+							list.Add(infoMaille);
+							list2.Remove(infoMaille);
+							infoMaille.majGraphPlancher();
+						}
+					}
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[7]) && list.Contains(infoMaille.tMaille[7]))
+					{
+						infoMaille.isRotationPlancher = !infoMaille.tMaille[7].isRotationPlancher;
+						list.Add(infoMaille);
+						list2.Remove(infoMaille);
+						infoMaille.majGraphPlancher();
+					}
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[3]) && list.Contains(infoMaille.tMaille[3]))
+					{
+						infoMaille.isRotationPlancher = !infoMaille.tMaille[3].isRotationPlancher;
+						list.Add(infoMaille);
+						list2.Remove(infoMaille);
+						infoMaille.majGraphPlancher();
+					}
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[1]) && list.Contains(infoMaille.tMaille[1]))
+					{
+						infoMaille.isRotationPlancher = !infoMaille.tMaille[1].isRotationPlancher;
+						list.Add(infoMaille);
+						list2.Remove(infoMaille);
+						infoMaille.majGraphPlancher();
+					}
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[5]) && list.Contains(infoMaille.tMaille[5]))
+					{
+						infoMaille.isRotationPlancher = !infoMaille.tMaille[5].isRotationPlancher;
+						list.Add(infoMaille);
+						list2.Remove(infoMaille);
+						infoMaille.majGraphPlancher();
+					}
+					num++;
+					if (num >= list2.Count)
+					{
+						num = 0;
+					}
+				}
+			}
+		}
+
+		/// <summary>
+		/// Returns 1 when the beam on this side is normal with the current direction but not with
+		/// the other, -1 in the reverse case, and 0 when the direction makes no difference. A sum
+		/// of 0 or less means changing direction needs no more reinforced beams.
+		/// </summary>
+		private int ajoutMoiseRenforcee(InfoMaille iMaille, InfoMaille mailleVoisine, bool isMaillesVerticales)
+		{
+			if (isMoiseNormale(iMaille, mailleVoisine, isMaillesVerticales, changerMaille: false) && !isMoiseNormale(iMaille, mailleVoisine, isMaillesVerticales, changerMaille: true))
+			{
+				return 1;
+			}
+			if (!isMoiseNormale(iMaille, mailleVoisine, isMaillesVerticales, changerMaille: false) && isMoiseNormale(iMaille, mailleVoisine, isMaillesVerticales, changerMaille: true))
+			{
+				return -1;
+			}
+			return 0;
+		}
+
+		/// <summary>
+		/// Tries to set non-rotated panels on linking cells. A wide rotated cell, or a tall
+		/// non-rotated one, is changed to non-rotated only when the reinforced-beam count does not
+		/// grow and no loaded edge shared with a linking neighbour would go over its limit.
+		/// </summary>
+		public void optimisationPlancherLiaison()
+		{
+			for (int i = 0; i < listInfoMaille.Count; i++)
+			{
+				for (int j = 0; j < listInfoMaille[i].Count; j++)
+				{
+					InfoMaille infoMaille = listInfoMaille[i][j];
+					InfoMaille infoMaille2 = infoMaille.tMaille[1];
+					InfoMaille infoMaille3 = infoMaille.tMaille[3];
+					InfoMaille infoMaille4 = infoMaille.tMaille[5];
+					InfoMaille infoMaille5 = infoMaille.tMaille[7];
+					if (!infoMaille.isLiaison || !infoMaille.isPlancher)
+					{
+						continue;
+					}
+					if (infoMaille.rWidth.cmDimension > infoMaille.rHeight.cmDimension && infoMaille.isRotationPlancher)
+					{
+						// Left and right tower neighbours must be rotated already, so the change
+						// cannot clash with them.
+						if ((!InfoMaille.MailleIsTec(infoMaille5) || infoMaille5.isRotationPlancher) && (!InfoMaille.MailleIsTec(infoMaille3) || infoMaille3.isRotationPlancher))
+						{
+							int num = 0;
+							bool flag = true;
+							if (infoMaille2 == null || infoMaille2.isVide || infoMaille2.isLiaison)
+							{
+								num += ajoutMoiseRenforcee(infoMaille, infoMaille2, isMaillesVerticales: true);
+							}
+							if (infoMaille3 == null || infoMaille3.isVide || infoMaille3.isLiaison)
+							{
+								num += ajoutMoiseRenforcee(infoMaille, infoMaille3, isMaillesVerticales: false);
+								if (infoMaille3 != null && infoMaille3.isLiaison && infoMaille3.isPlancher && !isChargeValide(infoMaille, infoMaille3, maillesVerticales: false, changerMaille: true))
+								{
+									flag = false;
+								}
+							}
+							if (infoMaille4 == null || infoMaille4.isVide || infoMaille4.isLiaison)
+							{
+								num += ajoutMoiseRenforcee(infoMaille, infoMaille4, isMaillesVerticales: true);
+							}
+							if (infoMaille5 == null || infoMaille5.isVide || infoMaille5.isLiaison)
+							{
+								num += ajoutMoiseRenforcee(infoMaille, infoMaille5, isMaillesVerticales: false);
+								if (infoMaille5 != null && infoMaille5.isLiaison && infoMaille5.isPlancher && !isChargeValide(infoMaille, infoMaille5, maillesVerticales: false, changerMaille: true))
+								{
+									flag = false;
+								}
+							}
+							if (flag && num <= 0)
+							{
+								// In both branches the result is always non-rotated.
+								infoMaille.isRotationPlancher = false;
+								infoMaille.majGraphPlancher();
+							}
+						}
+					}
+					else if (infoMaille.rWidth.cmDimension < infoMaille.rHeight.cmDimension && !infoMaille.isRotationPlancher && (!InfoMaille.MailleIsTec(infoMaille.tMaille[1]) || !infoMaille.tMaille[1].isRotationPlancher) && (!InfoMaille.MailleIsTec(infoMaille.tMaille[5]) || !infoMaille.tMaille[5].isRotationPlancher))
+					{
+						int num2 = 0;
+						bool flag2 = true;
+						if (infoMaille2 == null || infoMaille2.isVide || infoMaille2.isLiaison)
+						{
+							num2 += ajoutMoiseRenforcee(infoMaille, infoMaille2, isMaillesVerticales: true);
+							if (infoMaille2 != null && infoMaille2.isLiaison && infoMaille2.isPlancher && !isChargeValide(infoMaille, infoMaille2, maillesVerticales: true, changerMaille: true))
+							{
+								flag2 = false;
+							}
+						}
+						if (infoMaille3 == null || infoMaille3.isVide || infoMaille3.isLiaison)
+						{
+							num2 += ajoutMoiseRenforcee(infoMaille, infoMaille3, isMaillesVerticales: false);
+						}
+						if (infoMaille4 == null || infoMaille4.isVide || infoMaille4.isLiaison)
+						{
+							num2 += ajoutMoiseRenforcee(infoMaille, infoMaille4, isMaillesVerticales: true);
+							if (infoMaille4 != null && infoMaille4.isLiaison && infoMaille4.isPlancher && !isChargeValide(infoMaille, infoMaille4, maillesVerticales: true, changerMaille: true))
+							{
+								flag2 = false;
+							}
+						}
+						if (infoMaille5 == null || infoMaille5.isVide || infoMaille5.isLiaison)
+						{
+							num2 += ajoutMoiseRenforcee(infoMaille, infoMaille5, isMaillesVerticales: false);
+						}
+						if (flag2 && num2 <= 0)
+						{
+							infoMaille.isRotationPlancher = false;
+							infoMaille.majGraphPlancher();
+						}
+					}
+				}
+			}
+		}
+
+		/// <summary>
+		/// Marks each side of a linking cell whose shared beam with a linking neighbour is
+		/// overloaded. Each edge is checked from both cells. Each error flag is written only where
+		/// the neighbour is a linking cell, so an old value elsewhere stays until reinitErreurMoise
+		/// clears it.
+		/// </summary>
+		public void verifMoise(bool afficherLiaison)
+		{
+			for (int i = 0; i < listInfoMaille.Count; i++)
+			{
+				for (int j = 0; j < listInfoMaille[i].Count; j++)
+				{
+					InfoMaille infoMaille = listInfoMaille[i][j];
+					if (infoMaille.isLiaison)
+					{
+						if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[1]))
+						{
+							infoMaille.isErreurMoiseHaut = !isChargeValide(infoMaille, infoMaille.tMaille[1], maillesVerticales: true, changerMaille: false);
+						}
+						if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[3]))
+						{
+							infoMaille.isErreurMoiseDroite = !isChargeValide(infoMaille, infoMaille.tMaille[3], maillesVerticales: false, changerMaille: false);
+						}
+						if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[5]))
+						{
+							infoMaille.isErreurMoiseBas = !isChargeValide(infoMaille, infoMaille.tMaille[5], maillesVerticales: true, changerMaille: false);
+						}
+						if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[7]))
+						{
+							infoMaille.isErreurMoiseGauche = !isChargeValide(infoMaille, infoMaille.tMaille[7], maillesVerticales: false, changerMaille: false);
+						}
+						if (infoMaille.isErreurMoiseHaut || infoMaille.isErreurMoiseBas || infoMaille.isErreurMoiseGauche || infoMaille.isErreurMoiseDroite)
+						{
+							infoMaille.majAutoMaille(1, afficherLiaison);
+						}
+						if (!isErreurMoise && (infoMaille.isErreurMoiseHaut || infoMaille.isErreurMoiseBas || infoMaille.isErreurMoiseGauche || infoMaille.isErreurMoiseDroite))
+						{
+							isErreurMoise = true;
+						}
+					}
+				}
+			}
+		}
+
+		/// <summary>
+		/// Flags a cell when its panel runs the same way as that of an adjacent panel of a
+		/// different family (tower against bracket or linking, bracket against bracket or tower).
+		/// Above or below, both rotated conflicts. Left or right, both not rotated conflicts. Flags
+		/// are only ever set here, so reinitErreurPlancher must run first.
+		/// </summary>
+		public void verifSensPlancher()
+		{
+			for (int i = 0; i < listInfoMaille.Count; i++)
+			{
+				for (int j = 0; j < listInfoMaille[i].Count; j++)
+				{
+					InfoMaille infoMaille = listInfoMaille[i][j];
+					if (!infoMaille.isPlancher)
+					{
+						continue;
+					}
+					InfoMaille infoMaille2 = infoMaille.tMaille[1];
+					InfoMaille infoMaille3 = infoMaille.tMaille[5];
+					InfoMaille infoMaille4 = infoMaille.tMaille[7];
+					InfoMaille infoMaille5 = infoMaille.tMaille[3];
+					if (infoMaille.isTec)
+					{
+						if ((InfoMaille.MailleIsConsole(infoMaille2) || InfoMaille.MailleIsLiaison(infoMaille2)) && infoMaille2.isPlancher && infoMaille.isRotationPlancher && infoMaille2.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+						else if ((InfoMaille.MailleIsConsole(infoMaille3) || InfoMaille.MailleIsLiaison(infoMaille3)) && infoMaille3.isPlancher && infoMaille.isRotationPlancher && infoMaille3.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+						else if ((InfoMaille.MailleIsConsole(infoMaille4) || InfoMaille.MailleIsLiaison(infoMaille4)) && infoMaille4.isPlancher && !infoMaille.isRotationPlancher && !infoMaille4.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+						else if ((InfoMaille.MailleIsConsole(infoMaille5) || InfoMaille.MailleIsLiaison(infoMaille5)) && infoMaille5.isPlancher && !infoMaille.isRotationPlancher && !infoMaille5.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+					}
+					else if (infoMaille.isConsole)
+					{
+						if ((InfoMaille.MailleIsConsole(infoMaille2) || InfoMaille.MailleIsTec(infoMaille2)) && infoMaille2.isPlancher && infoMaille.isRotationPlancher && infoMaille2.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+						else if ((InfoMaille.MailleIsConsole(infoMaille3) || InfoMaille.MailleIsTec(infoMaille3)) && infoMaille3.isPlancher && infoMaille.isRotationPlancher && infoMaille3.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+						else if ((InfoMaille.MailleIsConsole(infoMaille4) || InfoMaille.MailleIsTec(infoMaille4)) && infoMaille4.isPlancher && !infoMaille.isRotationPlancher && !infoMaille4.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+						else if ((InfoMaille.MailleIsConsole(infoMaille5) || InfoMaille.MailleIsTec(infoMaille5)) && infoMaille5.isPlancher && !infoMaille.isRotationPlancher && !infoMaille5.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+					}
+					else if (infoMaille.isLiaison)
+					{
+						if (InfoMaille.MailleIsTec(infoMaille2) && infoMaille2.isPlancher && infoMaille.isRotationPlancher && infoMaille2.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+						else if (InfoMaille.MailleIsTec(infoMaille3) && infoMaille3.isPlancher && infoMaille.isRotationPlancher && infoMaille3.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+						else if (InfoMaille.MailleIsTec(infoMaille4) && infoMaille4.isPlancher && !infoMaille.isRotationPlancher && !infoMaille4.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+						else if (InfoMaille.MailleIsTec(infoMaille5) && infoMaille5.isPlancher && !infoMaille.isRotationPlancher && !infoMaille5.isRotationPlancher)
+						{
+							infoMaille.isErreurPlancher = true;
+						}
+					}
+					infoMaille.majGraphPlancher();
+					if (!isErreurPlancher && infoMaille.isErreurPlancher)
+					{
+						isErreurPlancher = true;
+					}
+				}
+			}
+		}
+
+		/// <summary>
+		/// Beam check used to count reinforced beams. Dimensions are turned into metres: num is the
+		/// beam span and num3 is half the panel depth carried from each side. changerMaille tests
+		/// the cell as if its direction were flipped. With no load on this side the beam is normal.
+		/// </summary>
+		private bool isMoiseNormale(InfoMaille iMaille, InfoMaille mailleVoisine, bool maillesVerticales, bool changerMaille)
+		{
+			float num = 0f;
+			float num2 = 0f;
+			float num3 = 0f;
+			float num4 = 0f;
+			if (maillesVerticales && changerMaille)
+			{
+				if (iMaille.isRotationPlancher && (mailleVoisine == null || !mailleVoisine.isLiaison || !mailleVoisine.isPlancher || !mailleVoisine.isRotationPlancher))
+				{
+					return true;
+				}
+				num = (float)iMaille.rWidth.cmDimension / 100f;
+				if (!iMaille.isRotationPlancher)
+				{
+					num3 = (float)iMaille.rHeight.cmDimension / 100f / 2f;
+				}
+				if (mailleVoisine != null && mailleVoisine.isLiaison && mailleVoisine.isPlancher && mailleVoisine.isRotationPlancher)
+				{
+					num3 += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
+				}
+			}
+			else if (maillesVerticales && !changerMaille)
+			{
+				if (!iMaille.isRotationPlancher && (mailleVoisine == null || !mailleVoisine.isLiaison || !mailleVoisine.isPlancher || !mailleVoisine.isRotationPlancher))
+				{
+					return true;
+				}
+				num = (float)iMaille.rWidth.cmDimension / 100f;
+				if (iMaille.isRotationPlancher)
+				{
+					num3 = (float)iMaille.rHeight.cmDimension / 100f / 2f;
+				}
+				if (mailleVoisine != null && mailleVoisine.isLiaison && mailleVoisine.isPlancher && mailleVoisine.isRotationPlancher)
+				{
+					num3 += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
+				}
+			}
+			else if (!maillesVerticales && changerMaille)
+			{
+				if (!iMaille.isRotationPlancher && (mailleVoisine == null || !mailleVoisine.isLiaison || !mailleVoisine.isPlancher || mailleVoisine.isRotationPlancher))
+				{
+					return true;
+				}
+				num = (float)iMaille.rHeight.cmDimension / 100f;
+				if (iMaille.isRotationPlancher)
+				{
+					num3 = (float)iMaille.rWidth.cmDimension / 100f / 2f;
+				}
+				if (mailleVoisine != null && mailleVoisine.isLiaison && mailleVoisine.isPlancher && !mailleVoisine.isRotationPlancher)
+				{
+					num3 += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
+				}
+			}
+			else if (!maillesVerticales && !changerMaille)
+			{
+				if (iMaille.isRotationPlancher && (mailleVoisine == null || !mailleVoisine.isLiaison || !mailleVoisine.isPlancher || mailleVoisine.isRotationPlancher))
+				{
+					return true;
+				}
+				num = (float)iMaille.rHeight.cmDimension / 100f;
+				if (!iMaille.isRotationPlancher)
+				{
+					num3 = (float)iMaille.rWidth.cmDimension / 100f / 2f;
+				}
+				if (mailleVoisine != null && mailleVoisine.isLiaison && mailleVoisine.isPlancher && !mailleVoisine.isRotationPlancher)
+				{
+					num3 += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
+				}
+			}
+			// num2 stays 0, so this branch never runs and the load always uses factor 200. For
+			// example, num3 = 1.5 gives 1.5*200 + 1.5*22 = 333.
+			if (num == 3f && num2 == 3f)
+			{
+				num4 = num3 * 150f + num3 * 22f;
+			}
+			else
+			{
+				num4 = num3 * 200f + num3 * 22f;
+			}
+			// Exact float comparisons. 0.7f, 1.5f and 2.5f match only when the division by 100
+			// gives the same float, and any span not listed uses the smallest limit, 65.
+			if (num == 0.7f)
+			{
+				if (num4 > 1900f)
+				{
+					return false;
+				}
+				return true;
+			}
+			if (num == 1f)
+			{
+				if (num4 > 950f)
+				{
+					return false;
+				}
+				return true;
+			}
+			if (num == 1.5f)
+			{
+				if (num4 > 465f)
+				{
+					return false;
+				}
+				return true;
+			}
+			if (num == 2f)
+			{
+				if (num4 > 179f)
+				{
+					return false;
+				}
+				return true;
+			}
+			if (num == 2.5f)
+			{
+				if (num4 > 98f)
+				{
+					return false;
+				}
+				return true;
+			}
+			if (num4 > 65f)
+			{
+				return false;
+			}
+			return true;
+		}
+
+		/// <summary>
+		/// Load check for a beam shared by two cells with panels, with the same metre conversion as
+		/// isMoiseNormale. A 300 by 300 panel on either side lowers the factor to 150. For example,
+		/// two 300 cm panels give num2 = 1.5 + 1.5 = 3, so 3*150 + 3*22 = 516; over a 2 m span this
+		/// passes, since 516 is no more than 817. mailleVoisine must not be null.
+		/// </summary>
+		private bool isChargeValide(InfoMaille iMaille, InfoMaille mailleVoisine, bool maillesVerticales, bool changerMaille)
+		{
+			float num = 0f;
+			float num2 = 0f;
+			float num3 = 0f;
+			bool flag = false;
+			// If either cell has no panel, no shared load is checked.
+			if (!iMaille.isPlancher || !mailleVoisine.isPlancher)
+			{
+				return true;
+			}
+			if (maillesVerticales && changerMaille)
+			{
+				if (iMaille.isRotationPlancher && !mailleVoisine.isRotationPlancher)
+				{
+					return true;
+				}
+				num = (float)iMaille.rWidth.cmDimension / 100f;
+				if (!iMaille.isRotationPlancher)
+				{
+					num2 = (float)iMaille.rHeight.cmDimension / 100f / 2f;
+					if (iMaille.rWidth.cmDimension == 300 && iMaille.rHeight.cmDimension == 300)
+					{
+						flag = true;
+					}
+				}
+				if (mailleVoisine.isRotationPlancher)
+				{
+					num2 += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
+					if (mailleVoisine.rWidth.cmDimension == 300 && mailleVoisine.rHeight.cmDimension == 300)
+					{
+						flag = true;
+					}
+				}
+			}
+			else if (maillesVerticales && !changerMaille)
+			{
+				if (!iMaille.isRotationPlancher && !mailleVoisine.isRotationPlancher)
+				{
+					return true;
+				}
+				num = (float)iMaille.rWidth.cmDimension / 100f;
+				if (iMaille.isRotationPlancher)
+				{
+					num2 = (float)iMaille.rHeight.cmDimension / 100f / 2f;
+					if (iMaille.rWidth.cmDimension == 300 && iMaille.rHeight.cmDimension == 300)
+					{
+						flag = true;
+					}
+				}
+				if (mailleVoisine.isRotationPlancher)
+				{
+					num2 += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
+					if (mailleVoisine.rWidth.cmDimension == 300 && mailleVoisine.rHeight.cmDimension == 300)
+					{
+						flag = true;
+					}
+				}
+			}
+			else if (!maillesVerticales && changerMaille)
+			{
+				if (!iMaille.isRotationPlancher && mailleVoisine.isRotationPlancher)
+				{
+					return true;
+				}
+				num = (float)iMaille.rHeight.cmDimension / 100f;
+				if (iMaille.isRotationPlancher)
+				{
+					num2 = (float)iMaille.rWidth.cmDimension / 100f / 2f;
+					if (iMaille.rWidth.cmDimension == 300 && iMaille.rHeight.cmDimension == 300)
+					{
+						flag = true;
+					}
+				}
+				if (!mailleVoisine.isRotationPlancher)
+				{
+					num2 += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
+					if (mailleVoisine.rWidth.cmDimension == 300 && mailleVoisine.rHeight.cmDimension == 300)
+					{
+						flag = true;
+					}
+				}
+			}
+			else if (!maillesVerticales && !changerMaille)
+			{
+				if (iMaille.isRotationPlancher && mailleVoisine.isRotationPlancher)
+				{
+					return true;
+				}
+				num = (float)iMaille.rHeight.cmDimension / 100f;
+				if (!iMaille.isRotationPlancher)
+				{
+					num2 = (float)iMaille.rWidth.cmDimension / 100f / 2f;
+					if (iMaille.rWidth.cmDimension == 300 && iMaille.rHeight.cmDimension == 300)
+					{
+						flag = true;
+					}
+				}
+				if (!mailleVoisine.isRotationPlancher)
+				{
+					num2 += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
+					if (mailleVoisine.rWidth.cmDimension == 300 && mailleVoisine.rHeight.cmDimension == 300)
+					{
+						flag = true;
+					}
+				}
+			}
+			if (flag)
+			{
+				num3 = num2 * 150f + num2 * 22f;
+			}
+			else
+			{
+				num3 = num2 * 200f + num2 * 22f;
+			}
+			// Spans of 70 cm or less always pass. Other unlisted spans use the strictest limit,
+			// 305.
+			if (num <= 0.7f)
+			{
+				return true;
+			}
+			if (num == 1f)
+			{
+				if (num3 > 1510f)
+				{
+					return false;
+				}
+				return true;
+			}
+			if (num == 1.5f)
+			{
+				if (num3 > 1370f)
+				{
+					return false;
+				}
+				return true;
+			}
+			if (num == 2f)
+			{
+				if (num3 > 817f)
+				{
+					return false;
+				}
+				return true;
+			}
+			if (num == 2.5f)
+			{
+				if (num3 > 545f)
+				{
+					return false;
+				}
+				return true;
+			}
+			if (num3 > 305f)
+			{
+				return false;
+			}
+			return true;
+		}
+
+		/// <summary>
+		/// Finds 4-connected groups by breadth-first search, either of bracket cells that can take
+		/// a panel or of linking cells. Each cell joins at most one group.
+		/// </summary>
+		private List<List<InfoMaille>> findAdjacentGroups(bool findConsole)
+		{
+			bool[,] array = new bool[heightRangeeList.Count, widthRangeeList.Count];
+			List<List<InfoMaille>> list = new List<List<InfoMaille>>();
+			int[] dr = new int[4] { -1, 1, 0, 0 };
+			int[] dc = new int[4] { 0, 0, -1, 1 };
+			for (int i = 0; i < heightRangeeList.Count; i++)
+			{
+				for (int j = 0; j < widthRangeeList.Count; j++)
+				{
+					if (findConsole)
+					{
+						if (listInfoMaille[i][j].isConsole && listInfoMaille[i][j].isPlancherPossible() && !array[i, j])
+						{
+							List<InfoMaille> list2 = new List<InfoMaille>();
+							exploreGroup(i, j, array, dr, dc, list2, findConsole);
+							list.Add(list2);
+						}
+					}
+					else if (listInfoMaille[i][j].isLiaison && !array[i, j])
+					{
+						List<InfoMaille> list3 = new List<InfoMaille>();
+						exploreGroup(i, j, array, dr, dc, list3, findConsole);
+						list.Add(list3);
+					}
+				}
+			}
+			return list;
+		}
+
+		private void exploreGroup(int row, int col, bool[,] visited, int[] dr, int[] dc, List<InfoMaille> group, bool findConsole)
+		{
+			int count = heightRangeeList.Count;
+			int count2 = widthRangeeList.Count;
+			Queue<(int, int)> queue = new Queue<(int, int)>();
+			queue.Enqueue((row, col));
+			// Cells are marked visited when queued rather than when taken out, so no cell is
+			// queued twice.
+			visited[row, col] = true;
+			while (queue.Count > 0)
+			{
+				(int, int) tuple = queue.Dequeue();
+				int item = tuple.Item1;
+				int item2 = tuple.Item2;
+				group.Add(listInfoMaille[item][item2]);
+				for (int i = 0; i < 4; i++)
+				{
+					int item3 = item + dr[i];
+					int num = item2 + dc[i];
+					if (findConsole)
+					{
+						if (item3 >= 0 && item3 < count && num >= 0 && num < count2 && !visited[item3, num] && listInfoMaille[item3][num].isConsole && listInfoMaille[item3][num].isPlancherPossible())
+						{
+							queue.Enqueue((item3, num));
+							visited[item3, num] = true;
+						}
+					}
+					else if (item3 >= 0 && item3 < count && num >= 0 && num < count2 && !visited[item3, num] && listInfoMaille[item3][num].isLiaison)
+					{
+						queue.Enqueue((item3, num));
+						visited[item3, num] = true;
+					}
+				}
+			}
+		}
+	}
+}

@@ -1,0 +1,7 @@
+namespace Noemi.Presentation.TaldaNor.Graph
+{
+    /// <summary>
+    /// Side of a tower cell.
+    /// </summary>
+    public enum Side { Left, Top, Right, Bottom }
+}

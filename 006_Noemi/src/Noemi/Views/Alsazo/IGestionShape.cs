@@ -1,0 +1,16 @@
+using Noemi.Metier;
+using Noemi.Metier.ChildItem;
+using System.Collections.Generic;
+using System.Windows.Shapes;
+
+namespace Noemi.Views.Alsazo
+{
+    public interface IGestionShape
+    {
+        /// <summary>
+        /// Returns the WPF shapes that this object manages.
+        /// </summary>
+        List <Shape> retourListeShape ();
+
+    }
+}

@@ -1,0 +1,15 @@
+using Noemi.Metier;
+using Noemi.Metier.ChildItem;
+
+
+namespace Noemi.Views.Alsazo.Pages_Outils
+{
+  public interface InterfaceFenetre
+    {
+        /// <summary>
+        /// Refreshes the window contents after a data change.
+        /// </summary>
+        void refreshFenetre();
+
+    }
+}

@@ -1,0 +1,6 @@
+namespace ALRERIA.Verification
+{
+    public partial class DessinPoutrelle
+    {
+    }
+}

@@ -1,0 +1,2 @@
+namespace ALRERIA.ViewModels.DescenteDeCharges {
+}

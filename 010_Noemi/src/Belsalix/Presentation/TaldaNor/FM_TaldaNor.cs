@@ -1,0 +1,1125 @@
+using Belsalix.Metier;
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Linq;
+using System.Resources;
+using System.Windows.Forms;
+
+namespace Belsalix.Presentation.TaldaNor;
+
+public partial class FM_TaldaNor : Form
+{
+	/// <summary>
+	/// A row can become an extension only when neither adjacent row holds a bracket (console) cell;
+	/// the first and last rows check one neighbour only. Null cells are skipped here, unlike the
+	/// column version.
+	/// </summary>
+	private bool isExtensionPossibleHeight(int index)
+	{
+		if (index > 0)
+		{
+			for (int i = 0; i < widthRangeeList.Count; i++)
+			{
+				if (listInfoMaille[index - 1][i] != null && listInfoMaille[index - 1][i].isConsole)
+				{
+					return false;
+				}
+			}
+		}
+		if (index < heightRangeeList.Count - 1)
+		{
+			for (int j = 0; j < widthRangeeList.Count; j++)
+			{
+				if (listInfoMaille[index + 1][j] != null && listInfoMaille[index + 1][j].isConsole)
+				{
+					return false;
+				}
+			}
+		}
+		return true;
+	}
+
+	/// <summary>
+	/// Column counterpart of isExtensionPossibleHeight: fails if any cell of the column before or
+	/// after is a bracket. Cells are assumed non-null here.
+	/// </summary>
+	private bool isExtensionPossibleWidth(int index)
+	{
+		if (index > 0)
+		{
+			for (int i = 0; i < heightRangeeList.Count; i++)
+			{
+				if (listInfoMaille[i][index - 1].isConsole)
+				{
+					return false;
+				}
+			}
+		}
+		if (index < widthRangeeList.Count - 1)
+		{
+			for (int j = 0; j < heightRangeeList.Count; j++)
+			{
+				if (listInfoMaille[j][index + 1].isConsole)
+				{
+					return false;
+				}
+			}
+		}
+		return true;
+	}
+
+	private void addWidthControls(int value)
+	{
+		addWidthControls(widthRangeeList.Count, value);
+	}
+
+	/// <summary>
+	/// A new column adds one "+" button after it; the very first column also gets a second one so
+	/// there is a button on each side of it.
+	/// </summary>
+	private void addWidthControls(int index, int value)
+	{
+		insertWidthLabelMaille(index, value);
+		insertWidthPbMore(widthPbMore.Count);
+		if (widthRangeeList.Count == 1)
+		{
+			insertWidthPbMore(widthPbMore.Count);
+		}
+	}
+
+	private void insertWidthControlMaille(int pos)
+	{
+		try
+		{
+			// One new cell per row is inserted at pos, so every row list stays as long as
+			// widthRangeeList; widthRangeeList[pos] must already be inserted before this runs.
+			int count = heightRangeeList.Count;
+			for (int i = 0; i < count; i++)
+			{
+				InfoRangee rWidth = widthRangeeList[pos];
+				InfoRangee rHeight = heightRangeeList[i];
+				InfoMaille value = new InfoMaille(rWidth, rHeight, uneStructure);
+				listInfoMaille[i].Insert(pos, value);
+			}
+		}
+		catch (Exception)
+		{
+			throw;
+		}
+	}
+
+	private void insertWidthControlPoteau(int pos)
+	{
+		try
+		{
+			// There is one more post row than bay rows because posts sit on both edges of each
+			// bay, e.g. 3 bay rows need 4 post rows. With no bay rows nothing is inserted.
+			int num = heightRangeeList.Count;
+			if (num > 0)
+			{
+				num++;
+			}
+			for (int i = 0; i < num; i++)
+			{
+				InfoPoteau value = new InfoPoteau();
+				listInfoPoteau[i].Insert(pos, value);
+			}
+		}
+		catch (Exception)
+		{
+			throw;
+		}
+	}
+
+	private void insertWidthLabelMaille(int index, int value)
+	{
+		InfoRangee infoRangee = new InfoRangee(value, isConsole: false);
+		Control label = infoRangee.createLabelRangee();
+		label.Click += labelMailleWidth_Click;
+		widthRangeeList.Insert(index, infoRangee);
+		((Control)panelStruct).Controls.Add(label);
+		Control control = iStructureTec.createPictureBoxLess(infoRangee);
+		control.Click += bt_lessPanelWidth_Click;
+		label.Controls.Add(control);
+		// These reads do nothing with the neighbours; they only throw if the index lies outside
+		// the list.
+		if (index > 0 && index < widthRangeeList.Count - 1)
+		{
+			_ = widthRangeeList[index - 1];
+			_ = widthRangeeList[index + 1];
+		}
+	}
+
+	private void insertWidthPbMore(int index)
+	{
+		Control control = iStructureTec.createPictureBoxMore();
+		control.Click += bt_morePanelWidth_Click;
+		widthPbMore.Insert(index, control);
+		((Control)panelStruct).Controls.Add(control);
+	}
+
+	private void verifiedRmWidthControls(int index)
+	{
+		if (isAttLiaisonWidth(index))
+		{
+			showMsgIsLiaison();
+		}
+		else if (isConsoleWidth(index))
+		{
+			showMsgIsConsole();
+		}
+		else
+		{
+			rmWidthControls(index);
+		}
+	}
+
+	private bool isAttLiaisonWidth(int index)
+	{
+		bool result = false;
+		for (int i = 0; i < heightRangeeList.Count; i++)
+		{
+			InfoMaille infoMaille = listInfoMaille[i][index];
+			if (infoMaille.isTec || infoMaille.isExtension)
+			{
+				// Slots 3 and 7 of tMaille are read as the two opposite neighbours across the
+				// column. The column is blocked when a tower or extension cell has a link on one
+				// side and a non-tower cell on the other, so removing it would leave that link
+				// hanging.
+				bool flag = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[3]) && InfoMaille.MailleIsLiaison(infoMaille.tMaille[7]);
+				bool flag2 = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[7]) && InfoMaille.MailleIsLiaison(infoMaille.tMaille[3]);
+				if (flag || flag2)
+				{
+					result = true;
+					break;
+				}
+			}
+		}
+		return result;
+	}
+
+	/// <summary>
+	/// Returns true when no tower cell in this column sits next to a link column; edge columns only
+	/// check their inner neighbour.
+	/// </summary>
+	private bool isAttNotLiaisonWidth(int index)
+	{
+		bool result = false;
+		for (int i = 0; i < heightRangeeList.Count; i++)
+		{
+			bool isTec = listInfoMaille[i][index].isTec;
+			bool flag = index != 0 && listInfoMaille[i][index - 1].isLiaison;
+			bool flag2 = index != widthRangeeList.Count - 1 && listInfoMaille[i][index + 1].isLiaison;
+			if (isTec && (flag || flag2))
+			{
+				result = true;
+				break;
+			}
+		}
+		return !result;
+	}
+
+	private bool isLiaisonPossibleWidth(int index)
+	{
+		bool result = false;
+		for (int i = 0; i < heightRangeeList.Count; i++)
+		{
+			if (listInfoMaille[i][index].isLiaisonPossible())
+			{
+				result = true;
+				break;
+			}
+		}
+		return result;
+	}
+
+	/// <summary>
+	/// Whatever the removed index, the last "+" button is dropped, since there is always one more
+	/// button than columns and their positions are recalculated by updatePanel.
+	/// </summary>
+	private void rmWidthControls(int index)
+	{
+		InfoRangee infoRangee = widthRangeeList[index];
+		infoRangee.rmControlRangee();
+		widthRangeeList.Remove(infoRangee);
+		Control item = Enumerable.Last<Control>((IEnumerable<Control>)widthPbMore);
+		((Control)panelStruct).Controls.Remove(item);
+		widthPbMore.Remove(item);
+		((Component)(object)item).Dispose();
+		// Only heightRangeeList.Count post rows are trimmed here, while insertWidthControlPoteau
+		// fills one more post row than that.
+		for (int i = 0; i < heightRangeeList.Count; i++)
+		{
+			listInfoMaille[i].RemoveAt(index);
+			listInfoPoteau[i].RemoveAt(index);
+		}
+		updatePanel();
+	}
+
+	private bool isTecWidth(int index)
+	{
+		bool result = false;
+		for (int i = 0; i < heightRangeeList.Count; i++)
+		{
+			if (listInfoMaille[i][index].isTec)
+			{
+				result = true;
+				break;
+			}
+		}
+		return result;
+	}
+
+	private bool isCadreTopBottom(int index)
+	{
+		bool result = false;
+		for (int i = 0; i < heightRangeeList.Count; i++)
+		{
+			if (listInfoMaille[i][index].IsCadreTop || listInfoMaille[i][index].IsCadreBottom)
+			{
+				result = true;
+				break;
+			}
+		}
+		return result;
+	}
+
+	private bool isLiaisonWidth(int index)
+	{
+		bool result = false;
+		for (int i = 0; i < heightRangeeList.Count; i++)
+		{
+			if (listInfoMaille[i][index].isLiaison)
+			{
+				result = true;
+				break;
+			}
+		}
+		return result;
+	}
+
+	private bool isConsoleWidth(int index)
+	{
+		bool result = false;
+		for (int i = 0; i < heightRangeeList.Count; i++)
+		{
+			InfoMaille infoMaille = listInfoMaille[i][index];
+			if (infoMaille.isTec || infoMaille.isExtension)
+			{
+				// Unlike isAttLiaisonWidth, both sides must match at once: a bracket on one side
+				// and a non-tower cell on the other, in either order.
+				bool flag = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[3]) && InfoMaille.MailleIsConsole(infoMaille.tMaille[7]);
+				bool flag2 = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[7]) && InfoMaille.MailleIsConsole(infoMaille.tMaille[3]);
+				if (flag && flag2)
+				{
+					result = true;
+					break;
+				}
+			}
+		}
+		return result;
+	}
+
+	/// <summary>
+	/// Edge columns can always take a bracket. An inner column qualifies only when exactly one
+	/// neighbouring column is entirely void or wall, so the bracket faces open space on a single
+	/// side.
+	/// </summary>
+	private bool isConsolePossibleWidth(int index)
+	{
+		if (index == 0 || index == widthRangeeList.Count - 1)
+		{
+			return true;
+		}
+		bool flag2 = true;
+		bool flag3 = true;
+		for (int i = 0; i < heightRangeeList.Count; i++)
+		{
+			if (!listInfoMaille[i][index - 1].isVide && !listInfoMaille[i][index - 1].isMur)
+			{
+				flag2 = false;
+				break;
+			}
+		}
+		for (int j = 0; j < heightRangeeList.Count; j++)
+		{
+			if (!listInfoMaille[j][index + 1].isVide && !listInfoMaille[j][index + 1].isMur)
+			{
+				flag3 = false;
+				break;
+			}
+		}
+		return flag2 ^ flag3;
+	}
+
+	private void bt_morePanelWidth_Click(object sender, EventArgs e)
+	{
+		// The clicked "+" button's position in widthPbMore is the insertion index: button k
+		// inserts before current column k, and the last button appends.
+		int num = widthPbMore.IndexOf((Control)sender);
+		if (num < 0)
+		{
+			return;
+		}
+		int num2 = (int)cbb_LongueurTec.SelectedValue;
+		insertWidthLabelMaille(num, num2);
+		insertWidthControlPoteau(num);
+		insertWidthControlMaille(num);
+		// A column inserted next to an extension becomes an extension too, at the 35 cm used for
+		// extensions. For index 0 only the east neighbour is checked, otherwise only the west one.
+		if (num > 0)
+		{
+			if (widthRangeeList[num - 1].isExtension)
+			{
+				widthRangeeList[num].isExtension = true;
+				widthRangeeList[num].cmDimension = 35;
+			}
+		}
+		else if (num < widthRangeeList.Count - 1 && widthRangeeList[num + 1].isExtension)
+		{
+			widthRangeeList[num].isExtension = true;
+			widthRangeeList[num].cmDimension = 35;
+		}
+		// Each new cell is set up from its west and east neighbours in the same row, and is an
+		// extension or bracket when either its column or its row is one.
+		int count = heightRangeeList.Count;
+		for (int i = 0; i < count; i++)
+		{
+			InfoMaille infoMaille = listInfoMaille[i][num];
+			InfoMaille tMailleWest = null;
+			InfoMaille tMailleEast = null;
+			if (num > 0)
+			{
+				tMailleWest = listInfoMaille[i][num - 1];
+			}
+			if (num < widthRangeeList.Count - 1)
+			{
+				tMailleEast = listInfoMaille[i][num + 1];
+			}
+			infoMaille.paramInsertMaille(tMailleWest, tMailleEast, widthRangeeList[num].isExtension || heightRangeeList[i].isExtension, widthRangeeList[num].isConsole || heightRangeeList[i].isConsole, cb_Platelage.Checked);
+		}
+		// The extra "+" button is added only after the column, so button and column counts stay
+		// one apart.
+		insertWidthPbMore(widthPbMore.Count);
+		updatePanel();
+	}
+
+	private void bt_lessPanelWidth_Click(object sender, EventArgs e)
+	{
+		// The last remaining column or row can never be removed.
+		if (widthRangeeList.Count <= 1)
+		{
+			return;
+		}
+		int index = widthRangeeList.IndexOf((InfoRangee)((Control)sender).Tag);
+		if (index >= 0)
+		{
+			verifiedRmWidthControls(index);
+		}
+	}
+
+	private void labelMailleWidth_Click(object sender, EventArgs e)
+	{
+		InfoRangee rWidth = (InfoRangee)((Control)sender).Tag;
+		if (((MouseEventArgs)(object)e).Button == MouseButtons.Left)
+		{
+			showContextMenuDimensionWidth(rWidth);
+		}
+		else if (((MouseEventArgs)(object)e).Button == MouseButtons.Right)
+		{
+			showContextMenuDimensionWidth(rWidth);
+		}
+	}
+
+	/// <summary>
+	/// Same steps as bt_morePanelWidth_Click along the other axis; here "west" and "east" mean the
+	/// rows above and below.
+	/// </summary>
+	private void bt_morePanelHeight_Click(object sender, EventArgs e)
+	{
+		int num = heightPbMore.IndexOf((Control)sender);
+		if (num < 0)
+		{
+			return;
+		}
+		int num2 = (int)cbb_LargeurTec.SelectedValue;
+		insertHeightLabelMaille(num, num2);
+		insertHeightControlPoteau(num);
+		insertHeightControlMaille(num);
+		if (num > 0)
+		{
+			if (heightRangeeList[num - 1].isExtension)
+			{
+				heightRangeeList[num].isExtension = true;
+				heightRangeeList[num].cmDimension = 35;
+			}
+		}
+		else if (num < heightRangeeList.Count - 1 && heightRangeeList[num + 1].isExtension)
+		{
+			heightRangeeList[num].isExtension = true;
+			heightRangeeList[num].cmDimension = 35;
+		}
+		int count = widthRangeeList.Count;
+		for (int i = 0; i < count; i++)
+		{
+			InfoMaille infoMaille = listInfoMaille[num][i];
+			InfoMaille tMailleWest = null;
+			InfoMaille tMailleEast = null;
+			if (num > 0)
+			{
+				tMailleWest = listInfoMaille[num - 1][i];
+			}
+			if (num < heightRangeeList.Count - 1)
+			{
+				tMailleEast = listInfoMaille[num + 1][i];
+			}
+			infoMaille.paramInsertMaille(tMailleWest, tMailleEast, heightRangeeList[num].isExtension || widthRangeeList[i].isExtension, heightRangeeList[num].isConsole || widthRangeeList[i].isConsole, cb_Platelage.Checked, isHeight: true);
+		}
+		insertHeightPbMore(heightPbMore.Count);
+		updatePanel();
+	}
+
+	private void bt_lessPanelHeight_Click(object sender, EventArgs e)
+	{
+		if (heightRangeeList.Count <= 1)
+		{
+			return;
+		}
+		int index = heightRangeeList.IndexOf((InfoRangee)((Control)sender).Tag);
+		if (index >= 0)
+		{
+			verifiedRmHeightControls(index);
+		}
+	}
+
+	private void labelMailleHeight_Click(object sender, EventArgs e)
+	{
+		InfoRangee rHeight = (InfoRangee)((Control)sender).Tag;
+		if (((MouseEventArgs)(object)e).Button == MouseButtons.Left)
+		{
+			showContextMenuDimensionHeight(rHeight);
+		}
+		else if (((MouseEventArgs)(object)e).Button == MouseButtons.Right)
+		{
+			showContextMenuDimensionHeight(rHeight);
+		}
+	}
+
+	private void panelStruct_Paint(object sender, PaintEventArgs e)
+	{
+		try
+		{
+			Graphics graphics = e.Graphics;
+			foreach (IGraphControl graphControl in lGraphControl)
+			{
+				graphControl.draw(graphics);
+			}
+		}
+		catch (Exception)
+		{
+			throw;
+		}
+	}
+
+	private void panelStruct_MouseClick(object sender, MouseEventArgs e)
+	{
+		if (!rb_ModeVolume.Checked)
+		{
+			return;
+		}
+		// Cells only react to clicks in volume mode. A right click opens the cell menu and records
+		// currentMaille for its handlers; a left click swaps void and tower.
+		IGraphControl mailleClick = getMailleClick(e);
+		if (!(mailleClick is InfoMaille tMaille))
+		{
+			return;
+		}
+		if (e.Button == MouseButtons.Right)
+		{
+			((ToolStripDropDown)contextMenuStripMaille).Show(MousePosition.X, MousePosition.Y);
+			currentMaille = tMaille;
+			((ToolStripItem)ajouterPlancherToolStripMenuItem).Visible = cb_Platelage.Checked && (tMaille.isLiaison || tMaille.isExtension);
+			((ToolStripItem)toolStripSeparator2).Visible = cb_Platelage.Checked && (tMaille.isLiaison || tMaille.isExtension);
+			// The board-rotation entry is hidden for a link cell that has boards when either of
+			// its bay sizes is 70 cm or less.
+			if (tMaille.isLiaison && (tMaille.rWidth.cmDimension <= 70 || tMaille.rHeight.cmDimension <= 70) && tMaille.isPlancher)
+			{
+				((ToolStripItem)rotationPlancherToolStripMenuItem).Visible = false;
+			}
+			else
+			{
+				((ToolStripItem)rotationPlancherToolStripMenuItem).Visible = tMaille.isPlancher;
+			}
+			// This replaces the visibility set just above, so only isPlancherPossible decides
+			// whether the board entry shows.
+			if (tMaille.isPlancherPossible())
+			{
+				((ToolStripItem)ajouterPlancherToolStripMenuItem).Visible = true;
+				((ToolStripItem)toolStripSeparator2).Visible = true;
+			}
+			else
+			{
+				((ToolStripItem)ajouterPlancherToolStripMenuItem).Visible = false;
+				((ToolStripItem)toolStripSeparator2).Visible = false;
+			}
+			// The entry's text swaps with the board state; the resource keys are used as they
+			// stand.
+			string text = maRM.GetString("SupprimerStructureVide");
+			if (tMaille.isPlancher)
+			{
+				text = maRM.GetString("AjouterStructureVide");
+			}
+			((ToolStripItem)ajouterPlancherToolStripMenuItem).Text = text;
+		}
+		else if (e.Button == MouseButtons.Left && mailleClick is InfoMaille && !tMaille.isMur)
+		{
+			if (tMaille.isVide)
+			{
+				if (tMaille.ajouterTourechaf())
+				{
+					updatePanel();
+				}
+			}
+			else if (tMaille.ajouterVide())
+			{
+				updatePanel();
+			}
+		}
+	}
+
+	/// <summary>
+	/// A double click swaps between wall and tower, while a single click (above) handles void and
+	/// tower.
+	/// </summary>
+	private void panelStruct_MouseDoubleClick(object sender, MouseEventArgs e)
+	{
+		if (!rb_ModeVolume.Checked || e.Button != MouseButtons.Left)
+		{
+			return;
+		}
+		IGraphControl mailleClick = getMailleClick(e);
+		if (mailleClick is InfoMaille infoMaille)
+		{
+			if (infoMaille.isMur)
+			{
+				if (infoMaille.ajouterTourechaf())
+				{
+					updatePanel();
+				}
+			}
+			else if (infoMaille.ajouterMur())
+			{
+				updatePanel();
+			}
+		}
+	}
+
+	private void rotationPlancherToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		InfoMaille obj = currentMaille;
+		obj.isRotationPlancher = !obj.isRotationPlancher;
+		updatePanel(isLiaison: false);
+	}
+
+	private void ajouterPlancherToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		InfoMaille obj = currentMaille;
+		obj.isPlancher = !obj.isPlancher;
+		updatePanel(isLiaison: false);
+	}
+
+	private void ajouterVideToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		if (currentMaille.ajouterVide())
+		{
+			updatePanel();
+		}
+	}
+
+	private void ajouterMurToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		if (currentMaille.ajouterMur())
+		{
+			updatePanel();
+		}
+	}
+
+	private void ajouterLiaisonToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		if (currentMaille.isLiaisonPossible() && currentMaille.isLiaisonDimensionPossible())
+		{
+			currentMaille.addLiaison(cb_Platelage.Checked);
+		}
+		else
+		{
+			showMsgLiaisonImpossible();
+		}
+		updatePanel();
+	}
+
+	private void ajouterTourechafToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		if (currentMaille.ajouterTourechaf())
+		{
+			updatePanel();
+		}
+	}
+
+	/// <summary>
+	/// After a bracket's size changes, boards are added or removed in each cell of the current row
+	/// or column as isPlancherPossible now allows.
+	/// </summary>
+	private void majPlancherConsole()
+	{
+		if (currentRangeeIsWidth)
+		{
+			int num = widthRangeeList.IndexOf(currentRangee);
+			for (int i = 0; i < heightRangeeList.Count; i++)
+			{
+				listInfoMaille[i][num].isPlancher = listInfoMaille[i][num].isPlancherPossible();
+			}
+			return;
+		}
+		int num2 = heightRangeeList.IndexOf(currentRangee);
+		for (int j = 0; j < widthRangeeList.Count; j++)
+		{
+			listInfoMaille[num2][j].isPlancher = listInfoMaille[num2][j].isPlancherPossible();
+		}
+	}
+
+	private void dimensionToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		int num = (int)((ToolStripMenuItem)sender).Tag;
+		currentRangee.cmDimension = num;
+		if (currentRangee.isConsole)
+		{
+			majPlancherConsole();
+		}
+		updatePanel();
+	}
+
+	/// <summary>
+	/// Each keystroke restarts the timer, so the typed size is applied only after typing pauses.
+	/// </summary>
+	private void userDimToolStripMenuItem_TextChanged(object sender, EventArgs e)
+	{
+		timerUserDim.Stop();
+		timerUserDim.Start();
+	}
+
+	private void timerUserDim_Tick(object sender, EventArgs e)
+	{
+		timerUserDim.Stop();
+		int result;
+		if (int.TryParse(((ToolStripItem)contextMenuUserDim).Text, out result))
+		{
+			// Below 35 cm the text is reset to 35 and nothing is applied; that change restarts the
+			// timer, and 35 is applied on the next tick. Text that does not parse is ignored.
+			if (result < 35)
+			{
+				((ToolStripItem)contextMenuUserDim).Text = "35";
+				return;
+			}
+			currentRangee.cmDimension = result;
+			updatePanel();
+		}
+	}
+
+	private void ajouterTourechafRangeeToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		if (currentRangeeIsWidth)
+		{
+			paramModifTecWidth(currentRangee);
+		}
+		else
+		{
+			paramModifTecHeight(currentRangee);
+		}
+	}
+
+	private void ajouterLiaisonRangeeToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		if (currentRangeeIsWidth)
+		{
+			int num = widthRangeeList.IndexOf(currentRangee);
+			// A link row must be an inner row with a size isLiaisonDimPossible accepts, must have
+			// at least one cell where a link can go, and must not touch a tower already bordering
+			// a link.
+			if (isLiaisonPossibleWidth(num) && isAttNotLiaisonWidth(num) && InfoStructureTec.isLiaisonDimPossible(currentRangee.cmDimension) && num > 0 && num < widthRangeeList.Count - 1)
+			{
+				currentRangee.isExtension = false;
+				currentRangee.isConsole = false;
+				for (int i = 0; i < heightRangeeList.Count; i++)
+				{
+					listInfoMaille[i][num].addLiaison(cb_Platelage.Checked);
+				}
+			}
+			else
+			{
+				showMsgLiaisonImpossible();
+			}
+		}
+		else
+		{
+			int num2 = heightRangeeList.IndexOf(currentRangee);
+			if (isLiaisonPossibleHeight(num2) && isAttNotLiaisonHeight(num2) && InfoStructureTec.isLiaisonDimPossible(currentRangee.cmDimension) && num2 > 0 && num2 < heightRangeeList.Count - 1)
+			{
+				currentRangee.isExtension = false;
+				currentRangee.isConsole = false;
+				for (int j = 0; j < widthRangeeList.Count; j++)
+				{
+					listInfoMaille[num2][j].addLiaison(cb_Platelage.Checked);
+				}
+			}
+			else
+			{
+				showMsgLiaisonImpossible();
+			}
+		}
+		updatePanel();
+	}
+
+	private void ajouterVideRangeeToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		if (currentRangeeIsWidth)
+		{
+			int index = widthRangeeList.IndexOf(currentRangee);
+			if (!isAttNotLiaisonWidth(index))
+			{
+				showMsgIsLiaison();
+			}
+			else
+			{
+				currentRangee.isExtension = false;
+				currentRangee.isConsole = false;
+				for (int i = 0; i < heightRangeeList.Count; i++)
+				{
+					listInfoMaille[i][index].isVide = true;
+				}
+			}
+		}
+		else
+		{
+			int index2 = heightRangeeList.IndexOf(currentRangee);
+			if (!isAttNotLiaisonHeight(index2))
+			{
+				showMsgIsLiaison();
+			}
+			else
+			{
+				currentRangee.isExtension = false;
+				currentRangee.isConsole = false;
+				for (int j = 0; j < widthRangeeList.Count; j++)
+				{
+					listInfoMaille[index2][j].isVide = true;
+				}
+			}
+		}
+		updatePanel();
+	}
+
+	private void ajouterMurRangeeToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		if (currentRangeeIsWidth)
+		{
+			int index = widthRangeeList.IndexOf(currentRangee);
+			if (!isAttNotLiaisonWidth(index))
+			{
+				showMsgIsLiaison();
+			}
+			else
+			{
+				currentRangee.isExtension = false;
+				currentRangee.isConsole = false;
+				for (int i = 0; i < heightRangeeList.Count; i++)
+				{
+					listInfoMaille[i][index].isMur = true;
+				}
+			}
+		}
+		else
+		{
+			int index2 = heightRangeeList.IndexOf(currentRangee);
+			if (!isAttNotLiaisonHeight(index2))
+			{
+				showMsgIsLiaison();
+			}
+			else
+			{
+				currentRangee.isExtension = false;
+				currentRangee.isConsole = false;
+				for (int j = 0; j < widthRangeeList.Count; j++)
+				{
+					listInfoMaille[index2][j].isMur = true;
+				}
+			}
+		}
+		updatePanel();
+	}
+
+	private void ajouterExtensionRangeeToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		// The menu item's name tells whether the extension uses a diagonal; both entries share
+		// this handler.
+		bool isDiag = ((ToolStripItem)(ToolStripMenuItem)sender).Name == "extensionAvecDiagonaleToolStripMenuItem";
+		if (currentRangeeIsWidth)
+		{
+			int num = widthRangeeList.IndexOf(currentRangee);
+			if (isExtensionPossibleWidth(num))
+			{
+				currentRangee.isConsole = false;
+				currentRangee.isExtension = true;
+				currentRangee.isDiagExtension = isDiag;
+				currentRangee.cmDimension = 35;
+				paramModifExtWidth(currentRangee, isDiag);
+			}
+		}
+		else
+		{
+			int num2 = heightRangeeList.IndexOf(currentRangee);
+			if (isExtensionPossibleHeight(num2))
+			{
+				currentRangee.isConsole = false;
+				currentRangee.isExtension = true;
+				currentRangee.isDiagExtension = isDiag;
+				currentRangee.cmDimension = 35;
+				paramModifExtHeight(currentRangee, isDiag);
+			}
+		}
+	}
+
+	private void ajouterConsoleRangeeToolStripMenuItem_Click(object sender, EventArgs e)
+	{
+		int num = 0;
+		if (currentRangeeIsWidth)
+		{
+			int num2 = widthRangeeList.IndexOf(currentRangee);
+			if (!isAttNotLiaisonWidth(num2))
+			{
+				showMsgIsLiaison();
+			}
+			else if (!isConsolePossibleWidth(num2))
+			{
+				showMsgConsoleImpossible();
+			}
+			else
+			{
+				// The row is marked as a bracket only when paramModifConsoleWidth reports through
+				// num that more than zero cells changed; brackets are fixed at 70 cm.
+				paramModifConsoleWidth(currentRangee, ref num);
+				if (num > 0)
+				{
+					currentRangee.isExtension = false;
+					currentRangee.isConsole = true;
+					currentRangee.cmDimension = 70;
+				}
+				updatePanel();
+			}
+		}
+		else
+		{
+			int num3 = heightRangeeList.IndexOf(currentRangee);
+			if (!isAttNotLiaisonHeight(num3))
+			{
+				showMsgIsLiaison();
+			}
+			else if (!isConsolePossibleHeight(num3))
+			{
+				showMsgConsoleImpossible();
+			}
+			else
+			{
+				paramModifConsoleHeight(currentRangee, ref num);
+				if (num > 0)
+				{
+					currentRangee.isExtension = false;
+					currentRangee.isConsole = true;
+					currentRangee.cmDimension = 70;
+				}
+				updatePanel();
+			}
+		}
+		// Boards are refreshed even when the checks failed and the row was left as it was.
+		majPlancherConsole();
+	}
+
+	/// <summary>
+	/// The timer coalesces repeated Resize events into one redraw on its tick.
+	/// </summary>
+	private void FM_Volume_Resize(object sender, EventArgs e)
+	{
+		timerResize.Start();
+	}
+
+	private void timerResize_Tick(object sender, EventArgs e)
+	{
+		timerResize.Stop();
+		updatePanel(isLiaison: false);
+	}
+
+	private void FM_TaldaNor_FormClosed(object sender, FormClosedEventArgs e)
+	{
+		iHauteur.closeFMVerins();
+	}
+
+	private void rb_ModeVolume_CheckedChanged(object sender, EventArgs e)
+	{
+		colorMode(rb_ModeVolume);
+		((Control)panelVolume).Visible = rb_ModeVolume.Checked;
+		iHauteur.calculerHauteur();
+	}
+
+	private void rb_ModeClavetage_CheckedChanged(object sender, EventArgs e)
+	{
+		colorMode(rb_ModeClavetage);
+		((Control)uC_Clavetage).Visible = rb_ModeClavetage.Checked;
+		iHauteur.calculerHauteur();
+		// 15 with scale 1 is 1.5, so both sizes passed are 1.5; the 6-leg version below passes 3
+		// and 1.5.
+		construireStructureAuto(new decimal(15, 0, 0, isNegative: false, 1), new decimal(15, 0, 0, isNegative: false, 1));
+	}
+
+	private void rb_ModeRoulant_CheckedChanged(object sender, EventArgs e)
+	{
+		colorMode(rb_ModeRoulant);
+		((Control)uC_Roulant).Visible = rb_ModeRoulant.Checked;
+		construireStructureAuto(new decimal(15, 0, 0, isNegative: false, 1), new decimal(15, 0, 0, isNegative: false, 1));
+	}
+
+	private void colorMode(RadioButton rb)
+	{
+		if (rb.Checked)
+		{
+			((Control)rb).BackColor = Color.FromArgb(226, 174, 220);
+		}
+		else
+		{
+			((Control)rb).BackColor = Color.White;
+		}
+	}
+
+	private void rb_ModeVolume_MouseEnter(object sender, EventArgs e)
+	{
+		expandMode(rb_ModeVolume, imgVolume);
+	}
+
+	private void rb_ModeVolume_MouseLeave(object sender, EventArgs e)
+	{
+		collapseMode(rb_ModeVolume, maRM.GetString("Volume"));
+	}
+
+	private void rb_ModeClavetage_MouseEnter(object sender, EventArgs e)
+	{
+		expandMode(rb_ModeClavetage, imgClavetage);
+	}
+
+	private void rb_ModeClavetage_MouseLeave(object sender, EventArgs e)
+	{
+		collapseMode(rb_ModeClavetage, maRM.GetString("Clavetage"));
+	}
+
+	private void rb_ModeRoulant_MouseEnter(object sender, EventArgs e)
+	{
+		expandMode(rb_ModeRoulant, imgRoulant);
+	}
+
+	private void rb_ModeRoulant_MouseLeave(object sender, EventArgs e)
+	{
+		collapseMode(rb_ModeRoulant, maRM.GetString("Roulant"));
+	}
+
+	private void expandMode(ButtonBase bt, Image image)
+	{
+		bt.Image = image;
+		((Control)bt).Text = null;
+		((Control)bt).Height = 128;
+	}
+
+	private void collapseMode(ButtonBase bt, string nom)
+	{
+		bt.Image = null;
+		((Control)bt).Text = nom;
+		((Control)bt).Height = 32;
+	}
+
+	private void bt_Valider_Click(object sender, EventArgs e)
+	{
+		if (!isVolume)
+		{
+			return;
+		}
+		if (!uneStructure.isMiniTour)
+		{
+			// The fork-bottom height must lie in the height object's min/max range for the current
+			// number of frame levels, except in rolling mode.
+			if (!rb_ModeRoulant.Checked && (iHauteur.hauteurFF < (decimal)iHauteur.hauteurMin || iHauteur.hauteurFF > (decimal)iHauteur.hauteurMax))
+			{
+				MessageBox.Show($"La hauteur fond de fourche doit être supérieure à {iHauteur.hauteurMin}m et inférieur à {iHauteur.hauteurMax}m pour {iHauteur.nbNiv} niveau(x) de cadre.", maRM.GetString("Info"), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+				uC_HauteurFF.focusHauteur();
+				return;
+			}
+		}
+		else
+		{
+			// A mini tower is valid between 0.47 and 0.69 m, or between the rounded min and max
+			// from the height object; for example 0.80 fails if that minimum is above 0.80.
+			if (iHauteur.hauteurFF < new decimal(47, 0, 0, isNegative: false, 2) || (iHauteur.hauteurFF > new decimal(69, 0, 0, isNegative: false, 2) && iHauteur.hauteurFF < Math.Round((decimal)iHauteur.getHauteurMinMiniTour(), 2)) || iHauteur.hauteurFF > Math.Round((decimal)iHauteur.getHauteurMaxMiniTour(), 2))
+			{
+				MessageBox.Show("La hauteur d'une tour petite hauteur doit être comprise entre 0.47 m et 0.69 m ou entre " + Math.Round(iHauteur.getHauteurMinMiniTour(), 2) + " m et " + Math.Round(iHauteur.getHauteurMaxMiniTour(), 2) + " m", maRM.GetString("ErreurTitreHauteurMinitour"), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+				uC_HauteurFF.focusHauteur();
+				return;
+			}
+			setMiniTour();
+			iHauteur.calculerHauteur();
+		}
+		// Above 6 m only a stability warning is shown; saving still goes ahead.
+		if (iHauteur.hauteurFF > 6m)
+		{
+			MessageBox.Show(maRM.GetString("InfoStabTec"), maRM.GetString("Avertissement"), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+		}
+		if (configPlancher.isErreurMoise && configPlancher.isErreurPlancher)
+		{
+			MessageBox.Show(maRM.GetString("ErreurMoisePlancher"), maRM.GetString("Avertissement"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+		}
+		else if (configPlancher.isErreurMoise)
+		{
+			MessageBox.Show(maRM.GetString("ErreurMoise"), maRM.GetString("Avertissement"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+		}
+		else if (configPlancher.isErreurPlancher)
+		{
+			MessageBox.Show(maRM.GetString("ErreurPlancher"), maRM.GetString("Avertissement"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+		}
+		// The previous structure is cleared before it is saved again, and the size totals are set
+		// back to zero afterwards.
+		if (uneStructure.structure != null)
+		{
+			uneStructure.structure.clear();
+		}
+		EnregistrementStructure();
+		uneStructure.LongueurStructure = 0f;
+		uneStructure.LargeurStructure = 0f;
+		iHauteur.closeFMVerins();
+		base.DialogResult = DialogResult.OK;
+	}
+
+	private void bt_Annuler_Click(object sender, EventArgs e)
+	{
+	}
+
+	private void bt_start_Click(object sender, EventArgs e)
+	{
+		construireStructureAuto();
+	}
+
+	private void panelImgAuto4p_Click(object sender, EventArgs e)
+	{
+		construireStructureAuto(new decimal(15, 0, 0, isNegative: false, 1), new decimal(15, 0, 0, isNegative: false, 1));
+	}
+
+	private void panelImgAuto6p_Click(object sender, EventArgs e)
+	{
+		construireStructureAuto(new decimal(3), new decimal(15, 0, 0, isNegative: false, 1));
+	}
+}

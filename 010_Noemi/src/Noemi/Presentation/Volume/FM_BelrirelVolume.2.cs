@@ -1,0 +1,921 @@
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+using System.Collections.Generic;
+using System.Linq;
+using System.Resources;
+using Noemi.Metier.Volume;
+using Noemi.Utilitaires;
+
+namespace Noemi.Presentation.Volume
+{
+    public partial class FM_BelrirelVolume : Form
+    {
+        /// <summary>
+        /// Build a bay for the volume from a stair cell. Unlike createMailleStructure it copies the
+        /// stair type and sets no clearances. It adds entries to uneStructure's bracing lists as a
+        /// side effect.
+        /// </summary>
+        private MailleVolume createMailleEscalier(float x, int r, int j, int i, InfoRangee iRangeeHeight, InfoRangee iRangeeWidth, InfoMaille iMaille)
+        {
+            MailleVolume mailleVolume = new MailleVolume();
+            // cmDimension is in centimetres and longueur is in metres, so 250 becomes 2.5.
+            mailleVolume.longueur = (float)iRangeeWidth.cmDimension / 100f;
+            mailleVolume.X1 = x;
+            mailleVolume.idLongeurMaille = iRangeeWidth.idDimension;
+            mailleVolume.isPlancher = iMaille.isPlancher;
+            mailleVolume.isAcces = iMaille.isAcces;
+            mailleVolume.isPorteeX = iMaille.isRotationPlancher;
+            mailleVolume.isMur = iMaille.isMur;
+            mailleVolume.isVide = iMaille.isVide;
+            mailleVolume.isEscalier = iMaille.isEscalier;
+            mailleVolume.typEscalier = iMaille.typeEscalier;
+            mailleVolume.isStructureVide = iMaille.isStructureVide;
+            mailleVolume.faceTop.decalageDiag = iMaille.diagTop.decalageDiag;
+            mailleVolume.faceBottom.decalageDiag = iMaille.diagBottom.decalageDiag;
+            mailleVolume.faceRight.decalageDiag = iMaille.diagRight.decalageDiag;
+            mailleVolume.faceLeft.decalageDiag = iMaille.diagLeft.decalageDiag;
+            if (iMaille.diagTop.isDiag)
+            {
+                if (iMaille.diagTop.isPalee)
+                {
+                    mailleVolume.isDiagoInt = true;
+                }
+                else if (!uneStructure.contreventementLong.indexContrevDEnsemble.Contains(r + 1))
+                {
+                    uneStructure.contreventementLong.indexContrevDEnsemble.Add(r + 1);
+                }
+            }
+            if (iMaille.diagBottom.isDiag)
+            {
+                if (iMaille.diagBottom.isPalee)
+                {
+                    mailleVolume.isDiagoExt = true;
+                }
+                else if (!uneStructure.contreventementLong.indexContrevDEnsemble.Contains(r))
+                {
+                    uneStructure.contreventementLong.indexContrevDEnsemble.Add(r);
+                }
+            }
+            if (iMaille.diagLeft.isDiag)
+            {
+                if (iMaille.diagLeft.isPalee)
+                {
+                    mailleVolume.isDiagoG = true;
+                }
+                else if (!uneStructure.contreventementLarg.indexContrevDEnsemble.Contains(j))
+                {
+                    uneStructure.contreventementLarg.indexContrevDEnsemble.Add(j);
+                }
+            }
+            if (iMaille.diagRight.isDiag)
+            {
+                if (iMaille.diagRight.isPalee)
+                {
+                    mailleVolume.isDiagoD = true;
+                }
+                else if (!uneStructure.contreventementLarg.indexContrevDEnsemble.Contains(j + 1))
+                {
+                    uneStructure.contreventementLarg.indexContrevDEnsemble.Add(j + 1);
+                }
+            }
+            return mailleVolume;
+        }
+
+        /// <summary>
+        /// Build a bay for the volume from a grid cell. Clearances are set here, and it adds
+        /// entries to uneStructure's bracing lists as a side effect.
+        /// </summary>
+        private MailleVolume createMailleStructure(float x, int r, int j, int i, InfoRangee iRangeeHeight, InfoRangee iRangeeWidth, InfoMaille iMaille)
+        {
+            MailleVolume mailleVolume = new MailleVolume();
+            mailleVolume.longueur = (float)iRangeeWidth.cmDimension / 100f;
+            mailleVolume.X1 = x;
+            mailleVolume.idLongeurMaille = iRangeeWidth.idDimension;
+            mailleVolume.isPlancher = iMaille.isPlancher;
+            mailleVolume.isAcces = iMaille.isAcces;
+            mailleVolume.isPorteeX = iMaille.isRotationPlancher;
+            mailleVolume.isMur = iMaille.isMur;
+            mailleVolume.isVide = iMaille.isVide;
+            mailleVolume.isStructureVide = iMaille.isStructureVide;
+            mailleVolume.isEscalier = iMaille.isEscalier;
+            mailleVolume.faceTop.decalageDiag = iMaille.diagTop.decalageDiag;
+            mailleVolume.faceBottom.decalageDiag = iMaille.diagBottom.decalageDiag;
+            mailleVolume.faceRight.decalageDiag = iMaille.diagRight.decalageDiag;
+            mailleVolume.faceLeft.decalageDiag = iMaille.diagLeft.decalageDiag;
+            if (iMaille.diagTop.isDiag)
+            {
+                if (iMaille.diagTop.isPalee)
+                {
+                    mailleVolume.isDiagoInt = true;
+                }
+                else if (!uneStructure.contreventementLong.indexContrevDEnsemble.Contains(r + 1))
+                {
+                    uneStructure.contreventementLong.indexContrevDEnsemble.Add(r + 1);
+                }
+            }
+            if (iMaille.diagBottom.isDiag)
+            {
+                if (iMaille.diagBottom.isPalee)
+                {
+                    mailleVolume.isDiagoExt = true;
+                }
+                else if (!uneStructure.contreventementLong.indexContrevDEnsemble.Contains(r))
+                {
+                    uneStructure.contreventementLong.indexContrevDEnsemble.Add(r);
+                }
+            }
+            if (iMaille.diagLeft.isDiag)
+            {
+                if (iMaille.diagLeft.isPalee)
+                {
+                    mailleVolume.isDiagoG = true;
+                }
+                else if (!uneStructure.contreventementLarg.indexContrevDEnsemble.Contains(j))
+                {
+                    uneStructure.contreventementLarg.indexContrevDEnsemble.Add(j);
+                }
+            }
+            if (iMaille.diagRight.isDiag)
+            {
+                if (iMaille.diagRight.isPalee)
+                {
+                    mailleVolume.isDiagoD = true;
+                }
+                else if (!uneStructure.contreventementLarg.indexContrevDEnsemble.Contains(j + 1))
+                {
+                    uneStructure.contreventementLarg.indexContrevDEnsemble.Add(j + 1);
+                }
+            }
+            if (iMaille.width.isDegagement)
+            {
+                mailleVolume.degagementX = new Degagement();
+                mailleVolume.degagementX.hauteurDegagement = (float)iMaille.width.hauteurDegagement;
+                mailleVolume.degagementX.idTypeDegagement = iMaille.width.idTypeDegagement;
+                if (iMaille.width.rangee2Degagement != null)
+                {
+                    // IndexOf returns -1 when the linked row is not in the list, and the clearance
+                    // then links neither way. Otherwise it links to the previous or next column
+                    // depending on which side of j the row lies.
+                    int num = widthRangeeList.IndexOf(iMaille.width.rangee2Degagement);
+                    if (num < 0)
+                    {
+                        mailleVolume.degagementX.precedent = false;
+                        mailleVolume.degagementX.suivant = false;
+                    }
+                    else
+                    {
+                        // Equal indexes count as next.
+                        if (num < j)
+                        {
+                            mailleVolume.degagementX.precedent = true;
+                        }
+                        else
+                        {
+                            mailleVolume.degagementX.suivant = true;
+                        }
+                    }
+                    mailleVolume.degagementX.initPoteaut(uneStructure.HauteurPlancher, uneStructure.idProtecCouvreur, uneStructure.idFinitionExt, uneStructure.idFinitionInt);
+                }
+                else
+                {
+                    mailleVolume.degagementX.precedent = false;
+                    mailleVolume.degagementX.suivant = false;
+                }
+            }
+            if (iMaille.height.isDegagement)
+            {
+                mailleVolume.degagementY = new Degagement();
+                mailleVolume.degagementY.hauteurDegagement = (float)iMaille.height.hauteurDegagement;
+                mailleVolume.degagementY.idTypeDegagement = iMaille.height.idTypeDegagement;
+                if (iMaille.height.rangee2Degagement != null)
+                {
+                    int num2 = heightRangeeList.IndexOf(iMaille.height.rangee2Degagement);
+                    if (num2 < 0)
+                    {
+                        mailleVolume.degagementY.precedent = false;
+                        mailleVolume.degagementY.suivant = false;
+                    }
+                    else
+                    {
+                        if (num2 < i)
+                        {
+                            mailleVolume.degagementY.precedent = true;
+                        }
+                        else
+                        {
+                            mailleVolume.degagementY.suivant = true;
+                        }
+                    }
+                    mailleVolume.degagementY.initPoteaut(uneStructure.HauteurPlancher, uneStructure.idProtecCouvreur, uneStructure.idFinitionExt, uneStructure.idFinitionInt);
+                }
+            }
+            return mailleVolume;
+        }
+
+        /// <summary>
+        /// Refresh every extension label for the two start modes (facade and base) and the four
+        /// wedge types. Each wedge type lowers the available height by a fixed amount.
+        /// </summary>
+        private void calcul_SortieSR()
+        {
+            try
+            {
+                // The same fixed amount is removed from the height again in line 322, so both
+                // calculations start from the same reference.
+                float num = (float)hauteur - 0.0192f;
+                Maj_labelsSortieSR(0, lb_DepFacAucun, num - (float)val_DP);
+                Maj_labelsSortieSR(1, lb_DepFacCP, num - (float)val_DP - 0.018f);
+                Maj_labelsSortieSR(2, lb_DepFacMadrier, num - (float)val_DP - 0.07f);
+                Maj_labelsSortieSR(3, lb_DepFacCamar, num - (float)val_DP - 0.14f);
+                Maj_labelsSortieSR(10, lb_BaseAucun, num - (float)val_base);
+                Maj_labelsSortieSR(11, lb_BaseCP, num - (float)val_base - 0.018f);
+                Maj_labelsSortieSR(12, lb_BaseMadrier, num - (float)val_base - 0.07f);
+                Maj_labelsSortieSR(13, lb_BaseCamar, num - (float)val_base - 0.14f);
+                // This compares the exact ARGB value set for the selected label. Any other colour,
+                // including Color.Red, does not count as over the limit here.
+                if (lb_AffichSortieSR.ForeColor == Color.FromArgb(160, 0, 0) && cbb_ChoixSR.SelectedIndex < 1)
+                {
+                    pb_Exclamation.Visible = true;
+                }
+                else
+                {
+                    pb_Exclamation.Visible = false;
+                    grpb_DepFacade.ForeColor = SystemColors.ControlText;
+                }
+            }
+            catch (Exception ex)
+            {
+                NoemiError noemiError = new NoemiError(maRM.GetString("ErreurCalcul"), "\nNoemi_Teltarix.Ent_Automatique.Calcul_SortieSR()", ex.Message);
+                noemiError.ShowError();
+                noemiError.PushError();
+            }
+        }
+
+        /// <summary>
+        /// Show the jack extension for one combination in unLabel. When the combination is the
+        /// selected one, also update the summary, the allowed height range and the suggested start
+        /// posts.
+        /// </summary>
+        private void Maj_labelsSortieSR(int unTest, Label unLabel, float myHauteur)
+        {
+            float val_Sortie_Max = 0f;
+            float num = myHauteur;
+            try
+            {
+                num = hauteurApresVerin(num, out val_Sortie_Max);
+                // Round to five decimals first so float noise, such as 2.9999998, does not push
+                // the fraction to just under 1 and produce a value near 50 cm.
+                num = (float)Math.Round(num, 5);
+                // Keep only the part of the height beyond the last whole half metre, then turn it
+                // into centimetres. For example, 3.37 m gives 0.37 and then 37 cm, and 2.82 m
+                // gives 0.82, then 0.32, then 32 cm. The result is always below 50 cm.
+                float num2 = num % 1f;
+                while (num2 >= 0.5f)
+                {
+                    num2 -= 0.5f;
+                }
+                num2 *= 100f;
+                decimal d = decimal.Round(Convert.ToDecimal(num2), 2);
+                unLabel.Text = d.ToString() + " cm";
+                // val_Sortie_Max is 0 for every cbb_ChoixSR choice except the first, so any
+                // non-zero extension shows in red for those choices.
+                if (num2 > val_Sortie_Max)
+                {
+                    unLabel.ForeColor = Color.Red;
+                }
+                else
+                {
+                    unLabel.ForeColor = Color.FromArgb(30, 130, 30);
+                }
+                int num3;
+                if (cbb_ChoixDepFacade.SelectedIndex == 0)
+                {
+                    num3 = 0;
+                }
+                else
+                {
+                    num3 = 10;
+                }
+                // Label codes are 0 to 3 for the facade start and 10 to 13 for the base, and the
+                // offset within each group matches the cbb_Calage index. Only the label matching
+                // the current choices drives the summary label, the min/max heights and the post
+                // configuration. The other labels only get coloured.
+                if (unTest == num3 + cbb_Calage.SelectedIndex)
+                {
+                    lb_AffichSortieSR.Text = unLabel.Text;
+                    if (num2 > val_Sortie_Max)
+                    {
+                        unLabel.ForeColor = Color.FromArgb(160, 0, 0);
+                        lb_AffichSortieSR.ForeColor = Color.FromArgb(160, 0, 0);
+                    }
+                    else
+                    {
+                        unLabel.ForeColor = Color.Black;
+                        lb_AffichSortieSR.ForeColor = Color.Black;
+                    }
+                    bool enabled;
+                    decimal num4 = hauteur;
+                    if (cbb_ChoixSR.SelectedIndex < 1)
+                    {
+                        // In the first cbb_ChoixSR mode the suggested range depends on the rounded
+                        // extension d. Above 25 cm the range runs from the height plus the
+                        // remaining margin up to the height minus the maximum plus 0.5 m.
+                        // Otherwise it runs from the height minus d up to the height plus the
+                        // remaining margin. All values are in metres, so centimetres are divided
+                        // by 100.
+                        if (d > 25m)
+                        {
+                            hauteurInf = decimal.Round(num4 + Convert.ToDecimal(val_Sortie_Max - num2) / 100m, 3);
+                            hauteurSup = decimal.Round(num4 - Convert.ToDecimal(val_Sortie_Max / 100f) + Convert.ToDecimal(0.5), 3);
+                        }
+                        else
+                        {
+                            hauteurInf = decimal.Round(num4 - d / 100m, 3);
+                            hauteurSup = decimal.Round(num4 + Convert.ToDecimal(val_Sortie_Max - num2) / 100m, 3);
+                        }
+                        enabled = true;
+                    }
+                    else
+                    {
+                        // In the other modes the range starts at the height minus the extension
+                        // and spans 0.5 m. The simulation controls are disabled because the
+                        // extension is not adjustable there.
+                        hauteurInf = decimal.Round(num4 - Convert.ToDecimal(num2 / 100f), 4);
+                        hauteurSup = decimal.Round(num4 - d / 100m + 0.5m, 4);
+                        enabled = false;
+                    }
+                    lb_AffichHauteurMin.Text = hauteurInf.ToString("0.00") + " m";
+                    lb_AffichHauteurMax.Text = hauteurSup.ToString("0.00") + " m";
+                    lb_SortiActSR.Enabled = enabled;
+                    lb_AffichSortieSR.Enabled = enabled;
+                    grpb_SimulatSR.Enabled = enabled;
+                    // This is the height with the extension removed, rounded to the centimetre.
+                    // With cbb_ChoixDepFacade at index 2 it is raised by 0.5 m.
+                    float myHauteur2 = (float)Math.Round(num - num2 / 100f, 2);
+                    if (cbb_ChoixDepFacade.SelectedIndex == 2)
+                    {
+                        myHauteur2 += 0.5f;
+                    }
+                    uneStructure.configurationPoteau.initConfig(cbb_Calage.SelectedIndex, cbb_ChoixSR.SelectedIndex, cbb_ChoixDepFacade.SelectedIndex, cbb_DepartExt.SelectedIndex, cbb_DepartInt.SelectedIndex, 0, 0);
+                    uneStructure.configurationPoteau.calculSR_Apres_select((float)hauteurText);
+                    float num5 = 0f;
+                    // The extra 0.5 m applies only to the "Montant classique" start with a jack
+                    // whose idp is neither "galemb" nor "embgal".
+                    if (uneStructure.configurationPoteau.typeDepart == "Montant classique" && uneStructure.configurationPoteau.Verin.idp != "galemb" && uneStructure.configurationPoteau.Verin.idp != "embgal")
+                    {
+                        num5 = 0.5f;
+                    }
+                    // The floor-to-post height is reduced modulo 2 m. For example, 5.3 gives 3.3
+                    // and then 1.3, and the Ext start is then 2.3. An exact multiple of 2 stays at
+                    // 2, not 0. A remainder of 1.5 maps the Ext start to 0.5 instead of 2.5.
+                    float num6 = (float)hauteurText - uneStructure.configurationPoteau.hauteurPlancherBas - 0.0192f + num5;
+                    num6 = (float)Math.Round(num6, 1);
+                    while (num6 > 2f)
+                    {
+                        num6 -= 2f;
+                    }
+                    float num7 = num6 + 1f;
+                    if (num6 == 1.5)
+                    {
+                        num7 = 0.5f;
+                    }
+                    float num8 = (float)Math.Round(num6, 1);
+                    // The handlers are detached so that setting SelectedIndex from code does not
+                    // run the user-change handlers, which could re-enter this calculation. They
+                    // are reattached right after, before the guard-rail sync below.
+                    cbb_DepartExt.SelectedIndexChanged -= cbb_DepartExt_SelectedIndexChanged;
+                    cbb_DepartInt.SelectedIndexChanged -= cbb_DepartInt_SelectedIndexChanged;
+                    // The float values are compared for exact equality. Any value that matches
+                    // none of 0.5, 1, 1.5 or 3 falls back to index 3.
+                    if (num7 == 0.5)
+                    {
+                        cbb_DepartExt.SelectedIndex = 0;
+                    }
+                    else if (num7 == 1f)
+                    {
+                        cbb_DepartExt.SelectedIndex = 1;
+                    }
+                    else if (num7 == 1.5f)
+                    {
+                        cbb_DepartExt.SelectedIndex = 2;
+                    }
+                    else if (num7 == 3f)
+                    {
+                        cbb_DepartExt.SelectedIndex = 4;
+                    }
+                    else
+                    {
+                        cbb_DepartExt.SelectedIndex = 3;
+                    }
+                    if (num8 == 0.5)
+                    {
+                        cbb_DepartInt.SelectedIndex = 0;
+                    }
+                    else if (num8 == 1f)
+                    {
+                        cbb_DepartInt.SelectedIndex = 1;
+                    }
+                    else if (num8 == 1.5f)
+                    {
+                        cbb_DepartInt.SelectedIndex = 2;
+                    }
+                    else if (num8 == 3f)
+                    {
+                        cbb_DepartInt.SelectedIndex = 4;
+                    }
+                    else
+                    {
+                        cbb_DepartInt.SelectedIndex = 3;
+                    }
+                    // Keep the computed Ext index as the default so a later user change can be
+                    // compared with it.
+                    defaultIndexExt = cbb_DepartExt.SelectedIndex;
+                    cbb_DepartExt.SelectedIndexChanged += cbb_DepartExt_SelectedIndexChanged;
+                    cbb_DepartInt.SelectedIndexChanged += cbb_DepartInt_SelectedIndexChanged;
+                    // This runs after the handlers are reattached, so copying the Ext index to Int
+                    // fires cbb_DepartInt_SelectedIndexChanged.
+                    if (cbb_GardeCorps.SelectedIndex == 1)
+                    {
+                        cbb_DepartInt.SelectedIndex = cbb_DepartExt.SelectedIndex;
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                NoemiError noemiError = new NoemiError(maRM.GetString("ErreurCalcul"), "\nNoemi.Ent_Automatique.Maj_labelsSortieSR()", ex.Message);
+                noemiError.ShowError();
+                noemiError.PushError();
+            }
+        }
+
+        /// <summary>
+        /// Subtract the jack's fixed part for the chosen support type and report the maximum
+        /// allowed extension in centimetres. Only the first choice allows any extension. Unknown
+        /// indexes subtract nothing.
+        /// </summary>
+        private float hauteurApresVerin(float myHauteur, out float val_Sortie_Max)
+        {
+            float num = myHauteur;
+            switch (cbb_ChoixSR.SelectedIndex)
+            {
+                case 0:
+                    val_Sortie_Max = 35.6f;
+                    num -= ht_maneton;
+                    break;
+                case 1:
+                    val_Sortie_Max = 0f;
+                    num -= 0.008f;
+                    break;
+                case 2:
+                    val_Sortie_Max = 0f;
+                    num -= 0.178f;
+                    break;
+                case 3:
+                    val_Sortie_Max = 0f;
+                    num -= 0.42f;
+                    break;
+                case 4:
+                    val_Sortie_Max = 0f;
+                    num -= 0.366f;
+                    break;
+                default:
+                    val_Sortie_Max = 0f;
+                    break;
+            }
+            return num;
+        }
+
+        private PictureBox createPictureBoxMore()
+        {
+            return createPictureBox(imgPlus, maRM.GetString("InfoInsertMaille"));
+        }
+
+        /// <summary>
+        /// The icon is centred vertically on the row label. The InfoRangee is kept in Tag so the
+        /// click handler can find which row to remove.
+        /// </summary>
+        private PictureBox createPictureBoxLess(InfoRangee iRangee)
+        {
+            PictureBox pictureBox = createPictureBox(imgMoins, maRM.GetString("InfoSupprMaille"));
+            pictureBox.Location = new Point(0, iRangee.labelRangee.Height / 2 - pictureBox.Height / 2);
+            iRangee.pbLess = pictureBox;
+            pictureBox.Tag = iRangee;
+            return pictureBox;
+        }
+
+        private PictureBox createPictureBox(Image image, string toolTip)
+        {
+            PictureBox pictureBox = new PictureBox();
+            pictureBox.Size = new Size(14, 14);
+            pictureBox.BackColor = Color.Transparent;
+            pictureBox.Image = image;
+            pictureBox.SizeMode = PictureBoxSizeMode.StretchImage;
+            pictureBox.Cursor = Cursors.Hand;
+            // A new ToolTip is created for each icon.
+            new ToolTip().SetToolTip(pictureBox, toolTip);
+            return pictureBox;
+        }
+
+        private void updatePanel()
+        {
+            // With no rows or no columns there is nothing to lay out or validate, and the sums
+            // below would divide by zero.
+            if (heightRangeeList.Count == 0 || widthRangeeList.Count == 0)
+            {
+                bt_Valider.Enabled = false;
+                return;
+            }
+            bt_Valider.Enabled = !uneStructure.isLock;
+            // Layout is suspended while every bay is moved, so the panel relayouts once at
+            // ResumeLayout.
+            panelStruct.SuspendLayout();
+            decimal d = widthRangeeList.Sum((InfoRangee iRangee) => iRangee.cmDimension);
+            decimal d2 = heightRangeeList.Sum((InfoRangee iRangee) => iRangee.cmDimension);
+            numericWidth.Value = d / 100m;
+            numericHeight.Value = d2 / 100m;
+            int num = 55;
+            int top = 55;
+            int num2 = 15;
+            int num3 = 15;
+            int num4 = panelStruct.Width - num - num2;
+            int num5 = panelStruct.Height - top - num3;
+            decimal d4;
+            int num8;
+            int num7;
+            // Pick the scale from whichever axis is tighter, so the whole grid fits and is centred
+            // on the other axis. d4 is centimetres per pixel. For example, a drawing area of
+            // 400x200 px for a 1000x1000 cm structure gives 400/1000 > 200/1000, so d4 = 5 cm/px
+            // and the 200 px wide grid is shifted right by 100 px.
+            if ((decimal)num4 / d > (decimal)num5 / d2)
+            {
+                d4 = d2 / (decimal)num5;
+                num8 = num;
+                num7 = (int)((decimal)num4 / 2m - d / (d4 * 2m)) + top;
+            }
+            else
+            {
+                d4 = d / (decimal)num4;
+                num8 = (int)((decimal)num5 / 2m - d2 / (d4 * 2m)) + num;
+                num7 = top;
+            }
+            if (controlMurTop != null)
+            {
+                controlMurTop.Top = num8 - 25;
+                controlMurTop.Left = num7 - 5;
+                controlMurTop.Width = (int)(d / d4) + 10;
+                controlMurTop.Height = 20;
+            }
+            if (controlMurBottom != null)
+            {
+                controlMurBottom.Top = num8 + (int)(d2 / d4) + 5;
+                controlMurBottom.Left = num7 - 5;
+                controlMurBottom.Width = (int)(d / d4) + 10;
+                controlMurBottom.Height = 20;
+            }
+            if (controlMurLeft != null)
+            {
+                controlMurLeft.Top = num8 - 5;
+                controlMurLeft.Left = num7 - 25;
+                controlMurLeft.Width = 20;
+                controlMurLeft.Height = (int)(d2 / d4) + 10;
+            }
+            if (controlMurRight != null)
+            {
+                controlMurRight.Top = num8 - 5;
+                controlMurRight.Left = num7 + (int)(d / d4) + 5;
+                controlMurRight.Width = 20;
+                controlMurRight.Height = (int)(d2 / d4) + 10;
+            }
+            int num9 = num8;
+            for (int i = 0; i < heightRangeeList.Count; i++)
+            {
+                int num12 = num7;
+                for (int j = 0; j < widthRangeeList.Count; j++)
+                {
+                    InfoMaille infoMaille = listInfoMaille[i][j];
+                    Control controlMaille = infoMaille.controlMaille;
+                    infoMaille.tMaille = getMailleVoisine(i, j);
+                    int cmDimension = infoMaille.height.cmDimension;
+                    int cmDimension2 = infoMaille.width.cmDimension;
+                    controlMaille.Left = num12;
+                    controlMaille.Top = num9;
+                    controlMaille.Width = (int)((decimal)cmDimension2 / d4);
+                    controlMaille.Height = (int)((decimal)cmDimension / d4);
+                    if (uneStructure.isPlancherAuto)
+                    {
+                        majPl(infoMaille, i, j);
+                    }
+                    infoMaille.majControl();
+                    num12 += controlMaille.Width;
+                    // Move down one row only after the last column, using that bay's height.
+                    if (widthRangeeList.Count.Equals(j + 1))
+                    {
+                        num9 += controlMaille.Height;
+                    }
+                    // Every structure bay owns its left and top edges. Non-structure bays drop any
+                    // brace controls they had.
+                    if (infoMaille.isStructure)
+                    {
+                        if (infoMaille.diagLeft.controlDiag == null)
+                        {
+                            Control control = infoMaille.diagLeft.createControlDiag();
+                            control.Click += diag_Click;
+                            panelStruct.Controls.Add(control);
+                            control.BringToFront();
+                        }
+                        infoMaille.diagLeft.majControlDiag(new Rectangle(controlMaille.Left, controlMaille.Top, 4, controlMaille.Height));
+                        if (infoMaille.diagTop.controlDiag == null)
+                        {
+                            Control control2 = infoMaille.diagTop.createControlDiag();
+                            control2.Click += diag_Click;
+                            panelStruct.Controls.Add(control2);
+                            control2.BringToFront();
+                        }
+                        infoMaille.diagTop.majControlDiag(new Rectangle(controlMaille.Left, controlMaille.Top, controlMaille.Width, 4));
+                    }
+                    else
+                    {
+                        infoMaille.diagLeft.rmControlDiag();
+                        infoMaille.diagTop.rmControlDiag();
+                    }
+                    // A right brace belongs to a bay only on the last column or next to a
+                    // non-structure bay. Inside the grid that edge is the neighbour's left brace,
+                    // so it is never drawn twice. Bottom braces follow the same rule with rows.
+                    if ((j == widthRangeeList.Count - 1 || !listInfoMaille[i][j + 1].isStructure) && infoMaille.isStructure)
+                    {
+                        if (infoMaille.diagRight.controlDiag == null)
+                        {
+                            Control control3 = infoMaille.diagRight.createControlDiag();
+                            control3.Click += diag_Click;
+                            panelStruct.Controls.Add(control3);
+                            control3.BringToFront();
+                        }
+                        infoMaille.diagRight.majControlDiag(new Rectangle(controlMaille.Right, controlMaille.Top, 4, controlMaille.Height));
+                    }
+                    else
+                    {
+                        infoMaille.diagRight.rmControlDiag();
+                    }
+                    if ((i == heightRangeeList.Count - 1 || !listInfoMaille[i + 1][j].isStructure) && infoMaille.isStructure)
+                    {
+                        if (infoMaille.diagBottom.controlDiag == null)
+                        {
+                            Control control4 = infoMaille.diagBottom.createControlDiag();
+                            control4.Click += diag_Click;
+                            panelStruct.Controls.Add(control4);
+                            control4.BringToFront();
+                        }
+                        infoMaille.diagBottom.majControlDiag(new Rectangle(controlMaille.Left, controlMaille.Bottom, controlMaille.Width, 4));
+                    }
+                    else
+                    {
+                        infoMaille.diagBottom.rmControlDiag();
+                    }
+                }
+            }
+            panelStruct.ResumeLayout();
+            if (uneStructure.isPlancherAuto)
+            {
+                uneStructure.isPlancherAuto = true;
+                bt_resetPlanchersAuto.Visible = false;
+            }
+            // Automatic bracing is rebuilt from scratch after every layout change. Manual bracing
+            // only has its overall bracing list and controls refreshed.
+            if (uneStructure.isDiagoAuto)
+            {
+                removeAllDiag();
+                diagAuto();
+            }
+            else
+            {
+                majDiagDEnsemble();
+                majControlDiag();
+            }
+            majDiagColision();
+            verifEscalier();
+            updateControlWidth(3);
+            updateControlHeight(2);
+            majLl(Convert.ToSingle(d / 100m), Convert.ToSingle(d2 / 100m));
+        }
+
+        /// <summary>
+        /// Start posts cannot be chosen once any bay is a stair.
+        /// </summary>
+        private void verifEscalier()
+        {
+            bool flag = false;
+            for (int i = 0; i < listInfoMaille.Count; i++)
+            {
+                for (int j = 0; j < listInfoMaille[i].Count; j++)
+                {
+                    if (listInfoMaille[i][j].isEscalier)
+                    {
+                        flag = true;
+                        break;
+                    }
+                }
+                if (flag)
+                {
+                    break;
+                }
+            }
+            cbb_DepartInt.Enabled = !flag;
+            cbb_DepartExt.Enabled = !flag;
+        }
+
+        /// <summary>
+        /// Centre each column label on the first row's bay and put a plus icon at each left edge.
+        /// The last column also gets the icon at its right edge.
+        /// </summary>
+        private void updateControlWidth(int y)
+        {
+            for (int i = 0; i < widthRangeeList.Count; i++)
+            {
+                if (listInfoMaille.Count > 0)
+                {
+                    Control controlMaille = listInfoMaille[0][i].controlMaille;
+                    int num = controlMaille.Left + controlMaille.Width / 2;
+                    widthRangeeList[i].labelRangee.Left = num - widthRangeeList[i].labelRangee.Width / 2;
+                    widthPbMore[i].Location = new Point(controlMaille.Left - widthPbMore[i].Width / 2, y);
+                    if (i == widthRangeeList.Count - 1)
+                    {
+                        widthPbMore[i + 1].Location = new Point(controlMaille.Right - widthPbMore[i].Width / 2, y);
+                    }
+                }
+            }
+        }
+
+        /// <summary>
+        /// Row counterpart of updateControlWidth, using the first column's bays.
+        /// </summary>
+        private void updateControlHeight(int x)
+        {
+            for (int i = 0; i < heightRangeeList.Count; i++)
+            {
+                if (listInfoMaille[0].Count > 0)
+                {
+                    Control controlMaille = listInfoMaille[i][0].controlMaille;
+                    int num = controlMaille.Top + controlMaille.Height / 2;
+                    heightRangeeList[i].labelRangee.Top = num - heightRangeeList[i].labelRangee.Height / 2;
+                    heightPbMore[i].Location = new Point(x, controlMaille.Top - heightPbMore[i].Height / 2);
+                    if (i == heightRangeeList.Count - 1)
+                    {
+                        heightPbMore[i + 1].Location = new Point(x, controlMaille.Bottom - heightPbMore[i].Height / 2);
+                    }
+                }
+            }
+        }
+
+        private void addHeightControls(int value)
+        {
+            addHeightControls(heightRangeeList.Count, value);
+        }
+
+        /// <summary>
+        /// There is one plus icon per row gap, including both ends, so the count is rows + 1. The
+        /// first row therefore adds two.
+        /// </summary>
+        private void addHeightControls(int index, int value)
+        {
+            insertHeightLabelMaille(index, value);
+            insertHeightPbMore(heightPbMore.Count);
+            if (heightRangeeList.Count == 1)
+            {
+                insertHeightPbMore(heightPbMore.Count);
+            }
+        }
+
+        private void insertHeightControlM(int pos)
+        {
+            try
+            {
+                listInfoMaille.Insert(pos, new List<InfoMaille>());
+                int num = pos - 1;
+                // A new first row has no row above it, so it copies its braces from the row below.
+                if (pos == 0)
+                {
+                    num = 1;
+                }
+                for (int i = widthRangeeList.Count, num2 = 0; num2 < i; num2++)
+                {
+                    InfoRangee iRangeeWith = widthRangeeList[num2];
+                    InfoRangee iRangeeHeight = heightRangeeList[pos];
+                    InfoMaille newIMaille = new InfoMailleBelrirel(iRangeeWith, iRangeeHeight);
+                    // Braces are copied only when another row exists. With at most two columns,
+                    // the copied row also takes over the outer edge brace from the new row.
+                    if (listInfoMaille.Count > 1)
+                    {
+                        if ((pos == 0 || pos == heightRangeeList.Count - 1) && widthRangeeList.Count - 1 > 1)
+                        {
+                            InfoMaille value = listInfoMaille[num][num2];
+                            transfertDiag(value, newIMaille);
+                        }
+                        else if (widthRangeeList.Count - 1 <= 1)
+                        {
+                            InfoMaille value2 = listInfoMaille[num][num2];
+                            transfertDiag(value2, newIMaille);
+                            if (pos == 0)
+                            {
+                                newIMaille.diagBottom.isDiag = false;
+                                value2.diagBottom.isDiag = true;
+                            }
+                            else if (pos == 1)
+                            {
+                                newIMaille.diagTop.isDiag = false;
+                                value2.diagTop.isDiag = true;
+                            }
+                            // A stair bay has no side braces, so the copy beside it drops them.
+                            if (value2.isEscalier)
+                            {
+                                newIMaille.diagLeft.isDiag = false;
+                                newIMaille.diagRight.isDiag = false;
+                            }
+                        }
+                    }
+                    Control control = newIMaille.createControlMaille();
+                    control.MouseClick += panel_Click;
+                    control.MouseDoubleClick += panel_DoubleClick;
+                    listInfoMaille[pos].Add(newIMaille);
+                    panelStruct.Controls.Add(control);
+                }
+            }
+            catch (Exception e)
+            {
+                throw e;
+            }
+        }
+
+        private void insertHeightLabelMaille(int index, int value)
+        {
+            InfoRangee infoRangee = new InfoRangee(value, cmMailleSizes, strMailleSizes);
+            Control control = infoRangee.createLabelRangee();
+            control.Click += labelMailleHeight_Click;
+            heightRangeeList.Insert(index, infoRangee);
+            panelStruct.Controls.Add(control);
+            PictureBox pictureBoxLess = createPictureBoxLess(infoRangee);
+            pictureBoxLess.Click += bt_lessPanelHeight_Click;
+            control.Controls.Add(pictureBoxLess);
+            // When the new row lands between two clearance rows, the clearance on the previous one
+            // is removed.
+            if (index > 0 && index < heightRangeeList.Count - 1)
+            {
+                InfoRangee infoRangee2 = heightRangeeList[index - 1];
+                InfoRangee infoRangee3 = heightRangeeList[index + 1];
+                if (infoRangee2.isDegagement && infoRangee3.isDegagement)
+                {
+                    infoRangee2.rmDegagement();
+                }
+            }
+        }
+
+        private void insertHeightPbMore(int index)
+        {
+            PictureBox pictureBoxMore = createPictureBoxMore();
+            pictureBoxMore.Click += bt_morePanelHeight_Click;
+            heightPbMore.Insert(index, pictureBoxMore);
+            panelStruct.Controls.Add(pictureBoxMore);
+        }
+
+        private void rmHeightControls(int index)
+        {
+            InfoRangee infoRangee = heightRangeeList[index];
+            infoRangee.rmControlRangee();
+            heightRangeeList.Remove(infoRangee);
+            // Plus icons are interchangeable, so removing the last one keeps the count at rows +
+            // 1. Positions are reassigned in updatePanel.
+            PictureBox pictureBox = heightPbMore.Last();
+            panelStruct.Controls.Remove(pictureBox);
+            heightPbMore.Remove(pictureBox);
+            pictureBox.Dispose();
+            // The row's bay controls must go before the list is dropped, otherwise they stay on
+            // the panel.
+            List<InfoMaille> list = listInfoMaille[index];
+            foreach (InfoMaille item in list)
+            {
+                item.rmControlMaille();
+            }
+            list.Clear();
+            listInfoMaille.Remove(list);
+            updatePanel();
+        }
+
+        private void addWidthControls(int value)
+        {
+            addWidthControls(widthRangeeList.Count, value);
+        }
+
+        /// <summary>
+        /// Same rule as the height controls: the plus icons number columns + 1.
+        /// </summary>
+        private void addWidthControls(int index, int value)
+        {
+            insertWidthLabelMaille(index, value);
+            insertWidthPbMore(widthPbMore.Count);
+            if (widthRangeeList.Count == 1)
+            {
+                insertWidthPbMore(widthPbMore.Count);
+            }
+        }
+    }
+}

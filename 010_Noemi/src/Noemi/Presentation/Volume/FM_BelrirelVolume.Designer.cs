@@ -1,0 +1,1326 @@
+namespace Noemi.Presentation.Volume
+{
+	partial class FM_BelrirelVolume
+	{
+		private void InitializeComponent()
+		{
+			this.components = new System.ComponentModel.Container();
+			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(Noemi.Presentation.Volume.FM_BelrirelVolume));
+			this.groupBoxAutoMake = new System.Windows.Forms.GroupBox();
+			this.bt_Start = new System.Windows.Forms.Button();
+			this.labelMailleDefaut = new System.Windows.Forms.Label();
+			this.cbb_MailleDefaut = new System.Windows.Forms.ComboBox();
+			this.numericHeight = new System.Windows.Forms.NumericUpDown();
+			this.numericWidth = new System.Windows.Forms.NumericUpDown();
+			this.labelLong = new System.Windows.Forms.Label();
+			this.labelLarg = new System.Windows.Forms.Label();
+			this.label3 = new System.Windows.Forms.Label();
+			this.panel4 = new System.Windows.Forms.Panel();
+			this.label4 = new System.Windows.Forms.Label();
+			this.panel5 = new System.Windows.Forms.Panel();
+			this.label2 = new System.Windows.Forms.Label();
+			this.panel3 = new System.Windows.Forms.Panel();
+			this.label1 = new System.Windows.Forms.Label();
+			this.panelStruct = new System.Windows.Forms.Panel();
+			this.rb_plancherDamier = new System.Windows.Forms.RadioButton();
+			this.rb_plancherContinu = new System.Windows.Forms.RadioButton();
+			this.contextMenuStripMaille = new System.Windows.Forms.ContextMenuStrip(this.components);
+			this.rotationPlancherToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+			this.ajouterStructureVideToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+			this.toolStripSeparator2 = new System.Windows.Forms.ToolStripSeparator();
+			this.ajouterAlsazoToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+			this.ajouterVideToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+			this.ajouterMurToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+			this.escalierToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+			this.grpb_ProtecCouvreur = new System.Windows.Forms.GroupBox();
+			this.cbb_ProtecCouvreur = new System.Windows.Forms.ComboBox();
+			this.grpb_MontDepFinit = new System.Windows.Forms.GroupBox();
+			this.lb_Calage = new System.Windows.Forms.Label();
+			this.cbb_Calage = new System.Windows.Forms.ComboBox();
+			this.cbb_ChoixSR = new System.Windows.Forms.ComboBox();
+			this.cbb_ChoixDepFacade = new System.Windows.Forms.ComboBox();
+			this.bt_AffichCompoMont = new System.Windows.Forms.Button();
+			this.lb_Départ = new System.Windows.Forms.Label();
+			this.cbb_DepartExt = new System.Windows.Forms.ComboBox();
+			this.cbb_DepartInt = new System.Windows.Forms.ComboBox();
+			this.lb_Exterieur = new System.Windows.Forms.Label();
+			this.lb_Interieur = new System.Windows.Forms.Label();
+			this.grpb_Amarrage = new System.Windows.Forms.GroupBox();
+			this.num_amarrage = new System.Windows.Forms.NumericUpDown();
+			this.lb_nbAmarage = new System.Windows.Forms.Label();
+			this.cbb_AmarrageRaccord = new System.Windows.Forms.ComboBox();
+			this.cbb_AmarrageBache = new System.Windows.Forms.ComboBox();
+			this.grpb_Goupille = new System.Windows.Forms.GroupBox();
+			this.cb_Levage = new System.Windows.Forms.CheckBox();
+			this.cbb_Goupilles = new System.Windows.Forms.ComboBox();
+			this.grpb_Planchers = new System.Windows.Forms.GroupBox();
+			this.cb_Moise1m = new System.Windows.Forms.CheckBox();
+			this.pb_InfoPlancher = new System.Windows.Forms.PictureBox();
+			this.cbb_NiveauPlancher = new System.Windows.Forms.ComboBox();
+			this.grpb_TypeGC = new System.Windows.Forms.GroupBox();
+			this.labelGcInt = new System.Windows.Forms.Label();
+			this.labelGcExt = new System.Windows.Forms.Label();
+			this.cbb_TypeGCInt = new System.Windows.Forms.ComboBox();
+			this.cbb_TypeGCExt = new System.Windows.Forms.ComboBox();
+			this.grpb_HauteurPlanc = new System.Windows.Forms.GroupBox();
+			this.bt_hauteurDown = new System.Windows.Forms.Button();
+			this.bt_hauteurUp = new System.Windows.Forms.Button();
+			this.tb_Hauteur = new System.Windows.Forms.TextBox();
+			this.lb_metre = new System.Windows.Forms.Label();
+			this.grpb_InfosSR = new System.Windows.Forms.GroupBox();
+			this.lb_AffichHauteurMax = new System.Windows.Forms.Label();
+			this.lb_AffichHauteurMin = new System.Windows.Forms.Label();
+			this.lb_AffichSortieSR = new System.Windows.Forms.Label();
+			this.lb_HautSupDispo = new System.Windows.Forms.Label();
+			this.lb_SortiActSR = new System.Windows.Forms.Label();
+			this.lb_HautInfDispo = new System.Windows.Forms.Label();
+			this.grpb_SimulatSR = new System.Windows.Forms.GroupBox();
+			this.grpb_DepFacade = new System.Windows.Forms.GroupBox();
+			this.tableLayoutPanelSortieSR = new System.Windows.Forms.TableLayoutPanel();
+			this.lb_BaseCamar = new System.Windows.Forms.Label();
+			this.lb_DepFacCamar = new System.Windows.Forms.Label();
+			this.lb_BaseMadrier = new System.Windows.Forms.Label();
+			this.lb_BaseCP = new System.Windows.Forms.Label();
+			this.lb_DepFacMadrier = new System.Windows.Forms.Label();
+			this.lb_BaseAucun = new System.Windows.Forms.Label();
+			this.lb_DepFacCP = new System.Windows.Forms.Label();
+			this.lb_DepFacAucun = new System.Windows.Forms.Label();
+			this.pb_Exclamation = new System.Windows.Forms.PictureBox();
+			this.lb_Camarteau = new System.Windows.Forms.Label();
+			this.lb_Madrier = new System.Windows.Forms.Label();
+			this.lb_ContrePlaqué = new System.Windows.Forms.Label();
+			this.lb_Aucun = new System.Windows.Forms.Label();
+			this.labelNbEchaf = new System.Windows.Forms.Label();
+			this.num_NbEchaf = new System.Windows.Forms.NumericUpDown();
+			this.grpb_Trappe = new System.Windows.Forms.GroupBox();
+			this.cbb_TrappeAcces = new System.Windows.Forms.ComboBox();
+			this.grpb_Caracteristique = new System.Windows.Forms.GroupBox();
+			this.lb_Largeur = new System.Windows.Forms.Label();
+			this.lb_Surface = new System.Windows.Forms.Label();
+			this.lb_Hauteur = new System.Windows.Forms.Label();
+			this.lb_Longueur = new System.Windows.Forms.Label();
+			this.grpb_AffichCaracteristiq = new System.Windows.Forms.GroupBox();
+			this.tableLayoutPanelLHS = new System.Windows.Forms.TableLayoutPanel();
+			this.lb_SurfaceEchafau = new System.Windows.Forms.Label();
+			this.lb_SurfaceTravail = new System.Windows.Forms.Label();
+			this.lb_HauteurTravail = new System.Windows.Forms.Label();
+			this.lb_HauteurEchafau = new System.Windows.Forms.Label();
+			this.lb_LargeurTravail = new System.Windows.Forms.Label();
+			this.lb_LongueurEchafau = new System.Windows.Forms.Label();
+			this.lb_LongueurTravail = new System.Windows.Forms.Label();
+			this.lb_LargeurEchafau = new System.Windows.Forms.Label();
+			this.groupBoxPlanchers = new System.Windows.Forms.GroupBox();
+			this.bt_resetPlanchersAuto = new System.Windows.Forms.Button();
+			this.groupBox1 = new System.Windows.Forms.GroupBox();
+			this.cb_GC150 = new System.Windows.Forms.CheckBox();
+			this.grpb_GardeCorps = new System.Windows.Forms.GroupBox();
+			this.pb_InfoGC = new System.Windows.Forms.PictureBox();
+			this.cbb_GardeCorps = new System.Windows.Forms.ComboBox();
+			this.pictureBoxMurGauche = new System.Windows.Forms.PictureBox();
+			this.pictureBoxMurHaut = new System.Windows.Forms.PictureBox();
+			this.pictureBoxMurDroite = new System.Windows.Forms.PictureBox();
+			this.pictureBoxMurBas = new System.Windows.Forms.PictureBox();
+			this.panel1 = new System.Windows.Forms.Panel();
+			this.groupBoxPlancherBas = new System.Windows.Forms.GroupBox();
+			this.cbb_Plancher_Bas_Partout = new System.Windows.Forms.CheckBox();
+			this.toolTip1 = new System.Windows.Forms.ToolTip(this.components);
+			this.panel6 = new System.Windows.Forms.Panel();
+			this.panel7 = new System.Windows.Forms.Panel();
+			this.panel2 = new System.Windows.Forms.Panel();
+			this.label5 = new System.Windows.Forms.Label();
+			this.lb_Responsabilite = new System.Windows.Forms.Label();
+			this.bt_Annuler = new System.Windows.Forms.Button();
+			this.bt_Valider = new System.Windows.Forms.Button();
+			this.contextMenuStripRangee = new System.Windows.Forms.ContextMenuStrip(this.components);
+			this.toolStripSeparator3 = new System.Windows.Forms.ToolStripSeparator();
+			this.ajouterAlsazoRangeeToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+			this.ajouterVideRangeeToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+			this.ajouterMurRangeeToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+			this.degagementToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+			this.timerResize = new System.Windows.Forms.Timer(this.components);
+			this.timerHauteur = new System.Windows.Forms.Timer(this.components);
+			this.groupBoxAutoMake.SuspendLayout();
+			((System.ComponentModel.ISupportInitialize)(this.numericHeight)).BeginInit();
+			((System.ComponentModel.ISupportInitialize)(this.numericWidth)).BeginInit();
+			this.contextMenuStripMaille.SuspendLayout();
+			this.grpb_ProtecCouvreur.SuspendLayout();
+			this.grpb_MontDepFinit.SuspendLayout();
+			this.grpb_Amarrage.SuspendLayout();
+			((System.ComponentModel.ISupportInitialize)(this.num_amarrage)).BeginInit();
+			this.grpb_Goupille.SuspendLayout();
+			this.grpb_Planchers.SuspendLayout();
+			((System.ComponentModel.ISupportInitialize)(this.pb_InfoPlancher)).BeginInit();
+			this.grpb_TypeGC.SuspendLayout();
+			this.grpb_HauteurPlanc.SuspendLayout();
+			this.grpb_InfosSR.SuspendLayout();
+			this.grpb_SimulatSR.SuspendLayout();
+			this.grpb_DepFacade.SuspendLayout();
+			this.tableLayoutPanelSortieSR.SuspendLayout();
+			((System.ComponentModel.ISupportInitialize)(this.pb_Exclamation)).BeginInit();
+			((System.ComponentModel.ISupportInitialize)(this.num_NbEchaf)).BeginInit();
+			this.grpb_Trappe.SuspendLayout();
+			this.grpb_Caracteristique.SuspendLayout();
+			this.grpb_AffichCaracteristiq.SuspendLayout();
+			this.tableLayoutPanelLHS.SuspendLayout();
+			this.groupBoxPlanchers.SuspendLayout();
+			this.groupBox1.SuspendLayout();
+			this.grpb_GardeCorps.SuspendLayout();
+			((System.ComponentModel.ISupportInitialize)(this.pb_InfoGC)).BeginInit();
+			((System.ComponentModel.ISupportInitialize)(this.pictureBoxMurGauche)).BeginInit();
+			((System.ComponentModel.ISupportInitialize)(this.pictureBoxMurHaut)).BeginInit();
+			((System.ComponentModel.ISupportInitialize)(this.pictureBoxMurDroite)).BeginInit();
+			((System.ComponentModel.ISupportInitialize)(this.pictureBoxMurBas)).BeginInit();
+			this.panel1.SuspendLayout();
+			this.groupBoxPlancherBas.SuspendLayout();
+			this.panel6.SuspendLayout();
+			this.contextMenuStripRangee.SuspendLayout();
+			this.SuspendLayout();
+			// 
+			// groupBoxAutoMake
+			// 
+			this.groupBoxAutoMake.BackColor = System.Drawing.Color.Transparent;
+			this.groupBoxAutoMake.Controls.Add(this.bt_Start);
+			this.groupBoxAutoMake.Controls.Add(this.labelMailleDefaut);
+			this.groupBoxAutoMake.Controls.Add(this.cbb_MailleDefaut);
+			this.groupBoxAutoMake.Controls.Add(this.numericHeight);
+			this.groupBoxAutoMake.Controls.Add(this.numericWidth);
+			this.groupBoxAutoMake.Controls.Add(this.labelLong);
+			this.groupBoxAutoMake.Controls.Add(this.labelLarg);
+			resources.ApplyResources(this.groupBoxAutoMake, "groupBoxAutoMake");
+			this.groupBoxAutoMake.Name = "groupBoxAutoMake";
+			this.groupBoxAutoMake.TabStop = false;
+			// 
+			// bt_Start
+			// 
+			this.bt_Start.BackColor = System.Drawing.Color.White;
+			resources.ApplyResources(this.bt_Start, "bt_Start");
+			this.bt_Start.Name = "bt_Start";
+			this.bt_Start.UseVisualStyleBackColor = false;
+			this.bt_Start.Click += new System.EventHandler(this.bt_start_Click);
+			// 
+			// labelMailleDefaut
+			// 
+			resources.ApplyResources(this.labelMailleDefaut, "labelMailleDefaut");
+			this.labelMailleDefaut.Name = "labelMailleDefaut";
+			// 
+			// cbb_MailleDefaut
+			// 
+			this.cbb_MailleDefaut.DisplayMember = "1";
+			this.cbb_MailleDefaut.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_MailleDefaut, "cbb_MailleDefaut");
+			this.cbb_MailleDefaut.FormattingEnabled = true;
+			this.cbb_MailleDefaut.Name = "cbb_MailleDefaut";
+			// 
+			// numericHeight
+			// 
+			this.numericHeight.DecimalPlaces = 2;
+			this.numericHeight.Increment = new decimal(new int[] {
+            5,
+            0,
+            0,
+            65536});
+			resources.ApplyResources(this.numericHeight, "numericHeight");
+			this.numericHeight.Maximum = new decimal(new int[] {
+            200,
+            0,
+            0,
+            0});
+			this.numericHeight.Name = "numericHeight";
+			this.numericHeight.Enter += new System.EventHandler(this.numeric_Enter);
+			this.numericHeight.KeyDown += new System.Windows.Forms.KeyEventHandler(this.numeric_width_KeyDown);
+			this.numericHeight.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.numericHeight_KeyPress);
+			// 
+			// numericWidth
+			// 
+			this.numericWidth.DecimalPlaces = 2;
+			this.numericWidth.Increment = new decimal(new int[] {
+            5,
+            0,
+            0,
+            65536});
+			resources.ApplyResources(this.numericWidth, "numericWidth");
+			this.numericWidth.Maximum = new decimal(new int[] {
+            200,
+            0,
+            0,
+            0});
+			this.numericWidth.Name = "numericWidth";
+			this.numericWidth.Enter += new System.EventHandler(this.numeric_Enter);
+			this.numericWidth.KeyDown += new System.Windows.Forms.KeyEventHandler(this.numeric_width_KeyDown);
+			this.numericWidth.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.numericWidth_KeyPress);
+			// 
+			// labelLong
+			// 
+			resources.ApplyResources(this.labelLong, "labelLong");
+			this.labelLong.Name = "labelLong";
+			// 
+			// labelLarg
+			// 
+			resources.ApplyResources(this.labelLarg, "labelLarg");
+			this.labelLarg.Name = "labelLarg";
+			// 
+			// label3
+			// 
+			resources.ApplyResources(this.label3, "label3");
+			this.label3.BackColor = System.Drawing.Color.Transparent;
+			this.label3.Name = "label3";
+			// 
+			// panel4
+			// 
+			this.panel4.BackColor = System.Drawing.Color.Beige;
+			this.panel4.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+			resources.ApplyResources(this.panel4, "panel4");
+			this.panel4.Name = "panel4";
+			// 
+			// label4
+			// 
+			resources.ApplyResources(this.label4, "label4");
+			this.label4.BackColor = System.Drawing.Color.Transparent;
+			this.label4.Name = "label4";
+			// 
+			// panel5
+			// 
+			this.panel5.BackColor = System.Drawing.Color.Gray;
+			this.panel5.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+			resources.ApplyResources(this.panel5, "panel5");
+			this.panel5.Name = "panel5";
+			// 
+			// label2
+			// 
+			resources.ApplyResources(this.label2, "label2");
+			this.label2.BackColor = System.Drawing.Color.Transparent;
+			this.label2.Name = "label2";
+			// 
+			// panel3
+			// 
+			this.panel3.BackColor = System.Drawing.Color.PaleVioletRed;
+			this.panel3.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+			resources.ApplyResources(this.panel3, "panel3");
+			this.panel3.Name = "panel3";
+			// 
+			// label1
+			// 
+			resources.ApplyResources(this.label1, "label1");
+			this.label1.BackColor = System.Drawing.Color.Transparent;
+			this.label1.Name = "label1";
+			// 
+			// panelStruct
+			// 
+			resources.ApplyResources(this.panelStruct, "panelStruct");
+			this.panelStruct.BackColor = System.Drawing.Color.White;
+			this.panelStruct.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
+			this.panelStruct.Name = "panelStruct";
+			// 
+			// rb_plancherDamier
+			// 
+			resources.ApplyResources(this.rb_plancherDamier, "rb_plancherDamier");
+			this.rb_plancherDamier.BackColor = System.Drawing.Color.Transparent;
+			this.rb_plancherDamier.Checked = true;
+			this.rb_plancherDamier.Name = "rb_plancherDamier";
+			this.rb_plancherDamier.TabStop = true;
+			this.rb_plancherDamier.UseVisualStyleBackColor = false;
+			this.rb_plancherDamier.CheckedChanged += new System.EventHandler(this.rb_plancher_CheckedChanged);
+			// 
+			// rb_plancherContinu
+			// 
+			resources.ApplyResources(this.rb_plancherContinu, "rb_plancherContinu");
+			this.rb_plancherContinu.BackColor = System.Drawing.Color.Transparent;
+			this.rb_plancherContinu.Name = "rb_plancherContinu";
+			this.rb_plancherContinu.UseVisualStyleBackColor = false;
+			this.rb_plancherContinu.CheckedChanged += new System.EventHandler(this.rb_plancher_CheckedChanged);
+			// 
+			// contextMenuStripMaille
+			// 
+			this.contextMenuStripMaille.Items.AddRange(new System.Windows.Forms.ToolStripItem[] {
+            this.rotationPlancherToolStripMenuItem,
+            this.ajouterStructureVideToolStripMenuItem,
+            this.toolStripSeparator2,
+            this.ajouterAlsazoToolStripMenuItem,
+            this.ajouterVideToolStripMenuItem,
+            this.ajouterMurToolStripMenuItem,
+            this.escalierToolStripMenuItem});
+			this.contextMenuStripMaille.Name = "menu_supp";
+			resources.ApplyResources(this.contextMenuStripMaille, "contextMenuStripMaille");
+			// 
+			// rotationPlancherToolStripMenuItem
+			// 
+			this.rotationPlancherToolStripMenuItem.Image = global::Noemi.Properties.Resources.rotatMailleV;
+			this.rotationPlancherToolStripMenuItem.Name = "rotationPlancherToolStripMenuItem";
+			resources.ApplyResources(this.rotationPlancherToolStripMenuItem, "rotationPlancherToolStripMenuItem");
+			this.rotationPlancherToolStripMenuItem.Click += new System.EventHandler(this.rotationPlancherToolStripMenuItem_Click);
+			// 
+			// ajouterStructureVideToolStripMenuItem
+			// 
+			this.ajouterStructureVideToolStripMenuItem.Image = global::Noemi.Properties.Resources.mailleNpl;
+			this.ajouterStructureVideToolStripMenuItem.Name = "ajouterStructureVideToolStripMenuItem";
+			resources.ApplyResources(this.ajouterStructureVideToolStripMenuItem, "ajouterStructureVideToolStripMenuItem");
+			this.ajouterStructureVideToolStripMenuItem.Click += new System.EventHandler(this.ajouterStructureVideToolStripMenuItem_Click);
+			// 
+			// toolStripSeparator2
+			// 
+			this.toolStripSeparator2.Name = "toolStripSeparator2";
+			resources.ApplyResources(this.toolStripSeparator2, "toolStripSeparator2");
+			// 
+			// ajouterAlsazoToolStripMenuItem
+			// 
+			this.ajouterAlsazoToolStripMenuItem.Image = global::Noemi.Properties.Resources.mailleV;
+			this.ajouterAlsazoToolStripMenuItem.Name = "ajouterAlsazoToolStripMenuItem";
+			resources.ApplyResources(this.ajouterAlsazoToolStripMenuItem, "ajouterAlsazoToolStripMenuItem");
+			this.ajouterAlsazoToolStripMenuItem.Click += new System.EventHandler(this.ajouterAlsazoToolStripMenuItem_Click);
+			// 
+			// ajouterVideToolStripMenuItem
+			// 
+			this.ajouterVideToolStripMenuItem.Image = global::Noemi.Properties.Resources.videV;
+			this.ajouterVideToolStripMenuItem.Name = "ajouterVideToolStripMenuItem";
+			resources.ApplyResources(this.ajouterVideToolStripMenuItem, "ajouterVideToolStripMenuItem");
+			this.ajouterVideToolStripMenuItem.Click += new System.EventHandler(this.ajouterVideToolStripMenuItem_Click);
+			// 
+			// ajouterMurToolStripMenuItem
+			// 
+			this.ajouterMurToolStripMenuItem.Image = global::Noemi.Properties.Resources.murV;
+			this.ajouterMurToolStripMenuItem.Name = "ajouterMurToolStripMenuItem";
+			resources.ApplyResources(this.ajouterMurToolStripMenuItem, "ajouterMurToolStripMenuItem");
+			this.ajouterMurToolStripMenuItem.Click += new System.EventHandler(this.ajouterMurToolStripMenuItem_Click);
+			// 
+			// escalierToolStripMenuItem
+			// 
+			this.escalierToolStripMenuItem.Image = global::Noemi.Properties.Resources.escalier16_16;
+			this.escalierToolStripMenuItem.Name = "escalierToolStripMenuItem";
+			resources.ApplyResources(this.escalierToolStripMenuItem, "escalierToolStripMenuItem");
+			this.escalierToolStripMenuItem.Click += new System.EventHandler(this.ajouterEscalierToolStripMenuItem_Click);
+			// 
+			// grpb_ProtecCouvreur
+			// 
+			this.grpb_ProtecCouvreur.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_ProtecCouvreur.Controls.Add(this.cbb_ProtecCouvreur);
+			resources.ApplyResources(this.grpb_ProtecCouvreur, "grpb_ProtecCouvreur");
+			this.grpb_ProtecCouvreur.Name = "grpb_ProtecCouvreur";
+			this.grpb_ProtecCouvreur.TabStop = false;
+			// 
+			// cbb_ProtecCouvreur
+			// 
+			this.cbb_ProtecCouvreur.BackColor = System.Drawing.Color.White;
+			this.cbb_ProtecCouvreur.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_ProtecCouvreur, "cbb_ProtecCouvreur");
+			this.cbb_ProtecCouvreur.FormattingEnabled = true;
+			this.cbb_ProtecCouvreur.Items.AddRange(new object[] {
+            resources.GetString("cbb_ProtecCouvreur.Items"),
+            resources.GetString("cbb_ProtecCouvreur.Items1"),
+            resources.GetString("cbb_ProtecCouvreur.Items2")});
+			this.cbb_ProtecCouvreur.Name = "cbb_ProtecCouvreur";
+			// 
+			// grpb_MontDepFinit
+			// 
+			this.grpb_MontDepFinit.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_MontDepFinit.Controls.Add(this.lb_Calage);
+			this.grpb_MontDepFinit.Controls.Add(this.cbb_Calage);
+			this.grpb_MontDepFinit.Controls.Add(this.cbb_ChoixSR);
+			this.grpb_MontDepFinit.Controls.Add(this.cbb_ChoixDepFacade);
+			this.grpb_MontDepFinit.Controls.Add(this.bt_AffichCompoMont);
+			this.grpb_MontDepFinit.Controls.Add(this.lb_Départ);
+			this.grpb_MontDepFinit.Controls.Add(this.cbb_DepartExt);
+			this.grpb_MontDepFinit.Controls.Add(this.cbb_DepartInt);
+			this.grpb_MontDepFinit.Controls.Add(this.lb_Exterieur);
+			this.grpb_MontDepFinit.Controls.Add(this.lb_Interieur);
+			resources.ApplyResources(this.grpb_MontDepFinit, "grpb_MontDepFinit");
+			this.grpb_MontDepFinit.Name = "grpb_MontDepFinit";
+			this.grpb_MontDepFinit.TabStop = false;
+			// 
+			// lb_Calage
+			// 
+			resources.ApplyResources(this.lb_Calage, "lb_Calage");
+			this.lb_Calage.Name = "lb_Calage";
+			// 
+			// cbb_Calage
+			// 
+			this.cbb_Calage.BackColor = System.Drawing.Color.White;
+			this.cbb_Calage.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_Calage, "cbb_Calage");
+			this.cbb_Calage.FormattingEnabled = true;
+			this.cbb_Calage.Name = "cbb_Calage";
+			this.cbb_Calage.SelectedIndexChanged += new System.EventHandler(this.cbb_Calage_SelectedIndexChanged);
+			// 
+			// cbb_ChoixSR
+			// 
+			this.cbb_ChoixSR.BackColor = System.Drawing.Color.White;
+			this.cbb_ChoixSR.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_ChoixSR, "cbb_ChoixSR");
+			this.cbb_ChoixSR.FormattingEnabled = true;
+			this.cbb_ChoixSR.Name = "cbb_ChoixSR";
+			this.cbb_ChoixSR.SelectedIndexChanged += new System.EventHandler(this.cbb_ChoixSR_SelectedIndexChanged);
+			// 
+			// cbb_ChoixDepFacade
+			// 
+			this.cbb_ChoixDepFacade.BackColor = System.Drawing.Color.White;
+			this.cbb_ChoixDepFacade.DisplayMember = "0.085";
+			this.cbb_ChoixDepFacade.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_ChoixDepFacade, "cbb_ChoixDepFacade");
+			this.cbb_ChoixDepFacade.FormattingEnabled = true;
+			this.cbb_ChoixDepFacade.Name = "cbb_ChoixDepFacade";
+			this.cbb_ChoixDepFacade.SelectedIndexChanged += new System.EventHandler(this.cbb_ChoixDepFacade_SelectedIndexChanged);
+			// 
+			// bt_AffichCompoMont
+			// 
+			this.bt_AffichCompoMont.BackColor = System.Drawing.Color.White;
+			resources.ApplyResources(this.bt_AffichCompoMont, "bt_AffichCompoMont");
+			this.bt_AffichCompoMont.Name = "bt_AffichCompoMont";
+			this.bt_AffichCompoMont.UseVisualStyleBackColor = false;
+			this.bt_AffichCompoMont.Click += new System.EventHandler(this.bt_AffichCompoMont_Click);
+			// 
+			// lb_Départ
+			// 
+			resources.ApplyResources(this.lb_Départ, "lb_Départ");
+			this.lb_Départ.Name = "lb_Départ";
+			// 
+			// cbb_DepartExt
+			// 
+			this.cbb_DepartExt.BackColor = System.Drawing.Color.White;
+			this.cbb_DepartExt.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			this.cbb_DepartExt.DropDownWidth = 100;
+			resources.ApplyResources(this.cbb_DepartExt, "cbb_DepartExt");
+			this.cbb_DepartExt.FormattingEnabled = true;
+			this.cbb_DepartExt.Name = "cbb_DepartExt";
+			this.cbb_DepartExt.SelectedIndexChanged += new System.EventHandler(this.cbb_DepartExt_SelectedIndexChanged);
+			// 
+			// cbb_DepartInt
+			// 
+			this.cbb_DepartInt.BackColor = System.Drawing.Color.White;
+			this.cbb_DepartInt.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			this.cbb_DepartInt.DropDownWidth = 100;
+			resources.ApplyResources(this.cbb_DepartInt, "cbb_DepartInt");
+			this.cbb_DepartInt.FormattingEnabled = true;
+			this.cbb_DepartInt.Name = "cbb_DepartInt";
+			this.cbb_DepartInt.SelectedIndexChanged += new System.EventHandler(this.cbb_DepartInt_SelectedIndexChanged);
+			// 
+			// lb_Exterieur
+			// 
+			resources.ApplyResources(this.lb_Exterieur, "lb_Exterieur");
+			this.lb_Exterieur.Name = "lb_Exterieur";
+			// 
+			// lb_Interieur
+			// 
+			resources.ApplyResources(this.lb_Interieur, "lb_Interieur");
+			this.lb_Interieur.Name = "lb_Interieur";
+			// 
+			// grpb_Amarrage
+			// 
+			this.grpb_Amarrage.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_Amarrage.Controls.Add(this.num_amarrage);
+			this.grpb_Amarrage.Controls.Add(this.lb_nbAmarage);
+			this.grpb_Amarrage.Controls.Add(this.cbb_AmarrageRaccord);
+			this.grpb_Amarrage.Controls.Add(this.cbb_AmarrageBache);
+			resources.ApplyResources(this.grpb_Amarrage, "grpb_Amarrage");
+			this.grpb_Amarrage.Name = "grpb_Amarrage";
+			this.grpb_Amarrage.TabStop = false;
+			// 
+			// num_amarrage
+			// 
+			this.num_amarrage.BackColor = System.Drawing.Color.White;
+			resources.ApplyResources(this.num_amarrage, "num_amarrage");
+			this.num_amarrage.Maximum = new decimal(new int[] {
+            3000,
+            0,
+            0,
+            0});
+			this.num_amarrage.Name = "num_amarrage";
+			// 
+			// lb_nbAmarage
+			// 
+			resources.ApplyResources(this.lb_nbAmarage, "lb_nbAmarage");
+			this.lb_nbAmarage.Name = "lb_nbAmarage";
+			// 
+			// cbb_AmarrageRaccord
+			// 
+			this.cbb_AmarrageRaccord.BackColor = System.Drawing.Color.White;
+			this.cbb_AmarrageRaccord.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_AmarrageRaccord, "cbb_AmarrageRaccord");
+			this.cbb_AmarrageRaccord.FormattingEnabled = true;
+			this.cbb_AmarrageRaccord.Name = "cbb_AmarrageRaccord";
+			// 
+			// cbb_AmarrageBache
+			// 
+			this.cbb_AmarrageBache.BackColor = System.Drawing.Color.White;
+			this.cbb_AmarrageBache.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_AmarrageBache, "cbb_AmarrageBache");
+			this.cbb_AmarrageBache.FormattingEnabled = true;
+			this.cbb_AmarrageBache.Name = "cbb_AmarrageBache";
+			this.cbb_AmarrageBache.SelectedIndexChanged += new System.EventHandler(this.cbb_AmarrageBache_SelectedIndexChanged);
+			// 
+			// grpb_Goupille
+			// 
+			this.grpb_Goupille.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_Goupille.Controls.Add(this.cb_Levage);
+			this.grpb_Goupille.Controls.Add(this.cbb_Goupilles);
+			resources.ApplyResources(this.grpb_Goupille, "grpb_Goupille");
+			this.grpb_Goupille.Name = "grpb_Goupille";
+			this.grpb_Goupille.TabStop = false;
+			// 
+			// cb_Levage
+			// 
+			resources.ApplyResources(this.cb_Levage, "cb_Levage");
+			this.cb_Levage.Name = "cb_Levage";
+			this.toolTip1.SetToolTip(this.cb_Levage, resources.GetString("cb_Levage.ToolTip"));
+			this.cb_Levage.UseVisualStyleBackColor = true;
+			this.cb_Levage.CheckedChanged += new System.EventHandler(this.cb_Levage_CheckedChanged);
+			// 
+			// cbb_Goupilles
+			// 
+			this.cbb_Goupilles.BackColor = System.Drawing.Color.White;
+			this.cbb_Goupilles.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_Goupilles, "cbb_Goupilles");
+			this.cbb_Goupilles.FormattingEnabled = true;
+			this.cbb_Goupilles.Name = "cbb_Goupilles";
+			// 
+			// grpb_Planchers
+			// 
+			this.grpb_Planchers.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_Planchers.Controls.Add(this.cb_Moise1m);
+			this.grpb_Planchers.Controls.Add(this.pb_InfoPlancher);
+			this.grpb_Planchers.Controls.Add(this.cbb_NiveauPlancher);
+			resources.ApplyResources(this.grpb_Planchers, "grpb_Planchers");
+			this.grpb_Planchers.Name = "grpb_Planchers";
+			this.grpb_Planchers.TabStop = false;
+			// 
+			// cb_Moise1m
+			// 
+			this.cb_Moise1m.BackColor = System.Drawing.Color.Transparent;
+			resources.ApplyResources(this.cb_Moise1m, "cb_Moise1m");
+			this.cb_Moise1m.Name = "cb_Moise1m";
+			this.cb_Moise1m.UseVisualStyleBackColor = false;
+			// 
+			// pb_InfoPlancher
+			// 
+			this.pb_InfoPlancher.Cursor = System.Windows.Forms.Cursors.Help;
+			this.pb_InfoPlancher.Image = global::Noemi.Properties.Resources.info_32;
+			resources.ApplyResources(this.pb_InfoPlancher, "pb_InfoPlancher");
+			this.pb_InfoPlancher.Name = "pb_InfoPlancher";
+			this.pb_InfoPlancher.TabStop = false;
+			this.pb_InfoPlancher.Click += new System.EventHandler(this.pb_InfoPlancher_Click);
+			// 
+			// cbb_NiveauPlancher
+			// 
+			this.cbb_NiveauPlancher.BackColor = System.Drawing.Color.White;
+			this.cbb_NiveauPlancher.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_NiveauPlancher, "cbb_NiveauPlancher");
+			this.cbb_NiveauPlancher.FormattingEnabled = true;
+			this.cbb_NiveauPlancher.Name = "cbb_NiveauPlancher";
+			this.cbb_NiveauPlancher.SelectedIndexChanged += new System.EventHandler(this.cbb_NiveauPlancher_SelectedIndexChanged);
+			// 
+			// grpb_TypeGC
+			// 
+			this.grpb_TypeGC.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_TypeGC.Controls.Add(this.labelGcInt);
+			this.grpb_TypeGC.Controls.Add(this.labelGcExt);
+			this.grpb_TypeGC.Controls.Add(this.cbb_TypeGCInt);
+			this.grpb_TypeGC.Controls.Add(this.cbb_TypeGCExt);
+			resources.ApplyResources(this.grpb_TypeGC, "grpb_TypeGC");
+			this.grpb_TypeGC.Name = "grpb_TypeGC";
+			this.grpb_TypeGC.TabStop = false;
+			// 
+			// labelGcInt
+			// 
+			resources.ApplyResources(this.labelGcInt, "labelGcInt");
+			this.labelGcInt.Name = "labelGcInt";
+			// 
+			// labelGcExt
+			// 
+			resources.ApplyResources(this.labelGcExt, "labelGcExt");
+			this.labelGcExt.Name = "labelGcExt";
+			// 
+			// cbb_TypeGCInt
+			// 
+			this.cbb_TypeGCInt.BackColor = System.Drawing.Color.White;
+			this.cbb_TypeGCInt.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_TypeGCInt, "cbb_TypeGCInt");
+			this.cbb_TypeGCInt.FormattingEnabled = true;
+			this.cbb_TypeGCInt.Name = "cbb_TypeGCInt";
+			// 
+			// cbb_TypeGCExt
+			// 
+			this.cbb_TypeGCExt.BackColor = System.Drawing.Color.White;
+			this.cbb_TypeGCExt.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_TypeGCExt, "cbb_TypeGCExt");
+			this.cbb_TypeGCExt.FormattingEnabled = true;
+			this.cbb_TypeGCExt.Name = "cbb_TypeGCExt";
+			this.cbb_TypeGCExt.SelectedIndexChanged += new System.EventHandler(this.cbb_TypeGC_SelectedIndexChanged);
+			// 
+			// grpb_HauteurPlanc
+			// 
+			this.grpb_HauteurPlanc.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_HauteurPlanc.Controls.Add(this.bt_hauteurDown);
+			this.grpb_HauteurPlanc.Controls.Add(this.bt_hauteurUp);
+			this.grpb_HauteurPlanc.Controls.Add(this.tb_Hauteur);
+			this.grpb_HauteurPlanc.Controls.Add(this.lb_metre);
+			resources.ApplyResources(this.grpb_HauteurPlanc, "grpb_HauteurPlanc");
+			this.grpb_HauteurPlanc.Name = "grpb_HauteurPlanc";
+			this.grpb_HauteurPlanc.TabStop = false;
+			// 
+			// bt_hauteurDown
+			// 
+			this.bt_hauteurDown.BackgroundImage = global::Noemi.Properties.Resources.spin_buttondown;
+			this.bt_hauteurDown.FlatAppearance.BorderSize = 0;
+			resources.ApplyResources(this.bt_hauteurDown, "bt_hauteurDown");
+			this.bt_hauteurDown.Name = "bt_hauteurDown";
+			this.bt_hauteurDown.UseVisualStyleBackColor = true;
+			this.bt_hauteurDown.Click += new System.EventHandler(this.bt_hauteurDown_Click);
+			// 
+			// bt_hauteurUp
+			// 
+			this.bt_hauteurUp.BackgroundImage = global::Noemi.Properties.Resources.spin_buttonup;
+			this.bt_hauteurUp.FlatAppearance.BorderSize = 0;
+			resources.ApplyResources(this.bt_hauteurUp, "bt_hauteurUp");
+			this.bt_hauteurUp.Name = "bt_hauteurUp";
+			this.bt_hauteurUp.UseVisualStyleBackColor = true;
+			this.bt_hauteurUp.Click += new System.EventHandler(this.bt_hauteurUp_Click);
+			// 
+			// tb_Hauteur
+			// 
+			this.tb_Hauteur.BackColor = System.Drawing.Color.White;
+			resources.ApplyResources(this.tb_Hauteur, "tb_Hauteur");
+			this.tb_Hauteur.Name = "tb_Hauteur";
+			this.tb_Hauteur.TextChanged += new System.EventHandler(this.tb_Hauteur_TextChanged);
+			this.tb_Hauteur.KeyDown += new System.Windows.Forms.KeyEventHandler(this.tb_Hauteur_KeyDown);
+			this.tb_Hauteur.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.tb_Hauteur_KeyPress);
+			// 
+			// lb_metre
+			// 
+			resources.ApplyResources(this.lb_metre, "lb_metre");
+			this.lb_metre.Name = "lb_metre";
+			// 
+			// grpb_InfosSR
+			// 
+			this.grpb_InfosSR.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_InfosSR.Controls.Add(this.lb_AffichHauteurMax);
+			this.grpb_InfosSR.Controls.Add(this.lb_AffichHauteurMin);
+			this.grpb_InfosSR.Controls.Add(this.lb_AffichSortieSR);
+			this.grpb_InfosSR.Controls.Add(this.lb_HautSupDispo);
+			this.grpb_InfosSR.Controls.Add(this.lb_SortiActSR);
+			this.grpb_InfosSR.Controls.Add(this.lb_HautInfDispo);
+			resources.ApplyResources(this.grpb_InfosSR, "grpb_InfosSR");
+			this.grpb_InfosSR.Name = "grpb_InfosSR";
+			this.grpb_InfosSR.TabStop = false;
+			// 
+			// lb_AffichHauteurMax
+			// 
+			this.lb_AffichHauteurMax.Cursor = System.Windows.Forms.Cursors.Default;
+			resources.ApplyResources(this.lb_AffichHauteurMax, "lb_AffichHauteurMax");
+			this.lb_AffichHauteurMax.Name = "lb_AffichHauteurMax";
+			// 
+			// lb_AffichHauteurMin
+			// 
+			this.lb_AffichHauteurMin.Cursor = System.Windows.Forms.Cursors.Default;
+			resources.ApplyResources(this.lb_AffichHauteurMin, "lb_AffichHauteurMin");
+			this.lb_AffichHauteurMin.Name = "lb_AffichHauteurMin";
+			// 
+			// lb_AffichSortieSR
+			// 
+			resources.ApplyResources(this.lb_AffichSortieSR, "lb_AffichSortieSR");
+			this.lb_AffichSortieSR.Name = "lb_AffichSortieSR";
+			// 
+			// lb_HautSupDispo
+			// 
+			resources.ApplyResources(this.lb_HautSupDispo, "lb_HautSupDispo");
+			this.lb_HautSupDispo.Name = "lb_HautSupDispo";
+			// 
+			// lb_SortiActSR
+			// 
+			resources.ApplyResources(this.lb_SortiActSR, "lb_SortiActSR");
+			this.lb_SortiActSR.Name = "lb_SortiActSR";
+			// 
+			// lb_HautInfDispo
+			// 
+			resources.ApplyResources(this.lb_HautInfDispo, "lb_HautInfDispo");
+			this.lb_HautInfDispo.Name = "lb_HautInfDispo";
+			// 
+			// grpb_SimulatSR
+			// 
+			this.grpb_SimulatSR.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_SimulatSR.Controls.Add(this.grpb_DepFacade);
+			this.grpb_SimulatSR.Controls.Add(this.pb_Exclamation);
+			this.grpb_SimulatSR.Controls.Add(this.lb_Camarteau);
+			this.grpb_SimulatSR.Controls.Add(this.lb_Madrier);
+			this.grpb_SimulatSR.Controls.Add(this.lb_ContrePlaqué);
+			this.grpb_SimulatSR.Controls.Add(this.lb_Aucun);
+			resources.ApplyResources(this.grpb_SimulatSR, "grpb_SimulatSR");
+			this.grpb_SimulatSR.Name = "grpb_SimulatSR";
+			this.grpb_SimulatSR.TabStop = false;
+			// 
+			// grpb_DepFacade
+			// 
+			this.grpb_DepFacade.Controls.Add(this.tableLayoutPanelSortieSR);
+			this.grpb_DepFacade.FlatStyle = System.Windows.Forms.FlatStyle.Popup;
+			resources.ApplyResources(this.grpb_DepFacade, "grpb_DepFacade");
+			this.grpb_DepFacade.Name = "grpb_DepFacade";
+			this.grpb_DepFacade.TabStop = false;
+			// 
+			// tableLayoutPanelSortieSR
+			// 
+			resources.ApplyResources(this.tableLayoutPanelSortieSR, "tableLayoutPanelSortieSR");
+			this.tableLayoutPanelSortieSR.Controls.Add(this.lb_BaseCamar, 1, 3);
+			this.tableLayoutPanelSortieSR.Controls.Add(this.lb_DepFacCamar, 0, 3);
+			this.tableLayoutPanelSortieSR.Controls.Add(this.lb_BaseMadrier, 1, 2);
+			this.tableLayoutPanelSortieSR.Controls.Add(this.lb_BaseCP, 1, 1);
+			this.tableLayoutPanelSortieSR.Controls.Add(this.lb_DepFacMadrier, 0, 2);
+			this.tableLayoutPanelSortieSR.Controls.Add(this.lb_BaseAucun, 1, 0);
+			this.tableLayoutPanelSortieSR.Controls.Add(this.lb_DepFacCP, 0, 1);
+			this.tableLayoutPanelSortieSR.Controls.Add(this.lb_DepFacAucun, 0, 0);
+			this.tableLayoutPanelSortieSR.Name = "tableLayoutPanelSortieSR";
+			// 
+			// lb_BaseCamar
+			// 
+			this.lb_BaseCamar.Cursor = System.Windows.Forms.Cursors.Hand;
+			resources.ApplyResources(this.lb_BaseCamar, "lb_BaseCamar");
+			this.lb_BaseCamar.Name = "lb_BaseCamar";
+			this.lb_BaseCamar.Tag = "3";
+			this.lb_BaseCamar.Click += new System.EventHandler(this.lb_Base_Click);
+			// 
+			// lb_DepFacCamar
+			// 
+			this.lb_DepFacCamar.Cursor = System.Windows.Forms.Cursors.Hand;
+			resources.ApplyResources(this.lb_DepFacCamar, "lb_DepFacCamar");
+			this.lb_DepFacCamar.Name = "lb_DepFacCamar";
+			this.lb_DepFacCamar.Tag = "3";
+			this.lb_DepFacCamar.Click += new System.EventHandler(this.lb_DepFac_Click);
+			// 
+			// lb_BaseMadrier
+			// 
+			this.lb_BaseMadrier.Cursor = System.Windows.Forms.Cursors.Hand;
+			resources.ApplyResources(this.lb_BaseMadrier, "lb_BaseMadrier");
+			this.lb_BaseMadrier.Name = "lb_BaseMadrier";
+			this.lb_BaseMadrier.Tag = "2";
+			this.lb_BaseMadrier.Click += new System.EventHandler(this.lb_Base_Click);
+			// 
+			// lb_BaseCP
+			// 
+			this.lb_BaseCP.Cursor = System.Windows.Forms.Cursors.Hand;
+			resources.ApplyResources(this.lb_BaseCP, "lb_BaseCP");
+			this.lb_BaseCP.Name = "lb_BaseCP";
+			this.lb_BaseCP.Tag = "1";
+			this.lb_BaseCP.Click += new System.EventHandler(this.lb_Base_Click);
+			// 
+			// lb_DepFacMadrier
+			// 
+			this.lb_DepFacMadrier.Cursor = System.Windows.Forms.Cursors.Hand;
+			resources.ApplyResources(this.lb_DepFacMadrier, "lb_DepFacMadrier");
+			this.lb_DepFacMadrier.Name = "lb_DepFacMadrier";
+			this.lb_DepFacMadrier.Tag = "2";
+			this.lb_DepFacMadrier.Click += new System.EventHandler(this.lb_DepFac_Click);
+			// 
+			// lb_BaseAucun
+			// 
+			this.lb_BaseAucun.Cursor = System.Windows.Forms.Cursors.Hand;
+			resources.ApplyResources(this.lb_BaseAucun, "lb_BaseAucun");
+			this.lb_BaseAucun.Name = "lb_BaseAucun";
+			this.lb_BaseAucun.Tag = "0";
+			this.lb_BaseAucun.Click += new System.EventHandler(this.lb_Base_Click);
+			// 
+			// lb_DepFacCP
+			// 
+			this.lb_DepFacCP.Cursor = System.Windows.Forms.Cursors.Hand;
+			resources.ApplyResources(this.lb_DepFacCP, "lb_DepFacCP");
+			this.lb_DepFacCP.Name = "lb_DepFacCP";
+			this.lb_DepFacCP.Tag = "1";
+			this.lb_DepFacCP.Click += new System.EventHandler(this.lb_DepFac_Click);
+			// 
+			// lb_DepFacAucun
+			// 
+			this.lb_DepFacAucun.Cursor = System.Windows.Forms.Cursors.Hand;
+			resources.ApplyResources(this.lb_DepFacAucun, "lb_DepFacAucun");
+			this.lb_DepFacAucun.Name = "lb_DepFacAucun";
+			this.lb_DepFacAucun.Tag = "0";
+			this.lb_DepFacAucun.Click += new System.EventHandler(this.lb_DepFac_Click);
+			// 
+			// pb_Exclamation
+			// 
+			this.pb_Exclamation.Image = global::Noemi.Properties.Resources.warning;
+			resources.ApplyResources(this.pb_Exclamation, "pb_Exclamation");
+			this.pb_Exclamation.Name = "pb_Exclamation";
+			this.pb_Exclamation.TabStop = false;
+			// 
+			// lb_Camarteau
+			// 
+			resources.ApplyResources(this.lb_Camarteau, "lb_Camarteau");
+			this.lb_Camarteau.Name = "lb_Camarteau";
+			// 
+			// lb_Madrier
+			// 
+			resources.ApplyResources(this.lb_Madrier, "lb_Madrier");
+			this.lb_Madrier.Name = "lb_Madrier";
+			// 
+			// lb_ContrePlaqué
+			// 
+			resources.ApplyResources(this.lb_ContrePlaqué, "lb_ContrePlaqué");
+			this.lb_ContrePlaqué.Name = "lb_ContrePlaqué";
+			// 
+			// lb_Aucun
+			// 
+			resources.ApplyResources(this.lb_Aucun, "lb_Aucun");
+			this.lb_Aucun.Name = "lb_Aucun";
+			// 
+			// labelNbEchaf
+			// 
+			resources.ApplyResources(this.labelNbEchaf, "labelNbEchaf");
+			this.labelNbEchaf.BackColor = System.Drawing.Color.Transparent;
+			this.labelNbEchaf.Name = "labelNbEchaf";
+			// 
+			// num_NbEchaf
+			// 
+			resources.ApplyResources(this.num_NbEchaf, "num_NbEchaf");
+			this.num_NbEchaf.BackColor = System.Drawing.Color.White;
+			this.num_NbEchaf.Maximum = new decimal(new int[] {
+            1000000,
+            0,
+            0,
+            0});
+			this.num_NbEchaf.Minimum = new decimal(new int[] {
+            100000,
+            0,
+            0,
+            -2147483648});
+			this.num_NbEchaf.Name = "num_NbEchaf";
+			this.num_NbEchaf.Value = new decimal(new int[] {
+            1,
+            0,
+            0,
+            0});
+			// 
+			// grpb_Trappe
+			// 
+			this.grpb_Trappe.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_Trappe.Controls.Add(this.cbb_TrappeAcces);
+			resources.ApplyResources(this.grpb_Trappe, "grpb_Trappe");
+			this.grpb_Trappe.Name = "grpb_Trappe";
+			this.grpb_Trappe.TabStop = false;
+			// 
+			// cbb_TrappeAcces
+			// 
+			this.cbb_TrappeAcces.BackColor = System.Drawing.Color.White;
+			this.cbb_TrappeAcces.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_TrappeAcces, "cbb_TrappeAcces");
+			this.cbb_TrappeAcces.FormattingEnabled = true;
+			this.cbb_TrappeAcces.Name = "cbb_TrappeAcces";
+			// 
+			// grpb_Caracteristique
+			// 
+			this.grpb_Caracteristique.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_Caracteristique.Controls.Add(this.lb_Largeur);
+			this.grpb_Caracteristique.Controls.Add(this.lb_Surface);
+			this.grpb_Caracteristique.Controls.Add(this.lb_Hauteur);
+			this.grpb_Caracteristique.Controls.Add(this.lb_Longueur);
+			this.grpb_Caracteristique.Controls.Add(this.grpb_AffichCaracteristiq);
+			resources.ApplyResources(this.grpb_Caracteristique, "grpb_Caracteristique");
+			this.grpb_Caracteristique.Name = "grpb_Caracteristique";
+			this.grpb_Caracteristique.TabStop = false;
+			// 
+			// lb_Largeur
+			// 
+			resources.ApplyResources(this.lb_Largeur, "lb_Largeur");
+			this.lb_Largeur.Name = "lb_Largeur";
+			// 
+			// lb_Surface
+			// 
+			resources.ApplyResources(this.lb_Surface, "lb_Surface");
+			this.lb_Surface.Name = "lb_Surface";
+			// 
+			// lb_Hauteur
+			// 
+			resources.ApplyResources(this.lb_Hauteur, "lb_Hauteur");
+			this.lb_Hauteur.Name = "lb_Hauteur";
+			// 
+			// lb_Longueur
+			// 
+			resources.ApplyResources(this.lb_Longueur, "lb_Longueur");
+			this.lb_Longueur.Name = "lb_Longueur";
+			// 
+			// grpb_AffichCaracteristiq
+			// 
+			this.grpb_AffichCaracteristiq.Controls.Add(this.tableLayoutPanelLHS);
+			this.grpb_AffichCaracteristiq.FlatStyle = System.Windows.Forms.FlatStyle.Popup;
+			resources.ApplyResources(this.grpb_AffichCaracteristiq, "grpb_AffichCaracteristiq");
+			this.grpb_AffichCaracteristiq.Name = "grpb_AffichCaracteristiq";
+			this.grpb_AffichCaracteristiq.TabStop = false;
+			// 
+			// tableLayoutPanelLHS
+			// 
+			resources.ApplyResources(this.tableLayoutPanelLHS, "tableLayoutPanelLHS");
+			this.tableLayoutPanelLHS.Controls.Add(this.lb_SurfaceEchafau, 0, 3);
+			this.tableLayoutPanelLHS.Controls.Add(this.lb_SurfaceTravail, 0, 3);
+			this.tableLayoutPanelLHS.Controls.Add(this.lb_HauteurTravail, 1, 2);
+			this.tableLayoutPanelLHS.Controls.Add(this.lb_HauteurEchafau, 0, 2);
+			this.tableLayoutPanelLHS.Controls.Add(this.lb_LargeurTravail, 1, 1);
+			this.tableLayoutPanelLHS.Controls.Add(this.lb_LongueurEchafau, 0, 0);
+			this.tableLayoutPanelLHS.Controls.Add(this.lb_LongueurTravail, 1, 0);
+			this.tableLayoutPanelLHS.Controls.Add(this.lb_LargeurEchafau, 0, 1);
+			this.tableLayoutPanelLHS.Name = "tableLayoutPanelLHS";
+			// 
+			// lb_SurfaceEchafau
+			// 
+			resources.ApplyResources(this.lb_SurfaceEchafau, "lb_SurfaceEchafau");
+			this.lb_SurfaceEchafau.Name = "lb_SurfaceEchafau";
+			// 
+			// lb_SurfaceTravail
+			// 
+			resources.ApplyResources(this.lb_SurfaceTravail, "lb_SurfaceTravail");
+			this.lb_SurfaceTravail.Name = "lb_SurfaceTravail";
+			// 
+			// lb_HauteurTravail
+			// 
+			resources.ApplyResources(this.lb_HauteurTravail, "lb_HauteurTravail");
+			this.lb_HauteurTravail.Name = "lb_HauteurTravail";
+			// 
+			// lb_HauteurEchafau
+			// 
+			resources.ApplyResources(this.lb_HauteurEchafau, "lb_HauteurEchafau");
+			this.lb_HauteurEchafau.Name = "lb_HauteurEchafau";
+			// 
+			// lb_LargeurTravail
+			// 
+			resources.ApplyResources(this.lb_LargeurTravail, "lb_LargeurTravail");
+			this.lb_LargeurTravail.Name = "lb_LargeurTravail";
+			// 
+			// lb_LongueurEchafau
+			// 
+			resources.ApplyResources(this.lb_LongueurEchafau, "lb_LongueurEchafau");
+			this.lb_LongueurEchafau.Name = "lb_LongueurEchafau";
+			// 
+			// lb_LongueurTravail
+			// 
+			resources.ApplyResources(this.lb_LongueurTravail, "lb_LongueurTravail");
+			this.lb_LongueurTravail.Name = "lb_LongueurTravail";
+			// 
+			// lb_LargeurEchafau
+			// 
+			resources.ApplyResources(this.lb_LargeurEchafau, "lb_LargeurEchafau");
+			this.lb_LargeurEchafau.Name = "lb_LargeurEchafau";
+			// 
+			// groupBoxPlanchers
+			// 
+			this.groupBoxPlanchers.BackColor = System.Drawing.Color.Transparent;
+			this.groupBoxPlanchers.Controls.Add(this.bt_resetPlanchersAuto);
+			this.groupBoxPlanchers.Controls.Add(this.rb_plancherDamier);
+			this.groupBoxPlanchers.Controls.Add(this.rb_plancherContinu);
+			resources.ApplyResources(this.groupBoxPlanchers, "groupBoxPlanchers");
+			this.groupBoxPlanchers.Name = "groupBoxPlanchers";
+			this.groupBoxPlanchers.TabStop = false;
+			// 
+			// bt_resetPlanchersAuto
+			// 
+			this.bt_resetPlanchersAuto.BackColor = System.Drawing.Color.White;
+			resources.ApplyResources(this.bt_resetPlanchersAuto, "bt_resetPlanchersAuto");
+			this.bt_resetPlanchersAuto.Name = "bt_resetPlanchersAuto";
+			this.bt_resetPlanchersAuto.UseVisualStyleBackColor = false;
+			this.bt_resetPlanchersAuto.Click += new System.EventHandler(this.bt_resetPlanchersAuto_Click);
+			// 
+			// groupBox1
+			// 
+			this.groupBox1.BackColor = System.Drawing.Color.Transparent;
+			this.groupBox1.Controls.Add(this.cb_GC150);
+			resources.ApplyResources(this.groupBox1, "groupBox1");
+			this.groupBox1.Name = "groupBox1";
+			this.groupBox1.TabStop = false;
+			// 
+			// cb_GC150
+			// 
+			resources.ApplyResources(this.cb_GC150, "cb_GC150");
+			this.cb_GC150.Checked = true;
+			this.cb_GC150.CheckState = System.Windows.Forms.CheckState.Checked;
+			this.cb_GC150.Name = "cb_GC150";
+			this.cb_GC150.UseVisualStyleBackColor = true;
+			// 
+			// grpb_GardeCorps
+			// 
+			this.grpb_GardeCorps.BackColor = System.Drawing.Color.Transparent;
+			this.grpb_GardeCorps.Controls.Add(this.pb_InfoGC);
+			this.grpb_GardeCorps.Controls.Add(this.cbb_GardeCorps);
+			resources.ApplyResources(this.grpb_GardeCorps, "grpb_GardeCorps");
+			this.grpb_GardeCorps.Name = "grpb_GardeCorps";
+			this.grpb_GardeCorps.TabStop = false;
+			// 
+			// pb_InfoGC
+			// 
+			this.pb_InfoGC.Cursor = System.Windows.Forms.Cursors.Help;
+			this.pb_InfoGC.Image = global::Noemi.Properties.Resources.info_32;
+			resources.ApplyResources(this.pb_InfoGC, "pb_InfoGC");
+			this.pb_InfoGC.Name = "pb_InfoGC";
+			this.pb_InfoGC.TabStop = false;
+			this.pb_InfoGC.Click += new System.EventHandler(this.pb_InfoGC_Click);
+			// 
+			// cbb_GardeCorps
+			// 
+			this.cbb_GardeCorps.BackColor = System.Drawing.Color.White;
+			this.cbb_GardeCorps.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+			resources.ApplyResources(this.cbb_GardeCorps, "cbb_GardeCorps");
+			this.cbb_GardeCorps.FormattingEnabled = true;
+			this.cbb_GardeCorps.Name = "cbb_GardeCorps";
+			// 
+			// pictureBoxMurGauche
+			// 
+			this.pictureBoxMurGauche.BackColor = System.Drawing.Color.Transparent;
+			this.pictureBoxMurGauche.Cursor = System.Windows.Forms.Cursors.Hand;
+			this.pictureBoxMurGauche.Image = global::Noemi.Properties.Resources.murGauche;
+			resources.ApplyResources(this.pictureBoxMurGauche, "pictureBoxMurGauche");
+			this.pictureBoxMurGauche.Name = "pictureBoxMurGauche";
+			this.pictureBoxMurGauche.TabStop = false;
+			this.pictureBoxMurGauche.Click += new System.EventHandler(this.pictureBoxMurGauche_Click);
+			// 
+			// pictureBoxMurHaut
+			// 
+			this.pictureBoxMurHaut.BackColor = System.Drawing.Color.Transparent;
+			this.pictureBoxMurHaut.Cursor = System.Windows.Forms.Cursors.Hand;
+			this.pictureBoxMurHaut.Image = global::Noemi.Properties.Resources.murHaut;
+			resources.ApplyResources(this.pictureBoxMurHaut, "pictureBoxMurHaut");
+			this.pictureBoxMurHaut.Name = "pictureBoxMurHaut";
+			this.pictureBoxMurHaut.TabStop = false;
+			this.pictureBoxMurHaut.Click += new System.EventHandler(this.pictureBoxMurHaut_Click);
+			// 
+			// pictureBoxMurDroite
+			// 
+			resources.ApplyResources(this.pictureBoxMurDroite, "pictureBoxMurDroite");
+			this.pictureBoxMurDroite.BackColor = System.Drawing.Color.Transparent;
+			this.pictureBoxMurDroite.Cursor = System.Windows.Forms.Cursors.Hand;
+			this.pictureBoxMurDroite.Image = global::Noemi.Properties.Resources.murDroite;
+			this.pictureBoxMurDroite.Name = "pictureBoxMurDroite";
+			this.pictureBoxMurDroite.TabStop = false;
+			this.pictureBoxMurDroite.Click += new System.EventHandler(this.pictureBoxMurDroite_Click);
+			// 
+			// pictureBoxMurBas
+			// 
+			resources.ApplyResources(this.pictureBoxMurBas, "pictureBoxMurBas");
+			this.pictureBoxMurBas.BackColor = System.Drawing.Color.Transparent;
+			this.pictureBoxMurBas.Cursor = System.Windows.Forms.Cursors.Hand;
+			this.pictureBoxMurBas.Image = global::Noemi.Properties.Resources.murBas;
+			this.pictureBoxMurBas.Name = "pictureBoxMurBas";
+			this.pictureBoxMurBas.TabStop = false;
+			this.pictureBoxMurBas.Click += new System.EventHandler(this.pictureBoxMurBas_Click);
+			// 
+			// panel1
+			// 
+			resources.ApplyResources(this.panel1, "panel1");
+			this.panel1.BackColor = System.Drawing.Color.Transparent;
+			this.panel1.Controls.Add(this.groupBoxPlancherBas);
+			this.panel1.Controls.Add(this.grpb_HauteurPlanc);
+			this.panel1.Controls.Add(this.grpb_InfosSR);
+			this.panel1.Controls.Add(this.grpb_MontDepFinit);
+			this.panel1.Controls.Add(this.grpb_SimulatSR);
+			this.panel1.Controls.Add(this.grpb_Caracteristique);
+			this.panel1.Controls.Add(this.grpb_Planchers);
+			this.panel1.Controls.Add(this.groupBox1);
+			this.panel1.Controls.Add(this.grpb_GardeCorps);
+			this.panel1.Controls.Add(this.grpb_Trappe);
+			this.panel1.Controls.Add(this.groupBoxAutoMake);
+			this.panel1.Controls.Add(this.grpb_Goupille);
+			this.panel1.Controls.Add(this.grpb_TypeGC);
+			this.panel1.Controls.Add(this.groupBoxPlanchers);
+			this.panel1.Controls.Add(this.grpb_ProtecCouvreur);
+			this.panel1.Name = "panel1";
+			// 
+			// groupBoxPlancherBas
+			// 
+			this.groupBoxPlancherBas.BackColor = System.Drawing.Color.Transparent;
+			this.groupBoxPlancherBas.Controls.Add(this.cbb_Plancher_Bas_Partout);
+			resources.ApplyResources(this.groupBoxPlancherBas, "groupBoxPlancherBas");
+			this.groupBoxPlancherBas.Name = "groupBoxPlancherBas";
+			this.groupBoxPlancherBas.TabStop = false;
+			// 
+			// cbb_Plancher_Bas_Partout
+			// 
+			resources.ApplyResources(this.cbb_Plancher_Bas_Partout, "cbb_Plancher_Bas_Partout");
+			this.cbb_Plancher_Bas_Partout.Name = "cbb_Plancher_Bas_Partout";
+			this.cbb_Plancher_Bas_Partout.UseVisualStyleBackColor = true;
+			// 
+			// toolTip1
+			// 
+			this.toolTip1.AutoPopDelay = 10000;
+			this.toolTip1.InitialDelay = 500;
+			this.toolTip1.ReshowDelay = 100;
+			// 
+			// panel6
+			// 
+			resources.ApplyResources(this.panel6, "panel6");
+			this.panel6.BackColor = System.Drawing.Color.White;
+			this.panel6.Controls.Add(this.panel7);
+			this.panel6.Controls.Add(this.panel2);
+			this.panel6.Controls.Add(this.label3);
+			this.panel6.Controls.Add(this.label1);
+			this.panel6.Controls.Add(this.panel4);
+			this.panel6.Controls.Add(this.panel3);
+			this.panel6.Controls.Add(this.label5);
+			this.panel6.Controls.Add(this.label2);
+			this.panel6.Controls.Add(this.panel5);
+			this.panel6.Controls.Add(this.label4);
+			this.panel6.Name = "panel6";
+			// 
+			// panel7
+			// 
+			this.panel7.BackColor = System.Drawing.Color.LightSteelBlue;
+			this.panel7.BackgroundImage = global::Noemi.Properties.Resources.npl;
+			resources.ApplyResources(this.panel7, "panel7");
+			this.panel7.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+			this.panel7.Name = "panel7";
+			// 
+			// panel2
+			// 
+			this.panel2.BackColor = System.Drawing.Color.LightSteelBlue;
+			this.panel2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+			resources.ApplyResources(this.panel2, "panel2");
+			this.panel2.Name = "panel2";
+			// 
+			// label5
+			// 
+			resources.ApplyResources(this.label5, "label5");
+			this.label5.BackColor = System.Drawing.Color.Transparent;
+			this.label5.Name = "label5";
+			// 
+			// lb_Responsabilite
+			// 
+			resources.ApplyResources(this.lb_Responsabilite, "lb_Responsabilite");
+			this.lb_Responsabilite.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(239)))), ((int)(((byte)(77)))), ((int)(((byte)(63)))));
+			this.lb_Responsabilite.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+			this.lb_Responsabilite.ForeColor = System.Drawing.Color.White;
+			this.lb_Responsabilite.Name = "lb_Responsabilite";
+			// 
+			// bt_Annuler
+			// 
+			resources.ApplyResources(this.bt_Annuler, "bt_Annuler");
+			this.bt_Annuler.BackColor = System.Drawing.Color.White;
+			this.bt_Annuler.DialogResult = System.Windows.Forms.DialogResult.Cancel;
+			this.bt_Annuler.Image = global::Noemi.Properties.Resources.annuler;
+			this.bt_Annuler.Name = "bt_Annuler";
+			this.bt_Annuler.UseVisualStyleBackColor = false;
+			this.bt_Annuler.Click += new System.EventHandler(this.bt_Annuler_Click);
+			// 
+			// bt_Valider
+			// 
+			resources.ApplyResources(this.bt_Valider, "bt_Valider");
+			this.bt_Valider.BackColor = System.Drawing.Color.White;
+			this.bt_Valider.Image = global::Noemi.Properties.Resources.ok_32;
+			this.bt_Valider.Name = "bt_Valider";
+			this.bt_Valider.UseVisualStyleBackColor = false;
+			this.bt_Valider.Click += new System.EventHandler(this.bt_Valider_Click);
+			// 
+			// contextMenuStripRangee
+			// 
+			this.contextMenuStripRangee.Items.AddRange(new System.Windows.Forms.ToolStripItem[] {
+            this.toolStripSeparator3,
+            this.ajouterAlsazoRangeeToolStripMenuItem,
+            this.ajouterVideRangeeToolStripMenuItem,
+            this.ajouterMurRangeeToolStripMenuItem,
+            this.degagementToolStripMenuItem});
+			this.contextMenuStripRangee.Name = "contextMenuStripRangee";
+			resources.ApplyResources(this.contextMenuStripRangee, "contextMenuStripRangee");
+			// 
+			// toolStripSeparator3
+			// 
+			this.toolStripSeparator3.Name = "toolStripSeparator3";
+			resources.ApplyResources(this.toolStripSeparator3, "toolStripSeparator3");
+			// 
+			// ajouterAlsazoRangeeToolStripMenuItem
+			// 
+			this.ajouterAlsazoRangeeToolStripMenuItem.Image = global::Noemi.Properties.Resources.mailleV;
+			this.ajouterAlsazoRangeeToolStripMenuItem.Name = "ajouterAlsazoRangeeToolStripMenuItem";
+			resources.ApplyResources(this.ajouterAlsazoRangeeToolStripMenuItem, "ajouterAlsazoRangeeToolStripMenuItem");
+			this.ajouterAlsazoRangeeToolStripMenuItem.Click += new System.EventHandler(this.ajouterAlsazoRangeeToolStripMenuItem_Click);
+			// 
+			// ajouterVideRangeeToolStripMenuItem
+			// 
+			this.ajouterVideRangeeToolStripMenuItem.Image = global::Noemi.Properties.Resources.videV;
+			this.ajouterVideRangeeToolStripMenuItem.Name = "ajouterVideRangeeToolStripMenuItem";
+			resources.ApplyResources(this.ajouterVideRangeeToolStripMenuItem, "ajouterVideRangeeToolStripMenuItem");
+			this.ajouterVideRangeeToolStripMenuItem.Click += new System.EventHandler(this.ajouterVideRangeeToolStripMenuItem_Click);
+			// 
+			// ajouterMurRangeeToolStripMenuItem
+			// 
+			this.ajouterMurRangeeToolStripMenuItem.Image = global::Noemi.Properties.Resources.murV;
+			this.ajouterMurRangeeToolStripMenuItem.Name = "ajouterMurRangeeToolStripMenuItem";
+			resources.ApplyResources(this.ajouterMurRangeeToolStripMenuItem, "ajouterMurRangeeToolStripMenuItem");
+			this.ajouterMurRangeeToolStripMenuItem.Click += new System.EventHandler(this.ajouterMurRangeeToolStripMenuItem_Click);
+			// 
+			// degagementToolStripMenuItem
+			// 
+			this.degagementToolStripMenuItem.Name = "degagementToolStripMenuItem";
+			resources.ApplyResources(this.degagementToolStripMenuItem, "degagementToolStripMenuItem");
+			// 
+			// timerResize
+			// 
+			this.timerResize.Tick += new System.EventHandler(this.timerResize_Tick);
+			// 
+			// timerHauteur
+			// 
+			this.timerHauteur.Interval = 1000;
+			this.timerHauteur.Tick += new System.EventHandler(this.timerHauteur_Tick);
+			// 
+			// FM_BelrirelVolume
+			// 
+			resources.ApplyResources(this, "$this");
+			this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
+			this.CancelButton = this.bt_Annuler;
+			this.Controls.Add(this.bt_Annuler);
+			this.Controls.Add(this.bt_Valider);
+			this.Controls.Add(this.lb_Responsabilite);
+			this.Controls.Add(this.panelStruct);
+			this.Controls.Add(this.panel1);
+			this.Controls.Add(this.pictureBoxMurBas);
+			this.Controls.Add(this.pictureBoxMurDroite);
+			this.Controls.Add(this.pictureBoxMurHaut);
+			this.Controls.Add(this.pictureBoxMurGauche);
+			this.Controls.Add(this.labelNbEchaf);
+			this.Controls.Add(this.num_NbEchaf);
+			this.Controls.Add(this.panel6);
+			this.Controls.Add(this.grpb_Amarrage);
+			this.DoubleBuffered = true;
+			this.Name = "FM_BelrirelVolume";
+			this.ShowInTaskbar = false;
+			this.Resize += new System.EventHandler(this.FM_Volume_Resize);
+			this.groupBoxAutoMake.ResumeLayout(false);
+			this.groupBoxAutoMake.PerformLayout();
+			((System.ComponentModel.ISupportInitialize)(this.numericHeight)).EndInit();
+			((System.ComponentModel.ISupportInitialize)(this.numericWidth)).EndInit();
+			this.contextMenuStripMaille.ResumeLayout(false);
+			this.grpb_ProtecCouvreur.ResumeLayout(false);
+			this.grpb_MontDepFinit.ResumeLayout(false);
+			this.grpb_MontDepFinit.PerformLayout();
+			this.grpb_Amarrage.ResumeLayout(false);
+			this.grpb_Amarrage.PerformLayout();
+			((System.ComponentModel.ISupportInitialize)(this.num_amarrage)).EndInit();
+			this.grpb_Goupille.ResumeLayout(false);
+			this.grpb_Goupille.PerformLayout();
+			this.grpb_Planchers.ResumeLayout(false);
+			((System.ComponentModel.ISupportInitialize)(this.pb_InfoPlancher)).EndInit();
+			this.grpb_TypeGC.ResumeLayout(false);
+			this.grpb_TypeGC.PerformLayout();
+			this.grpb_HauteurPlanc.ResumeLayout(false);
+			this.grpb_HauteurPlanc.PerformLayout();
+			this.grpb_InfosSR.ResumeLayout(false);
+			this.grpb_InfosSR.PerformLayout();
+			this.grpb_SimulatSR.ResumeLayout(false);
+			this.grpb_SimulatSR.PerformLayout();
+			this.grpb_DepFacade.ResumeLayout(false);
+			this.tableLayoutPanelSortieSR.ResumeLayout(false);
+			((System.ComponentModel.ISupportInitialize)(this.pb_Exclamation)).EndInit();
+			((System.ComponentModel.ISupportInitialize)(this.num_NbEchaf)).EndInit();
+			this.grpb_Trappe.ResumeLayout(false);
+			this.grpb_Caracteristique.ResumeLayout(false);
+			this.grpb_Caracteristique.PerformLayout();
+			this.grpb_AffichCaracteristiq.ResumeLayout(false);
+			this.tableLayoutPanelLHS.ResumeLayout(false);
+			this.groupBoxPlanchers.ResumeLayout(false);
+			this.groupBoxPlanchers.PerformLayout();
+			this.groupBox1.ResumeLayout(false);
+			this.groupBox1.PerformLayout();
+			this.grpb_GardeCorps.ResumeLayout(false);
+			((System.ComponentModel.ISupportInitialize)(this.pb_InfoGC)).EndInit();
+			((System.ComponentModel.ISupportInitialize)(this.pictureBoxMurGauche)).EndInit();
+			((System.ComponentModel.ISupportInitialize)(this.pictureBoxMurHaut)).EndInit();
+			((System.ComponentModel.ISupportInitialize)(this.pictureBoxMurDroite)).EndInit();
+			((System.ComponentModel.ISupportInitialize)(this.pictureBoxMurBas)).EndInit();
+			this.panel1.ResumeLayout(false);
+			this.groupBoxPlancherBas.ResumeLayout(false);
+			this.groupBoxPlancherBas.PerformLayout();
+			this.panel6.ResumeLayout(false);
+			this.panel6.PerformLayout();
+			this.contextMenuStripRangee.ResumeLayout(false);
+			this.ResumeLayout(false);
+			this.PerformLayout();
+		}
+	}
+}
