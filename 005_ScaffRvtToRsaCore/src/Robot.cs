@@ -85,12 +85,12 @@ namespace ScaffRvtToRsa.Core
             };
 
         /// <summary>
-        /// Starts the application through COM by its class id and makes its window visible. The
+        /// Starts the application (its RobotApplication class) and makes its window visible. The
         /// path to the cladding types file is kept for the cladding pass.
         /// </summary>
         public Robot(string cheminTypesBardages)
         {
-            _app = (RobotOM.RobotApplication)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid("F7870790-CDE5-11D1-8FF1-00A02447BAAE")));
+            _app = new RobotOM.RobotApplication();
 
             _app.Visible = 1;
             this.cheminTypesBardages = cheminTypesBardages;
