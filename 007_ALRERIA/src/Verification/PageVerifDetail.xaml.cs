@@ -1,9 +1,3 @@
-using Noemi.Metier.Metier;
-using ALRERIA.Airtable.Tables;
-using ALRERIA.Controls;
-using ALRERIA.Cr239;
-using Noemi.Metier.Metier.Pdf_Report;
-using Noemi.Metier.Metier.Pdf_Report.Document;
 using System.ComponentModel;
 using System.Windows;
 using System.Windows.Controls;

@@ -1,4 +1,3 @@
-using ALRERIA.Cr239;
 using System.Windows;
 using System.Windows.Controls;
 

@@ -1,5 +1,4 @@
 using ALRERIA.Interfaces.Bibliotheque;
-using ALRERIA.Ressources.Bibliotheque;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
 using System.Linq;

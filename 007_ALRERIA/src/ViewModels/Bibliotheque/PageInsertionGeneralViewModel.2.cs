@@ -13,7 +13,7 @@ namespace ALRERIA.ViewModels.Bibliotheque
     /// Hosts the library page and the quick insertion page, switching between them, and holds the
     /// working coordinate system angle.
     /// </summary>
-    public class PageInsertionGeneralViewModel : ObservableObject
+    public partial class PageInsertionGeneralViewModel : ObservableObject
     {
         private PageBibliothequeViewModel _pageBibliothequeViewModel;
         private PageInsertionRapideViewModel _pageInsertionRapideViewModel;

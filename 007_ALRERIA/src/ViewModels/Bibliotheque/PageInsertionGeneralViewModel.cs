@@ -1,10 +1,9 @@
-using Noemi.Metier.Interfaces.bibliotheque;
 using System.Runtime.CompilerServices;
 
 namespace ALRERIA.ViewModels.Bibliotheque {
     /// <summary>
     /// Passed as the DataContext of PageInsertionGeneral; it has no members of its own.
     /// </summary>
-    public class PageInsertionGeneralViewModel {
+    public partial class PageInsertionGeneralViewModel {
     }
 }

@@ -2,7 +2,6 @@ using CommunityToolkit.Mvvm.ComponentModel;
 using CommunityToolkit.Mvvm.Input;
 using Microsoft.Win32;
 using ALRERIA.Interfaces.DescenteDeCharges;
-using ALRERIA.Ressources.DescenteDeCharges;
 using ALRERIA.Views.DescenteDeCharges;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

@@ -1,6 +1,5 @@
 using CommunityToolkit.Mvvm.ComponentModel;
 using CommunityToolkit.Mvvm.Input;
-using Noemi.Metier.Implemente.TourechafIsolee;
 using Noemi.Metier.Interfaces.TourechafIsolee;
 using System;
 using System.ComponentModel.DataAnnotations;

@@ -1,6 +1,6 @@
 using CommunityToolkit.Mvvm.ComponentModel;
 using CommunityToolkit.Mvvm.Input;
-using Belsalix.Metier.Interfaces.TourechafIsolee;
+using Noemi.Metier.Interfaces.TourechafIsolee;
 using System.Windows.Input;
 
 namespace ALRERIA.ViewModels.TourechafIsolee

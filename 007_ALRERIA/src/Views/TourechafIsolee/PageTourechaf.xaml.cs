@@ -1,4 +1,3 @@
-using ALRERIA.Utils;
 using ALRERIA.ViewModels.TourechafIsolee;
 using System.ComponentModel;
 using System.Windows;

@@ -1,6 +1,3 @@
-using Noemi.Metier.Models;
-using Noemi.Metier.Models.TourechafIsolee;
-using Noemi.Metier.Util;
 using ALRERIA.ViewModels.TourechafIsolee;
 using System.Windows;
 using System.Windows.Controls;

@@ -1,8 +1,5 @@
 using System.Windows;
 using System.Windows.Controls;
-using Noemi.Metier.Models;
-using Noemi.Metier.Models.TourechafIsolee;
-using Noemi.Metier.Util;
 using ALRERIA.ViewModels.TourechafIsolee;
 
 namespace ALRERIA.Views.TourechafIsolee
