@@ -10,7 +10,7 @@ Public Class Commun
     Public Shared ReadOnly Dir_Bureau As String = "C:\Documents and Settings\All Users\Bureau\"
 
     Public Shared ReadOnly Chemin_scaff As String = "\\fileserver.example\DFSDomaine\Utilisateurs\SCAFFCAD\"
-    Public Shared ReadOnly Chemin_http As String = "http://noemi.vendor.example/ScaffCAD/"
+    Public Shared ReadOnly Chemin_http As String = If(System.Configuration.ConfigurationManager.AppSettings("Chemin_http"), "http://noemi.vendor.example/ScaffCAD/")
     Public Shared ReadOnly Chemin_http_noemi As String = "http://www.partner-two.example/download/noemi.zip"
     Public Shared ReadOnly Chemin_http_noemiEE As String = "http://noemi.vendor-net.example/noemi/install/NOEMI%20ENT%20INSTALL.zip"
 
