@@ -322,7 +322,7 @@ Public Class ACR_Dialog
         ST.Text = Math.Round((largeur + 1) * (hauteurV + 2), 2) & " m²"
 
         ' Insertion is possible only when there is at least one bay.
-        If largeur > 0 Then Valid_trac.Enabled = True Else : Valid_trac.Enabled = False
+        If largeur > 0 Then Valid_trac.Enabled = True Else Valid_trac.Enabled = False
     End Sub
     Private Sub Test_AjDeg()
         ' The trap choice is offered only when some bay has an access.
@@ -495,7 +495,7 @@ Public Class ACR_Dialog
 
         ' Codes 0–3 mean embase plus Cal, and 10–13 mean post plus Cal. MAJ_SortieSR compares them
         ' with iTest to find the active combination.
-        If MontEmb.SelectedIndex = 0 Then x = 0 Else : x = 10
+        If MontEmb.SelectedIndex = 0 Then x = 0 Else x = 10
 
         MAJ_SortieSR(x + Cal.SelectedIndex, SortieSR, height - emb_height - Couv_height)
         MAJ_SortieSR(0, DPAuc, height - 0.085)
@@ -543,7 +543,7 @@ Public Class ACR_Dialog
         Else : iLabel.ForeColor = Color.FromArgb(30, 130, 30)
         End If
 
-        If MontEmb.SelectedIndex = 0 Then test = 0 Else : test = 10
+        If MontEmb.SelectedIndex = 0 Then test = 0 Else test = 10
         ' Only the label of the active combination updates the heights, enables the simulation
         ' frame and turns red into the dark red that Valid_trac tests.
         If iTest = test + Cal.SelectedIndex Then

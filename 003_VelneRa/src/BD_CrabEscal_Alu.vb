@@ -18,11 +18,11 @@ Public Class BD_CrabEscal_Alu
 
     Private Sub BD_CrabEscal_Alu_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Me.Icon = New Icon(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico")
+        Me.Icon = New Icon(CStr(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico"))
 
 
         If Pic_Escalu.Image Is Nothing Then
-            Pic_Escalu.Image = New Bitmap(Registre.GetKeyValueSC("Path") & "Ico\CrabEscalAlu.gif")
+            Pic_Escalu.Image = New Bitmap(CStr(Registre.GetKeyValueSC("Path") & "Ico\CrabEscalAlu.gif"))
         End If
 
 

@@ -21,7 +21,7 @@ Public Class BD_CrabEscal_Cht
     maCIclone.NumberFormat.NumberDecimalSeparator = "."
     System.Threading.Thread.CurrentThread.CurrentCulture = maCIclone
 
-    Me.Icon = New Icon(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico")
+    Me.Icon = New Icon(CStr(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico"))
     MAJ_Pic_CRABESCAL()
   End Sub
   '======================================================================================================================
@@ -30,14 +30,14 @@ Public Class BD_CrabEscal_Cht
   Private Sub MAJ_Pic_CRABESCAL()
     If RB_Larg100.Checked Then
       If RB_8Poteaux.Checked Then
-        Pic_Esc.Image = New Bitmap(Registre.GetKeyValueSC("Path") & "Ico\CrabEscalAcier100_8POT.gif")
+        Pic_Esc.Image = New Bitmap(CStr(Registre.GetKeyValueSC("Path") & "Ico\CrabEscalAcier100_8POT.gif"))
       Else
-        Pic_Esc.Image = New Bitmap(Registre.GetKeyValueSC("Path") & "Ico\CrabEscalAcier100_10POT.gif")
+        Pic_Esc.Image = New Bitmap(CStr(Registre.GetKeyValueSC("Path") & "Ico\CrabEscalAcier100_10POT.gif"))
       End If
     End If
 
     If RB_Larg070.Checked Then
-      Pic_Esc.Image = New Bitmap(Registre.GetKeyValueSC("Path") & "Ico\CrabEscalAcier070.gif")
+      Pic_Esc.Image = New Bitmap(CStr(Registre.GetKeyValueSC("Path") & "Ico\CrabEscalAcier070.gif"))
       ' A 0.70 m width allows only 8 posts.
       RB_8Poteaux.Checked = True
       RB_10poteaux.Enabled = False

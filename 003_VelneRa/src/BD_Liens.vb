@@ -119,7 +119,7 @@ Public Class BD_Liens
 
     Private Sub BD_Liens_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' The registry path is concatenated directly, so it must end with a separator.
-        Me.Icon = New System.Drawing.Icon(commonSC.Registre.GetKeyValueSC("Path") & "Ico\S'C.ico")
+        Me.Icon = New System.Drawing.Icon(CStr(commonSC.Registre.GetKeyValueSC("Path") & "Ico\S'C.ico"))
     End Sub
 
 

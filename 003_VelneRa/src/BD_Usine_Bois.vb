@@ -26,7 +26,7 @@ Public Class BD_Usine_Bois
         ' "." for IsNumeric, FormatNumber and the text sent to the CAD command line.
         Threading.Thread.CurrentThread.CurrentCulture = maCIclone
 
-        Icon = New Icon(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico")
+        Icon = New Icon(CStr(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico"))
         MAJ_Dim_Visu()
     End Sub
 

@@ -25,9 +25,9 @@ Public Class BD_Usine_Esc_Beton
     'Affectation des paramètres à la culture du Thread
     System.Threading.Thread.CurrentThread.CurrentCulture = maCIclone
 
-    Me.Icon = New Icon(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico")
+    Me.Icon = New Icon(CStr(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico"))
 
-    Me.PicEsc.Image = New System.Drawing.Bitmap(Registre.GetKeyValueSC("Path") & "Ico\Esc_Bat.JPG") 'affecter l'image dans la picturebox
+    Me.PicEsc.Image = New System.Drawing.Bitmap(CStr(Registre.GetKeyValueSC("Path") & "Ico\Esc_Bat.JPG")) 'affecter l'image dans la picturebox
 
   End Sub
 

@@ -29,7 +29,7 @@ Public Class BD_Usine_Poutrelles_Alu
         System.Threading.Thread.CurrentThread.CurrentCulture = maCIclone
         '-------------------------------------------------------------------------------
 
-        Me.Icon = New System.Drawing.Icon(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico")
+        Me.Icon = New System.Drawing.Icon(CStr(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico"))
 
         If Registre.GetKeyValueSC("ID-ENTREPRISE") = "SCAFF-TELTARIX" Then
             Me.Name = "Poutrelle Aluminium TELTARIX - Poutralu"
@@ -38,7 +38,7 @@ Public Class BD_Usine_Poutrelles_Alu
 
         End If
 
-        Pic_poutrelleAlu.Image = New System.Drawing.Bitmap(Registre.GetKeyValueSC("Path") & "Ico\Poutrelle_Alu.jpg")
+        Pic_poutrelleAlu.Image = New System.Drawing.Bitmap(CStr(Registre.GetKeyValueSC("Path") & "Ico\Poutrelle_Alu.jpg"))
 
     End Sub
 

@@ -27,8 +27,8 @@ Public Class BD_Usine_Poutrelles_Bois
       maCIclone.NumberFormat.NumberDecimalSeparator = "."
       System.Threading.Thread.CurrentThread.CurrentCulture = maCIclone
 
-      Me.Icon = New Icon(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico")
-      Pic_poutrelleBois.Image = New System.Drawing.Bitmap(Registre.GetKeyValueSC("Path") & "Ico\Poutrelle_Bois20.JPG")
+      Me.Icon = New Icon(CStr(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico"))
+      Pic_poutrelleBois.Image = New System.Drawing.Bitmap(CStr(Registre.GetKeyValueSC("Path") & "Ico\Poutrelle_Bois20.JPG"))
    End Sub
 
    Private Sub BD_Usine_Poutrelles_Bois_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing

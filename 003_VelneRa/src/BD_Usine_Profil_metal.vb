@@ -42,8 +42,8 @@ Public Class BD_Usine_Profil_metal
         System.Threading.Thread.CurrentThread.CurrentCulture = maCIclone
 
         'Icon
-        Me.Icon = New Icon(commonSC.Registre.GetKeyValueSC("Path") & "Ico\" & "S'C.ico")
-        Me.Pic_poutre_metal.Image = New Bitmap(commonSC.Registre.GetKeyValueSC("Path") & "Ico\Poutre_Metal.JPG")
+        Me.Icon = New Icon(CStr(commonSC.Registre.GetKeyValueSC("Path") & "Ico\" & "S'C.ico"))
+        Me.Pic_poutre_metal.Image = New Bitmap(CStr(commonSC.Registre.GetKeyValueSC("Path") & "Ico\Poutre_Metal.JPG"))
     End Sub
 
     ''' <summary>

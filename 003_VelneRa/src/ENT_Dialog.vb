@@ -135,7 +135,7 @@ Public Class ENT_Dialog
             End If
         End If
 
-        ENT_BELSALIX.Calcul_MR()
+        ENT_NOEMI.Calcul_MR()
 
         Dim Val3 As String
         ' Mise à jour valeur OrdreM
@@ -144,14 +144,14 @@ Public Class ENT_Dialog
         ' There is one entry per bay across all six widths. A missing access or diagonal entry
         ' becomes nil, so the three lists stay aligned bay by bay.
         For k = 1 To M1.Value + M2.Value + M3.Value + M4.Value + M5.Value + M6.Value
-            Val3 = Val3 & " " & Recup_str(Colonne_BELSALIX, "OM" & k)
-            Val33 = Recup_str(Colonne_BELSALIX, "OA" & k)
+            Val3 = Val3 & " " & Recup_str(Colonne_NOEMI, "OM" & k)
+            Val33 = Recup_str(Colonne_NOEMI, "OA" & k)
             If Val33 = "" Then
                 Val31 = Val31 & " nil"
             Else
                 Val31 = Val31 & " " & Val33
             End If
-            Val34 = Recup_str(Colonne_BELSALIX, "OD" & k)
+            Val34 = Recup_str(Colonne_NOEMI, "OD" & k)
             If Val34 = "" Then
                 Val32 = Val32 & " nil"
             Else
@@ -218,11 +218,11 @@ Public Class ENT_Dialog
         Val2 = add_Val_acad(Val2, "FinExt", FinitionExt.SelectedIndex)
         Val2 = add_Val_acad(Val2, "FinInt", FinitionInt.SelectedIndex)
         Val2 = add_Val_acad(Val2, "Couv", Couv.SelectedIndex)
-        Val2 = add_Val_acad(Val2, "Ordre", """" & Recup_str(Colonne_BELSALIX, "Ordre") & """")
+        Val2 = add_Val_acad(Val2, "Ordre", """" & Recup_str(Colonne_NOEMI, "Ordre") & """")
 
         lancer_command("(setq val3 " & Val2 & "))")
 
-        Dim value = "(cons '" & Colonne_BELSALIX & " (list (append val1 val2 val3 valM valA valD)))"
+        Dim value = "(cons '" & Colonne_NOEMI & " (list (append val1 val2 val3 valM valA valD)))"
 
         Me.Hide()
 
@@ -299,10 +299,10 @@ Public Class ENT_Dialog
         ' The default diagonal count is one plus a third of the remaining bays, rounded down. For
         ' example, 7 bays give 3, 1 bay gives 1 and 0 bays give 0.
         D.Value = Int(1 + (D.Maximum - 1) / 3)
-        Aff_key(Colonne_BELSALIX, M.Name, M.Value)
-        Aff_key(Colonne_BELSALIX, D.Name, D.Value)
+        Aff_key(Colonne_NOEMI, M.Name, M.Value)
+        Aff_key(Colonne_NOEMI, D.Name, D.Value)
         ' Any bay change voids the custom per-bay order.
-        Aff_key(Colonne_BELSALIX, "Ordre", "Non")
+        Aff_key(Colonne_NOEMI, "Ordre", "Non")
         Test_AjDeg()
     End Sub
 
@@ -317,7 +317,7 @@ Public Class ENT_Dialog
         End If
         Modif_M_D(M, D)
         If change_disabled Then Exit Sub
-        Aff_key(Colonne_BELSALIX, A.Name, A.Value)
+        Aff_key(Colonne_NOEMI, A.Name, A.Value)
     End Sub
 
     Private Sub Modifier_L_H_S()
@@ -395,19 +395,19 @@ Public Class ENT_Dialog
 
     Private Sub Test_Ord_Plan()
         If change_disabled Then Exit Sub
-        Aff_key(Colonne_BELSALIX, "Ordre", "Non")
+        Aff_key(Colonne_NOEMI, "Ordre", "Non")
     End Sub
 
     Private Sub Acces_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles A3.ValueChanged, A4.ValueChanged, A5.ValueChanged, A6.ValueChanged
-        Aff_key(Colonne_BELSALIX, sender.name, sender.Value)
+        Aff_key(Colonne_NOEMI, sender.name, sender.Value)
         Test_AjDeg()
     End Sub
 
 
     Private Sub Diago_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
         D1.ValueChanged, D2.ValueChanged, D3.ValueChanged, D4.ValueChanged, D5.ValueChanged, D6.ValueChanged
-        Aff_key(Colonne_BELSALIX, sender.name, sender.Value)
+        Aff_key(Colonne_NOEMI, sender.name, sender.Value)
     End Sub
 
     Private Sub Haut_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Haut.Enter
@@ -427,7 +427,7 @@ Public Class ENT_Dialog
         maCIclone.NumberFormat.NumberDecimalSeparator = "."
         System.Threading.Thread.CurrentThread.CurrentCulture = maCIclone
 
-        myFormBELSALIX_ENT = Me
+        myFormNOEMI_ENT = Me
 
         DMM.Text = "Définir structure" & Chr(13) & Chr(10) & "Maille/Maille"
 
@@ -510,12 +510,12 @@ Public Class ENT_Dialog
         change_disabled = True
 
         ' Mise  à jour valeurs Mailles
-        M1.Value = Recup_str(Colonne_BELSALIX, "M1")
-        M2.Value = Recup_str(Colonne_BELSALIX, "M2")
-        M3.Value = Recup_str(Colonne_BELSALIX, "M3")
-        M4.Value = Recup_str(Colonne_BELSALIX, "M4")
-        M5.Value = Recup_str(Colonne_BELSALIX, "M5")
-        M6.Value = Recup_str(Colonne_BELSALIX, "M6")
+        M1.Value = Recup_str(Colonne_NOEMI, "M1")
+        M2.Value = Recup_str(Colonne_NOEMI, "M2")
+        M3.Value = Recup_str(Colonne_NOEMI, "M3")
+        M4.Value = Recup_str(Colonne_NOEMI, "M4")
+        M5.Value = Recup_str(Colonne_NOEMI, "M5")
+        M6.Value = Recup_str(Colonne_NOEMI, "M6")
 
         change_disabled = False
 
@@ -526,51 +526,51 @@ Public Class ENT_Dialog
         ' A1 and A2 always stay 0; only A3 to A6 are read from storage.
         A1.Value = 0
         A2.Value = 0
-        A3.Value = Recup_str(Colonne_BELSALIX, "A3")
-        A4.Value = Recup_str(Colonne_BELSALIX, "A4")
-        A5.Value = Recup_str(Colonne_BELSALIX, "A5")
-        A6.Value = Recup_str(Colonne_BELSALIX, "A6")
+        A3.Value = Recup_str(Colonne_NOEMI, "A3")
+        A4.Value = Recup_str(Colonne_NOEMI, "A4")
+        A5.Value = Recup_str(Colonne_NOEMI, "A5")
+        A6.Value = Recup_str(Colonne_NOEMI, "A6")
         ' Mise à jour Valeurs diagonales
-        D1.Value = Recup_str(Colonne_BELSALIX, "D1")
-        D2.Value = Recup_str(Colonne_BELSALIX, "D2")
-        D3.Value = Recup_str(Colonne_BELSALIX, "D3")
-        D4.Value = Recup_str(Colonne_BELSALIX, "D4")
-        D5.Value = Recup_str(Colonne_BELSALIX, "D5")
-        D6.Value = Recup_str(Colonne_BELSALIX, "D6")
+        D1.Value = Recup_str(Colonne_NOEMI, "D1")
+        D2.Value = Recup_str(Colonne_NOEMI, "D2")
+        D3.Value = Recup_str(Colonne_NOEMI, "D3")
+        D4.Value = Recup_str(Colonne_NOEMI, "D4")
+        D5.Value = Recup_str(Colonne_NOEMI, "D5")
+        D6.Value = Recup_str(Colonne_NOEMI, "D6")
 
         ' Mise à jour des valeurs stockées dans SymbolTable
-        Larg.SelectedIndex = Recup_val(Colonne_BELSALIX, "Larg")
-        MontEmb.SelectedIndex = Recup_val(Colonne_BELSALIX, "MontEmb")
-        Cal.SelectedIndex = Recup_val(Colonne_BELSALIX, "Cal")
-        Planch.SelectedIndex = Recup_val(Colonne_BELSALIX, "Planch")
-        Haut.Text = Recup_str(Colonne_BELSALIX, "Hauteur")
-        GC150.Checked = Recup_bool(Colonne_BELSALIX, "GC150")
-        GC.SelectedIndex = Recup_val(Colonne_BELSALIX, "GC")
+        Larg.SelectedIndex = Recup_val(Colonne_NOEMI, "Larg")
+        MontEmb.SelectedIndex = Recup_val(Colonne_NOEMI, "MontEmb")
+        Cal.SelectedIndex = Recup_val(Colonne_NOEMI, "Cal")
+        Planch.SelectedIndex = Recup_val(Colonne_NOEMI, "Planch")
+        Haut.Text = Recup_str(Colonne_NOEMI, "Hauteur")
+        GC150.Checked = Recup_bool(Colonne_NOEMI, "GC150")
+        GC.SelectedIndex = Recup_val(Colonne_NOEMI, "GC")
 
         ' Mettre apres Planch
-        Emb.SelectedIndex = Recup_val(Colonne_BELSALIX, "Emb")
+        Emb.SelectedIndex = Recup_val(Colonne_NOEMI, "Emb")
         ' This rebuilds the FlDiago items before the stored FlDiago index is restored below.
         Test_AjDeg()
         change_disabled = False
 
-        Trap.SelectedIndex = Recup_val(Colonne_BELSALIX, "Trap")
-        Diago.SelectedIndex = Recup_val(Colonne_BELSALIX, "Diago")
-        FlDiago.SelectedIndex = Recup_val(Colonne_BELSALIX, "FlDiago")
-        MoiseSol.Checked = Recup_bool(Colonne_BELSALIX, "MoiseSol")
-        Moise1m.Checked = Recup_bool(Colonne_BELSALIX, "Moise1m")
-        Direction.Text = Recup_val(Colonne_BELSALIX, "Dir")
-        If Recup_bool(Colonne_BELSALIX, "Etrier") Then
+        Trap.SelectedIndex = Recup_val(Colonne_NOEMI, "Trap")
+        Diago.SelectedIndex = Recup_val(Colonne_NOEMI, "Diago")
+        FlDiago.SelectedIndex = Recup_val(Colonne_NOEMI, "FlDiago")
+        MoiseSol.Checked = Recup_bool(Colonne_NOEMI, "MoiseSol")
+        Moise1m.Checked = Recup_bool(Colonne_NOEMI, "Moise1m")
+        Direction.Text = Recup_val(Colonne_NOEMI, "Dir")
+        If Recup_bool(Colonne_NOEMI, "Etrier") Then
             Etrier.Checked = True
         Else
             Dessus_Planch.Checked = True
         End If
-        DepartExt.SelectedIndex = Recup_val(Colonne_BELSALIX, "DepExtENT")
-        DepartInt.SelectedIndex = Recup_val(Colonne_BELSALIX, "DepIntENT")
+        DepartExt.SelectedIndex = Recup_val(Colonne_NOEMI, "DepExtENT")
+        DepartInt.SelectedIndex = Recup_val(Colonne_NOEMI, "DepIntENT")
 
-        FinitionExt.SelectedIndex = Recup_val(Colonne_BELSALIX, "FinExt")
-        FinitionInt.SelectedIndex = Recup_val(Colonne_BELSALIX, "FinInt")
+        FinitionExt.SelectedIndex = Recup_val(Colonne_NOEMI, "FinExt")
+        FinitionInt.SelectedIndex = Recup_val(Colonne_NOEMI, "FinInt")
 
-        Couv.SelectedIndex = Recup_val(Colonne_BELSALIX, "Couv")
+        Couv.SelectedIndex = Recup_val(Colonne_NOEMI, "Couv")
 
 
         If A3.Value + A4.Value + A5.Value + A6.Value = 0 Then

@@ -16,6 +16,7 @@ Module ElvaRixmun
     Public Typ_NOEMI As String
     Public Data, Champ_Haut As Object
     Public Colonne_NOEMI As Integer
+    Public Change_disabled As Boolean
 
     Public myFormNOEMI_ACR As ACR_Dialog
     Public myFormNOEMI_ENT As ENT_Dialog

@@ -19,9 +19,9 @@ Public Class ElvaRixposition
 
         ' GetKeyValueSC("Path") must end with a path separator. A missing image file makes the
         ' Bitmap constructor throw and stops the load.
-        mur.Image = New Bitmap(GetKeyValueSC("Path") & "Ico\mur.jpg")
-        Il100.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\l100.bmp")
-        Iseparateur.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\separateur.bmp")
+        mur.Image = New Bitmap(CStr(GetKeyValueSC("Path") & "Ico\mur.jpg"))
+        Il100.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\l100.bmp"))
+        Iseparateur.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\separateur.bmp"))
 
         Dim Y_Debut As Int32 = 34
         Dim X_mur As Int32 = 97
@@ -44,12 +44,12 @@ Public Class ElvaRixposition
         ' 25 px tall.
         Select Case Typ_NOEMI
             Case "ENT"
-                Ie27.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\25e27.bmp")
-                Idf.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\25df.bmp")
-                IBase.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\25bs.bmp")
-                I100.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\25m100.bmp")
-                I200.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\25m200.bmp")
-                I300.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\25m300.bmp")
+                Ie27.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\25e27.bmp"))
+                Idf.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\25df.bmp"))
+                IBase.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\25bs.bmp"))
+                I100.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\25m100.bmp"))
+                I200.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\25m200.bmp"))
+                I300.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\25m300.bmp"))
 
                 'Récupère les propriétés
                 With myFormNOEMI_ENT
@@ -209,12 +209,12 @@ Public Class ElvaRixposition
                 Y_Bas = Y_mur + 70
             Case "ACR"
 
-                IBase.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\aemb.bmp")
-                I50.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\ap050.bmp")
-                I100.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\ap100.bmp")
-                I150.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\ap150.bmp")
-                I200.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\ap200.bmp")
-                I300.Image = New System.Drawing.Bitmap(GetKeyValueSC("Path") & "Ico\ap300.bmp")
+                IBase.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\aemb.bmp"))
+                I50.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\ap050.bmp"))
+                I100.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\ap100.bmp"))
+                I150.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\ap150.bmp"))
+                I200.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\ap200.bmp"))
+                I300.Image = New System.Drawing.Bitmap(CStr(GetKeyValueSC("Path") & "Ico\ap300.bmp"))
 
                 'Récupère les propriétés
                 With myFormNOEMI_ACR

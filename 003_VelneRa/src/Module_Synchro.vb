@@ -103,7 +103,7 @@ Public Module Module_Synchro
 
     Public Sub thread_suivi_plan()
         Dim ficPlanLocal As String = Registre.GetKeyValueSC("cheminSC")
-        If test_ELMERO() Then
+        If test_SCAFF() Then
             Try
                 If IO.File.Exists(ficPlanLocal) Then
                     Dim ficPlanDist As String = Dir_Suivi & "Plan\" & Environment.UserName.ToString & " - Plan.xls"
