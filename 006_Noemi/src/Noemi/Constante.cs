@@ -113,9 +113,19 @@ namespace Noemi {
             get { return CheminResource + @"\" + (Constante.societe == Constante.EE_progfiles ? Constante.EE_LogoPath : Constante.MI_LogoPath); }
         }
 
+        /// <summary>
+        /// Host of the licence web pages (add or remove a licence in the browser); a setting of
+        /// the program's .config can point it elsewhere.
+        /// </summary>
+        public static string urlNoemiServeur {
+            get {
+                return System.Configuration.ConfigurationManager.AppSettings["urlNoemiServeur"] ?? "noemireg.example";
+            }
+        }
+
         public static string Maj2PathWeb {
             get {
-                return "https://noemimaj.updates.example/maj2/";
+                return System.Configuration.ConfigurationManager.AppSettings["Maj2PathWeb"] ?? "https://noemimaj.updates.example/maj2/";
             }
         }
 

@@ -2,6 +2,11 @@ namespace Noemi {
 
     using System;
     using System.Diagnostics;
+    using System.IO;
+    using System.IO.Pipes;
+    using System.Linq;
+    using System.Runtime.InteropServices;
+    using System.Threading;
     using System.Windows.Forms;
     using Presentation;
     using Utilitaires;
@@ -48,9 +53,12 @@ namespace Noemi {
                         break;
                     }
                 }
+                // Mono has neither the window handles of other processes nor user32: there the first
+                // copy listens on a pipe (ecouterCopies) and the second copy sends through it.
+                NamedPipeClientStream copieMono = (otherInstance == IntPtr.Zero && isMono) ? connecterCopie() : null;
                 // Sends the arguments as "mode;file", with an empty mode for a plain open, then
                 // exits without opening a window.
-                if (otherInstance != IntPtr.Zero) {
+                if (otherInstance != IntPtr.Zero || copieMono != null) {
                     if (args.Length > 0) {
                         string argMessage;
                         if (isDecompress) {
@@ -60,10 +68,15 @@ namespace Noemi {
                         } else {
                             argMessage = ";" + ext;
                         }
+                        if (copieMono != null) {
+                            using (StreamWriter writer = new StreamWriter(copieMono)) { writer.Write(argMessage); }
+                        } else
                         MessageWin32.SendString(otherInstance, argMessage);
                     }
+                    if (copieMono != null) copieMono.Dispose();
                     return;
                 }
+                if (isMono) new Thread(ecouterCopies) { IsBackground = true }.Start();
 
                 // Must come before FM_Start, since every path in Constante depends on noemiPath.
                 Constante.initConstante(System.Windows.Forms.Application.StartupPath);
@@ -76,6 +89,38 @@ namespace Noemi {
             } finally {
                 // Runs even after the early return for a second copy and after a start error.
                 S_NoemiService.Instance.Close();
+            }
+        }
+
+        private static readonly bool isMono = Type.GetType("Mono.Runtime") != null;
+
+        private static NamedPipeClientStream connecterCopie() {
+            NamedPipeClientStream pipe = new NamedPipeClientStream(".", "NOEMI_ent", PipeDirection.Out);
+            try { pipe.Connect(300); return pipe; } catch { pipe.Dispose(); return null; }
+        }
+
+        /// <summary>
+        /// Mono: hands what a second copy sends to the main window as the WM_COPYDATA that
+        /// Windows would deliver there (FM_Tableau.WndProc).
+        /// </summary>
+        private static void ecouterCopies() {
+            while (true) {
+                using (NamedPipeServerStream pipe = new NamedPipeServerStream("NOEMI_ent")) {
+                    pipe.WaitForConnection();
+                    string msg = new StreamReader(pipe).ReadToEnd();
+                    FM_Tableau fmTableau = Application.OpenForms.OfType<FM_Tableau>().FirstOrDefault();
+                    if (fmTableau == null || msg.Length == 0) continue;
+                    fmTableau.BeginInvoke(new Action(() => {
+                        MessageWin32.COPYDATASTRUCT copyData;
+                        copyData.dwData = IntPtr.Zero;
+                        copyData.cbData = msg.Length * 2;
+                        copyData.lpData = Marshal.StringToHGlobalUni(msg);
+                        IntPtr lParam = Marshal.AllocHGlobal(Marshal.SizeOf(copyData));
+                        Marshal.StructureToPtr(copyData, lParam, false);
+                        Message message = Message.Create(fmTableau.Handle, MessageWin32.WM_COPYDATA, IntPtr.Zero, lParam);
+                        fmTableau.WindowTarget.OnMessage(ref message);
+                    }));
+                }
             }
         }
     }

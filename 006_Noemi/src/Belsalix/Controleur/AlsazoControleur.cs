@@ -4,12 +4,12 @@ using System.Windows.Controls;
 using System.Windows.Shapes;
 using System.Windows.Media;
 using System.Linq;
-using Belsalix.Views.Alsazo;
-using Belsalix.Metier;
-using Belsalix.Metier.Volume;
+using Noemi.Views.Alsazo;
+using Noemi.Metier;
+using Noemi.Metier.Volume;
 using System.Windows;
 
-namespace Belsalix.Controleur
+namespace Noemi.Controleur
 {
     public partial class AlsazoControleur
     {

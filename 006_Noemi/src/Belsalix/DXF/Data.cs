@@ -1,4 +1,4 @@
-namespace Belsalix.DXF
+namespace Noemi.DXF
 {
     /// <summary>
     /// One numbered code/value pair; the value is boxed, so any type fits.

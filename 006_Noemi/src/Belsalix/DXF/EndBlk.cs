@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 
-namespace Belsalix.DXF
+namespace Noemi.DXF
 {
     public class EndBlk : Element
     {

@@ -1,4 +1,4 @@
-namespace Belsalix.DXF
+namespace Noemi.DXF
 {
     /// <summary>
     /// The ENTITIES section, filled through AddEntity.

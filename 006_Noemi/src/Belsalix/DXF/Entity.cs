@@ -1,7 +1,7 @@
 using System.Collections.Generic;
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 
-namespace Belsalix.DXF
+namespace Noemi.DXF
 {
     public abstract class Entity : Element
     {

@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 
-namespace Belsalix.DXF
+namespace Noemi.DXF
 {
     /// <summary>
     /// Block reference: code 2 names the block, 10/20/30 give the insertion point, 50 the rotation,

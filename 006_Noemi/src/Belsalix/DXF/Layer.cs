@@ -1,8 +1,8 @@
 using System;
 using System.Collections.Generic;
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 
-namespace Belsalix.DXF
+namespace Noemi.DXF
 {
     public class Layer : TableEntry
     {

@@ -1,4 +1,4 @@
-namespace Belsalix.DXF
+namespace Noemi.DXF
 {
     public class Tables : Section
     {

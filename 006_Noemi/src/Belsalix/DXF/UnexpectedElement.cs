@@ -1,6 +1,6 @@
 using System;
 
-namespace Belsalix.DXF
+namespace Noemi.DXF
 {
     /// <summary>
     /// The message asks whether the code was not accepted.

@@ -1,9 +1,9 @@
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 using System;
 using System.Globalization;
 using System.IO;
 
-namespace Belsalix.DXF
+namespace Noemi.DXF
 {
     public static class Writer
     {

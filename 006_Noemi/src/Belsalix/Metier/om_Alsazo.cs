@@ -1,10 +1,9 @@
 using System;
 using System.Collections.Generic;
 
-using Belsalix.Geometry;
-using Belsalix.DXF;
+using Noemi.DXF;
 
-namespace Belsalix.Metier
+namespace Noemi.Metier
 {
     public partial class om_Alsazo :om_Multidirectionnel
     {
@@ -437,8 +436,8 @@ namespace Belsalix.Metier
 
                             // Builds mirrored block pairs for each access bay. Their names are
                             // kept for insertion by orientation.
-                            Belsalix.DXF.Block img_pataccess = Creat_BlocImb_pl_ht(float.Parse(semelle[i - 4]), largeurCm, "normal");
-                            Belsalix.DXF.Block img_pataccess_inv = Creat_BlocImb_pl_ht(float.Parse(semelle[i - 4]), largeurCm, "inverse");
+                            Noemi.DXF.Block img_pataccess = Creat_BlocImb_pl_ht(float.Parse(semelle[i - 4]), largeurCm, "normal");
+                            Noemi.DXF.Block img_pataccess_inv = Creat_BlocImb_pl_ht(float.Parse(semelle[i - 4]), largeurCm, "inverse");
 
                             Bloc_Acces_htNormal[i] = img_pataccess.Name;
                             Bloc_Acces_htInverse[i] = img_pataccess_inv.Name;

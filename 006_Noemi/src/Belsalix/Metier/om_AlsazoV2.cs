@@ -1,13 +1,13 @@
-using Belsalix.DXF;
-using Belsalix.Metier;
-using Belsalix.Metier.Volume;
-using Belsalix.Utilitaires;
+using Noemi.DXF;
+using Noemi.Metier;
+using Noemi.Metier.Volume;
+using Noemi.Utilitaires;
 using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
 
-namespace Belsalix.Metier
+namespace Noemi.Metier
 {
     public class om_AlsazoV2 : om_Structure
     {
@@ -21,7 +21,7 @@ namespace Belsalix.Metier
 
         public override System.Drawing.Color getColor => color;
 
-        public Belsalix.Metier.Volume.Structure structure;
+        public Noemi.Metier.Volume.Structure structure;
 
         /// <summary>
         /// calcul de vent associe a la structure
@@ -245,13 +245,13 @@ namespace Belsalix.Metier
         {
             this.mesPlans.ClearDocuments();
 
-            foreach (Belsalix.Metier.om_Structure.CompteurPiece unCompteur in this.mesCompteursPiece)
+            foreach (Noemi.Metier.om_Structure.CompteurPiece unCompteur in this.mesCompteursPiece)
             {
                 unCompteur.nombreAuto = 0;
                 unCompteur.piece.mesCompteurs.Clear();
             }
             ecrireDxf.blocksImb.mesPiecesImbriquees.Clear();
-            ecrireDxf.documentDxf = new Belsalix.DXF.Document();
+            ecrireDxf.documentDxf = new Noemi.DXF.Document();
             ecrireDxf.DefinirCodeCinq();
             ecrireDxf.CreationDxf();
         }
@@ -329,7 +329,7 @@ namespace Belsalix.Metier
             HauteurPlancher = 6.3f;
             idGoupilles = 0;
             idTypeBase = 2;
-            structure = new Belsalix.Metier.Volume.Structure();
+            structure = new Noemi.Metier.Volume.Structure();
 
             structure.createExtremite();
             idMontDepExt = 3;
@@ -631,7 +631,7 @@ namespace Belsalix.Metier
                     nbNiveau = getNbNiveau();
                     uneMaille.decalagePoteauMulti(structure.isGCInt, nbNiveau);
                     uneMaille.configurationPoteau = configurationPoteau;
-                    foreach (Belsalix.Metier.Volume.INiveau unNiveau in uneMaille.niveaux)
+                    foreach (Noemi.Metier.Volume.INiveau unNiveau in uneMaille.niveaux)
                     {
                         unNiveau.majPoteau(nbNiveau);
                         nbNiveau -= 1;
@@ -642,7 +642,7 @@ namespace Belsalix.Metier
 
             structure.extremiteGauche.decalagePoteauMulti(structure.isGCInt, nbNiveau);
             structure.extremiteGauche.configurationPoteau = configurationPoteau;
-            foreach (Belsalix.Metier.Volume.INiveau unNiveau in structure.extremiteGauche.niveaux)
+            foreach (Noemi.Metier.Volume.INiveau unNiveau in structure.extremiteGauche.niveaux)
             {
                 unNiveau.majPoteau(nbNiveau);
                 nbNiveau -= 1;
@@ -650,7 +650,7 @@ namespace Belsalix.Metier
             nbNiveau = getNbNiveau();
             structure.extremiteDroite.decalagePoteauMulti(structure.isGCInt, nbNiveau);
             structure.extremiteDroite.configurationPoteau = configurationPoteau;
-            foreach (Belsalix.Metier.Volume.INiveau unNiveau in structure.extremiteDroite.niveaux)
+            foreach (Noemi.Metier.Volume.INiveau unNiveau in structure.extremiteDroite.niveaux)
             {
                 unNiveau.majPoteau(nbNiveau);
                 nbNiveau -= 1;
@@ -668,7 +668,7 @@ namespace Belsalix.Metier
             {
                 foreach (MailleVolume uneMaille in uneFile.mailles)
                 {
-                    Belsalix.Metier.Volume.INiveau lastNiv = uneMaille.niveaux.Last();
+                    Noemi.Metier.Volume.INiveau lastNiv = uneMaille.niveaux.Last();
                     lastNiv.hauteur = 1f + getHauteurNivCouvreur(idProtecCouvreur);
 
                     if (lastNiv is NiveauConsole)
@@ -677,7 +677,7 @@ namespace Belsalix.Metier
                     }
                 }
             }
-            Belsalix.Metier.Volume.INiveau lastNivGH = structure.extremiteGauche.niveaux.Last();
+            Noemi.Metier.Volume.INiveau lastNivGH = structure.extremiteGauche.niveaux.Last();
 
             lastNivGH.hauteur = 1f + getHauteurNivCouvreur(idProtecCouvreur);
 
@@ -686,7 +686,7 @@ namespace Belsalix.Metier
                 ((NiveauConsole)lastNivGH).hauteurCouvreur = getHauteurNivCouvreur(idProtecCouvreur);
             }
 
-            Belsalix.Metier.Volume.INiveau lastNivDh = structure.extremiteDroite.niveaux.Last();
+            Noemi.Metier.Volume.INiveau lastNivDh = structure.extremiteDroite.niveaux.Last();
 
             lastNivDh.hauteur = 1f + getHauteurNivCouvreur(idProtecCouvreur);
 
@@ -702,7 +702,7 @@ namespace Belsalix.Metier
             {
                 foreach (MailleVolume unElement in unStructureRow.mailles)
                 {
-                    foreach (Belsalix.Metier.Volume.INiveau unNiveau in unElement.niveaux)
+                    foreach (Noemi.Metier.Volume.INiveau unNiveau in unElement.niveaux)
                     {
                         unNiveau.reinitTracerPoteauPoteau();
                     }
@@ -731,7 +731,7 @@ namespace Belsalix.Metier
             {
                 foreach (MailleVolume uneMaille in uneFile.mailles)
                 {
-                    foreach (Belsalix.Metier.Volume.INiveau unNiveau in uneMaille.niveaux)
+                    foreach (Noemi.Metier.Volume.INiveau unNiveau in uneMaille.niveaux)
                     {
                         unNiveau.rmAmarrageD();
                         unNiveau.rmAmarrageG();
@@ -835,7 +835,7 @@ namespace Belsalix.Metier
             {
                 foreach (MailleVolume uneMaille in firstRow.mailles)
                 {
-                    foreach (Belsalix.Metier.Volume.INiveau unNiveau in uneMaille.niveaux)
+                    foreach (Noemi.Metier.Volume.INiveau unNiveau in uneMaille.niveaux)
                     {
                         unNiveau.rmAmarrageD();
                         unNiveau.rmAmarrageG();
@@ -1949,7 +1949,7 @@ namespace Belsalix.Metier
             string XGMelvaRio = null;
             // Looks up layer handles by name in the first table (group 2 is the name, group 5 the
             // handle). A missing layer is simply not frozen.
-            foreach (Belsalix.DXF.Element unElement in ecrireDxf.documentDxf.tables.elements[0].elements)
+            foreach (Noemi.DXF.Element unElement in ecrireDxf.documentDxf.tables.elements[0].elements)
             {
                 if ((string)unElement.GetDataFor(2).value == "YTexteMR")
                 {
@@ -2194,44 +2194,44 @@ namespace Belsalix.Metier
 
         }
 
-        private void AjouterBlockCotationBas(Belsalix.DXF.Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
+        private void AjouterBlockCotationBas(Noemi.DXF.Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
         {
-            Belsalix.DXF.Block block = new Belsalix.DXF.Block(blockName);
-            block.AddElement(new Belsalix.DXF.Line("1Cotation", X1, Y1 - 0.15f, X1, Y2 - 0.1f));
-            block.AddElement(new Belsalix.DXF.Line("1Cotation", X2, Y1 - 0.15f, X2, Y2 - 0.1f));
-            block.AddElement(new Belsalix.DXF.Line("1Cotation", X1, Y2, X2, Y2));
-            block.AddElement(new Belsalix.DXF.Solid(X1 + 0.15f, Y2 + 0.04f, X1 + 0.15f, Y2 - 0.04f, X1, Y2));
-            block.AddElement(new Belsalix.DXF.Solid(X2 - 0.15f, Y2 + 0.04f, X2 - 0.15f, Y2 - 0.04f, X2, Y2));
+            Noemi.DXF.Block block = new Noemi.DXF.Block(blockName);
+            block.AddElement(new Noemi.DXF.Line("1Cotation", X1, Y1 - 0.15f, X1, Y2 - 0.1f));
+            block.AddElement(new Noemi.DXF.Line("1Cotation", X2, Y1 - 0.15f, X2, Y2 - 0.1f));
+            block.AddElement(new Noemi.DXF.Line("1Cotation", X1, Y2, X2, Y2));
+            block.AddElement(new Noemi.DXF.Solid(X1 + 0.15f, Y2 + 0.04f, X1 + 0.15f, Y2 - 0.04f, X1, Y2));
+            block.AddElement(new Noemi.DXF.Solid(X2 - 0.15f, Y2 + 0.04f, X2 - 0.15f, Y2 - 0.04f, X2, Y2));
             float positionCenterText = X1 + ((X2 - X1) / 2);
             // The text is in centimetres: 2.5 m shows as "250". Lengths of 0.5 m or less use a
             // 0.12 text height so they fit between the arrows.
-            Belsalix.DXF.MText texteDimension = new Belsalix.DXF.MText(Math.Round(100f * longueur, 0).ToString(), positionCenterText, Y2 + 0.15f, true);
+            Noemi.DXF.MText texteDimension = new Noemi.DXF.MText(Math.Round(100f * longueur, 0).ToString(), positionCenterText, Y2 + 0.15f, true);
             if (longueur <= 0.5f)
             {
                 texteDimension.AddReplace(40, 0.12f);
             }
             block.AddElement(texteDimension);
             MonPlanDxf.blocks.addBlock(block);
-            MonPlanDxf.entities.AddEntity(new Belsalix.DXF.Dimension(blockName, X2, Y2, positionCenterText, Y2 + 0.1f, X1, Y1));
+            MonPlanDxf.entities.AddEntity(new Noemi.DXF.Dimension(blockName, X2, Y2, positionCenterText, Y2 + 0.1f, X1, Y1));
         }
 
-        private void AjouterBlockCotationGauche(Belsalix.DXF.Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
+        private void AjouterBlockCotationGauche(Noemi.DXF.Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
         {
-            Belsalix.DXF.Block block = new Belsalix.DXF.Block(blockName);
-            block.AddElement(new Belsalix.DXF.Line("1Cotation", X1 + 0.15f, Y2, X2 + 0.1f, Y2));
-            block.AddElement(new Belsalix.DXF.Line("1Cotation", X1 + 0.15f, Y1, X2 + 0.1f, Y1));
-            block.AddElement(new Belsalix.DXF.Line("1Cotation", X2, Y1, X2, Y2));
-            block.AddElement(new Belsalix.DXF.Solid(X2 - 0.04f, Y1 + 0.15f, X2 + 0.04f, Y1 + 0.15f, X2, Y1));
-            block.AddElement(new Belsalix.DXF.Solid(X2 - 0.04f, Y2 - 0.15f, X2 + 0.04f, Y2 - 0.15f, X2, Y2));
+            Noemi.DXF.Block block = new Noemi.DXF.Block(blockName);
+            block.AddElement(new Noemi.DXF.Line("1Cotation", X1 + 0.15f, Y2, X2 + 0.1f, Y2));
+            block.AddElement(new Noemi.DXF.Line("1Cotation", X1 + 0.15f, Y1, X2 + 0.1f, Y1));
+            block.AddElement(new Noemi.DXF.Line("1Cotation", X2, Y1, X2, Y2));
+            block.AddElement(new Noemi.DXF.Solid(X2 - 0.04f, Y1 + 0.15f, X2 + 0.04f, Y1 + 0.15f, X2, Y1));
+            block.AddElement(new Noemi.DXF.Solid(X2 - 0.04f, Y2 - 0.15f, X2 + 0.04f, Y2 - 0.15f, X2, Y2));
             float positionCenterText = Y1 + ((Y2 - Y1) / 2);
-            Belsalix.DXF.MText texteDimension = new Belsalix.DXF.MText(Math.Round(100f * longueur, 0).ToString(), X2 - 0.15f, positionCenterText, false);
+            Noemi.DXF.MText texteDimension = new Noemi.DXF.MText(Math.Round(100f * longueur, 0).ToString(), X2 - 0.15f, positionCenterText, false);
             if (longueur <= 0.5f)
             {
                 texteDimension.AddReplace(40, 0.12f);
             }
             block.AddElement(texteDimension);
             MonPlanDxf.blocks.addBlock(block);
-            MonPlanDxf.entities.AddEntity(new Belsalix.DXF.Dimension(blockName, X2, Y1, X2 - 0.1f, positionCenterText, X1, Y2, 90f));
+            MonPlanDxf.entities.AddEntity(new Noemi.DXF.Dimension(blockName, X2, Y1, X2 - 0.1f, positionCenterText, X1, Y2, 90f));
         }
 
         private void Cartouches()
@@ -2321,9 +2321,9 @@ namespace Belsalix.Metier
             newStruct.idGoupilles = this.idGoupilles;
             newStruct.typeCalage = this.typeCalage;
             newStruct.structure.isDiagInt = this.structure.isDiagInt;
-            foreach (Belsalix.Metier.om_Structure.CompteurPiece unCompteur in this.mesCompteursPiece)
+            foreach (Noemi.Metier.om_Structure.CompteurPiece unCompteur in this.mesCompteursPiece)
             {
-                Belsalix.Metier.om_Structure.CompteurPiece newCpt = new CompteurPiece(newStruct, unCompteur.piece);
+                Noemi.Metier.om_Structure.CompteurPiece newCpt = new CompteurPiece(newStruct, unCompteur.piece);
                 newCpt.nombreAuto = unCompteur.nombreAuto;
                 newCpt.nombreUser = unCompteur.nombreUser;
                 newStruct.mesCompteursPiece.Add(newCpt);
@@ -2886,7 +2886,7 @@ namespace Belsalix.Metier
         /// their second part at Z_VP, less 0.008 m for type 6. Any type above 7 leaves typeString1
         /// empty.
         /// </summary>
-        protected virtual void LireFichierTypeBase(int typeBase, Belsalix.DXF.Block block, Liste_Imbrik unBlockImb)
+        protected virtual void LireFichierTypeBase(int typeBase, Noemi.DXF.Block block, Liste_Imbrik unBlockImb)
         {
             string typeString1 = String.Empty;
             string typeString2 = String.Empty;
@@ -2953,25 +2953,25 @@ namespace Belsalix.Metier
 
             ecrireDxf.CopierFichier(typeString1, false);
 
-            block.AddEntity(new Belsalix.DXF.Insert(typeString1, 0f, 0f, ecrireDxf.Z_VP));
+            block.AddEntity(new Noemi.DXF.Insert(typeString1, 0f, 0f, ecrireDxf.Z_VP));
             if (typeBase < 5)
             {
                 ecrireDxf.CopierFichier("maneton49", false);
                 if (configurationPoteau != null)
                 {
-                    block.AddEntity(new Belsalix.DXF.Insert("maneton49", 0f, 0f, configurationPoteau.HauteurEcrou));
+                    block.AddEntity(new Noemi.DXF.Insert("maneton49", 0f, 0f, configurationPoteau.HauteurEcrou));
                     mesPlans.h_Embase = configurationPoteau.HauteurEcrou;
                 }
                 if (typeBase > 2)
                 {
                     ecrireDxf.CopierFichier(typeString2, false);
-                    block.AddEntity(new Belsalix.DXF.Insert(typeString2, 0f, 0f, ecrireDxf.Z_VP + 0.038f));
+                    block.AddEntity(new Noemi.DXF.Insert(typeString2, 0f, 0f, ecrireDxf.Z_VP + 0.038f));
                 }
             }
             else if (typeBase > 5 && typeBase < 8)
             {
                 ecrireDxf.CopierFichier(typeString2, false);
-                block.AddEntity(new Belsalix.DXF.Insert(typeString2, 0f, 0f, ecrireDxf.Z_VP - (new float[] { 0.008f, 0f })[typeBase - 6]));
+                block.AddEntity(new Noemi.DXF.Insert(typeString2, 0f, 0f, ecrireDxf.Z_VP - (new float[] { 0.008f, 0f })[typeBase - 6]));
             }
 
             ecrireDxf.documentDxf.blocks.addBlock(block);
@@ -3186,7 +3186,7 @@ namespace Belsalix.Metier
             int cptRefGC = 0;
             if (idGoupilles > 0)
             {
-                foreach (Belsalix.Metier.om_Structure.CompteurPiece unCompteur in mesCompteursPiece)
+                foreach (Noemi.Metier.om_Structure.CompteurPiece unCompteur in mesCompteursPiece)
                 {
                     if (unCompteur.piece.Reference == "250101-3" || unCompteur.piece.Reference == "250102-1" || unCompteur.piece.Reference == "250103-9" || unCompteur.piece.Reference == "253027-7")
                     {

@@ -1,7 +1,7 @@
 using System.Drawing;
 using System.Windows.Forms;
 
-namespace Belsalix.Metier
+namespace Noemi.Metier
 {
     /// <summary>
     /// Structure whose part counts are the result of adding, subtracting or taking the maximum of
@@ -32,8 +32,8 @@ namespace Belsalix.Metier
 
         public TypeFiltrage FiltrageValeurs { get; set; }
 
-        public Belsalix.Metier.CalculStructure.Operation operation;
-        public Belsalix.Metier.CalculStructure.Operation maxCalcul;
+        public Noemi.Metier.CalculStructure.Operation operation;
+        public Noemi.Metier.CalculStructure.Operation maxCalcul;
 
         public om_CalculStructure() : base() {
             Initialisation();
@@ -130,7 +130,7 @@ namespace Belsalix.Metier
         {
             foreach (CalculStructure.ElementOperation eo in operation)
             {
-                if ((eo.operande.operandeChoisie == CalculStructure.Operande.operande.add) || (eo.operande.operandeChoisie == CalculStructure.Operande.operande.defaut))
+                if ((eo.operande.operandeChoisie == CalculStructure.Operande.operande.add) || (eo.operande.operandeChoisie == CalculStructure.Operande.operande.first))
                 {
                     add(eo.structure);
                 }
@@ -150,7 +150,7 @@ namespace Belsalix.Metier
         {
             foreach (CalculStructure.ElementOperation eo in maxCalcul)
             {
-                if ((eo.operande.operandeChoisie == CalculStructure.Operande.operande.defaut) || (eo.operande.operandeChoisie == CalculStructure.Operande.operande.max))
+                if ((eo.operande.operandeChoisie == CalculStructure.Operande.operande.first) || (eo.operande.operandeChoisie == CalculStructure.Operande.operande.max))
                 {
                     maxAvecFiltrage(eo.structure);
                 }

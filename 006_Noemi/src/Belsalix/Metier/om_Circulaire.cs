@@ -2,18 +2,15 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Text;
-using Belsalix.DXF;
-using Belsalix.Metier.Circulaire.Direction;
+using Noemi.DXF;
 using System.Windows.Media.Media3D;
-using Belsalix.Directions.Circulaire;
 using System.Drawing;
-using static Belsalix.Metier.om_Structure;
-using Belsalix.Metier.Pieces;
-using Belsalix.Metier.Circulaire;
-using PdfSharp.Drawing;
-using PdfSharp.Pdf.Advanced;
+using static Noemi.Metier.om_Structure;
+using Noemi.Metier.Circulaire;
+using PdfSharpCore.Drawing;
+using PdfSharpCore.Pdf.Advanced;
 
-namespace Belsalix.Metier
+namespace Noemi.Metier
 {
     public class om_Circulaire : om_Structure, IConfigurationPoteauCrabe
     {

@@ -1,12 +1,12 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using Belsalix.DXF;
+using Noemi.DXF;
 using System.Windows;
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 using System.Xml.Serialization;
 
-namespace Belsalix.Metier
+namespace Noemi.Metier
 {
     /// <summary>
     /// Spiral stair tower, 1.5 m by 1.5 m. Corners A, B, C and D are turned so that the exit face
@@ -1020,19 +1020,19 @@ namespace Belsalix.Metier
             // The count modulo 4 picks the face: 0 → CD, 1 → BC, 2 → AB, 3 → DA.
             if (Math.Truncate(resteTrouverHauteur) % 4 == 0)
             {
-                this.sortie.faceDeSortie = Belsalix.Metier.Helicrab.faceSortie.CD;
+                this.sortie.faceDeSortie = Noemi.Metier.Helicrab.faceSortie.CD;
             }
             else if (Math.Truncate(resteTrouverHauteur) % 4 == 1)
             {
-                this.sortie.faceDeSortie = Belsalix.Metier.Helicrab.faceSortie.BC;
+                this.sortie.faceDeSortie = Noemi.Metier.Helicrab.faceSortie.BC;
             }
             else if (Math.Truncate(resteTrouverHauteur) % 4 == 2)
             {
-                this.sortie.faceDeSortie = Belsalix.Metier.Helicrab.faceSortie.AB;
+                this.sortie.faceDeSortie = Noemi.Metier.Helicrab.faceSortie.AB;
             }
             else 
             {
-                this.sortie.faceDeSortie = Belsalix.Metier.Helicrab.faceSortie.DA;
+                this.sortie.faceDeSortie = Noemi.Metier.Helicrab.faceSortie.DA;
                 isFaceMur = true;
             }
         }

@@ -1,12 +1,12 @@
 using System;
 using System.Collections.Generic;
 using System.Xml.Serialization;
-using Belsalix.Metier;
+using Noemi.Metier;
 using System.Windows;
 
-using Belsalix.DXF;
+using Noemi.DXF;
 
-namespace Belsalix.Metier
+namespace Noemi.Metier
 {
     public class om_Multidirectionnel : om_Structure
     {

@@ -1,13 +1,13 @@
-using Belsalix.DXF;
-using Belsalix.Metier.Volume;
-using Belsalix.Utilitaires;
+using Noemi.DXF;
+using Noemi.Metier.Volume;
+using Noemi.Utilitaires;
 using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
 using System.Xml.Serialization;
 
-namespace Belsalix.Metier
+namespace Noemi.Metier
 {
     public class om_StructureVolume : om_Structure
     {
@@ -33,11 +33,11 @@ namespace Belsalix.Metier
 
 
 
-        [XmlIgnore] public Belsalix.Metier.Volume.PoidsDetails poidsPoteau;
-        [XmlIgnore] public Belsalix.Metier.Volume.PoidsDetails poidsMoise;
-        [XmlIgnore] public Belsalix.Metier.Volume.PoidsDetails poidsPlancher;
-        [XmlIgnore] public Belsalix.Metier.Volume.PoidsDetails poidsTrappe;
-        [XmlIgnore] public Belsalix.Metier.Volume.PoidsDetails poidsPoutre;
+        [XmlIgnore] public Noemi.Metier.Volume.PoidsDetails poidsPoteau;
+        [XmlIgnore] public Noemi.Metier.Volume.PoidsDetails poidsMoise;
+        [XmlIgnore] public Noemi.Metier.Volume.PoidsDetails poidsPlancher;
+        [XmlIgnore] public Noemi.Metier.Volume.PoidsDetails poidsTrappe;
+        [XmlIgnore] public Noemi.Metier.Volume.PoidsDetails poidsPoutre;
         [XmlIgnore] private CollectionPiece catalogue;
         protected float[] ListeHauteursPoteaux;
         public Structure structure;
@@ -2522,7 +2522,7 @@ namespace Belsalix.Metier
             posDim += 1;
         }
 
-        private void AjouterBlockCotationBas(Belsalix.DXF.Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
+        private void AjouterBlockCotationBas(Noemi.DXF.Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
         {
             Block cotationBloc = new Block(blockName);
             cotationBloc.AddElement(new Line("1Cotation", X1, Y1 - 0.15f, X1, Y2 - 0.1f));
@@ -2542,7 +2542,7 @@ namespace Belsalix.Metier
             MonPlanDxf.entities.AddEntity(new Dimension(blockName, X2, Y2, X3, Y2 + 0.1f, X1, Y1));
         }
 
-        private void AjouterBlockCotationGauche(Belsalix.DXF.Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
+        private void AjouterBlockCotationGauche(Noemi.DXF.Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
         {
             Block cotationBloc = new Block(blockName);
             cotationBloc.AddElement(new Line("1Cotation", X1 + 0.15f, Y2, X2 + 0.1f, Y2));

@@ -1,8 +1,8 @@
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 using System.Drawing;
 using System.Xml.Serialization;
 
-namespace Belsalix.Metier
+namespace Noemi.Metier
 {
     /// <summary>
     /// Synchronisation marker in a structure list: it produces no drawing file and users cannot

@@ -1,12 +1,12 @@
-using Belsalix.DXF;
-using Belsalix.Metier.Calcul;
+using Noemi.DXF;
+using Noemi.Metier.Calcul;
 using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
 using System.Xml.Serialization;
 
-namespace Belsalix.Metier
+namespace Noemi.Metier
 {
   /// <summary>
   /// Calculated shoring volume: the towers and the primary and secondary beams come from the CEP
@@ -150,12 +150,12 @@ namespace Belsalix.Metier
 
       // The cast is needed because structure is declared with the base type. The link settings
       // below apply only to this StructureTec.
-      structure = new Belsalix.Metier.TaldaNor.StructureTec();
-      ((Belsalix.Metier.TaldaNor.StructureTec)structure).isGC = true;
-      ((Belsalix.Metier.TaldaNor.StructureTec)structure).liaisonDecHaut = 2;
-      ((Belsalix.Metier.TaldaNor.StructureTec)structure).liaisonIdHeight = 1;
-      ((Belsalix.Metier.TaldaNor.StructureTec)structure).liaisonPitch = 4;
-      ((Belsalix.Metier.TaldaNor.StructureTec)structure).isLiaisonInf = false;
+      structure = new Noemi.Metier.TaldaNor.StructureTec();
+      ((Noemi.Metier.TaldaNor.StructureTec)structure).isGC = true;
+      ((Noemi.Metier.TaldaNor.StructureTec)structure).liaisonDecHaut = 2;
+      ((Noemi.Metier.TaldaNor.StructureTec)structure).liaisonIdHeight = 1;
+      ((Noemi.Metier.TaldaNor.StructureTec)structure).liaisonPitch = 4;
+      ((Noemi.Metier.TaldaNor.StructureTec)structure).isLiaisonInf = false;
 
       bibPoutrelleSecondaire = new GestionPoutrelle("BibPoutrelle_sec.xml");
       bibPoutrellePrimaire = new GestionPoutrelle("BibPoutrelle_prim.xml");
@@ -188,15 +188,15 @@ namespace Belsalix.Metier
       ListMailleCalcul listHeight = cep.listHeight;
       for (int i = 0; i < listHeight.Count; i++)
       {
-        Belsalix.Metier.TaldaNor.StructureRowTec r = new Belsalix.Metier.TaldaNor.StructureRowTec();
-        ((Belsalix.Metier.TaldaNor.StructureTec)structure).rows.Add(r);
+        Noemi.Metier.TaldaNor.StructureRowTec r = new Noemi.Metier.TaldaNor.StructureRowTec();
+        ((Noemi.Metier.TaldaNor.StructureTec)structure).rows.Add(r);
         r.largeur = (float)listHeight[i].Dim;
         r.Y1 = 0;
         // Metres to whole centimetres by truncation. For example, 1.5 m gives 150.
         r.cmLargeurMaille = (int)(listHeight[i].Dim * 100);
         for (int j = 0; j < listWidth.Count; j++)
         {
-          Belsalix.Metier.TaldaNor.MailleVolumeTec mail = new Belsalix.Metier.TaldaNor.MailleVolumeTec();
+          Noemi.Metier.TaldaNor.MailleVolumeTec mail = new Noemi.Metier.TaldaNor.MailleVolumeTec();
           r.mailles.Add(mail);
           // A cell becomes a floor only where both its column and its row are structural. The
           // other cells become links with platelage, or empty without it.
@@ -283,9 +283,9 @@ namespace Belsalix.Metier
       float centerYPlan = Yo - 0.1f;
       bool isAcces = false;
       //tronquer la vue en plan/
-      foreach (Belsalix.Metier.TaldaNor.StructureRowTec r in structure.rows)
+      foreach (Noemi.Metier.TaldaNor.StructureRowTec r in structure.rows)
       {
-        foreach (Belsalix.Metier.TaldaNor.MailleVolumeTec m in r.mailles)
+        foreach (Noemi.Metier.TaldaNor.MailleVolumeTec m in r.mailles)
         {
           if (m.isAcces)
           {
@@ -303,9 +303,9 @@ namespace Belsalix.Metier
       if (!isAcces)//si pas d'acces
       {
         bool firstMaille = false;
-        foreach (Belsalix.Metier.TaldaNor.StructureRowTec r in structure.rows)
+        foreach (Noemi.Metier.TaldaNor.StructureRowTec r in structure.rows)
         {
-          foreach (Belsalix.Metier.TaldaNor.MailleVolumeTec m in r.mailles)
+          foreach (Noemi.Metier.TaldaNor.MailleVolumeTec m in r.mailles)
           {
             if (!m.isMur && !m.isVide)
             {
@@ -378,7 +378,7 @@ namespace Belsalix.Metier
         }
       }
       //vue en plan
-      Viewport vue1 = new Belsalix.DXF.Viewport(Xo, Yo, Zo, 26);
+      Viewport vue1 = new Noemi.DXF.Viewport(Xo, Yo, Zo, 26);
       vue1.AddReplace(10, dxfXStart);
       vue1.AddReplace(20, dxfYStart);
       vue1.AddReplace(40, tPlaqueX);
@@ -395,7 +395,7 @@ namespace Belsalix.Metier
       ecrireDxf.documentDxf.entities.AddEntity(vue1);
       //vue coté
 
-      Viewport vue2 = new Belsalix.DXF.Viewport(Xo, Yo, Zo, 16);
+      Viewport vue2 = new Noemi.DXF.Viewport(Xo, Yo, Zo, 16);
       vue2.AddReplace(10, dxfXStart + tPlaqueX / 2 + espacePlaqueX / 2);
       vue2.AddReplace(20, dxfYStart);
       vue2.AddReplace(40, espacePlaqueX);
@@ -411,7 +411,7 @@ namespace Belsalix.Metier
       }
       ecrireDxf.documentDxf.entities.AddEntity(vue2);
       //vue de face
-      Viewport vue3 = new Belsalix.DXF.Viewport(Xo, Yo, Zo, 36);
+      Viewport vue3 = new Noemi.DXF.Viewport(Xo, Yo, Zo, 36);
       vue3.AddReplace(10, dxfXStart);
       vue3.AddReplace(20, dxfYStart - tPlaqueY / 2 - espacePlaqueY / 2);
       vue3.AddReplace(40, tPlaqueX);
@@ -449,7 +449,7 @@ namespace Belsalix.Metier
       y2 = y - 0.45f;
       // Only the first row's cells are measured, so that row must exist and is taken as
       // representative of all columns.
-      foreach (Belsalix.Metier.TaldaNor.MailleVolumeTec mail in structure.rows[0].mailles)
+      foreach (Noemi.Metier.TaldaNor.MailleVolumeTec mail in structure.rows[0].mailles)
       {
         float dim = mail.longueur;
         float coefDim = dim * Coef;
@@ -472,7 +472,7 @@ namespace Belsalix.Metier
       y2b = y = y0;
       x = x2;
       x2 += 0.45f;
-      foreach (Belsalix.Metier.TaldaNor.StructureRowTec r in structure.rows)
+      foreach (Noemi.Metier.TaldaNor.StructureRowTec r in structure.rows)
       {
         float dim = r.largeur;
         float coefDim = dim * Coef;
@@ -506,7 +506,7 @@ namespace Belsalix.Metier
       y2 = y = y0;
       x = x0 + LargeurStructure * Coef;
       x2 = x + 0.45f;
-      foreach (Belsalix.Metier.TaldaNor.INiveau v in structure.rows[0].mailles[0].niveaux)
+      foreach (Noemi.Metier.TaldaNor.INiveau v in structure.rows[0].mailles[0].niveaux)
       {
         float dim = v.hauteur;
         float coefDim = dim * Coef;
@@ -528,11 +528,11 @@ namespace Belsalix.Metier
     private void AjouterBlockCotationBas(Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
     {
       Block BlockCotHD = new Block(blockName);
-      BlockCotHD.AddElement(new Belsalix.DXF.Line("1Cotation", X1, Y1 - 0.15f, X1, Y2 - 0.1f));
-      BlockCotHD.AddElement(new Belsalix.DXF.Line("1Cotation", X2, Y1 - 0.15f, X2, Y2 - 0.1f));
-      BlockCotHD.AddElement(new Belsalix.DXF.Line("1Cotation", X1, Y2, X2, Y2));
-      BlockCotHD.AddElement(new Belsalix.DXF.Solid(X1 + 0.15f, Y2 + 0.04f, X1 + 0.15f, Y2 - 0.04f, X1, Y2));
-      BlockCotHD.AddElement(new Belsalix.DXF.Solid(X2 - 0.15f, Y2 + 0.04f, X2 - 0.15f, Y2 - 0.04f, X2, Y2));
+      BlockCotHD.AddElement(new Noemi.DXF.Line("1Cotation", X1, Y1 - 0.15f, X1, Y2 - 0.1f));
+      BlockCotHD.AddElement(new Noemi.DXF.Line("1Cotation", X2, Y1 - 0.15f, X2, Y2 - 0.1f));
+      BlockCotHD.AddElement(new Noemi.DXF.Line("1Cotation", X1, Y2, X2, Y2));
+      BlockCotHD.AddElement(new Noemi.DXF.Solid(X1 + 0.15f, Y2 + 0.04f, X1 + 0.15f, Y2 - 0.04f, X1, Y2));
+      BlockCotHD.AddElement(new Noemi.DXF.Solid(X2 - 0.15f, Y2 + 0.04f, X2 - 0.15f, Y2 - 0.04f, X2, Y2));
       float X3 = X1 + (X2 - X1) / 2;
       // The label is in centimetres. For example, 1.5 m is written "150".
       MText MTextCotHD = new MText((Math.Round((100 * longueur), 0)).ToString(), X3, Y2 + 0.15f, true);
@@ -543,7 +543,7 @@ namespace Belsalix.Metier
       }
       BlockCotHD.AddElement(MTextCotHD);
       MonPlanDxf.blocks.addBlock(BlockCotHD);
-      MonPlanDxf.entities.AddEntity(new Belsalix.DXF.Dimension(blockName, X2, Y2, X3, Y2 + 0.1f, X1, Y1));
+      MonPlanDxf.entities.AddEntity(new Noemi.DXF.Dimension(blockName, X2, Y2, X3, Y2 + 0.1f, X1, Y1));
     }
     /// <summary>
     /// Vertical counterpart of AjouterBlockCotationBas, with the dimension rotated 90 degrees.
@@ -551,11 +551,11 @@ namespace Belsalix.Metier
     private void AjouterBlockCotationGauche(Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
     {
       Block BlockCotHD = new Block(blockName);
-      BlockCotHD.AddElement(new Belsalix.DXF.Line("1Cotation", X1 + 0.15f, Y2, X2 + 0.1f, Y2));
-      BlockCotHD.AddElement(new Belsalix.DXF.Line("1Cotation", X1 + 0.15f, Y1, X2 + 0.1f, Y1));
-      BlockCotHD.AddElement(new Belsalix.DXF.Line("1Cotation", X2, Y1, X2, Y2));
-      BlockCotHD.AddElement(new Belsalix.DXF.Solid(X2 - 0.04f, Y1 + 0.15f, X2 + 0.04f, Y1 + 0.15f, X2, Y1));
-      BlockCotHD.AddElement(new Belsalix.DXF.Solid(X2 - 0.04f, Y2 - 0.15f, X2 + 0.04f, Y2 - 0.15f, X2, Y2));
+      BlockCotHD.AddElement(new Noemi.DXF.Line("1Cotation", X1 + 0.15f, Y2, X2 + 0.1f, Y2));
+      BlockCotHD.AddElement(new Noemi.DXF.Line("1Cotation", X1 + 0.15f, Y1, X2 + 0.1f, Y1));
+      BlockCotHD.AddElement(new Noemi.DXF.Line("1Cotation", X2, Y1, X2, Y2));
+      BlockCotHD.AddElement(new Noemi.DXF.Solid(X2 - 0.04f, Y1 + 0.15f, X2 + 0.04f, Y1 + 0.15f, X2, Y1));
+      BlockCotHD.AddElement(new Noemi.DXF.Solid(X2 - 0.04f, Y2 - 0.15f, X2 + 0.04f, Y2 - 0.15f, X2, Y2));
       float Y3 = Y1 + (Y2 - Y1) / 2;
       MText MTextCotHD = new MText((Math.Round((100 * longueur), 0)).ToString(), X2 - 0.15f, Y3, false);
       if (longueur <= 0.5f)
@@ -564,7 +564,7 @@ namespace Belsalix.Metier
       }
       BlockCotHD.AddElement(MTextCotHD);
       MonPlanDxf.blocks.addBlock(BlockCotHD);
-      MonPlanDxf.entities.AddEntity(new Belsalix.DXF.Dimension(blockName, X2, Y1, X2 - 0.1f, Y3, X1, Y2, 90));
+      MonPlanDxf.entities.AddEntity(new Noemi.DXF.Dimension(blockName, X2, Y1, X2 - 0.1f, Y3, X1, Y2, 90));
     }
     void Cartouches()
     {
@@ -596,10 +596,10 @@ namespace Belsalix.Metier
         cart_caracteristique = new Insert("cart_cadre_caracteristique", leftSide + 0.4f, 0, 0);
 
       // Code 67 = 1 places each title block in paper space instead of model space.
-      cart_cadre.InsertData(2, new Belsalix.DXF.Data(67, 1));
-      cart_client.InsertData(2, new Belsalix.DXF.Data(67, 1));
-      cart_caracteristique.InsertData(2, new Belsalix.DXF.Data(67, 1));
-      cart_cadre_A4.InsertData(2, new Belsalix.DXF.Data(67, 1));
+      cart_cadre.InsertData(2, new Noemi.DXF.Data(67, 1));
+      cart_client.InsertData(2, new Noemi.DXF.Data(67, 1));
+      cart_caracteristique.InsertData(2, new Noemi.DXF.Data(67, 1));
+      cart_cadre_A4.InsertData(2, new Noemi.DXF.Data(67, 1));
       ecrireDxf.documentDxf.entities.AddEntity(cart_cadre);
       ecrireDxf.documentDxf.entities.AddEntity(cart_client);
       ecrireDxf.documentDxf.entities.AddEntity(cart_caracteristique);
@@ -608,7 +608,7 @@ namespace Belsalix.Metier
       if (isMD)
       {
         Insert cart_diago = new Insert("cart_info_diago", xDiag, yDiag, 0);
-        cart_diago.InsertData(2, new Belsalix.DXF.Data(67, 1));
+        cart_diago.InsertData(2, new Noemi.DXF.Data(67, 1));
         ecrireDxf.documentDxf.entities.AddEntity(cart_diago);
       }
     }
@@ -1023,4 +1023,4 @@ namespace Belsalix.Metier
     #endregion
 
   }//om_Tec
-}//Belsalix.Metier
+}//Noemi.Metier

@@ -1,6 +1,6 @@
 using System.Windows.Forms;
 
-namespace Belsalix.Metier {
+namespace Noemi.Metier {
     /// <summary>
     /// Hexagonal stair tower kit. Part counts scale with nbKit; the detailed list in
     /// ajouterPieceTalsavikDeta adds extra guard rails and posts above 20 module levels.

@@ -3,11 +3,11 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Text;
 using System.Windows.Forms;
-using Belsalix.Metier;
+using Noemi.Metier;
 using System.Xml.Serialization;
-using Belsalix.DXF;
+using Noemi.DXF;
 
-namespace Belsalix.Metier
+namespace Noemi.Metier
 {
     /// <summary>
     /// brief Classe de gestion de la Tour d'echafaudage

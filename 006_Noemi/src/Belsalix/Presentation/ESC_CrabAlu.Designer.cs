@@ -1,4 +1,4 @@
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     partial class ESC_CrabAlu
     {

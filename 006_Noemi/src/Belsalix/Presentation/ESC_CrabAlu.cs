@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     public partial class ESC_CrabAlu : Form
     {

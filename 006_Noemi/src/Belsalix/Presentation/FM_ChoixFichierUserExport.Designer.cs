@@ -1,4 +1,4 @@
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     partial class FM_ChoixFichierUserExport
     {
@@ -78,7 +78,7 @@ namespace Belsalix.Presentation
             // 
             this.buttonExporter.BackColor = System.Drawing.Color.White;
             resources.ApplyResources(this.buttonExporter, "buttonExporter");
-            this.buttonExporter.Image = global::Belsalix.Properties.Resources.Export;
+            this.buttonExporter.Image = global::Noemi.Properties.Resources.Export;
             this.buttonExporter.Name = "buttonExporter";
             this.buttonExporter.UseVisualStyleBackColor = false;
             this.buttonExporter.Click += new System.EventHandler(this.buttonExporter_Click);
@@ -88,7 +88,7 @@ namespace Belsalix.Presentation
             this.buttonAnnuler.BackColor = System.Drawing.Color.White;
             this.buttonAnnuler.DialogResult = System.Windows.Forms.DialogResult.Cancel;
             resources.ApplyResources(this.buttonAnnuler, "buttonAnnuler");
-            this.buttonAnnuler.Image = global::Belsalix.Properties.Resources.annuler;
+            this.buttonAnnuler.Image = global::Noemi.Properties.Resources.annuler;
             this.buttonAnnuler.Name = "buttonAnnuler";
             this.buttonAnnuler.UseVisualStyleBackColor = false;
             // 
@@ -96,7 +96,7 @@ namespace Belsalix.Presentation
             // 
             this.buttonEnvoiMail.BackColor = System.Drawing.Color.White;
             resources.ApplyResources(this.buttonEnvoiMail, "buttonEnvoiMail");
-            this.buttonEnvoiMail.Image = global::Belsalix.Properties.Resources.email_16;
+            this.buttonEnvoiMail.Image = global::Noemi.Properties.Resources.email_16;
             this.buttonEnvoiMail.Name = "buttonEnvoiMail";
             this.buttonEnvoiMail.UseVisualStyleBackColor = false;
             this.buttonEnvoiMail.Click += new System.EventHandler(this.buttonEnvoiMail_Click);

@@ -1,4 +1,4 @@
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -8,7 +8,7 @@ using System.Resources;
 using System.Text;
 using System.Windows.Forms;
 
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     public partial class FM_ChoixFichierUserExport : Form
     {
@@ -20,9 +20,9 @@ namespace Belsalix.Presentation
         {
             InitializeComponent();
             ToolBox.initSocieteForm(this);
-            // Translated messages for this dialog come from the shared Belsalix.MesTraductions
+            // Translated messages for this dialog come from the shared Noemi.MesTraductions
             // resources.
-            maRM = new ResourceManager("Belsalix.MesTraductions", System.Reflection.Assembly.GetExecutingAssembly());
+            maRM = new ResourceManager("Noemi.MesTraductions", System.Reflection.Assembly.GetExecutingAssembly());
             listeFichiers = new List<string>();
             dossierExport = "";
             dossierExportZip = "";
@@ -37,13 +37,13 @@ namespace Belsalix.Presentation
         /// </summary>
         private void verifFichiers()
         {
-            cbUserBasePiece.Enabled = File.Exists(Constante.belsalixAppDataPath + "\\user_base_piece.xml");
-            cbUserBibPoutrelle.Enabled = File.Exists(Constante.belsalixAppDataPath + "\\user_BibPoutrelle.xml");
-            cbUserPrintParameters.Enabled = File.Exists(Constante.belsalixAppDataPath + "\\user_print_parameters.xml");
-            cbUserProfilParameters.Enabled = File.Exists(Constante.belsalixAppDataPath + "\\user_profil_parameters.xml");
-            cbUserRef.Enabled = File.Exists(Constante.belsalixAppDataPath + "\\user_Ref.xml");
-            cbUserTarif.Enabled = File.Exists(Constante.belsalixAppDataPath + "\\user_Tarif.xml");
-            cbUserTarifCalcule.Enabled = File.Exists(Constante.belsalixAppDataPath + "\\user_Tarif_calcule.xml");
+            cbUserBasePiece.Enabled = File.Exists(Constante.noemiAppDataPath + "\\user_base_piece.xml");
+            cbUserBibPoutrelle.Enabled = File.Exists(Constante.noemiAppDataPath + "\\user_BibPoutrelle.xml");
+            cbUserPrintParameters.Enabled = File.Exists(Constante.noemiAppDataPath + "\\user_print_parameters.xml");
+            cbUserProfilParameters.Enabled = File.Exists(Constante.noemiAppDataPath + "\\user_profil_parameters.xml");
+            cbUserRef.Enabled = File.Exists(Constante.noemiAppDataPath + "\\user_Ref.xml");
+            cbUserTarif.Enabled = File.Exists(Constante.noemiAppDataPath + "\\user_Tarif.xml");
+            cbUserTarifCalcule.Enabled = File.Exists(Constante.noemiAppDataPath + "\\user_Tarif_calcule.xml");
         }
 
         private void buttonExporter_Click(object sender, EventArgs e)
@@ -118,7 +118,7 @@ namespace Belsalix.Presentation
                         {
                             // The entry name is the bare file name, matching what compressFile and
                             // isDoublon look up.
-                            archive.CreateEntryFromFile(Constante.belsalixAppDataPath + "\\" + s, s);
+                            archive.CreateEntryFromFile(Constante.noemiAppDataPath + "\\" + s, s);
                         }
                     }
                 };
@@ -172,7 +172,7 @@ namespace Belsalix.Presentation
                 return;
             }
             compressFileMail();
-            Belsalix.Utilitaires.MailOutlook mail = new Belsalix.Utilitaires.MailOutlook();
+            Noemi.Utilitaires.MailOutlook mail = new Noemi.Utilitaires.MailOutlook();
             mail.envoiMail();
             this.Close();
         }
@@ -241,11 +241,11 @@ namespace Belsalix.Presentation
                             if (archive.GetEntry(s) != null & ecraser)
                             {
                                 archive.GetEntry(s).Delete();
-                                archive.CreateEntryFromFile(Constante.belsalixAppDataPath + "\\" + s, s);
+                                archive.CreateEntryFromFile(Constante.noemiAppDataPath + "\\" + s, s);
                             }
                             else if (archive.GetEntry(s) == null)
                             {
-                                archive.CreateEntryFromFile(Constante.belsalixAppDataPath + "\\" + s, s);
+                                archive.CreateEntryFromFile(Constante.noemiAppDataPath + "\\" + s, s);
                             }
                         }
                     }

@@ -1,4 +1,4 @@
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     partial class FM_DemandeColisage
     {
@@ -70,7 +70,7 @@ namespace Belsalix.Presentation
             // 
             // pictureBoxInterrogation
             // 
-            this.pictureBoxInterrogation.Image = global::Belsalix.Properties.Resources.pointInterrogation;
+            this.pictureBoxInterrogation.Image = global::Noemi.Properties.Resources.pointInterrogation;
             this.pictureBoxInterrogation.Location = new System.Drawing.Point(41, 22);
             this.pictureBoxInterrogation.Name = "pictureBoxInterrogation";
             this.pictureBoxInterrogation.Size = new System.Drawing.Size(35, 35);

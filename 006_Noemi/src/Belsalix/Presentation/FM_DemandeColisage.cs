@@ -1,9 +1,9 @@
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 using System.Drawing;
 using System.Resources;
 using System.Windows.Forms;
 
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     public partial class FM_DemandeColisage : Form
     {
@@ -11,7 +11,7 @@ namespace Belsalix.Presentation
 
         public FM_DemandeColisage()
         {
-            maRM = new ResourceManager("Belsalix.MesTraductions", System.Reflection.Assembly.GetExecutingAssembly());
+            maRM = new ResourceManager("Noemi.MesTraductions", System.Reflection.Assembly.GetExecutingAssembly());
             InitializeComponent();
             ToolBox.initSocieteForm(this);
             // The label text is set before the layout below is computed, because AutoSize width

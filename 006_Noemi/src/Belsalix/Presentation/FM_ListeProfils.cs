@@ -6,10 +6,10 @@ using System.IO;
 using System.Reflection;
 using System.Resources;
 using System.Windows.Forms;
-using Belsalix.Utilitaires;
-using Belsalix.Metier;
+using Noemi.Utilitaires;
+using Noemi.Metier;
 
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     public class FM_ListeProfils : Form
     {
@@ -81,12 +81,12 @@ namespace Belsalix.Presentation
         public FM_ListeProfils(string cheminBddProfil, CollectionPiece listePieceBelsalix)
         {
 
-            maRM = new System.Resources.ResourceManager("Belsalix.MesTraductions", Assembly.GetExecutingAssembly());
+            maRM = new System.Resources.ResourceManager("Noemi.MesTraductions", Assembly.GetExecutingAssembly());
             winReg = S_WinReg.Instance;
             InitializeComponent();
             Utilitaires.ToolBox.initSocieteForm(this);
             this.pathXMLDataFileBase = cheminBddProfil;
-            this.pathXMLDataFileUser = Constante.belsalixAppDataPath + "\\user_profil_parameters.xml";
+            this.pathXMLDataFileUser = Constante.noemiAppDataPath + "\\user_profil_parameters.xml";
             this.listeProfilsBase = ListeProfil.lireProfils(pathXMLDataFileBase);
             // Starts as the built-in list alone. When a user file is read it is replaced by the
             // union, so later additions to listeProfils do not reach listeProfilsBase.
@@ -360,7 +360,7 @@ namespace Belsalix.Presentation
         /// </summary>
         private void saveProfils()
         {
-            Belsalix.Utilitaires.ListeProfil.ecrireProfils(pathXMLDataFileUser, this.listeProfilsUser);
+            Noemi.Utilitaires.ListeProfil.ecrireProfils(pathXMLDataFileUser, this.listeProfilsUser);
             this.winReg.setParamReg("nomProfilUser", profilSelect.nom);
         }
 
@@ -425,8 +425,8 @@ namespace Belsalix.Presentation
                         // The image is copied into the application data folder under the new
                         // profile's name, overwriting any file of that name. If the copy fails,
                         // the message is shown and the duplicate keeps no image.
-                        File.Copy(pathImage, Constante.belsalixAppDataPath + @"\" + profilCopy.nom + extImg, true);
-                        newPathImage = Constante.belsalixAppDataPath + @"\" + profilCopy.nom + extImg;
+                        File.Copy(pathImage, Constante.noemiAppDataPath + @"\" + profilCopy.nom + extImg, true);
+                        newPathImage = Constante.noemiAppDataPath + @"\" + profilCopy.nom + extImg;
                     }
                     catch (Exception exc)
                     {
@@ -571,7 +571,7 @@ namespace Belsalix.Presentation
             // 
             resources.ApplyResources(this.buttonModifier, "buttonModifier");
             this.buttonModifier.BackColor = System.Drawing.Color.White;
-            this.buttonModifier.Image = global::Belsalix.Properties.Resources.modifStructure;
+            this.buttonModifier.Image = global::Noemi.Properties.Resources.modifStructure;
             this.buttonModifier.Name = "buttonModifier";
             this.buttonModifier.UseVisualStyleBackColor = false;
             this.buttonModifier.Click += new System.EventHandler(this.buttonModifier_Click);
@@ -580,7 +580,7 @@ namespace Belsalix.Presentation
             // 
             resources.ApplyResources(this.buttonDupliquer, "buttonDupliquer");
             this.buttonDupliquer.BackColor = System.Drawing.Color.White;
-            this.buttonDupliquer.Image = global::Belsalix.Properties.Resources.copier_16;
+            this.buttonDupliquer.Image = global::Noemi.Properties.Resources.copier_16;
             this.buttonDupliquer.Name = "buttonDupliquer";
             this.buttonDupliquer.UseVisualStyleBackColor = false;
             this.buttonDupliquer.Click += new System.EventHandler(this.buttonDupliquer_Click);
@@ -589,7 +589,7 @@ namespace Belsalix.Presentation
             // 
             resources.ApplyResources(this.button_supr, "button_supr");
             this.button_supr.BackColor = System.Drawing.Color.White;
-            this.button_supr.Image = global::Belsalix.Properties.Resources.moins;
+            this.button_supr.Image = global::Noemi.Properties.Resources.moins;
             this.button_supr.Name = "button_supr";
             this.button_supr.UseVisualStyleBackColor = false;
             this.button_supr.Click += new System.EventHandler(this.button_supr_Click);
@@ -598,7 +598,7 @@ namespace Belsalix.Presentation
             // 
             resources.ApplyResources(this.button_nouveau, "button_nouveau");
             this.button_nouveau.BackColor = System.Drawing.Color.White;
-            this.button_nouveau.Image = global::Belsalix.Properties.Resources.nouveau_16;
+            this.button_nouveau.Image = global::Noemi.Properties.Resources.nouveau_16;
             this.button_nouveau.Name = "button_nouveau";
             this.button_nouveau.UseVisualStyleBackColor = false;
             this.button_nouveau.Click += new System.EventHandler(this.button_nouveau_Click);

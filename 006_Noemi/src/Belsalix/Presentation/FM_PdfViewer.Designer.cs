@@ -1,7 +1,7 @@
 using System;
 using System.ComponentModel;
 
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     partial class FM_PdfViewer : global::System.Windows.Forms.Form
     {
@@ -24,7 +24,7 @@ namespace Belsalix.Presentation
         /// </summary>
         private void InitializeComponent()
         {
-            global::System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(Belsalix.Presentation.FM_PdfViewer));
+            global::System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(Noemi.Presentation.FM_PdfViewer));
             this.panPDF = new System.Windows.Forms.Panel();
             this.enregistrerSous = new System.Windows.Forms.Button();
             this.Imprimer = new System.Windows.Forms.Button();
@@ -46,7 +46,7 @@ namespace Belsalix.Presentation
             // 
             resources.ApplyResources(this.enregistrerSous, "enregistrerSous");
             this.enregistrerSous.BackColor = System.Drawing.Color.White;
-            this.enregistrerSous.Image = global::Belsalix.Properties.Resources.enregistrer_48;
+            this.enregistrerSous.Image = global::Noemi.Properties.Resources.enregistrer_48;
             this.enregistrerSous.Name = "enregistrerSous";
             this.enregistrerSous.UseVisualStyleBackColor = false;
             this.enregistrerSous.Click += new System.EventHandler(this.enregistrerSous_Click);
@@ -55,7 +55,7 @@ namespace Belsalix.Presentation
             // 
             resources.ApplyResources(this.Imprimer, "Imprimer");
             this.Imprimer.BackColor = System.Drawing.Color.White;
-            this.Imprimer.Image = global::Belsalix.Properties.Resources.print_48;
+            this.Imprimer.Image = global::Noemi.Properties.Resources.print_48;
             this.Imprimer.Name = "Imprimer";
             this.Imprimer.UseVisualStyleBackColor = false;
             this.Imprimer.Click += new System.EventHandler(this.Imprimer_Click);
@@ -72,7 +72,7 @@ namespace Belsalix.Presentation
             // 
             resources.ApplyResources(this.button1, "button1");
             this.button1.BackColor = System.Drawing.Color.White;
-            this.button1.Image = global::Belsalix.Properties.Resources.go_previous_32;
+            this.button1.Image = global::Noemi.Properties.Resources.go_previous_32;
             this.button1.Name = "button1";
             this.button1.UseVisualStyleBackColor = false;
             this.button1.Click += new System.EventHandler(this.button1_Click_1);

@@ -6,11 +6,11 @@ using System.Reflection;
 using System.Resources;
 using System.Windows.Forms;
 
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     public partial class FM_PdfViewer : Form
     {
-        private ResourceManager maRM = new ResourceManager("Belsalix.MesTraductions", Assembly.GetExecutingAssembly());
+        private ResourceManager maRM = new ResourceManager("Noemi.MesTraductions", Assembly.GetExecutingAssembly());
 
         ///Lorsque l'on ouvre la fenêtre de visualisation avec le path. On rentre le formulaire appelé pour que l'on puisse récupérer les infos sur sa position, sa taille etc ...
         Form maForm;
@@ -22,14 +22,14 @@ namespace Belsalix.Presentation
 
                 if (Constante.societe == "EE")
                 {
-                    BackgroundImage = (Image)Belsalix.Properties.Resources.degrade_ee;
-                    Icon = Belsalix.Properties.Resources.ico_belsalix_EE;
+                    BackgroundImage = (Image)Noemi.Properties.Resources.degrade_ee;
+                    Icon = Noemi.Properties.Resources.ico_belsalix_EE;
                 }
                 else
                 {
                     BackgroundImage = null;
                     BackColor = Color.FromArgb(242, 243, 245);
-                    Icon = Belsalix.Properties.Resources.ico_belsalix_MI;
+                    Icon = Noemi.Properties.Resources.ico_belsalix_MI;
                     Text = Constante.societe_app3DVersion;
                 }
 

@@ -1,7 +1,7 @@
-namespace Belsalix.ServiceReferenceBelsalix {
+namespace Noemi.ServiceReferenceNoemi {
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
     [System.Diagnostics.DebuggerStepThroughAttribute()]
-    [System.Runtime.Serialization.DataContractAttribute(Name="CPC", Namespace="http://schemas.datacontract.org/2004/07/BelsalixWcf")]
+    [System.Runtime.Serialization.DataContractAttribute(Name="CPC", Namespace="http://schemas.datacontract.org/2004/07/NoemiWcf")]
     [System.SerializableAttribute()]
     public class CPC : object, System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged {
         [System.NonSerializedAttribute()]
@@ -141,7 +141,7 @@ namespace Belsalix.ServiceReferenceBelsalix {
     
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
     [System.Diagnostics.DebuggerStepThroughAttribute()]
-    [System.Runtime.Serialization.DataContractAttribute(Name="CUser", Namespace="http://schemas.datacontract.org/2004/07/BelsalixWcf")]
+    [System.Runtime.Serialization.DataContractAttribute(Name="CUser", Namespace="http://schemas.datacontract.org/2004/07/NoemiWcf")]
     [System.SerializableAttribute()]
     public class CUser : object, System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged {
         [System.NonSerializedAttribute()]
@@ -377,7 +377,7 @@ namespace Belsalix.ServiceReferenceBelsalix {
     
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
     [System.Diagnostics.DebuggerStepThroughAttribute()]
-    [System.Runtime.Serialization.DataContractAttribute(Name="CInfoDemo", Namespace="http://schemas.datacontract.org/2004/07/BelsalixWcf")]
+    [System.Runtime.Serialization.DataContractAttribute(Name="CInfoDemo", Namespace="http://schemas.datacontract.org/2004/07/NoemiWcf")]
     [System.SerializableAttribute()]
     public class CInfoDemo : object, System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged {
         [System.NonSerializedAttribute()]
@@ -387,7 +387,7 @@ namespace Belsalix.ServiceReferenceBelsalix {
         private System.DateTime CExpirationField;
 
         [System.Runtime.Serialization.OptionalFieldAttribute()]
-        private Belsalix.ServiceReferenceBelsalix.CInfoActiv CInfoField;
+        private Noemi.ServiceReferenceNoemi.CInfoActiv CInfoField;
 
         [System.Runtime.Serialization.OptionalFieldAttribute()]
         private string CSignatureField;
@@ -416,7 +416,7 @@ namespace Belsalix.ServiceReferenceBelsalix {
         }
         
         [System.Runtime.Serialization.DataMemberAttribute()]
-        public Belsalix.ServiceReferenceBelsalix.CInfoActiv CInfo {
+        public Noemi.ServiceReferenceNoemi.CInfoActiv CInfo {
             get {
                 return this.CInfoField;
             }
@@ -453,7 +453,7 @@ namespace Belsalix.ServiceReferenceBelsalix {
     
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
     [System.Diagnostics.DebuggerStepThroughAttribute()]
-    [System.Runtime.Serialization.DataContractAttribute(Name="CInfoLicence", Namespace="http://schemas.datacontract.org/2004/07/BelsalixWcf")]
+    [System.Runtime.Serialization.DataContractAttribute(Name="CInfoLicence", Namespace="http://schemas.datacontract.org/2004/07/NoemiWcf")]
     [System.SerializableAttribute()]
     public class CInfoLicence : object, System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged {
         [System.NonSerializedAttribute()]
@@ -463,7 +463,7 @@ namespace Belsalix.ServiceReferenceBelsalix {
         private System.DateTime CExpirationField;
 
         [System.Runtime.Serialization.OptionalFieldAttribute()]
-        private Belsalix.ServiceReferenceBelsalix.CInfoActiv CInfoField;
+        private Noemi.ServiceReferenceNoemi.CInfoActiv CInfoField;
 
         [System.Runtime.Serialization.OptionalFieldAttribute()]
         private string[] COptionField;
@@ -495,7 +495,7 @@ namespace Belsalix.ServiceReferenceBelsalix {
         }
         
         [System.Runtime.Serialization.DataMemberAttribute()]
-        public Belsalix.ServiceReferenceBelsalix.CInfoActiv CInfo {
+        public Noemi.ServiceReferenceNoemi.CInfoActiv CInfo {
             get {
                 return this.CInfoField;
             }
@@ -545,7 +545,7 @@ namespace Belsalix.ServiceReferenceBelsalix {
     
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
     [System.Diagnostics.DebuggerStepThroughAttribute()]
-    [System.Runtime.Serialization.DataContractAttribute(Name="CStatEE", Namespace="http://schemas.datacontract.org/2004/07/BelsalixWcf")]
+    [System.Runtime.Serialization.DataContractAttribute(Name="CStatEE", Namespace="http://schemas.datacontract.org/2004/07/NoemiWcf")]
     [System.SerializableAttribute()]
     public class CStatEE : object, System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged {
         [System.NonSerializedAttribute()]

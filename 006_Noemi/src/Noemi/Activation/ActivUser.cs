@@ -145,7 +145,7 @@ namespace Noemi.Activation
                     // Any other result leaves the lock and code untouched. Exceptions are only
                     // logged, with no dialog, so the tool keeps working offline.
                     CInfoActiv result = nService.srv.VerifActivUser(codeActivUser);
-                    if (result == CInfoActiv.Ok)
+                    if (result == CInfoActiv.Valid)
                     {
                         // Bien validé
                         connect.modifLastConnection(DateTime.Now);
@@ -188,7 +188,7 @@ namespace Noemi.Activation
             string codeActiv = null;
             #pragma warning disable CS0618
             // A null or empty answer keeps any code already stored.
-            codeActiv = nService.srv.EnregistrerUserElmero(ToolBox.getUserName(), myPC.getCPC());
+            codeActiv = nService.srv.EnregistrerUserScaff(ToolBox.getUserName(), myPC.getCPC());
 #pragma warning restore CS0618
             if (!String.IsNullOrEmpty(codeActiv))
             {

@@ -92,7 +92,7 @@ namespace Noemi.Activation
 
             // dateVerif is only created outside the SCAFF domain. Members that use it without a
             // null check (isActiv for non-SCAFF, initDateVerif) rely on this domain test matching.
-            if (!ToolBox.isSCAFFDomain())
+            if (!ToolBox.isELMERODomain())
             {
                 // date
                 dateVerif = new DateVerif();
@@ -119,7 +119,7 @@ namespace Noemi.Activation
                 {
                     activUser.verifWebAuto();
                     // demo lié à l'utilisateur
-                    if (activUser.isActiv && !ToolBox.isSCAFFDomain())
+                    if (activUser.isActiv && !ToolBox.isELMERODomain())
                     {
                         // demo
                         if (Constante.societe == "EE")
@@ -179,7 +179,7 @@ namespace Noemi.Activation
         // gestion utilisateur
         public void newUserScaff()
         {
-            activUser.enregistrerUserScaff();
+            activUser.enregistrerUserElmero();
             activUser.verifLocal();
         }
 
@@ -228,7 +228,7 @@ namespace Noemi.Activation
         public bool isActiv()
         {
             bool bRet = false;
-            if (ToolBox.isSCAFFDomain())
+            if (ToolBox.isELMERODomain())
             {
                 bRet = true;
             }
@@ -245,30 +245,30 @@ namespace Noemi.Activation
 
         public bool isBR()
         {
-            return ToolBox.isSCAFFDomain() || activLicence.isBR();
+            return ToolBox.isELMERODomain() || activLicence.isBR();
         }
 
         public bool isLogo()
         {
-            return ToolBox.isSCAFFDomain() || activLicence.isLogo();
+            return ToolBox.isELMERODomain() || activLicence.isLogo();
         }
 
         public bool isVolume()
         {
             // A running demo also unlocks the volume feature.
-            return ToolBox.isSCAFFDomain() || activLicence.isVolume() || activDemo.isActiv;
+            return ToolBox.isELMERODomain() || activLicence.isVolume() || activDemo.isActiv;
         }
 
         public bool isCalcul()
         {
             if ( Constante.societe == "EE")
             {
-                return ToolBox.isSCAFFDomain() || activLicence.isCalcul();
+                return ToolBox.isELMERODomain() || activLicence.isCalcul();
             }
             else
             {
                 // en mi , calcul = incluse dans Volume
-                return ToolBox.isSCAFFDomain() || activLicence.isCalcul() || activLicence.isVolume();
+                return ToolBox.isELMERODomain() || activLicence.isCalcul() || activLicence.isVolume();
             }
         }       
 

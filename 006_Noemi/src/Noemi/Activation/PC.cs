@@ -104,8 +104,8 @@ namespace Noemi.Activation
             majDomainName();
             majHostNameIP();
             majOS();
-            majMotherboardSerial();
-            majHDD();
+            // WMI is not implemented under Mono: there both serials stay empty.
+            try { majMotherboardSerial(); majHDD(); } catch (NotImplementedException) { }
             majLangue();
         }
 

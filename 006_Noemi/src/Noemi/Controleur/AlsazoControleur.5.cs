@@ -1,12 +1,9 @@
 using DocumentFormat.OpenXml;
 using Noemi.Activation;
-using Noemi.API;
-using Noemi.Dao;
 using Noemi.Metier;
 using Noemi.Metier.Calcul;
 using Noemi.Metier.Volume;
 using Noemi.Utilitaires;
-using Noemi.Utilitaires.Manager;
 using Noemi.Views.Alsazo;
 using Microsoft.Win32;
 using System;
@@ -32,31 +29,9 @@ using Visual = System.Windows.Media.Visual;
 
 namespace Noemi.Controleur
 {
-    public class AlsazoControleur
+    public partial class AlsazoControleur
     {
         public om_AlsazoV2 structureMulti = new om_AlsazoV2();
-        public ResourceManager maRM;
-
-        public enum Tools
-        {
-            Diagonale,
-            None,
-            Acces,
-            Console,
-            Franchissement,
-            Stabilisateur,
-            PassagePieton
-        }
-
-        public Alsazo fenetre;
-
-        public List<float> listePoidsDifferentsPotExt = new List<float>();
-        public List<float> listePoidsDifferentsPotInt = new List<float>();
-
-        public List<PoidsDetails> listePoteauxAv = new List<PoidsDetails>();
-
-        public List<PoidsDetails> listePoteauxAr = new List<PoidsDetails>();
-
         public string getTypeGCId(int idTypeGC)
         {
             string type = "mds";

@@ -8,21 +8,16 @@ using System.Reflection;
 using System.Windows;
 using Noemi.Controleur;
 using Noemi.Metier.Volume;
-using Noemi.Controleur.Export;
-using Noemi.Controleur.Path;
 using Noemi.Metier;
 using Noemi.Views.Alsazo;
 using System.Windows.Media;
 using System.Windows.Controls;
-using Noemi.Commun;
 using Noemi.Views.Alsazo.Pages_Outils;
-using Noemi.Views.Alsazo.Pages_Choix_Modele;
 
 namespace Noemi.Controleur
 {    public partial class AlsazoControleur
     {
         //La structure du alsazo
-        public om_AlsazoV2 structureMulti;
         //Liste temp pour recuperer le poids propre des tiges selon le resultat de l'algo repmat
         public List<float> listePoidsDifferentsPotExt = new List<float>();
         public List<float> listePoidsDifferentsPotInt = new List<float>();
@@ -37,7 +32,7 @@ namespace Noemi.Controleur
         public ParamStabilisateur paramStab;
         public ParamDegagement paramDegagement;
         //Enumeration des tools
-        public enum Tools { Diag, Console, Cotation, Stabilisateur, Franchissement, Acces, PassagePieton, Palette };
+        public enum Tools { Diag, Console, Cotation, Stabilisateur, Franchissement, Acces, PassagePieton, Palette, Diagonale, None };
         public bool isVersionClient;
         public Tools activeTool;
 

@@ -1,7 +1,6 @@
 namespace Noemi.Metier
 {
     using Noemi.DXF;
-    using Liste_Imbrik = Noemi.DXF.Liste_Imbrik;
     using System.Resources;
     using Noemi.Metier.Volume;
 

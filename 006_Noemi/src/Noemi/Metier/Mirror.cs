@@ -1,6 +1,5 @@
 using Noemi.Activation;
 using Noemi.Utilitaires;
-using Noemi.Utilitaires.Log;
 
 namespace Noemi.Metier
 {

@@ -1,21 +1,4 @@
-using Microsoft.Office.Interop.Excel;
-using Noemi.DAL.Context;
 using Noemi.DXF;
-using Noemi.DXF.Draw;
-using Noemi.IO;
-using Noemi.Model.ObjectModel;
-using Noemi.Model.S_l.struct_SLComFinLoc;
-using Noemi.Model.SLL;
-using Noemi.Model.SLL.Data;
-using Noemi.Model.TaldaNor;
-using Noemi.Noemi.Commandes;
-using Noemi.Operation;
-using Noemi.PopUp;
-using Noemi.Service;
-using Noemi.Ui.ModelView;
-using Noemi.Ui.Store;
-using Noemi.Ui.UserControls.ApplisMod.Dorbebex;
-using Noemi.Ui.Windows.Etiquette;
 using System;
 using System.Collections.Generic;
 
@@ -27,18 +10,15 @@ using System.Windows.Forms;
 using System.Windows.Threading;
 using System.Xml.Serialization;
 using Noemi.Metier.Calcul;
-using MigraDoc.Rendering;
-using MigraDoc.DocumentObjectModel.Tables;
-using MigraDoc.DocumentObjectModel.Shapes;
-using MigraDoc.DocumentObjectModel;
+using MigraDocCore.Rendering;
+using MigraDocCore.DocumentObjectModel.Tables;
+using MigraDocCore.DocumentObjectModel.Shapes;
+using MigraDocCore.DocumentObjectModel;
 using System.Drawing;
-using OpenXmlPowerTools;
 using DocumentFormat.OpenXml.Office2016.Drawing.Command;
 using DocumentFormat.OpenXml.Presentation;
 using Line = Noemi.DXF.Line;
-using Rectangle = Noemi.DXF.Rectangle;
 using Color = System.Drawing.Color;
-using Noemi.Service.DorbebexImport;
 
 namespace Noemi.Metier
 {
@@ -978,7 +958,7 @@ namespace Noemi.Metier
             tablePoutrelle = _tablePoutrelle;
             imagePoutrelle = _imagePoutrelle;
             this.typePoutrelle = _typePoutrelle;
-            if (_typePoutrelle == TypePoutrelleTableau.casSf)
+            if (_typePoutrelle == TypePoutrelleTableau.sousFilante)
             {
                 this.isSF = true;
             }

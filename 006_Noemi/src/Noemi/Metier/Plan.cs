@@ -32,7 +32,7 @@ namespace Noemi.Metier
 
         }
 
-        public void AddEntity(string bloc, float px, float py, float pz, float angle)
+        public void AddEntity(string bloc, float px, float py, float pz, float angle = 0)
         {
             PointInsert p = new PointInsert();
             p.X = px;
@@ -71,7 +71,7 @@ namespace Noemi.Metier
             AddEntity(bloc, m);
         }
 
-        public void AddEntity(string bloc, float px, float py, float pz, float angle, bool mx, bool my, bool mz)
+        public void AddEntity(string bloc, float px, float py, float pz, float angle, bool mx, bool my = false, bool mz = false)
         {
             PointInsert p = new PointInsert();
             p.X = px;

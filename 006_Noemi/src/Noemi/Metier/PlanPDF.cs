@@ -1,16 +1,14 @@
 using System;
-using MigraDoc.DocumentObjectModel;
-using MigraDoc.Rendering;
+using MigraDocCore.DocumentObjectModel;
+using MigraDocCore.Rendering;
 using System.Reflection;
 using System.Windows.Forms;
 using System.Resources;
 using System.IO;
 using Noemi.Utilitaires;
-using MigraDoc.DocumentObjectModel.Shapes;
-using MigraDoc.DocumentObjectModel.Tables;
+using MigraDocCore.DocumentObjectModel.Shapes;
+using MigraDocCore.DocumentObjectModel.Tables;
 
-using Noemi.Configuration;
-using Constante = Noemi.Configuration.Constante;
 
 namespace Noemi.Metier
 {
@@ -50,7 +48,7 @@ namespace Noemi.Metier
 
             // PdfSharp is told to take fonts from the Windows font folder, so "Arial" must be
             // installed on the machine that renders.
-            PdfSharp.Fonts.GlobalFontSettings.UseWindowsFontsUnderWindows = true;
+            // PDFsharp's UseWindowsFontsUnderWindows: PdfSharpCore's default font resolver already reads the system's fonts.
         }
 
         #endregion
@@ -273,7 +271,7 @@ namespace Noemi.Metier
             row.Height = Unit.FromCentimeter(1.0);
             var colNote = row.Cells[1];
             colNote.AddParagraph().AddFormattedText(maRM.GetString("NotaTE") ?? "NB: The design, dimensioning and stability of the shoring are the responsibility of the company which is solely in charge of erection.",
-                new MigraDoc.DocumentObjectModel.Font("Arial", 8) { Color = Colors.Red });
+                new MigraDocCore.DocumentObjectModel.Font("Arial", 8) { Color = Colors.Red });
             colNote.Format.Alignment = ParagraphAlignment.Left;
 
             // --- espace
@@ -587,7 +585,7 @@ namespace Noemi.Metier
         /// </summary>
         private Cell GetCellLogo()
         {
-            Image image = new Image(Constante.logoPath);
+            Image image = new Image { Source = MigraDocImages.Source(Constante.logoPath) };
             image.LockAspectRatio = true;
             image.Width = Unit.FromCentimeter(4.0);
             Cell cellLogo = new Cell();

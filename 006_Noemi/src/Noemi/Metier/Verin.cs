@@ -1,4 +1,3 @@
-using Noemi.Metier.Interfaces.TourechafIsolee;
 using System;
 using System.Collections.Generic;
 using System.Text;

@@ -2,7 +2,6 @@ using System;
 using System.Linq;
 using System.Xml.Serialization;
 using System.Resources;
-using Noemi.Metier.Shared;
 using Noemi.Metier.Volume;
 using System.Drawing;
 
@@ -12,7 +11,7 @@ namespace Noemi.Metier
     /// Alsazo variant of the multidirectional scaffold; adds per-side overhang helpers comparing
     /// console lengths, held in centimetres, with stabiliser widths, held in metres.
     /// </summary>
-    public class om_Alsazo : om_Multidirectionnel
+    public partial class om_Alsazo : om_Multidirectionnel
     {
         /// <summary>
         /// fonction qui determine la plus grande longueur de console ou de stab sur le coté Droit

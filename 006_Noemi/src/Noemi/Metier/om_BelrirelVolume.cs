@@ -142,7 +142,7 @@ namespace Noemi.Metier
                         maille.isAcces = false;
                     // Every bay in this layout is a stair bay of the steel four-flight type.
                     maille.isEscalier = true;
-                    maille.typEscalier = om_Structure.typeEscalier.escalier4pAcierMI;
+                    maille.typEscalier = om_StructureVolume.escalier4pAcierMI;
                 };
             };
         }
@@ -172,7 +172,7 @@ namespace Noemi.Metier
             om_BelrirelVolume struct2 = new om_BelrirelVolume();
             struct2.cataloguePiece = this.cataloguePiece;
             struct2.collecPiece = this.collecPiece;
-            struct2.typEscalier = om_Structure.typeEscalier.escalier4pAcierMI;
+            struct2.typEscalier = om_StructureVolume.escalier4pAcierMI;
             struct2.structure = this.structure.copier();
             struct2.isLock = this.isLock;
             struct2.NomMateriel = this.NomMateriel;

@@ -1,11 +1,8 @@
-using Noemi.Lib;
 using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Text;
-using ParamNoemiACAD;
 using Noemi.Persistance;
-using Noemi.VueMetier;
 
 namespace Noemi.Metier
 {

@@ -92,6 +92,14 @@ namespace Noemi.Metier
             tableLayer = new Table("LAYER");
             documentDxf.tables.addTable(tableLayer);
         }
+        /// <summary>
+        /// Copies a block whose nesting is looked up in the nested-block list.
+        /// </summary>
+        public bool CopierFichier(string nomFichier)
+        {
+            return CopierFichier(nomFichier, isBlocImbrique(nomFichier));
+        }
+
 
         public bool CopierFichier(string nomFichier, bool imbrique)
         {
@@ -1073,7 +1081,7 @@ namespace Noemi.Metier
             block.AddElement(new Line("1Cotation", XDef, YDef, XDef, YHaut));
             block.AddElement(new Solid(XDef - 0.04f, YDef + 0.15f, XDef + 0.04f, YDef + 0.15f, XDef, YDef));
             block.AddElement(new Solid(XDef - 0.04f, YHaut - 0.15f, XDef + 0.04f, YHaut - 0.15f, XDef, YHaut));
-            block.AddElement(new MText(HtStructure, XDef - 0.15f, YTexte));
+            block.AddElement(new MText(HtStructure, XDef - 0.15f, YTexte, false));
 
             this.documentDxf.blocks.addBlock(block);
             this.documentDxf.entities.AddEntity(new Dimension("*D3" + index, XDef, YDef, XDef - 0.1f, YTexte, XGauche, YHaut, 90));

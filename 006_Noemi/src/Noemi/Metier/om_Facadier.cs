@@ -1,6 +1,5 @@
 using Noemi.DXF;
 using Noemi.Metier.Facadier;
-using Noemi.Ref.Tourelles;
 using Noemi.Utilitaires;
 using System;
 using System.Collections.Generic;
@@ -334,7 +333,7 @@ namespace Noemi.Metier
             #endregion
 
             ecrireDxf.GelerCalqueGabarit("MELVARIO");
-            ecrireDxf.lastCodeDXF = Noemi.DXF.Constante.LastCodeDXF;
+            ecrireDxf.lastCodeDXF = Noemi.Constante.LastCodeDXF;
         }
 
         /// <summary>

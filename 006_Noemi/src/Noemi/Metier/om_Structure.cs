@@ -335,7 +335,7 @@ namespace Noemi.Metier
             lCompteur.nombreAuto = lCompteur.nombreAuto + ajoutAuto;
             lCompteur.nombreUser = lCompteur.nombreUser + ajoutManu;
         }
-        public void addPieceCompteurs(string refPiece, string designationPiece, int ajoutAuto, int ajoutManu)
+        public void addPieceCompteurs(string refPiece, string designationPiece, int ajoutAuto, int ajoutManu = 0)
         {
             addPieceCompteurs(refPiece, designationPiece, decimal.Zero, ajoutAuto, ajoutManu);
         }
@@ -343,7 +343,7 @@ namespace Noemi.Metier
         /// Search order is structure parts, then the catalogue; an unknown reference is added to
         /// the catalogue as a new part with the given weight.
         /// </summary>
-        public void addPieceCompteurs(string refPiece, string designationPiece, decimal poids, int ajoutAuto, int ajoutManu)
+        public void addPieceCompteurs(string refPiece, string designationPiece, decimal poids, int ajoutAuto, int ajoutManu = 0)
         {
             om_Piece laPiece = null;
 

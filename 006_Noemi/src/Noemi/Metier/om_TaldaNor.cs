@@ -1,6 +1,5 @@
 using System.Linq;
 using Noemi.DXF;
-using Noemi.Metier.OriTec;
 using Noemi.Metier.TaldaNor;
 using System;
 using System.Collections.Generic;
@@ -8,8 +7,6 @@ using System.Drawing;
 using System.Resources;
 using System.Text;
 using System.Windows.Forms;
-using Noemi.Metier.Goupille;
-using Noemi.Metier.Database;
 
 namespace Noemi.Metier
 {

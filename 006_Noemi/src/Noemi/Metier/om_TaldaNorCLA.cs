@@ -1,8 +1,6 @@
 using Noemi.DXF;
-using Noemi.Metier.Access;
 using Noemi.Metier.Calcul;
 using Noemi.Metier.TaldaNor;
-using Noemi.Tools;
 using System;
 using System.Collections.Generic;
 using System.Drawing;

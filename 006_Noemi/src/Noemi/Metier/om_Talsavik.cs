@@ -1,7 +1,4 @@
-using Noemi.Lib;
 using Noemi.Persistance;
-using Noemi.Tools.News;
-using Noemi.VueMetier;
 using System;
 using System.Drawing;
 

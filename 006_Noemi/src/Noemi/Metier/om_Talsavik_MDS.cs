@@ -1,4 +1,3 @@
-using Noemi.Lib;
 using Noemi.Persistance;
 using System;
 

@@ -1,6 +1,5 @@
 using System.Windows.Forms;
 using Noemi.Utilitaires;
-using Noemi.Configuration;
 
 namespace Noemi.Metier
 {

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.IO;
 using System.Xml.Serialization;
 using Noemi.Utilitaires;
-using Noemi.Utilitaires.Comparateur;
 
 namespace Noemi.Persistance
 {

@@ -1,5 +1,4 @@
 using Noemi.Metier;
-using Noemi.Presentation.Properties;
 using System;
 using System.Data;
 using System.Resources;

@@ -1,6 +1,5 @@
 namespace Noemi.Presentation
 {
-    using Noemi.Metier.Outil;
     using Noemi.Presentation;
     using Noemi.Properties;
     using System;

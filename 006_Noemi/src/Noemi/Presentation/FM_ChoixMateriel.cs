@@ -6,7 +6,7 @@ using System.Windows.Forms;
 
 using Noemi.Utilitaires;
 using Noemi.Properties;
-using Noemi.Metier.om_Structure;
+using static Noemi.Metier.om_Structure;
 
 namespace Noemi.Presentation
 {

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using ClosedXML.Excel;
-using Noemi.Metier.Metier;
 
 
 namespace Noemi.Presentation

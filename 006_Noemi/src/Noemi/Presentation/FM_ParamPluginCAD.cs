@@ -9,7 +9,6 @@ using System.IO;
 using System.Resources;
 using System.Text;
 using System.Windows.Forms;
-using ParamNoemiACAD;
 
 namespace Noemi.Presentation
 {

@@ -7,7 +7,6 @@ using System.Linq;
 using System.Windows.Forms;
 using Noemi.Utilitaires;
 using Noemi.Metier;
-using Noemi.Lignes;
 using System.Drawing;
 using System.Text.RegularExpressions;
 

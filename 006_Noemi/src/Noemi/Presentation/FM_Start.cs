@@ -273,7 +273,7 @@ namespace Noemi.Presentation
             this.initPathNoemi2d();
             this.VerifWeb();
             verifNavis();
-            if(ToolBox.isSCAFFDomain())
+            if(ToolBox.isELMERODomain())
             {
                 majRevitShortcuts();
             }
@@ -315,7 +315,7 @@ namespace Noemi.Presentation
                 if (this.activ.isUser)
                 {
                     NoemiError.codeActivUser = activ.getCodeActivUser;
-                    if (!ToolBox.isSCAFFDomain())
+                    if (!ToolBox.isELMERODomain())
                     {
 
                         String signatureLicence = S_WinReg.Instance.getNoemiReg("codeli");
@@ -594,7 +594,7 @@ namespace Noemi.Presentation
         /// </summary>
         public void NewUser()
         {
-            if (ToolBox.isSCAFFDomain())
+            if (ToolBox.isELMERODomain())
             {
                 if (ToolBox.pingAlaska())
                 {
@@ -618,7 +618,7 @@ namespace Noemi.Presentation
             {
                 NoemiError.codeActivUser = activ.getCodeActivUser;
 
-                if (!ToolBox.isSCAFFDomain())
+                if (!ToolBox.isELMERODomain())
                 {
                     this.activ.getOldLicence();
                     this.activ.initDateVerif();
@@ -628,7 +628,7 @@ namespace Noemi.Presentation
                     {
                         this.activ.verifWebDemo();
                         this.activ.verifWebLicence();
-                        if (!this.activ.isLicenceActiv && !ToolBox.isSCAFFDomain())
+                        if (!this.activ.isLicenceActiv && !ToolBox.isELMERODomain())
                         {
                             this.Invoke(new Func<bool>(this.ShowFmInfoDemo));
                         }

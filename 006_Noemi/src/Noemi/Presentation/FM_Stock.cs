@@ -8,7 +8,6 @@ using System.Windows.Forms;
 using Noemi.Utilitaires;
 using Noemi.Metier;
 using System.Text.RegularExpressions;
-using Microsoft.Office.Interop.Excel;
 using System.Data.SqlClient;
 
 namespace Noemi.Presentation

@@ -1,12 +1,10 @@
-using MigraDoc.DocumentObjectModel;
-using MigraDoc.DocumentObjectModel.Shapes;
-using MigraDoc.DocumentObjectModel.Tables;
-using MigraDoc.DocumentObjectModel.Fields;
-using MigraDoc.DocumentObjectModel.Shapes.Charts;
-using MigraDoc.Rendering;
+using MigraDocCore.DocumentObjectModel;
+using MigraDocCore.DocumentObjectModel.Shapes;
+using MigraDocCore.DocumentObjectModel.Tables;
+using MigraDocCore.DocumentObjectModel.Fields;
+using MigraDocCore.DocumentObjectModel.Shapes.Charts;
+using MigraDocCore.Rendering;
 using Noemi.Metier;
-using Noemi.ClassAcad;
-using ParamNoemiACAD;
 using System;
 using System.Linq;
 using System.Collections.Generic;
@@ -24,16 +22,16 @@ namespace Noemi.Presentation
         {
             // This lets PDFsharp resolve "Arial" and the other styles' fonts from the installed
             // Windows fonts when the document is rendered.
-            PdfSharp.Fonts.GlobalFontSettings.UseWindowsFontsUnderWindows = true;
+            // PDFsharp's UseWindowsFontsUnderWindows: PdfSharpCore's default font resolver already reads the system's fonts.
 
-            MigraDoc.DocumentObjectModel.Document document = new MigraDoc.DocumentObjectModel.Document();
-            MigraDoc.DocumentObjectModel.Section section = document.AddSection();
+            MigraDocCore.DocumentObjectModel.Document document = new MigraDocCore.DocumentObjectModel.Document();
+            MigraDocCore.DocumentObjectModel.Section section = document.AddSection();
 
             // Réduire les marges au strict minimum pour maximiser l'espace
-            section.PageSetup.TopMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(1);
-            section.PageSetup.LeftMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(1);
-            section.PageSetup.RightMargin = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(1);
-            section.PageSetup.HeaderDistance = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(1);
+            section.PageSetup.TopMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(1);
+            section.PageSetup.LeftMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(1);
+            section.PageSetup.RightMargin = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(1);
+            section.PageSetup.HeaderDistance = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(1);
 
             //CALCUL TAILLE DU TABLEAU
             int nbStructure = MaListe.MesStructures.Count;
@@ -48,33 +46,33 @@ namespace Noemi.Presentation
             float tableWidth = 0;
             if (printParameters.format == "A3")
             {
-                section.PageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A3;
+                section.PageSetup.PageFormat = MigraDocCore.DocumentObjectModel.PageFormat.A3;
                 // More than 9 structure column pairs do not fit in A3 portrait, so the page
                 // switches to landscape. tableWidth is the point width shared out among all
                 // columns below.
                 if (nbStructure > 9)
                 {
-                    section.PageSetup.Orientation = MigraDoc.DocumentObjectModel.Orientation.Landscape;
+                    section.PageSetup.Orientation = MigraDocCore.DocumentObjectModel.Orientation.Landscape;
                     tableWidth = 1131.31f; // Optimisé pour A3 Landscape
                 }
                 else
                 {
-                    section.PageSetup.Orientation = MigraDoc.DocumentObjectModel.Orientation.Portrait;
+                    section.PageSetup.Orientation = MigraDocCore.DocumentObjectModel.Orientation.Portrait;
                     tableWidth = 778.78f; // Optimisé pour A3 Portrait
                 }
             }
             else
             {
-                section.PageSetup.PageFormat = MigraDoc.DocumentObjectModel.PageFormat.A4;
+                section.PageSetup.PageFormat = MigraDocCore.DocumentObjectModel.PageFormat.A4;
                 // On A4 the landscape threshold is 5 structures instead of 9.
                 if (nbStructure > 5)
                 {
-                    section.PageSetup.Orientation = MigraDoc.DocumentObjectModel.Orientation.Landscape;
+                    section.PageSetup.Orientation = MigraDocCore.DocumentObjectModel.Orientation.Landscape;
                     tableWidth = 800f; // Optimisé pour A4 Landscape
                 }
                 else
                 {
-                    section.PageSetup.Orientation = MigraDoc.DocumentObjectModel.Orientation.Portrait;
+                    section.PageSetup.Orientation = MigraDocCore.DocumentObjectModel.Orientation.Portrait;
                     tableWidth = 550f; // Optimisé pour A4 Portrait
                 }
             }
@@ -111,10 +109,10 @@ namespace Noemi.Presentation
                 colonnesStructures.Add((idxPiece, idxPiece + 1));
             }
 
-            MigraDoc.DocumentObjectModel.Color bleu = new MigraDoc.DocumentObjectModel.Color(22, 21, 190);
+            MigraDocCore.DocumentObjectModel.Color bleu = new MigraDocCore.DocumentObjectModel.Color(22, 21, 190);
 
             // Style optimisé
-            MigraDoc.DocumentObjectModel.Style style = document.Styles.AddStyle("Italic6", "Normal");
+            MigraDocCore.DocumentObjectModel.Style style = document.Styles.AddStyle("Italic6", "Normal");
             style.Font.Name = "Arial"; style.Font.Size = 6; style.Font.Italic = true;
 
             style = document.Styles.AddStyle("Normal7", "Normal");
@@ -126,13 +124,13 @@ namespace Noemi.Presentation
             style.Font.Name = "Arial"; style.Font.Size = 8;
 
             document.Styles.AddStyle("Normal8Blue", "normal8").Font.Color = bleu;
-            document.Styles.AddStyle("Normal8Red", "normal8").Font.Color = MigraDoc.DocumentObjectModel.Colors.Red;
+            document.Styles.AddStyle("Normal8Red", "normal8").Font.Color = MigraDocCore.DocumentObjectModel.Colors.Red;
             document.Styles.AddStyle("Bold8", "Normal8").Font.Bold = true;
-            document.Styles.AddStyle("Bold8Red", "Bold8").Font.Color = MigraDoc.DocumentObjectModel.Colors.Red;
+            document.Styles.AddStyle("Bold8Red", "Bold8").Font.Color = MigraDocCore.DocumentObjectModel.Colors.Red;
 
             style = document.Styles.AddStyle("Normal10Red", "Normal");
             style.Font.Name = "Arial"; style.Font.Size = 10;
-            style.Font.Color = MigraDoc.DocumentObjectModel.Colors.Red;
+            style.Font.Color = MigraDocCore.DocumentObjectModel.Colors.Red;
 
             style = document.Styles.AddStyle("Normal10Blue", "Normal");
             style.Font.Name = "Arial"; style.Font.Size = 10;
@@ -140,11 +138,11 @@ namespace Noemi.Presentation
 
             style = document.Styles.AddStyle("Normal10Green", "Normal");
             style.Font.Name = "Arial"; style.Font.Size = 10;
-            style.Font.Color = new MigraDoc.DocumentObjectModel.Color(3, 150, 3);
+            style.Font.Color = new MigraDocCore.DocumentObjectModel.Color(3, 150, 3);
 
             style = document.Styles.AddStyle("Normal10Violet", "Normal");
             style.Font.Name = "Arial"; style.Font.Size = 10;
-            style.Font.Color = new MigraDoc.DocumentObjectModel.Color(153, 51, 102);
+            style.Font.Color = new MigraDocCore.DocumentObjectModel.Color(153, 51, 102);
 
             document.Styles.AddStyle("Bold10Red", "Normal10Red").Font.Bold = true;
             document.Styles.AddStyle("Bold10Blue", "Normal10Blue").Font.Bold = true;
@@ -180,7 +178,7 @@ namespace Noemi.Presentation
             }
 
             // Largeurs de colonnes
-            List<MigraDoc.DocumentObjectModel.Unit> widths = new List<MigraDoc.DocumentObjectModel.Unit>();
+            List<MigraDocCore.DocumentObjectModel.Unit> widths = new List<MigraDocCore.DocumentObjectModel.Unit>();
 
             bool afficherImagePiece = printParameters.afficherImagePiece;
 
@@ -222,24 +220,24 @@ namespace Noemi.Presentation
 
             // widths = largeur physique de chaque colonne en points (somme == tableWidth, répartition naturelle)
             widths = sectionColWidthsCm
-                .Select(w => MigraDoc.DocumentObjectModel.Unit.FromPoint(w * unitPt))
+                .Select(w => MigraDocCore.DocumentObjectModel.Unit.FromPoint(w * unitPt))
                 .ToList();
             // ── Création du tableau principal ──
-            MigraDoc.DocumentObjectModel.Tables.Table table = null;
+            MigraDocCore.DocumentObjectModel.Tables.Table table = null;
 
             table = section.AddTable();
             table.Borders.Width = cellBorderThickness;
-            table.Rows.LeftIndent = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0);
+            table.Rows.LeftIndent = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0);
 
-            foreach (MigraDoc.DocumentObjectModel.Unit w in widths)
+            foreach (MigraDocCore.DocumentObjectModel.Unit w in widths)
             {
                 // Adding one column per width keeps the column count equal to
                 // sectionColWidthsCm.Count. Every r.Cells[index] below relies on that count.
-                table.AddColumn(w).Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+                table.AddColumn(w).Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
             }
 
             table.Rows.Alignment = RowAlignment.Center;
-            table.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+            table.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
 
 
             // Construction de l'en-tête (watermarks, titre, périmètre, entête pièces, en-têtes colonnes)
@@ -255,14 +253,14 @@ namespace Noemi.Presentation
             // In the grid, each structure's pair of columns starts right after the Total column.
             int firstdynCol = idx_Total + 1;
             // Ligne 3 vide en entette
-            MigraDoc.DocumentObjectModel.Tables.Row emptyHeaderRow = table.AddRow();
+            MigraDocCore.DocumentObjectModel.Tables.Row emptyHeaderRow = table.AddRow();
             // HeadingFormat makes this thin separator repeat with the header on every page.
             emptyHeaderRow.HeadingFormat = true;
             emptyHeaderRow.HeightRule = RowHeightRule.Exactly;
-            emptyHeaderRow.Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0.1);
+            emptyHeaderRow.Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0.1);
             for (int j = 0; j < table.Columns.Count; j++)
             {
-                MigraDoc.DocumentObjectModel.Tables.Cell cell = emptyHeaderRow.Cells[j];
+                MigraDocCore.DocumentObjectModel.Tables.Cell cell = emptyHeaderRow.Cells[j];
                 cell.Borders.Width = 0;
                 cell.Borders.Top.Width = cellBorderThickness;
             }
@@ -285,27 +283,27 @@ namespace Noemi.Presentation
                 {
 
 
-                    MigraDoc.DocumentObjectModel.Tables.Row r = table.AddRow();
+                    MigraDocCore.DocumentObjectModel.Tables.Row r = table.AddRow();
                     if (afficherImagePiece)
                     {
                         // With an exact height, an image larger than the cell is clipped to the
                         // row instead of stretching it, so every row stays IMG_ROW_H_CM high.
                         r.HeightRule = RowHeightRule.Exactly; // fixe -> image bornée à la cellule, pas d'élargissement de colonne
-                        r.Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(IMG_ROW_H_CM);
+                        r.Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(IMG_ROW_H_CM);
                     }
                     else
                     {
                         // Without images, rows are at least 0.4 cm and grow with wrapped
                         // designation text.
                         r.HeightRule = RowHeightRule.AtLeast; // auto-grow si image absente
-                        r.Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0.4);
+                        r.Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0.4);
                     }
-                    r.VerticalAlignment = MigraDoc.DocumentObjectModel.Tables.VerticalAlignment.Center;
+                    r.VerticalAlignment = MigraDocCore.DocumentObjectModel.Tables.VerticalAlignment.Center;
 
 
 
                     // --- CATALOGUE ---
-                    MigraDoc.DocumentObjectModel.Tables.Cell cellCat = r.Cells[0];
+                    MigraDocCore.DocumentObjectModel.Tables.Cell cellCat = r.Cells[0];
                     if (printParameters.isTarifVente)
                     {
                         // A zero price is printed as a blank so the price column stays sparse.
@@ -320,14 +318,14 @@ namespace Noemi.Presentation
                         }
                         cellCat.AddParagraph(txtTarifVente);
                         cellCat.Style = "Normal7Blue";
-                        cellCat.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right;
+                        cellCat.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right;
                         // The outer left border goes on the first column actually shown. The same
                         // rule is repeated below for rental, image and designation, each of which
                         // only draws the border when nothing sits to its left.
                         r.Cells[0].Borders.Left.Width = cellBorderThickness;
                         r.Cells[0].Borders.Top.Width = 0.3;
                         r.Cells[0].Borders.Bottom.Width = 0.3;
-                        r.Cells[0].Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right;
+                        r.Cells[0].Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right;
                     }
                     if (printParameters.isTarifLoc)
                     {
@@ -341,10 +339,10 @@ namespace Noemi.Presentation
                         // The rental price sits in column 1 when the sale column comes before it,
                         // and in column 0 otherwise.
                         int indexColCat = printParameters.isTarifVente ? 1 : 0;
-                        MigraDoc.DocumentObjectModel.Paragraph pLoc = r.Cells[indexColCat].AddParagraph(txtTarifLoc);
+                        MigraDocCore.DocumentObjectModel.Paragraph pLoc = r.Cells[indexColCat].AddParagraph(txtTarifLoc);
                         pLoc.Style = "Normal7Blue";
-                        pLoc.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right;
-                        r.Cells[indexColCat].Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right;
+                        pLoc.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right;
+                        r.Cells[indexColCat].Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right;
                         if (!printParameters.isTarifVente) // si pas de tarif de vente
                         {
                             r.Cells[indexColCat].Borders.Left.Width = cellBorderThickness; //Bordures gauches
@@ -379,33 +377,33 @@ namespace Noemi.Presentation
                     int indexColPoids = nbCtlg + (afficherImagePiece ? 1 : 0) + 2;
                     int indexColTotal = nbCtlg + (afficherImagePiece ? 1 : 0) + 3;
 
-                    MigraDoc.DocumentObjectModel.Paragraph pNom = r.Cells[indexColNom].AddParagraph(row.Cells[idx_Libpieces].FormattedValue.ToString());
+                    MigraDocCore.DocumentObjectModel.Paragraph pNom = r.Cells[indexColNom].AddParagraph(row.Cells[idx_Libpieces].FormattedValue.ToString());
                     pNom.Style = "Normal8";
-                    pNom.Format.LeftIndent = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(1);
+                    pNom.Format.LeftIndent = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(1);
                     r.Cells[indexColNom].Borders.Left.Width = (printParameters.isTarifVente || printParameters.isTarifLoc || afficherImagePiece) ? 0 : cellBorderThickness;
                     r.Cells[indexColNom].Borders.Top.Width = 0.3;
                     r.Cells[indexColNom].Borders.Bottom.Width = 0.3;
 
-                    MigraDoc.DocumentObjectModel.Paragraph pRef = r.Cells[indexColRef].AddParagraph(row.Cells[idx_RefPieces].FormattedValue.ToString());
+                    MigraDocCore.DocumentObjectModel.Paragraph pRef = r.Cells[indexColRef].AddParagraph(row.Cells[idx_RefPieces].FormattedValue.ToString());
                     pRef.Style = "Normal8";
-                    pRef.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
-                    r.Cells[indexColRef].Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+                    pRef.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
+                    r.Cells[indexColRef].Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
                     r.Cells[indexColRef].Borders.Top.Width = 0.3;
                     r.Cells[indexColRef].Borders.Bottom.Width = 0.3;
 
-                    MigraDoc.DocumentObjectModel.Tables.Cell cellPoids = r.Cells[indexColPoids];
-                    MigraDoc.DocumentObjectModel.Paragraph pPoids = cellPoids.AddParagraph(row.Cells[idx_Poids].FormattedValue.ToString());
+                    MigraDocCore.DocumentObjectModel.Tables.Cell cellPoids = r.Cells[indexColPoids];
+                    MigraDocCore.DocumentObjectModel.Paragraph pPoids = cellPoids.AddParagraph(row.Cells[idx_Poids].FormattedValue.ToString());
                     pPoids.Style = "Normal8";
-                    pPoids.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right;
-                    cellPoids.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right;
+                    pPoids.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right;
+                    cellPoids.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right;
                     cellPoids.Borders.Top.Width = 0.3;
                     cellPoids.Borders.Bottom.Width = 0.3;
 
-                    MigraDoc.DocumentObjectModel.Tables.Cell cellTotal = r.Cells[indexColTotal];
-                    MigraDoc.DocumentObjectModel.Paragraph pTotal = cellTotal.AddParagraph(row.Cells[idx_Total].FormattedValue.ToString());
+                    MigraDocCore.DocumentObjectModel.Tables.Cell cellTotal = r.Cells[indexColTotal];
+                    MigraDocCore.DocumentObjectModel.Paragraph pTotal = cellTotal.AddParagraph(row.Cells[idx_Total].FormattedValue.ToString());
                     pTotal.Style = "Bold8Red";
-                    pTotal.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
-                    cellTotal.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+                    pTotal.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
+                    cellTotal.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
                     cellTotal.Borders.Top.Width = 0.3;
                     cellTotal.Borders.Bottom.Width = 0.3;
 
@@ -426,30 +424,30 @@ namespace Noemi.Presentation
                         // pair starts at the right place.
                         if (printParameters.afficherUniquemetTotaux)
                         {
-                            MigraDoc.DocumentObjectModel.Tables.Cell merged = r.Cells[col1];
+                            MigraDocCore.DocumentObjectModel.Tables.Cell merged = r.Cells[col1];
                             merged.MergeRight = 1;
                             merged.Borders.Right.Width = cellBorderThickness;
                             merged.Borders.Top.Width = 0.3;
                             merged.Borders.Bottom.Width = 0.3;
-                            merged.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+                            merged.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
                             merged.AddParagraph().AddFormattedText(textTotalStruct).Style = "normal8Blue";
                         }
                         else
                         {
-                            MigraDoc.DocumentObjectModel.Tables.Cell cellPoidsStructure = r.Cells[col1];
+                            MigraDocCore.DocumentObjectModel.Tables.Cell cellPoidsStructure = r.Cells[col1];
                             // A thin inner border separates weight from total, and a thick border
                             // closes each structure's pair.
                             cellPoidsStructure.Borders.Right.Width = 0.15;
                             cellPoidsStructure.Borders.Top.Width = 0.3;
                             cellPoidsStructure.Borders.Bottom.Width = 0.3;
-                            cellPoidsStructure.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
-                            cellPoidsStructure.AddParagraph().AddFormattedText(textPoidsStruct, MigraDoc.DocumentObjectModel.TextFormat.NotBold);
+                            cellPoidsStructure.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
+                            cellPoidsStructure.AddParagraph().AddFormattedText(textPoidsStruct, MigraDocCore.DocumentObjectModel.TextFormat.NotBold);
 
-                            MigraDoc.DocumentObjectModel.Tables.Cell cellTotalStructure = r.Cells[col2];
+                            MigraDocCore.DocumentObjectModel.Tables.Cell cellTotalStructure = r.Cells[col2];
                             cellTotalStructure.Borders.Right.Width = cellBorderThickness;
                             cellTotalStructure.Borders.Top.Width = 0.3;
                             cellTotalStructure.Borders.Bottom.Width = 0.3;
-                            cellTotalStructure.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+                            cellTotalStructure.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
                             cellTotalStructure.AddParagraph().AddFormattedText(textTotalStruct).Style = "normal8Blue";
                         }
 
@@ -458,47 +456,47 @@ namespace Noemi.Presentation
             }
 
             //ligne 2
-            MigraDoc.DocumentObjectModel.Tables.Row endDataBodyRow = table.AddRow();
+            MigraDocCore.DocumentObjectModel.Tables.Row endDataBodyRow = table.AddRow();
             endDataBodyRow.HeightRule = RowHeightRule.Exactly;
-            endDataBodyRow.Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0.1);
+            endDataBodyRow.Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0.1);
             for (int j = 0; j < table.Columns.Count; j++)
             {
-                MigraDoc.DocumentObjectModel.Tables.Cell cell = endDataBodyRow.Cells[j];
+                MigraDocCore.DocumentObjectModel.Tables.Cell cell = endDataBodyRow.Cells[j];
                 cell.Borders.Width = 0;
                 cell.Borders.Top.Width = cellBorderThickness;
             }
 
             // Ligne 7 : Bandeau de poids total
-            MigraDoc.DocumentObjectModel.Tables.Row totalPoidsRow = table.AddRow();
+            MigraDocCore.DocumentObjectModel.Tables.Row totalPoidsRow = table.AddRow();
             totalPoidsRow.HeadingFormat = true;
-            totalPoidsRow.TopPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0.5);
-            totalPoidsRow.BottomPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0.5);
+            totalPoidsRow.TopPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0.5);
+            totalPoidsRow.BottomPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0.5);
             totalPoidsRow.Format.Font.Size = 8;
-            totalPoidsRow.VerticalAlignment = MigraDoc.DocumentObjectModel.Tables.VerticalAlignment.Center;
-            totalPoidsRow.Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0.4);
+            totalPoidsRow.VerticalAlignment = MigraDocCore.DocumentObjectModel.Tables.VerticalAlignment.Center;
+            totalPoidsRow.Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0.4);
 
             // Fusion des cellules de la colonne 0 à colFusionTotal - 1
             int colFusionTotal = 3 + (afficherImagePiece ? 1 : 0);
             if (printParameters.isTarifVente) colFusionTotal++;
             if (printParameters.isTarifLoc) colFusionTotal++;
 
-            MigraDoc.DocumentObjectModel.Tables.Cell phraseCell = totalPoidsRow.Cells[0];
+            MigraDocCore.DocumentObjectModel.Tables.Cell phraseCell = totalPoidsRow.Cells[0];
             // MergeRight counts the extra cells, so colFusionTotal - 1 leaves the Total column
             // itself free for the overall weight.
             phraseCell.MergeRight = colFusionTotal - 1;
-            MigraDoc.DocumentObjectModel.Paragraph phrasePoidsTotal = phraseCell.AddParagraph(maRM.GetString("PoidsTotal"));
+            MigraDocCore.DocumentObjectModel.Paragraph phrasePoidsTotal = phraseCell.AddParagraph(maRM.GetString("PoidsTotal"));
             phrasePoidsTotal.Style = "Normal8Red";
-            phrasePoidsTotal.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right;
+            phrasePoidsTotal.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right;
             phraseCell.Borders.Top.Width = cellBorderThickness;
             phraseCell.Borders.Bottom.Width = cellBorderThickness;
             phraseCell.Borders.Right.Width = 0;
 
             // Cellule poidsTotal
-            MigraDoc.DocumentObjectModel.Tables.Cell totalCell = totalPoidsRow.Cells[colFusionTotal];
+            MigraDocCore.DocumentObjectModel.Tables.Cell totalCell = totalPoidsRow.Cells[colFusionTotal];
             // The overall weight is copied from the form's label, not recomputed from the rows.
-            MigraDoc.DocumentObjectModel.Paragraph totalParagraph = totalCell.AddParagraph(lb_PoidsTotal.Text);
+            MigraDocCore.DocumentObjectModel.Paragraph totalParagraph = totalCell.AddParagraph(lb_PoidsTotal.Text);
             totalParagraph.Style = "Bold8Red";
-            totalParagraph.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+            totalParagraph.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
             totalCell.Borders.Top.Width = cellBorderThickness;
             totalCell.Borders.Bottom.Width = cellBorderThickness;
 
@@ -517,14 +515,14 @@ namespace Noemi.Presentation
                 if (printParameters.afficherUniquemetTotaux)
                 {
                     // Fusion sur 2 colonnes (poids + total)
-                    MigraDoc.DocumentObjectModel.Tables.Cell cellFusion = totalPoidsRow.Cells[indexCol1];
+                    MigraDocCore.DocumentObjectModel.Tables.Cell cellFusion = totalPoidsRow.Cells[indexCol1];
                     cellFusion.MergeRight = 1;
                     cellFusion.Borders.Top.Width = cellBorderThickness;
                     cellFusion.Borders.Bottom.Width = cellBorderThickness;
-                    cellFusion.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+                    cellFusion.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
                     // Paragraphe avec positionnement inline
-                    MigraDoc.DocumentObjectModel.Paragraph para = cellFusion.AddParagraph();
-                    para.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+                    MigraDocCore.DocumentObjectModel.Paragraph para = cellFusion.AddParagraph();
+                    para.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
                     para.Format.Font.Size = 7;
                     para.Format.Font.Name = "Arial";
                     para.Format.KeepTogether = true;
@@ -534,23 +532,23 @@ namespace Noemi.Presentation
                 else
                 {
                     // Colonne Poids
-                    MigraDoc.DocumentObjectModel.Tables.Cell cellPoids = totalPoidsRow.Cells[indexCol1];
+                    MigraDocCore.DocumentObjectModel.Tables.Cell cellPoids = totalPoidsRow.Cells[indexCol1];
                     cellPoids.Borders.Top.Width = cellBorderThickness;
                     cellPoids.Borders.Bottom.Width = cellBorderThickness;
-                    cellPoids.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
-                    MigraDoc.DocumentObjectModel.Paragraph paraPoids = cellPoids.AddParagraph();
-                    paraPoids.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+                    cellPoids.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
+                    MigraDocCore.DocumentObjectModel.Paragraph paraPoids = cellPoids.AddParagraph();
+                    paraPoids.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
                     paraPoids.Format.Font.Size = 7;
                     paraPoids.Format.Font.Name = "Arial";
                     paraPoids.Format.KeepTogether = true;
                     paraPoids.AddFormattedText(textPoidsStructure).Style = "Normal8";
                     // Colonne Total
-                    MigraDoc.DocumentObjectModel.Tables.Cell cellTotal = totalPoidsRow.Cells[indexCol2];
+                    MigraDocCore.DocumentObjectModel.Tables.Cell cellTotal = totalPoidsRow.Cells[indexCol2];
                     cellTotal.Borders.Top.Width = cellBorderThickness;
                     cellTotal.Borders.Bottom.Width = cellBorderThickness;
-                    cellTotal.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
-                    MigraDoc.DocumentObjectModel.Paragraph paraTotal = cellTotal.AddParagraph();
-                    paraTotal.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+                    cellTotal.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
+                    MigraDocCore.DocumentObjectModel.Paragraph paraTotal = cellTotal.AddParagraph();
+                    paraTotal.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
                     paraTotal.Format.Font.Size = 7;
                     paraTotal.Format.Font.Name = "Arial";
                     paraTotal.Format.KeepTogether = true;
@@ -559,16 +557,16 @@ namespace Noemi.Presentation
 
             }
             // ligne 1
-            MigraDoc.DocumentObjectModel.Tables.Row blanckRow = table.AddRow();
+            MigraDocCore.DocumentObjectModel.Tables.Row blanckRow = table.AddRow();
             for (int j = 0; j < table.Columns.Count; j++)
                 blanckRow.Cells[j].Borders.Width = 0;
 
             // ── Partie prix ──
             if (printParameters.isTarifVente || printParameters.isTarifLoc || printParameters.isTarifTonne)
             {
-                MigraDoc.DocumentObjectModel.Tables.Table prixTable = new MigraDoc.DocumentObjectModel.Tables.Table();
+                MigraDocCore.DocumentObjectModel.Tables.Table prixTable = new MigraDocCore.DocumentObjectModel.Tables.Table();
                 prixTable.Borders.Width = cellBorderThickness;
-                prixTable.Rows.LeftIndent = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0);
+                prixTable.Rows.LeftIndent = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0);
 
                 int nbColTarifAffiches = 0;
                 if (printParameters.isTarifVente) nbColTarifAffiches++;
@@ -579,13 +577,13 @@ namespace Noemi.Presentation
                 int nbColumnsPrix = nbColTarifAffiches * 2;
 
                 for (int i = 0; i < nbColumnsPrix; i++)
-                    prixTable.AddColumn(MigraDoc.DocumentObjectModel.Unit.FromCentimeter(i % 2 == 0 ? 2.5 : 3.5));
+                    prixTable.AddColumn(MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(i % 2 == 0 ? 2.5 : 3.5));
 
-                MigraDoc.DocumentObjectModel.Tables.Row prixRow1 = prixTable.AddRow();
+                MigraDocCore.DocumentObjectModel.Tables.Row prixRow1 = prixTable.AddRow();
                 if (printParameters.isTarifVente)
                 {
                     prixRow1.Cells[0].AddParagraph(maRM.GetString("VenteMaj")).Style = "Normal10Red";
-                    prixRow1.Cells[0].Format.LeftIndent = MigraDoc.DocumentObjectModel.Unit.FromPoint(3);
+                    prixRow1.Cells[0].Format.LeftIndent = MigraDocCore.DocumentObjectModel.Unit.FromPoint(3);
                     string valVente = "";
                     // When discounts are not printed, the reduced price, if one exists, is shown
                     // as the plain price. Otherwise the undiscounted label value is used.
@@ -597,7 +595,7 @@ namespace Noemi.Presentation
                 {
                     int indexColVenteEnd = printParameters.isTarifVente ? 2 : 0;
                     prixRow1.Cells[indexColVenteEnd].AddParagraph(maRM.GetString("LocMaj")).Style = "Bold10Blue";
-                    prixRow1.Cells[indexColVenteEnd].Format.LeftIndent = MigraDoc.DocumentObjectModel.Unit.FromPoint(3);
+                    prixRow1.Cells[indexColVenteEnd].Format.LeftIndent = MigraDocCore.DocumentObjectModel.Unit.FromPoint(3);
                     string valLoc = "";
                     if (!printParameters.isTarifRemise && lb_PrixlocReduit.Text != "") valLoc = lb_PrixlocReduit.Text;
                     else valLoc = lb_Location.Text;
@@ -609,7 +607,7 @@ namespace Noemi.Presentation
                     // present: at column 0, 2 or 4.
                     int indexColVenteEnd = (printParameters.isTarifVente ? 2 : 0) + (printParameters.isTarifLoc ? 2 : 0);
                     prixRow1.Cells[indexColVenteEnd].AddParagraph(maRM.GetString("PrixTotalTonne")).Style = "Normal10Violet";
-                    prixRow1.Cells[indexColVenteEnd].Format.LeftIndent = MigraDoc.DocumentObjectModel.Unit.FromPoint(3);
+                    prixRow1.Cells[indexColVenteEnd].Format.LeftIndent = MigraDocCore.DocumentObjectModel.Unit.FromPoint(3);
                     prixRow1.Cells[indexColVenteEnd + 1].AddParagraph(lb_PrixTonne.Text + " HT").Style = "Normal10Violet";
                 }
 
@@ -617,7 +615,7 @@ namespace Noemi.Presentation
                 // and at least one shown price kind has a value in its box.
                 if (printParameters.isTarifRemise && ((printParameters.isTarifVente && !string.IsNullOrEmpty(tb_RemiseVente.Text)) || (printParameters.isTarifLoc && !string.IsNullOrEmpty(tb_RemiseLoc.Text)) || (printParameters.isTarifTonne && !string.IsNullOrEmpty(tb_Ratio.Text))))
                 {
-                    MigraDoc.DocumentObjectModel.Tables.Row prixRowRemise = prixTable.AddRow();
+                    MigraDocCore.DocumentObjectModel.Tables.Row prixRowRemise = prixTable.AddRow();
                     if (printParameters.isTarifVente)
                     {
                         prixRowRemise.Cells[0].AddParagraph(maRM.GetString("Remise")).Style = "Normal10Green";
@@ -629,7 +627,7 @@ namespace Noemi.Presentation
                         prixRowRemise.Cells[indexColVenteEnd].AddParagraph(maRM.GetString("Remise")).Style = "Normal10Green";
                         prixRowRemise.Cells[indexColVenteEnd + 1].AddParagraph(String.IsNullOrEmpty(tb_RemiseLoc.Text) ? " " : tb_RemiseLoc.Text + "%").Style = "Normal10Green";
                     }
-                    MigraDoc.DocumentObjectModel.Tables.Row prixRow2 = prixTable.AddRow();
+                    MigraDocCore.DocumentObjectModel.Tables.Row prixRow2 = prixTable.AddRow();
                     if (printParameters.isTarifVente)
                     {
                         prixRow2.Cells[0].AddParagraph(maRM.GetString("VenteAbregee") + ". " + maRM.GetString("PrixRemise") + " :").Style = "Bold10Red";
@@ -653,7 +651,7 @@ namespace Noemi.Presentation
                 // fills only its own cells and shows a blank where its box is empty.
                 if (!string.IsNullOrEmpty(tb_TransportLoc.Text) || !string.IsNullOrEmpty(tb_TransportVente.Text) || !string.IsNullOrEmpty(tb_TransportPrixTonne.Text))
                 {
-                    MigraDoc.DocumentObjectModel.Tables.Row prixRow3 = prixTable.AddRow();
+                    MigraDocCore.DocumentObjectModel.Tables.Row prixRow3 = prixTable.AddRow();
                     if (printParameters.isTarifVente)
                     {
                         prixRow3.Cells[0].AddParagraph(maRM.GetString("Transport")).Style = "Normal10";
@@ -680,7 +678,7 @@ namespace Noemi.Presentation
             // ── Bloc Info Poutrelle ──
             if (printParameters.afficherInfoPoutrelle)
             {
-                MigraDoc.DocumentObjectModel.Tables.Table infoTable = BuildTableInfoPoutrelle(cellBorderThickness);
+                MigraDocCore.DocumentObjectModel.Tables.Table infoTable = BuildTableInfoPoutrelle(cellBorderThickness);
                 section.Add(infoTable);
             }
 
@@ -688,45 +686,45 @@ namespace Noemi.Presentation
             if (!string.IsNullOrEmpty(tb_Observations.Text))
             {
                 // The observations table gets tableWidth so it matches the parts table width.
-                MigraDoc.DocumentObjectModel.Tables.Table obsTable = BuildTableObservations(tb_Observations.Text, tableWidth);
+                MigraDocCore.DocumentObjectModel.Tables.Table obsTable = BuildTableObservations(tb_Observations.Text, tableWidth);
                 section.Add(obsTable);
             }
 
             // ── Footer ──
             HeaderFooter footer = section.Footers.Primary;
-            MigraDoc.DocumentObjectModel.Tables.Table footerTable = new MigraDoc.DocumentObjectModel.Tables.Table();
+            MigraDocCore.DocumentObjectModel.Tables.Table footerTable = new MigraDocCore.DocumentObjectModel.Tables.Table();
             footerTable.Borders.Width = 0;
             footerTable.Format.Font.Size = 7;
-            footerTable.TopPadding = MigraDoc.DocumentObjectModel.Unit.FromPoint(0);
-            footerTable.BottomPadding = MigraDoc.DocumentObjectModel.Unit.FromPoint(0);
-            footerTable.LeftPadding = MigraDoc.DocumentObjectModel.Unit.FromPoint(0);
-            footerTable.RightPadding = MigraDoc.DocumentObjectModel.Unit.FromPoint(0);
-            MigraDoc.DocumentObjectModel.Unit totalWidth = MigraDoc.DocumentObjectModel.Unit.FromPoint(tableWidth);
+            footerTable.TopPadding = MigraDocCore.DocumentObjectModel.Unit.FromPoint(0);
+            footerTable.BottomPadding = MigraDocCore.DocumentObjectModel.Unit.FromPoint(0);
+            footerTable.LeftPadding = MigraDocCore.DocumentObjectModel.Unit.FromPoint(0);
+            footerTable.RightPadding = MigraDocCore.DocumentObjectModel.Unit.FromPoint(0);
+            MigraDocCore.DocumentObjectModel.Unit totalWidth = MigraDocCore.DocumentObjectModel.Unit.FromPoint(tableWidth);
             // The footer is split into three equal thirds of tableWidth: version on the left, page
             // numbers in the middle, author on the right.
             footerTable.AddColumn(totalWidth / 3);
             footerTable.AddColumn(totalWidth / 3);
             footerTable.AddColumn(totalWidth / 3);
-            MigraDoc.DocumentObjectModel.Tables.Row footerRow = footerTable.AddRow();
-            footerRow.VerticalAlignment = MigraDoc.DocumentObjectModel.Tables.VerticalAlignment.Center;
-            MigraDoc.DocumentObjectModel.Paragraph footerParagraph = footerRow.Cells[0].AddParagraph();
+            MigraDocCore.DocumentObjectModel.Tables.Row footerRow = footerTable.AddRow();
+            footerRow.VerticalAlignment = MigraDocCore.DocumentObjectModel.Tables.VerticalAlignment.Center;
+            MigraDocCore.DocumentObjectModel.Paragraph footerParagraph = footerRow.Cells[0].AddParagraph();
             footerParagraph.AddText("Noemi " + Constante.noemiVersion.Version3D);
-            footerParagraph.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Left;
-            MigraDoc.DocumentObjectModel.Paragraph footerParagraph2 = footerRow.Cells[1].AddParagraph();
+            footerParagraph.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Left;
+            MigraDocCore.DocumentObjectModel.Paragraph footerParagraph2 = footerRow.Cells[1].AddParagraph();
             footerParagraph2.AddText("Page ");
             // The page and page-count fields are only resolved when the document is rendered, so
             // they stay correct however many pages the table takes.
             footerParagraph2.AddPageField();
             footerParagraph2.AddText(" / ");
             footerParagraph2.AddNumPagesField();
-            footerParagraph2.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center;
+            footerParagraph2.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center;
             // The author cell is left empty when no author is entered, and the center and left
             // cells keep their place.
             if (!string.IsNullOrWhiteSpace(tb_Auteur.Text))
             {
-                MigraDoc.DocumentObjectModel.Paragraph footerParagraphAuteur = footerRow.Cells[2].AddParagraph();
+                MigraDocCore.DocumentObjectModel.Paragraph footerParagraphAuteur = footerRow.Cells[2].AddParagraph();
                 footerParagraphAuteur.AddText("Auteur : " + tb_Auteur.Text);
-                footerParagraphAuteur.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Right;
+                footerParagraphAuteur.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Right;
             }
             footer.Add(footerTable);
 

@@ -4,9 +4,9 @@ using System.IO;
 using System.Linq;
 using System.Resources;
 using System.Windows.Forms;
-using MigraDoc.DocumentObjectModel;
-using MigraDoc.DocumentObjectModel.Shapes;
-using MigraDoc.DocumentObjectModel.Tables;
+using MigraDocCore.DocumentObjectModel;
+using MigraDocCore.DocumentObjectModel.Shapes;
+using MigraDocCore.DocumentObjectModel.Tables;
 using Noemi.Metier;
 using Noemi.Utilitaires;
 
@@ -21,8 +21,8 @@ namespace Noemi.Presentation
         /// it. All header rows repeat on each page.
         /// </summary>
         public void BuildHeaderTable(
-    MigraDoc.DocumentObjectModel.Section section,
-    MigraDoc.DocumentObjectModel.Tables.Table table,
+    MigraDocCore.DocumentObjectModel.Section section,
+    MigraDocCore.DocumentObjectModel.Tables.Table table,
     List<int> nbStruct,
     SavePrintParameters printParameters,
     string datePrix,
@@ -44,7 +44,7 @@ namespace Noemi.Presentation
             // 3) Bordures/police
             table.Borders.Width = bordTable;
             table.Format.Font.Size = 8;
-            table.LeftPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0.2);
+            table.LeftPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0.2);
 
             // ─────────────────────────────────────────────────
             // 4) Lignes fixes
@@ -62,12 +62,12 @@ namespace Noemi.Presentation
                 table.Rows[i].HeadingFormat = true; // pour répéter l’entête sur chaque page
             }
             // Row 6 is left out of this list; its height rule is only set in the later loops.
-            table.Rows[0].HeightRule = MigraDoc.DocumentObjectModel.Tables.RowHeightRule.Auto;
-            table.Rows[1].HeightRule = MigraDoc.DocumentObjectModel.Tables.RowHeightRule.Auto;
-            table.Rows[2].HeightRule = MigraDoc.DocumentObjectModel.Tables.RowHeightRule.Auto;
-            table.Rows[3].HeightRule = MigraDoc.DocumentObjectModel.Tables.RowHeightRule.Auto;
-            table.Rows[4].HeightRule = MigraDoc.DocumentObjectModel.Tables.RowHeightRule.Auto;
-            table.Rows[5].HeightRule = MigraDoc.DocumentObjectModel.Tables.RowHeightRule.Auto;
+            table.Rows[0].HeightRule = MigraDocCore.DocumentObjectModel.Tables.RowHeightRule.Auto;
+            table.Rows[1].HeightRule = MigraDocCore.DocumentObjectModel.Tables.RowHeightRule.Auto;
+            table.Rows[2].HeightRule = MigraDocCore.DocumentObjectModel.Tables.RowHeightRule.Auto;
+            table.Rows[3].HeightRule = MigraDocCore.DocumentObjectModel.Tables.RowHeightRule.Auto;
+            table.Rows[4].HeightRule = MigraDocCore.DocumentObjectModel.Tables.RowHeightRule.Auto;
+            table.Rows[5].HeightRule = MigraDocCore.DocumentObjectModel.Tables.RowHeightRule.Auto;
 
             // ─────────────────────────────────────────────────
             // 5) Mise en forme des lignes 0 à 5
@@ -79,9 +79,9 @@ namespace Noemi.Presentation
             for (j = 0; j <= 5; j++)
             {
                 Row rowE = entreprise.Rows[j];
-                rowE.TopPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0);      // espace haut
-                rowE.BottomPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0);
-                rowE.HeightRule = MigraDoc.DocumentObjectModel.Tables.RowHeightRule.Auto;
+                rowE.TopPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0);      // espace haut
+                rowE.BottomPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0);
+                rowE.HeightRule = MigraDocCore.DocumentObjectModel.Tables.RowHeightRule.Auto;
                 foreach (var cell in rowE.Cells.OfType<Cell>())
                 {
 
@@ -89,8 +89,8 @@ namespace Noemi.Presentation
                     {
                         para.Format.SpaceBefore = 0;
                         para.Format.SpaceAfter = 0;
-                        para.Format.LineSpacing = MigraDoc.DocumentObjectModel.Unit.FromPoint(7.0);
-                        para.Format.LineSpacingRule = MigraDoc.DocumentObjectModel.LineSpacingRule.Single;
+                        para.Format.LineSpacing = MigraDocCore.DocumentObjectModel.Unit.FromPoint(7.0);
+                        para.Format.LineSpacingRule = MigraDocCore.DocumentObjectModel.LineSpacingRule.Single;
                         para.Format.Font.Size = 6.5;
                     }
                 }
@@ -105,16 +105,16 @@ namespace Noemi.Presentation
                 // AtLeast with 0.32 cm keeps the count, height and length rows from collapsing
                 // when a structure leaves them empty, while still letting a two-line value grow
                 // the row.
-                row.HeightRule = MigraDoc.DocumentObjectModel.Tables.RowHeightRule.AtLeast;
-                row.Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0.32);
-                row.TopPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0);      // espace haut
-                row.BottomPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0);   // espace bas
+                row.HeightRule = MigraDocCore.DocumentObjectModel.Tables.RowHeightRule.AtLeast;
+                row.Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0.32);
+                row.TopPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0);      // espace haut
+                row.BottomPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0);   // espace bas
                 foreach (Cell cell in row.Cells)
                 {
                     foreach (var para in cell.Elements.OfType<Paragraph>())
                     {
-                        para.Format.LineSpacingRule = MigraDoc.DocumentObjectModel.LineSpacingRule.AtLeast;
-                        para.Format.LineSpacing = MigraDoc.DocumentObjectModel.Unit.FromPoint(6.0);
+                        para.Format.LineSpacingRule = MigraDocCore.DocumentObjectModel.LineSpacingRule.AtLeast;
+                        para.Format.LineSpacing = MigraDocCore.DocumentObjectModel.Unit.FromPoint(6.0);
                     }
                 }
             }
@@ -126,15 +126,15 @@ namespace Noemi.Presentation
                 // This pass runs after the per-row settings above and sets 1.5 mm padding on every
                 // row, so the zero top and bottom padding from the earlier loops is replaced.
                 // Change these values here if the spacing must differ.
-                rowI.TopPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(1.5);      // espace haut
-                rowI.BottomPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(1.5);   // espace bas
+                rowI.TopPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(1.5);      // espace haut
+                rowI.BottomPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(1.5);   // espace bas
 
                 foreach (Cell cell in rowI.Cells)
                 {
                     foreach (var para in cell.Elements.OfType<Paragraph>())
                     {
-                        para.Format.LeftIndent = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(1.5);   // marge interne gauche
-                        para.Format.RightIndent = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(1.5);   // marge interne droite
+                        para.Format.LeftIndent = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(1.5);   // marge interne gauche
+                        para.Format.RightIndent = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(1.5);   // marge interne droite
                     }
                 }
             }
@@ -159,21 +159,21 @@ namespace Noemi.Presentation
                 // MergeDown = 6 makes the banner cover all seven heading rows, from row 0 to row
                 // 6.
                 rowHead.MergeDown = 6;
-                rowHead.VerticalAlignment = MigraDoc.DocumentObjectModel.Tables.VerticalAlignment.Center;
+                rowHead.VerticalAlignment = MigraDocCore.DocumentObjectModel.Tables.VerticalAlignment.Center;
 
                 // An Upward text frame prints the banner vertically inside a narrow column. Its 6
                 // cm height has to fit within the merged height of the seven rows.
                 var frame = rowHead.AddTextFrame();
-                frame.Orientation = MigraDoc.DocumentObjectModel.Shapes.TextOrientation.Upward;
-                frame.Width = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(1.5);
-                frame.Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(6.0);
+                frame.Orientation = MigraDocCore.DocumentObjectModel.Shapes.TextOrientation.Upward;
+                frame.Width = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(1.5);
+                frame.Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(6.0);
                 // This frame is centred against the page, while the rental frame further down is
                 // left-aligned with the default reference. The two banners are therefore placed by
                 // different rules.
-                frame.RelativeHorizontal = MigraDoc.DocumentObjectModel.Shapes.RelativeHorizontal.Page;
-                frame.Left = MigraDoc.DocumentObjectModel.Shapes.ShapePosition.Center;
-                frame.RelativeVertical = MigraDoc.DocumentObjectModel.Shapes.RelativeVertical.Margin;
-                frame.Top = MigraDoc.DocumentObjectModel.Shapes.ShapePosition.Center;
+                frame.RelativeHorizontal = MigraDocCore.DocumentObjectModel.Shapes.RelativeHorizontal.Page;
+                frame.Left = MigraDocCore.DocumentObjectModel.Shapes.ShapePosition.Center;
+                frame.RelativeVertical = MigraDocCore.DocumentObjectModel.Shapes.RelativeVertical.Margin;
+                frame.Top = MigraDocCore.DocumentObjectModel.Shapes.ShapePosition.Center;
                 frame.MarginLeft = 0;
                 frame.MarginRight = 0;
                 frame.MarginTop = 0;
@@ -209,14 +209,14 @@ namespace Noemi.Presentation
                 // v2 : Row 0, colonne après le bandeau vente
                 Cell rowHead = table.Rows[0].Cells[locIndex];
                 rowHead.MergeDown = 6;
-                rowHead.VerticalAlignment = MigraDoc.DocumentObjectModel.Tables.VerticalAlignment.Center;
+                rowHead.VerticalAlignment = MigraDocCore.DocumentObjectModel.Tables.VerticalAlignment.Center;
 
                 var frame = rowHead.AddTextFrame();
-                frame.Orientation = MigraDoc.DocumentObjectModel.Shapes.TextOrientation.Upward;
-                frame.Width = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(1.5);
-                frame.Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(6.0);
-                frame.Left = MigraDoc.DocumentObjectModel.Shapes.ShapePosition.Left;
-                frame.Top = MigraDoc.DocumentObjectModel.Shapes.ShapePosition.Center;
+                frame.Orientation = MigraDocCore.DocumentObjectModel.Shapes.TextOrientation.Upward;
+                frame.Width = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(1.5);
+                frame.Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(6.0);
+                frame.Left = MigraDocCore.DocumentObjectModel.Shapes.ShapePosition.Left;
+                frame.Top = MigraDocCore.DocumentObjectModel.Shapes.ShapePosition.Center;
                 frame.MarginLeft = 0;
                 frame.MarginRight = 0;
                 frame.MarginTop = 0;
@@ -266,7 +266,7 @@ namespace Noemi.Presentation
                         Paragraph para = cellInfo.AddParagraph();
                         para.Format.Font.Size = 8;
                         para.Format.Alignment = ParagraphAlignment.Left;
-                        para.Format.LineSpacingRule = MigraDoc.DocumentObjectModel.LineSpacingRule.Single;
+                        para.Format.LineSpacingRule = MigraDocCore.DocumentObjectModel.LineSpacingRule.Single;
                         para.Format.KeepTogether = false;
                         para.Format.KeepWithNext = false;
 
@@ -301,12 +301,12 @@ namespace Noemi.Presentation
                     columnWidths,
                     startRow: 0,
                     startCol: explainIndex,
-                    colSpan: 2,
-                    rowSpan: 5,
+                    mergeRight: 2,
+                    mergeDown: 5,
                     imgPath: Constante.logoPath,
-                    pad: 1.5,     // marge
-                    minCm: 2.0,  // hauteur mini du logo en cm
-                    maxCm: 5.0
+                    paddingMm: 1.5,     // marge
+                    minHeightCm: 2.0,  // hauteur mini du logo en cm
+                    fallbackHeightCm: 5.0
                 );
                 }
             }
@@ -346,8 +346,8 @@ namespace Noemi.Presentation
             paraValeurs.Format.Font.Size = 5.5;
             paraValeurs.Format.Font.Italic = true;
             paraValeurs.Format.SpaceAfter = 0;
-            paraValeurs.Format.LineSpacingRule = MigraDoc.DocumentObjectModel.LineSpacingRule.Exactly;
-            paraValeurs.Format.LineSpacing = MigraDoc.DocumentObjectModel.Unit.FromPoint(7.5);
+            paraValeurs.Format.LineSpacingRule = MigraDocCore.DocumentObjectModel.LineSpacingRule.Exactly;
+            paraValeurs.Format.LineSpacing = MigraDocCore.DocumentObjectModel.Unit.FromPoint(7.5);
 
             int compteurLigne = 0;
             // Row 4 of the plan grid is printed only when its header tag matches the localised
@@ -638,7 +638,7 @@ namespace Noemi.Presentation
                     p.Format.Font.Size = 6.5;
                     p.Format.Font.Bold = true;
                     p.Format.SpaceAfter = 0;
-                    p.Format.LineSpacingRule = MigraDoc.DocumentObjectModel.LineSpacingRule.Single;
+                    p.Format.LineSpacingRule = MigraDocCore.DocumentObjectModel.LineSpacingRule.Single;
                     p.Format.Alignment = ParagraphAlignment.Center;
                     p.Format.Font.Name = "Arial"; 
                     p.AddFormattedText(strTitreStructure + "\n" + plan);
@@ -659,7 +659,7 @@ namespace Noemi.Presentation
                 paraDesi.Format.Font.Size = 7;
                 paraDesi.Format.Font.Italic = false;
                 paraDesi.Format.Font.Bold = true;
-                paraDesi.Format.Font.Color = new MigraDoc.DocumentObjectModel.Color(
+                paraDesi.Format.Font.Color = new MigraDocCore.DocumentObjectModel.Color(
                     myStruct.ForeColor.R,
                     myStruct.ForeColor.G,
                     myStruct.ForeColor.B
@@ -671,7 +671,7 @@ namespace Noemi.Presentation
                 // This is the same cell as cellDesi, so the name is printed over its structure's
                 // background colour.
                 Cell cellSpace = table.Rows[1].Cells[colIndex];
-                cellSpace.Shading.Color = new MigraDoc.DocumentObjectModel.Color(underlineColor.R, underlineColor.G, underlineColor.B);
+                cellSpace.Shading.Color = new MigraDocCore.DocumentObjectModel.Color(underlineColor.R, underlineColor.G, underlineColor.B);
                 cellSpace.Format.Alignment = ParagraphAlignment.Center;
                 cellSpace.VerticalAlignment = VerticalAlignment.Center;
 
@@ -679,10 +679,10 @@ namespace Noemi.Presentation
                 Row rowKX = table.Rows[1];
                 // This repeats the earlier row-1 correction inside the loop, so it runs once per
                 // structure. The result is the same each time.
-                rowKX.HeightRule = MigraDoc.DocumentObjectModel.Tables.RowHeightRule.AtLeast;
-                rowKX.Height = MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0.32);
-                rowKX.TopPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0);      // espace haut
-                rowKX.BottomPadding = MigraDoc.DocumentObjectModel.Unit.FromMillimeter(0);
+                rowKX.HeightRule = MigraDocCore.DocumentObjectModel.Tables.RowHeightRule.AtLeast;
+                rowKX.Height = MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0.32);
+                rowKX.TopPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0);      // espace haut
+                rowKX.BottomPadding = MigraDocCore.DocumentObjectModel.Unit.FromMillimeter(0);
 
                 // Circular structures show a diameter instead of length and width. Their detail
                 // cell stays empty and row 5 gets nothing.
@@ -716,8 +716,8 @@ namespace Noemi.Presentation
                     paraInfos.Format.Font.Italic = true;
                     paraInfos.Format.Alignment = ParagraphAlignment.Center;
                     paraInfos.Format.SpaceAfter = 0;
-                    paraInfos.Format.LineSpacingRule = MigraDoc.DocumentObjectModel.LineSpacingRule.Exactly;
-                    paraInfos.Format.LineSpacing = MigraDoc.DocumentObjectModel.Unit.FromPoint(7.5);
+                    paraInfos.Format.LineSpacingRule = MigraDocCore.DocumentObjectModel.LineSpacingRule.Exactly;
+                    paraInfos.Format.LineSpacing = MigraDocCore.DocumentObjectModel.Unit.FromPoint(7.5);
                 }
                 else if (!string.IsNullOrEmpty(strValeur1) || !string.IsNullOrEmpty(strInfo4[0]))
                 {
@@ -765,8 +765,8 @@ namespace Noemi.Presentation
                     paraInfos.Format.Font.Italic = true;
                     paraInfos.Format.Alignment = ParagraphAlignment.Center;
                     paraInfos.Format.SpaceAfter = 0;
-                    paraInfos.Format.LineSpacingRule = MigraDoc.DocumentObjectModel.LineSpacingRule.Exactly;
-                    paraInfos.Format.LineSpacing = MigraDoc.DocumentObjectModel.Unit.FromPoint(7.5);
+                    paraInfos.Format.LineSpacingRule = MigraDocCore.DocumentObjectModel.LineSpacingRule.Exactly;
+                    paraInfos.Format.LineSpacing = MigraDocCore.DocumentObjectModel.Unit.FromPoint(7.5);
 
                     // Parcourt lignes véritables
                     string[] infoLines = strContenu.Split(new[] { '\n' });
@@ -830,8 +830,8 @@ namespace Noemi.Presentation
                             paraInfos.Format.Font.Italic = true;
                             paraInfos.Format.Alignment = ParagraphAlignment.Center;
                             paraInfos.Format.SpaceAfter = 0;
-                            paraInfos.Format.LineSpacingRule = MigraDoc.DocumentObjectModel.LineSpacingRule.Exactly;
-                            paraInfos.Format.LineSpacing = MigraDoc.DocumentObjectModel.Unit.FromPoint(7.5);
+                            paraInfos.Format.LineSpacingRule = MigraDocCore.DocumentObjectModel.LineSpacingRule.Exactly;
+                            paraInfos.Format.LineSpacing = MigraDocCore.DocumentObjectModel.Unit.FromPoint(7.5);
 
                             string[] lines = strContenu.Split(new[] { '\n' });
                             for (int idx = 0; idx < lines.Length; idx++)
@@ -908,14 +908,14 @@ namespace Noemi.Presentation
 
                     // Logo plus petit s'il n'y a aucune valeur détaillée
                     Unit widthLogo = nothing
-                        ? MigraDoc.DocumentObjectModel.Unit.FromCentimeter(0.5)
-                        : MigraDoc.DocumentObjectModel.Unit.FromCentimeter(1.0);
+                        ? MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(0.5)
+                        : MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(1.0);
 
                     if (Constante.societe == "MI")
                     {
                         widthLogo = nothing
-                            ? MigraDoc.DocumentObjectModel.Unit.FromCentimeter(1.75)
-                            : MigraDoc.DocumentObjectModel.Unit.FromCentimeter(2.0);
+                            ? MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(1.75)
+                            : MigraDocCore.DocumentObjectModel.Unit.FromCentimeter(2.0);
                     }
 
                     logIcon.Width = widthLogo;

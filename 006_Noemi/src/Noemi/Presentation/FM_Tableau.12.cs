@@ -9,12 +9,8 @@ using Noemi.Presentation.Activ;
 using Noemi.Utilitaires;
 using Noemi.Persistance;
 using Noemi.Metier;
-using static Noemi.Utilitaires.Enumeration;
 using static Noemi.Utilitaires.Culture;
-using Noemi.Presentation.Activ.Calcul;
 using System.Drawing;
-using Noemi.Utilitaires.Gae;
-using Noemi.Utilitaires.XML;
 
 namespace Noemi.Presentation
 {

@@ -8,47 +8,14 @@ using System.Management;
 using System.Resources;
 using System.Windows.Forms;
 using System.Xml.Serialization;
-using Noemi.Classification;
 using Noemi.Metier;
 using Noemi.Persistance;
 using Noemi.Utilitaires;
-using Noemi.Utilitaires.DispatchBones;
-using Noemi.Utilitaires.GAE2;
 
 namespace Noemi.Presentation
 {
     public partial class FM_Tableau : Form
     {
-        // Fichiers de ressources (chaînes localisées)
-        private System.Resources.ResourceManager maRM;
-        private TarifsGAE2 tarifsGae;
-
-        #region "prop"
-
-        public om_Liste MaListe;
-
-        public bool isTarif;
-        public bool isTarifUser;
-
-        private CollectionPiece Piece_collec_All;
-
-        #endregion "prop"
-
-        private IContainer components;
-        private TextBox tb_client;
-        private TextBox tb_Dossier;
-        private TextBox tb_Chantier;
-
-        private DoubleBufferedDataGridView dgv_Pieces;
-        private TextBox tb_Ouvrage;
-        private RadioButton rbLivraisonNosSoins;
-        private RadioButton rbTransportClient;
-        private ToolStripMenuItem Suppression_Action_Manuel;
-
-        private string nomBddTarif;
-
-        private string nomBddTarifUser;
-
         #region "Methode privées"
 
         /// <summary>
@@ -75,7 +42,7 @@ namespace Noemi.Presentation
             {
                 // On the SCAFF domain, only TarifsGAE2 is read. If it returns an empty string, the
                 // local file is not tried and isTarif stays false.
-                if (ToolBox.isSCAFFDomain())
+                if (ToolBox.isELMERODomain())
                 {
                     string xml = tarifsGae.getStringTarif(fileNameTarif);
                     if (!string.IsNullOrEmpty(xml))

@@ -5,7 +5,6 @@ using System.IO;
 using System.Windows.Forms;
 using System.Resources;
 using System.Globalization;
-using Noemi.Presentation.AUTRES;
 using Noemi.Utilitaires;
 using Noemi.Activation;
 using Noemi.Metier;

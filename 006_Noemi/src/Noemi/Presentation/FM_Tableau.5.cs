@@ -15,7 +15,6 @@ using Noemi.Presentation.TalsavikHexa;
 using Noemi.Controleur;
 using System.Linq;
 using System.Drawing.Imaging;
-using Noemi.Divers.Btob;
 using Noemi.Persistance;
 
 namespace Noemi.Presentation
@@ -298,7 +297,7 @@ namespace Noemi.Presentation
             {
                 AlsazoControleur globalControleur = new AlsazoControleur(structure, MaListe);
                 // Client mode is on whenever the machine is not in the SCAFF domain.
-                globalControleur.isVersionClient = !ToolBox.isSCAFFDomain();
+                globalControleur.isVersionClient = !ToolBox.isELMERODomain();
                 // The copy is taken before the editor changes anything, so it is the state to fall
                 // back to on cancel.
                 om_Structure myClone = structure.copier();

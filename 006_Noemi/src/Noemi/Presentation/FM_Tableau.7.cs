@@ -1,14 +1,8 @@
-using AccesBDD_NoemiSQL;
-using AffichageRapport;
-using Noemi.Classe;
 using Noemi.Metier;
-using Noemi.Presentation.Tarif;
 using Noemi.Presentation.Transport;
 using Noemi.Properties;
-using Noemi.ReferenceExterne;
-using Noemi.Utilitaire;
-using PdfSharp.Pdf;
-using PdfSharp.Pdf.IO;
+using PdfSharpCore.Pdf;
+using PdfSharpCore.Pdf.IO;
 using System;
 using System.Data;
 using System.Drawing;

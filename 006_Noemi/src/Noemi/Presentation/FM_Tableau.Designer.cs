@@ -4,8 +4,8 @@ using System.Windows.Forms;
 using Noemi.Utilitaires;
 using Noemi.Metier;
 
-using MigraDoc.DocumentObjectModel.Tables;
-using MigraDoc.DocumentObjectModel;
+using MigraDocCore.DocumentObjectModel.Tables;
+using MigraDocCore.DocumentObjectModel;
 
 namespace Noemi.Presentation
 {

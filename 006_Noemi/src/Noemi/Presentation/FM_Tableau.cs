@@ -416,7 +416,7 @@ namespace Noemi.Presentation
                 this.commandeToolStripMenuItem.Visible = false;
                 // Only the licence separator is hidden here. The licence menu item itself is
                 // hidden after Initialisation, in the domain check below.
-                if (ToolBox.isSCAFFDomain())
+                if (ToolBox.isELMERODomain())
                 {
                     this.licenceToolStripSeparator.Visible = false;
                 }
@@ -436,7 +436,7 @@ namespace Noemi.Presentation
             // This domain check runs for both editions and overrides the visibility of
             // longueurPoutrelles set above. In the "EE" edition the poutrelle button is hidden
             // first and then shown again when the domain matches.
-            if (ToolBox.isSCAFFDomain())
+            if (ToolBox.isELMERODomain())
             {
                 this.licenceToolStripMenuItem.Visible = false;
                 this.longueurPoutrelles.Visible = true;

@@ -6,9 +6,8 @@ using System.Management;
 using System.Windows.Forms;
 using Noemi.Metier;
 using Noemi.Utilitaires;
-using ParamNoemiACAD;
-using MigraDoc.DocumentObjectModel;
-using MigraDoc.DocumentObjectModel.Tables;
+using MigraDocCore.DocumentObjectModel;
+using MigraDocCore.DocumentObjectModel.Tables;
 using System.Drawing;
 
 namespace Noemi.Presentation
@@ -38,7 +37,7 @@ namespace Noemi.Presentation
                     }
                 }
 
-                Noemi.Utilitaires.ScaffCadDecompte scaffCadDecompte = new Noemi.Utilitaires.ScaffCadDecompte(Piece_collec_All, MaListe);
+                Noemi.Utilitaires.ElmeroCadDecompte scaffCadDecompte = new Noemi.Utilitaires.ElmeroCadDecompte(Piece_collec_All, MaListe);
 
                 scaffCadDecompte.lireDecompte(idColonne, filePath);
 
@@ -85,7 +84,7 @@ namespace Noemi.Presentation
             try
             {
                 int ancienNbColonne = MaListe.MesStructures.Count;
-                Noemi.Utilitaires.ScaffCadDecompte scaffCadDecompte = new Noemi.Utilitaires.ScaffCadDecompte(Piece_collec_All, MaListe);
+                Noemi.Utilitaires.ElmeroCadDecompte scaffCadDecompte = new Noemi.Utilitaires.ElmeroCadDecompte(Piece_collec_All, MaListe);
 
                 // Same steps as ChargerScaffCadDec but with no column choice, so the sync read
                 // decides where its data goes.
@@ -324,7 +323,7 @@ namespace Noemi.Presentation
 
             // Reached even when the size read failed, for example an unreadable file; the image is
             // then added at the full maximum width, which can be taller than maxHeightCm.
-            MigraDoc.DocumentObjectModel.Shapes.Image img = p.AddImage(imgPath);
+            MigraDocCore.DocumentObjectModel.Shapes.Image img = p.AddImage(imgPath);
             img.LockAspectRatio = true;
             // Only the width is set, so with the locked ratio the height follows from it.
             img.Width = displayWidth.HasValue ? Unit.FromPoint(displayWidth.Value) : Unit.FromCentimeter(maxWidthCm);
@@ -498,11 +497,11 @@ namespace Noemi.Presentation
             // marker in the cell instead of an empty one.
             if (!File.Exists(imgPath))
             {
-                p.AddFormattedText("[image introuvable]", TextFormat.Italic);
+                p.AddFormattedText("[image introuvable]", MigraDocCore.DocumentObjectModel.TextFormat.Italic);
                 return;
             }
 
-            MigraDoc.DocumentObjectModel.Shapes.Image img = p.AddImage(imgPath);
+            MigraDocCore.DocumentObjectModel.Shapes.Image img = p.AddImage(imgPath);
             img.LockAspectRatio = true;
 
             using (System.Drawing.Image src = System.Drawing.Image.FromFile(imgPath))

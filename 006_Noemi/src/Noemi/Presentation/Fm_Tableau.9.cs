@@ -1,5 +1,5 @@
 using ClosedXML.Excel;
-using MigraDoc.Rendering;
+using MigraDocCore.Rendering;
 using Noemi.Activation;
 using Noemi.Metier;
 using Noemi.Presentation;
@@ -494,7 +494,7 @@ namespace Noemi.Presentation
                 // The file records the current 3D version; readListe refuses files whose major
                 // number differs.
                 MaListe.fileVersion = Constante.noemiVersion.Version3D;
-                MaListe.isScaff = ToolBox.isSCAFFDomain();
+                MaListe.isScaff = ToolBox.isELMERODomain();
                 MaListe.GAE2 = true;
                 // Counters are written into serializable form before the XML is produced.
                 MaListe.serializeCompteur();
@@ -938,7 +938,7 @@ namespace Noemi.Presentation
                 rbTransportClient.Checked = true;
             }
             //ratio PT
-            if (ToolBox.isSCAFFDomain() || !MaListe.isScaff)
+            if (ToolBox.isELMERODomain() || !MaListe.isScaff)
             {
                 tb_Ratio.Text = MaListe.ratioPT;
 

@@ -65,7 +65,7 @@ namespace Noemi.Presentation
         private void InitialisationComboBox()
         {
             //initialisation des combobox
-            if (ToolBox.isSCAFFDomain())
+            if (ToolBox.isELMERODomain())
             {
                 // In the SCAFF domain the list of frame levels goes up to 20 instead of 10.
                 // Chargement_Structure clamps any stored index that is longer than the current

@@ -1,6 +1,6 @@
 #region Using Directives
 
-using Noemi.Metier.om_Structure;
+using static Noemi.Metier.om_Structure;
 using System;
 using System.Drawing;
 using System.Windows.Forms;

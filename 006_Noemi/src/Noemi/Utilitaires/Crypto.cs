@@ -13,8 +13,8 @@ namespace Noemi.Utilitaires
 
         public Crypto(string strKey, string strIv)
         {
-            key = Convert.FromBase64String(strKey);
-            iv = Convert.FromBase64String(strIv);
+            // The keys are not in the source (placeholders): the instance then holds none, and each use of it fails.
+            try { key = Convert.FromBase64String(strKey); iv = Convert.FromBase64String(strIv); } catch (FormatException) { }
         }
 
         #region EncryptString / DecryptString

@@ -32,12 +32,12 @@ namespace Noemi.Utilitaires
         {
             try
             {
-                bd_elmeroCadDecompte myDec;
+                bd_scaffCadDecompte myDec;
 
-                XmlSerializer mySerializer = new XmlSerializer(typeof(bd_elmeroCadDecompte));
+                XmlSerializer mySerializer = new XmlSerializer(typeof(bd_scaffCadDecompte));
                 using (StreamReader reader = new StreamReader(decPath))
                 {
-                    myDec = (bd_elmeroCadDecompte) mySerializer.Deserialize(reader);
+                    myDec = (bd_scaffCadDecompte) mySerializer.Deserialize(reader);
                 }
 
                 // Remplacer les attributs de l'entête
@@ -98,14 +98,14 @@ namespace Noemi.Utilitaires
         {
             try
             {
-                bd_elmeroCadDecompte myDec;
+                bd_scaffCadDecompte myDec;
 
-                XmlSerializer mySerializer = new XmlSerializer(typeof(bd_elmeroCadDecompte));
+                XmlSerializer mySerializer = new XmlSerializer(typeof(bd_scaffCadDecompte));
                 // Unlike lireSycro, this one reads through XmlFilterStreamReader with the system
                 // default encoding.
                 using (XmlFilterStreamReader reader = new XmlFilterStreamReader(decPath, Encoding.Default))
                 {
-                    myDec = (bd_elmeroCadDecompte)mySerializer.Deserialize(reader);
+                    myDec = (bd_scaffCadDecompte)mySerializer.Deserialize(reader);
                 }
 
                 // Remplacer les attributs de l'entête
@@ -132,7 +132,7 @@ namespace Noemi.Utilitaires
         /// <summary>
         /// Empty header fields keep the list's current values.
         /// </summary>
-        private void majAttributs(bd_elmeroCadDecompte myDec)
+        private void majAttributs(bd_scaffCadDecompte myDec)
         {
             if (!string.IsNullOrEmpty(myDec.attributs.entreprise))
             {

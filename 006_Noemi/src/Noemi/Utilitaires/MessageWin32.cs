@@ -2,7 +2,6 @@ using System;
 using System.Diagnostics;
 using System.Runtime.InteropServices;
 using Noemi.Metier;
-using Microsoft.Office.Interop.Excel;
 
 namespace Noemi.Utilitaires
 {

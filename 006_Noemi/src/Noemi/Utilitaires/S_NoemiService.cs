@@ -35,7 +35,8 @@ namespace Noemi.Utilitaires
             // Changes the TLS choice for the whole process, not only this client.
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12;
 
-            EndpointAddress endPoint = new EndpointAddress("https://noemiws.service.example/ServiceNoemi.svc");
+            EndpointAddress endPoint = new EndpointAddress(System.Configuration.ConfigurationManager.AppSettings["ServiceNoemi"] ?? "https://noemiws.service.example/ServiceNoemi.svc");
+            if (endPoint.Uri.Scheme == Uri.UriSchemeHttp) binding.Security.Mode = BasicHttpSecurityMode.None;
             srv = new ServiceReferenceNoemi.ServiceNoemiClient(binding, endPoint);
         }
 

@@ -43,7 +43,7 @@ namespace Noemi.Utilitaires
         {
             // The connection string is built from the host and base fields with fixed SQL Server
             // credentials.
-            string name = "Data Source=" + sql_host + ";Initial Catalog=" + sql_base + ";User Id=app_db_user;Password=<password>;Asynchronous Processing=True";
+            string name = S_WinReg.Instance.getNoemiReg("ConnexionGAE2") ?? "Data Source=" + sql_host + ";Initial Catalog=" + sql_base + ";User Id=app_db_user;Password=<password>;Asynchronous Processing=True";
             this.connection = new SqlConnection(name);
             // The connection opens and a transaction begins in the constructor, so creating an
             // instance needs the server to be reachable and throws otherwise.

@@ -232,7 +232,7 @@ namespace Noemi.Utilitaires
         public void changerTarifs(string choixSocieteTarif, bool telechargerTarif)
         {
             // This runs outside the required domain and throws before any state changes.
-            if (!ToolBox.isSCAFFDomain())
+            if (!ToolBox.isELMERODomain())
             {
                 throw new UnauthorizedAccessException();
             }

@@ -211,11 +211,20 @@ namespace Noemi.Utilitaires
             }
         }
 
+        /// <summary>
+        /// Reads a picture through System.IO, which takes the program's backslash paths on every
+        /// platform (System.Drawing's Image.FromFile hands the path to GDI+ as it is).
+        /// </summary>
+        public static Image imageFromFile(string imagePath)
+        {
+            return Image.FromStream(new System.IO.MemoryStream(System.IO.File.ReadAllBytes(imagePath)));
+        }
+
         public static void loadPictureBox(PictureBox pictureBox, string imagePath)
         {
             try
             {
-                pictureBox.Image = System.Drawing.Image.FromFile(imagePath);
+                pictureBox.Image = imageFromFile(imagePath);
             }
             catch(Exception E)
             {

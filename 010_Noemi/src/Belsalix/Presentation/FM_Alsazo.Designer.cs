@@ -1,9 +1,9 @@
-using Belsalix.Utilitaires;
-using Belsalix.Views.Alsazo;
+using Noemi.Utilitaires;
+using Noemi.Views.Alsazo;
 using System.Windows.Controls;
 using System.Windows.Media;
 
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     public class FM_Alsazo : System.Windows.Forms.Form
     {
@@ -22,7 +22,7 @@ namespace Belsalix.Presentation
             ToolBox.initSocieteForm(this);
         }
 
-        public FM_Alsazo(Belsalix.Controleur.AlsazoControleur cMulti)
+        public FM_Alsazo(Noemi.Controleur.AlsazoControleur cMulti)
         {
             InitializeComponent();
 

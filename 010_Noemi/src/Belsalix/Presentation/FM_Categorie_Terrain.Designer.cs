@@ -1,6 +1,6 @@
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     public class FM_Categorie_Terrain : System.Windows.Forms.Form
     {

@@ -1,6 +1,6 @@
 using System.Windows.Media;
 
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     public class FM_DessinPoutrelle : System.Windows.Forms.Form
     {

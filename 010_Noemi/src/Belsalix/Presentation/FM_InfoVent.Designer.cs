@@ -1,6 +1,6 @@
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 
-namespace Belsalix.Presentation
+namespace Noemi.Presentation
 {
     public class FM_InfoVent : System.Windows.Forms.Form
     {

@@ -1,8 +1,8 @@
 using System;
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 using System.Linq;
 
-namespace Belsalix.Metier.Calcul
+namespace Noemi.Metier.Calcul
 {
     class CalculMatriciel
     {

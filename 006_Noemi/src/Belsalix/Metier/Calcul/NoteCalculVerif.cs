@@ -2,7 +2,7 @@ using System;
 using DocumentFormat.OpenXml;
 using DocumentFormat.OpenXml.Wordprocessing;
 
-namespace Belsalix.Metier.Calcul
+namespace Noemi.Metier.Calcul
 {
     /// <summary>
     /// Note de calcul des vérifications poutrelles à l'ELS et à l'ELU.

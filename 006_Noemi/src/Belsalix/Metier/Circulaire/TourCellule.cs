@@ -1,8 +1,8 @@
-using Belsalix.Utilitaires;
-using Belsalix.Utilitaires.DAO;
+using Noemi.Utilitaires;
+using Noemi.Utilitaires.DAO;
 using System;
 
-namespace Belsalix.Metier.Circulaire
+namespace Noemi.Metier.Circulaire
 {
     public class TourCellule : TourCirculaire
     {

@@ -1,10 +1,10 @@
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Xml.Serialization;
 
-namespace Belsalix.Metier.TaldaNor
+namespace Noemi.Metier.TaldaNor
 {
     /// <summary>
     /// One cell of a row in the scaffold grid, holding its levels stacked bottom to top. Side

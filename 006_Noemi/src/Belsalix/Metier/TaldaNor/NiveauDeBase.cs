@@ -1,6 +1,6 @@
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 
-namespace Belsalix.Metier.TaldaNor
+namespace Noemi.Metier.TaldaNor
 {
     /// <summary>
     /// Base for one level inside a cell. Every feature flag defaults to false, and subclasses

@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 
-namespace Belsalix.Metier.TaldaNor
+namespace Noemi.Metier.TaldaNor
 {
     /// <summary>
     /// One connecting level of a bay. Each part is optional: a null field or an empty list means
@@ -204,7 +204,7 @@ namespace Belsalix.Metier.TaldaNor
             pointTubeCollier.X = myMaille.X1;
             pointTubeCollier.Y = myMaille.myFile.Y2;
             pointTubeCollier.Z = Z1;
-            pointTubeCollier.mirror = myAutoCAD.Mirror.X;
+            pointTubeCollier.mirror = Mirror.X;
             // cmLongeurMaille is converted to metres, and decalageY1 is converted from cm to
             // metres on the next lines, so the tangent is taken in one unit. Example: a 250 cm bay
             // with a 50 cm offset gives atan(0.5/2.5), about 11.31°, so the angle is 180 - 11.31 =
@@ -224,7 +224,7 @@ namespace Belsalix.Metier.TaldaNor
             pointTubeCollier.X = myMaille.X1;
             pointTubeCollier.Y = myMaille.myFile.Y1;
             pointTubeCollier.Z = Z1;
-            pointTubeCollier.mirror = myAutoCAD.Mirror.none;
+            pointTubeCollier.mirror = Mirror.none;
             float longueurMaille = (float)(myMaille.cmLongeurMaille / 100f);
             float deltCote = (float)myMaille.myFile.GetMailleDroite(myMaille).decalageY2;
             // The outer side uses decalageY2 and a negated angle with no mirror. The inner side
@@ -251,7 +251,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointMoised.X = myMaille.X1;
                 pointMoised.Y = myMaille.myFile.Y2;
                 pointMoised.Z = Z1;
-                pointMoised.mirror = myAutoCAD.Mirror.X;
+                pointMoised.mirror = Mirror.X;
                 pointMoised.angle = 180;
             }
             else
@@ -259,7 +259,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointMoised.X = myMaille.X2;
                 pointMoised.Y = myMaille.myFile.Y2;
                 pointMoised.Z = Z1;
-                pointMoised.mirror = myAutoCAD.Mirror.none;
+                pointMoised.mirror = Mirror.none;
                 pointMoised.angle = 180;
             }
             moiseInt.Add(new Moise(pointMoised, myMaille.BlocMoise_X));
@@ -288,14 +288,14 @@ namespace Belsalix.Metier.TaldaNor
                 pointMoised.X = myMaille.X1;
                 pointMoised.Y = myMaille.myFile.Y1;
                 pointMoised.Z = Z1;
-                pointMoised.mirror = myAutoCAD.Mirror.none;
+                pointMoised.mirror = Mirror.none;
             }
             else
             {
                 pointMoised.X = myMaille.X2;
                 pointMoised.Y = myMaille.myFile.Y1;
                 pointMoised.Z = Z1;
-                pointMoised.mirror = myAutoCAD.Mirror.X;
+                pointMoised.mirror = Mirror.X;
             }
             moiseExt.Add(new Moise(pointMoised, myMaille.BlocMoise_X));
             if (addMoiseHaut)
@@ -326,7 +326,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointMoised.X = myMaille.X1;
                 pointMoised.Y = myMaille.myFile.Y1;
                 pointMoised.Z = Z1;
-                pointMoised.mirror = myAutoCAD.Mirror.X;
+                pointMoised.mirror = Mirror.X;
                 pointMoised.angle = 270;
             }
             else
@@ -334,7 +334,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointMoised.X = myMaille.X1;
                 pointMoised.Y = myMaille.myFile.Y2;
                 pointMoised.Z = Z1;
-                pointMoised.mirror = myAutoCAD.Mirror.none;
+                pointMoised.mirror = Mirror.none;
                 pointMoised.angle = 270;
             }
             moiseG.Add(new Moise(pointMoised, myMaille.myFile.BlocMoiseLiaison_Y));
@@ -361,7 +361,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointMoised.X = myMaille.X2;
                 pointMoised.Y = myMaille.myFile.Y1;
                 pointMoised.Z = Z1;
-                pointMoised.mirror = myAutoCAD.Mirror.none;
+                pointMoised.mirror = Mirror.none;
                 pointMoised.angle = 90;
             }
             else
@@ -369,7 +369,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointMoised.X = myMaille.X2;
                 pointMoised.Y = myMaille.myFile.Y2;
                 pointMoised.Z = Z1;
-                pointMoised.mirror = myAutoCAD.Mirror.X;
+                pointMoised.mirror = Mirror.X;
                 pointMoised.angle = 90;
             }
             moiseD.Add(new Moise(pointMoised, myMaille.myFile.BlocMoiseLiaison_Y));
@@ -396,7 +396,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointDiago.X = myMaille.X1;
                 pointDiago.Y = myMaille.myFile.Y2;
                 pointDiago.Z = Z1;
-                pointDiago.mirror = myAutoCAD.Mirror.X;
+                pointDiago.mirror = Mirror.X;
                 pointDiago.angle = 180;
             }
             else
@@ -404,7 +404,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointDiago.X = myMaille.X2;
                 pointDiago.Y = myMaille.myFile.Y2;
                 pointDiago.Z = Z1;
-                pointDiago.mirror = myAutoCAD.Mirror.none;
+                pointDiago.mirror = Mirror.none;
                 pointDiago.angle = 180;
             }
             // Any height above 1 takes the two-metre brace block. Heights of 1 or below take the
@@ -429,14 +429,14 @@ namespace Belsalix.Metier.TaldaNor
                 pointDiago.X = myMaille.X1;
                 pointDiago.Y = myMaille.myFile.Y1;
                 pointDiago.Z = Z1;
-                pointDiago.mirror = myAutoCAD.Mirror.none;
+                pointDiago.mirror = Mirror.none;
             }
             else
             {
                 pointDiago.X = myMaille.X2;
                 pointDiago.Y = myMaille.myFile.Y1;
                 pointDiago.Z = Z1;
-                pointDiago.mirror = myAutoCAD.Mirror.X;
+                pointDiago.mirror = Mirror.X;
             }
             var blocName = (hauteur > 1.0f) ? myMaille.BlocDiago_X2m : myMaille.BlocDiago_X;
             diagoExt = new Diago(pointDiago, blocName);
@@ -459,7 +459,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointDiago.X = myMaille.X1;
                 pointDiago.Y = myMaille.myFile.Y1;
                 pointDiago.Z = Z1;
-                pointDiago.mirror = myAutoCAD.Mirror.X;
+                pointDiago.mirror = Mirror.X;
                 pointDiago.angle = 270;
             }
             else
@@ -467,7 +467,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointDiago.X = myMaille.X1;
                 pointDiago.Y = myMaille.myFile.Y2;
                 pointDiago.Z = Z1;
-                pointDiago.mirror = myAutoCAD.Mirror.none;
+                pointDiago.mirror = Mirror.none;
                 pointDiago.angle = 270;
             }
             var blocName = (hauteur > 1.0f) ? myMaille.myFile.BlocDiagoLiaison_Y2m : myMaille.myFile.BlocDiagoLiaison_Y;
@@ -489,7 +489,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointDiago.X = myMaille.X2;
                 pointDiago.Y = myMaille.myFile.Y1;
                 pointDiago.Z = Z1;
-                pointDiago.mirror = myAutoCAD.Mirror.none;
+                pointDiago.mirror = Mirror.none;
                 pointDiago.angle = 90;
             }
             else
@@ -497,7 +497,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointDiago.X = myMaille.X2;
                 pointDiago.Y = myMaille.myFile.Y2;
                 pointDiago.Z = Z1;
-                pointDiago.mirror = myAutoCAD.Mirror.X;
+                pointDiago.mirror = Mirror.X;
                 pointDiago.angle = 90;
             }
             var blocName = (hauteur > 1.0f) ? myMaille.myFile.BlocDiagoLiaison_Y2m : myMaille.myFile.BlocDiagoLiaison_Y;
@@ -532,7 +532,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointDiago.X = myMaille.X1;
                 pointDiago.Y = myMaille.myFile.Y1;
                 pointDiago.Z = Z1 + decalageZ;
-                pointDiago.mirror = myAutoCAD.Mirror.Y;
+                pointDiago.mirror = Mirror.Y;
                 pointDiago.angle = 90;
             }
             else
@@ -540,7 +540,7 @@ namespace Belsalix.Metier.TaldaNor
                 pointDiago.X = myMaille.X2;
                 pointDiago.Y = myMaille.myFile.Y2;
                 pointDiago.Z = Z1 + decalageZ;
-                pointDiago.mirror = myAutoCAD.Mirror.none;
+                pointDiago.mirror = Mirror.none;
                 pointDiago.angle = 180;
             }
             diagoHorizontal = new Diago(pointDiago, myMaille.BlocDiago_H);
@@ -655,7 +655,7 @@ namespace Belsalix.Metier.TaldaNor
             p.X = myMaille.X2;
             p.Y = myMaille.myFile.Y2;
             p.Z = Z1;
-            p.mirror = myAutoCAD.Mirror.none;
+            p.mirror = Mirror.none;
             p.angle = 180;
             if (string.IsNullOrEmpty(myMaille.BlocGardeCorps_X))
             {
@@ -678,7 +678,7 @@ namespace Belsalix.Metier.TaldaNor
             p.X = myMaille.X1;
             p.Y = myMaille.myFile.Y1;
             p.Z = Z1;
-            p.mirror = myAutoCAD.Mirror.none;
+            p.mirror = Mirror.none;
             if (string.IsNullOrEmpty(myMaille.BlocGardeCorps_X))
             {
                 gardeCorpsExt = new GardeCorps(p, myMaille.BlocMoise_X, myMaille.BlocGCTube_X);
@@ -700,7 +700,7 @@ namespace Belsalix.Metier.TaldaNor
             p.X = myMaille.X1;
             p.Y = myMaille.myFile.Y2;
             p.Z = Z1;
-            p.mirror = myAutoCAD.Mirror.none;
+            p.mirror = Mirror.none;
             p.angle = 270;
             if (string.IsNullOrEmpty(myMaille.myFile.BlocGardeCorps_Y))
             {
@@ -724,7 +724,7 @@ namespace Belsalix.Metier.TaldaNor
             p.X = myMaille.X2;
             p.Y = myMaille.myFile.Y1;
             p.Z = Z1;
-            p.mirror = myAutoCAD.Mirror.none;
+            p.mirror = Mirror.none;
             p.angle = 90;
             if (string.IsNullOrEmpty(myMaille.myFile.BlocGardeCorps_Y))
             {
@@ -793,7 +793,7 @@ namespace Belsalix.Metier.TaldaNor
             pointDiago.X = myMaille.X2;
             pointDiago.Y = myMaille.myFile.Y2;
             pointDiago.Z = Z1;
-            pointDiago.mirror = myAutoCAD.Mirror.none;
+            pointDiago.mirror = Mirror.none;
             pointDiago.angle = 180;
             plintheInt = new Plinthe(pointDiago, myMaille.BlocPlinthe_X);
         }
@@ -803,7 +803,7 @@ namespace Belsalix.Metier.TaldaNor
             pointDiago.X = myMaille.X1;
             pointDiago.Y = myMaille.myFile.Y1;
             pointDiago.Z = Z1;
-            pointDiago.mirror = myAutoCAD.Mirror.none;
+            pointDiago.mirror = Mirror.none;
             plintheExt = new Plinthe(pointDiago, myMaille.BlocPlinthe_X);
         }
         public void addPlintheG()
@@ -812,7 +812,7 @@ namespace Belsalix.Metier.TaldaNor
             pointDiago.X = myMaille.X1;
             pointDiago.Y = myMaille.myFile.Y2;
             pointDiago.Z = Z1;
-            pointDiago.mirror = myAutoCAD.Mirror.none;
+            pointDiago.mirror = Mirror.none;
             pointDiago.angle = 270;
             plintheG = new Plinthe(pointDiago, myMaille.myFile.BlocPlinthe_Y);
         }
@@ -822,14 +822,14 @@ namespace Belsalix.Metier.TaldaNor
             pointDiago.X = myMaille.X2;
             pointDiago.Y = myMaille.myFile.Y1;
             pointDiago.Z = Z1;
-            pointDiago.mirror = myAutoCAD.Mirror.none;
+            pointDiago.mirror = Mirror.none;
             pointDiago.angle = 90;
             plintheD = new Plinthe(pointDiago, myMaille.myFile.BlocPlinthe_Y);
         }
 
 
         //TRACER
-        public override void tracer(myAutoCAD.Plan myPlan)
+        public override void tracer(Plan myPlan)
         {
             // Floor ledgers are drawn only together with a floor, and they are computed at draw
             // time from the neighbouring levels instead of being stored.
@@ -999,7 +999,7 @@ namespace Belsalix.Metier.TaldaNor
         /// neighbour does not, while the back side draws only when this floor spans X and the
         /// neighbour does not. This keeps a ledger shared by two floors from being drawn twice.
         /// </summary>
-        private void tracerMoisePlancherX(myAutoCAD.Plan myPlan)
+        private void tracerMoisePlancherX(Plan myPlan)
         {
             INiveau nivResultat;
             bool isMoiseRenforcee;
@@ -1034,7 +1034,7 @@ namespace Belsalix.Metier.TaldaNor
         /// the neighbour spans X, and the right side draws only when this floor spans Y and the
         /// neighbour spans X.
         /// </summary>
-        private void tracerMoisePlancherY(myAutoCAD.Plan myPlan)
+        private void tracerMoisePlancherY(Plan myPlan)
         {
             INiveau nivResultat;
             bool isMoiseRenforcee;

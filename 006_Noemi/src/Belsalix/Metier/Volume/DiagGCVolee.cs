@@ -1,4 +1,4 @@
-namespace Belsalix.Metier.Volume;
+namespace Noemi.Metier.Volume;
 
 /// <summary>
 /// Guardrail diagonal stacked along a stair flight, made of four pieces 0.5 apart above the given

@@ -1,7 +1,6 @@
-using Microsoft.Office.Interop.Excel;
 using System;
 
-namespace Belsalix.Metier.Volume
+namespace Noemi.Metier.Volume
 {
     public class NiveauBelrirelHaut : NiveauBelrirel
     {

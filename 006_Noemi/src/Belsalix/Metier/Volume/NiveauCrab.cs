@@ -1,9 +1,9 @@
 using System;
 using System.IO.Packaging;
 using System.Linq;
-using Belsalix.Controleur;
-using Belsalix.Metier.Volume.ParamInterface;
-using PdfSharp.Drawing;
+using Noemi.Controleur;
+using Noemi.Metier.Volume.ParamInterface;
+using PdfSharpCore.Drawing;
 
 
 /// Les Niveaux sont les conteneur qui composent une maille, chaque niveau
@@ -13,7 +13,7 @@ using PdfSharp.Drawing;
 /// <p></p>
 /// Utilisé par Volume.Maille
 /// </summary>
-namespace Belsalix.Metier.Volume
+namespace Noemi.Metier.Volume
 {
     /// <summary>
     /// One level of a bay (maille). It picks catalogue block names from its own sizes, builds its

@@ -1,7 +1,7 @@
 using System;
 using System.Linq;
 
-namespace Belsalix.Metier.Volume;
+namespace Noemi.Metier.Volume;
 
 /// <summary>
 /// Starting level of a stair tower bay. It places braces, deck, stair flight, ties, ledgers and
@@ -504,7 +504,7 @@ public class NiveauDepartEscalier4pAcierMI : NiveauBelrirelDepart
     public override void tracer(Plan myPlan)
     {
         // verif is read but never used here.
-        bool verif = myPlan.ecrireDxf;
+        bool verif = myPlan.ecrireDxf != null;
 
         // Ledgers are drawn before components, in this order. Both mutate this.isRenforcee, which
         // the second ledger of each pass reads.

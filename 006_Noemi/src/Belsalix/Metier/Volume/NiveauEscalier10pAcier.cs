@@ -1,4 +1,4 @@
-namespace Belsalix.Metier.Volume
+namespace Noemi.Metier.Volume
 {
     public class NiveauEscalier10pAcier : NiveauCrab
     {
@@ -707,7 +707,7 @@ namespace Belsalix.Metier.Volume
         /// </summary>
         public override void tracer(Plan myPlan)
         {
-            bool param = myPlan.ecrireDxf;
+            bool param = myPlan.ecrireDxf != null;
 
             // Add Block image in Plan (PS automatique en escalier x => métier pour calcul volume, surtout ne pas supprimer (EA = traitement PS et autoCAD))
             this.tracerMoisePlancherX(myPlan);

@@ -1,8 +1,7 @@
 using System.Collections.Generic;
 using System.Linq;
-using Belsalix.Metier.commandes;
 
-namespace Belsalix.Metier.Volume
+namespace Noemi.Metier.Volume
 {
     /// <summary>
     /// Ground level of a stair tower bay. It adds mid-side posts, the stair flight with its two
@@ -664,7 +663,7 @@ namespace Belsalix.Metier.Volume
         /// </summary>
         public override void tracer(Plan myPlan)
         {
-            bool ecrireDXF = myPlan.ecrireDxf;
+            bool ecrireDXF = myPlan.ecrireDxf != null;
 
             tracerMoisePlancherX(myPlan);
             tracerMoisePlancherY(myPlan);

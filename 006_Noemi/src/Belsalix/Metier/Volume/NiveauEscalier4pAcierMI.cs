@@ -1,6 +1,5 @@
-using Belsalix.Metier.Dessin;
 
-namespace Belsalix.Metier.Volume
+namespace Noemi.Metier.Volume
 {
     /// <summary>
     /// Niveau escalier acier 4 poteaux MI

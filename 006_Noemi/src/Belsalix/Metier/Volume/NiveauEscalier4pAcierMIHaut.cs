@@ -1,8 +1,6 @@
-using Belsalix.MetierIFC;
 using System;
-using MetierParam;
 
-namespace Belsalix.Metier.Volume
+namespace Noemi.Metier.Volume
 {
     public class NiveauEscalier4pAcierMIHaut : NiveauBelrirelHaut
     {

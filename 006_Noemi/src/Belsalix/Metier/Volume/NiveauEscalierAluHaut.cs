@@ -1,6 +1,5 @@
-using Belsalix.Communs.Enumerations;
 
-namespace Belsalix.Metier.Volume
+namespace Noemi.Metier.Volume
 {
     public class NiveauEscalierAluHaut : NiveauCrabHaut
     {

@@ -1,8 +1,8 @@
 using System.Collections.Generic;
 using System.Linq;
-using Belsalix.Metier.Volume.ParamInterface;
+using Noemi.Metier.Volume.ParamInterface;
 
-namespace Belsalix.Metier.Volume
+namespace Noemi.Metier.Volume
 {
     public class NiveauPassagePieton : NiveauDepartCrab
     {

@@ -1,8 +1,8 @@
-using Belsalix.Metier;
-using Belsalix.Metier.Volume.ParamInterface;
+using Noemi.Metier;
+using Noemi.Metier.Volume.ParamInterface;
 using System.Linq;
 
-namespace Belsalix.Metier.Volume
+namespace Noemi.Metier.Volume
 {
     /// <summary>
     /// A beam-carrying level of a scaffolding cell. It shares beam weight out to the corner posts,

@@ -3,10 +3,10 @@ using System.Drawing;
 using System.ComponentModel;
 using System.Windows.Forms;
 
-using Belsalix.Persistance;
-using Belsalix.Utilitaires;
+using Noemi.Persistance;
+using Noemi.Utilitaires;
 
-namespace Belsalix.Presentation.Activ
+namespace Noemi.Presentation.Activ
 {
     public class FM_ChoixAgence : System.Windows.Forms.Form
     {
@@ -78,7 +78,7 @@ namespace Belsalix.Presentation.Activ
             // 
             resources.ApplyResources(this.BT_Valider, "BT_Valider");
             this.BT_Valider.BackColor = System.Drawing.Color.White;
-            this.BT_Valider.Image = global::Belsalix.Properties.Resources.ok_32;
+            this.BT_Valider.Image = global::Noemi.Properties.Resources.ok_32;
             this.BT_Valider.Name = "BT_Valider";
             this.BT_Valider.UseVisualStyleBackColor = false;
             this.BT_Valider.Click += new System.EventHandler(this.BT_Valider_Click);

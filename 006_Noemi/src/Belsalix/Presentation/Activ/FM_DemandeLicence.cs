@@ -3,9 +3,9 @@ using System.Drawing;
 using System.ComponentModel;
 using System.Windows.Forms;
 
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 
-namespace Belsalix.Presentation.Activ
+namespace Noemi.Presentation.Activ
 {
     public class FM_DemandeLicence : System.Windows.Forms.Form
     {
@@ -78,7 +78,7 @@ namespace Belsalix.Presentation.Activ
             // 
             resources.ApplyResources(this.BT_Annuler, "BT_Annuler");
             this.BT_Annuler.BackColor = System.Drawing.Color.White;
-            this.BT_Annuler.Image = global::Belsalix.Properties.Resources.annuler_16;
+            this.BT_Annuler.Image = global::Noemi.Properties.Resources.annuler_16;
             this.BT_Annuler.Name = "BT_Annuler";
             this.BT_Annuler.UseVisualStyleBackColor = false;
             this.BT_Annuler.Click += new System.EventHandler(this.BT_Annuler_Click);
@@ -87,7 +87,7 @@ namespace Belsalix.Presentation.Activ
             // 
             resources.ApplyResources(this.BT_Valider, "BT_Valider");
             this.BT_Valider.BackColor = System.Drawing.Color.White;
-            this.BT_Valider.Image = global::Belsalix.Properties.Resources.ok_16;
+            this.BT_Valider.Image = global::Noemi.Properties.Resources.ok_16;
             this.BT_Valider.Name = "BT_Valider";
             this.BT_Valider.UseVisualStyleBackColor = false;
             this.BT_Valider.Click += new System.EventHandler(this.BT_Valider_Click);

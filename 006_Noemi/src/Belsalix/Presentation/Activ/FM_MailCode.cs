@@ -3,9 +3,9 @@ using System.Drawing;
 using System.ComponentModel;
 using System.Windows.Forms;
 
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 
-namespace Belsalix.Presentation.Activ
+namespace Noemi.Presentation.Activ
 {
     public class FM_MailCode : System.Windows.Forms.Form
     {
@@ -75,7 +75,7 @@ namespace Belsalix.Presentation.Activ
             // 
             resources.ApplyResources(this.BT_Valider, "BT_Valider");
             this.BT_Valider.BackColor = System.Drawing.Color.White;
-            this.BT_Valider.Image = global::Belsalix.Properties.Resources.ok_32;
+            this.BT_Valider.Image = global::Noemi.Properties.Resources.ok_32;
             this.BT_Valider.Name = "BT_Valider";
             this.BT_Valider.UseVisualStyleBackColor = false;
             this.BT_Valider.Click += new System.EventHandler(this.BT_Valider_Click);

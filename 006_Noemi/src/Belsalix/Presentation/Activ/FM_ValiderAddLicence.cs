@@ -4,10 +4,10 @@ using System.ComponentModel;
 using System.Windows.Forms;
 using System.Threading;
 
-using Belsalix.Activation;
-using Belsalix.Utilitaires;
+using Noemi.Activation;
+using Noemi.Utilitaires;
 
-namespace Belsalix.Presentation.Activ
+namespace Noemi.Presentation.Activ
 {
     public class FM_ValiderAddLicence : System.Windows.Forms.Form
     {
@@ -65,11 +65,11 @@ namespace Belsalix.Presentation.Activ
                     _textFromThreadByInvoke = (String)(this.Invoke(dg, TextDataFormat.Text));
                     String classeRetourDecrypt = crypto.DecryptURLWebString(_textFromThreadByInvoke);
                     _info = InfoRetourAddLicence.lireInfoURLString(classeRetourDecrypt);
-                    if (_info != null && _info.info == RetInfo.OK)
+                    if (_info != null && _info.info == Noemi.ServiceReferenceNoemi.CInfoActiv.Valid)
                     {
                         infoOK = true;
                     }
-                    else if(_info !=null && _info.info != RetInfo.OK)
+                    else if(_info !=null && _info.info != Noemi.ServiceReferenceNoemi.CInfoActiv.Valid)
                     {
                         infoOK = true;
                         result = DialogResult.Cancel;
@@ -111,7 +111,7 @@ namespace Belsalix.Presentation.Activ
             // 
             this.BT_Annuler.BackColor = System.Drawing.Color.White;
             resources.ApplyResources(this.BT_Annuler, "BT_Annuler");
-            this.BT_Annuler.Image = global::Belsalix.Properties.Resources.annuler;
+            this.BT_Annuler.Image = global::Noemi.Properties.Resources.annuler;
             this.BT_Annuler.Name = "BT_Annuler";
             this.BT_Annuler.UseVisualStyleBackColor = false;
             this.BT_Annuler.Click += new System.EventHandler(this.BT_Valider_Click);

@@ -4,10 +4,10 @@ using System.ComponentModel;
 using System.Windows.Forms;
 using System.Threading;
 
-using Belsalix.Activation;
-using Belsalix.Utilitaires;
+using Noemi.Activation;
+using Noemi.Utilitaires;
 
-namespace Belsalix.Presentation.Activ
+namespace Noemi.Presentation.Activ
 {
     public class FM_ValiderCodeWeb : System.Windows.Forms.Form
     {
@@ -112,7 +112,7 @@ namespace Belsalix.Presentation.Activ
             // 
             this.BT_Valider.BackColor = System.Drawing.Color.White;
             resources.ApplyResources(this.BT_Valider, "BT_Valider");
-            this.BT_Valider.Image = global::Belsalix.Properties.Resources.annuler;
+            this.BT_Valider.Image = global::Noemi.Properties.Resources.annuler;
             this.BT_Valider.Name = "BT_Valider";
             this.BT_Valider.UseVisualStyleBackColor = false;
             this.BT_Valider.Click += new System.EventHandler(this.BT_Valider_Click);

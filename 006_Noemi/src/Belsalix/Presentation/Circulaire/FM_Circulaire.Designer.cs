@@ -1,7 +1,7 @@
-using Belsalix.Metier;
-using Belsalix.Metier.Circulaire;
-using Belsalix.Presentation.Circulaire;
-using Belsalix.Utilitaires;
+using Noemi.Metier;
+using Noemi.Metier.Circulaire;
+using Noemi.Presentation.Circulaire;
+using Noemi.Utilitaires;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -11,7 +11,7 @@ using System.Reflection;
 using System.Resources;
 using System.Windows.Forms;
 
-namespace Belsalix.Presentation.Circulaire
+namespace Noemi.Presentation.Circulaire
 {
 	public class FM_Circulaire : Form
 	{
@@ -128,7 +128,7 @@ namespace Belsalix.Presentation.Circulaire
 
 		public FM_Circulaire(om_Circulaire MaStructure)
 		{
-			maRM = new ResourceManager("Belsalix.MesTraductions", Assembly.GetExecutingAssembly());
+			maRM = new ResourceManager("Noemi.MesTraductions", Assembly.GetExecutingAssembly());
 			omCirculaire = MaStructure;
 			ToolBox.initSocieteForm(this);
 			InitializeComponent();
@@ -745,14 +745,14 @@ namespace Belsalix.Presentation.Circulaire
 			resources.ApplyResources(bt_Annule, "bt_Annule");
 			bt_Annule.BackColor = Color.White;
 			bt_Annule.DialogResult = DialogResult.Cancel;
-			bt_Annule.Image = Belsalix.Properties.Resources.annuler_16;
+			bt_Annule.Image = Noemi.Properties.Resources.annuler_16;
 			bt_Annule.Name = "bt_Annule";
 			bt_Annule.UseVisualStyleBackColor = false;
 			bt_Annule.Click += bt_Annule_Click;
 			bt_Annule.KeyPress += textBoxHauteur_KeyPress;
 			resources.ApplyResources(bt_Ok, "bt_Ok");
 			bt_Ok.BackColor = Color.White;
-			bt_Ok.Image = Belsalix.Properties.Resources.ok_16;
+			bt_Ok.Image = Noemi.Properties.Resources.ok_16;
 			bt_Ok.Name = "bt_Ok";
 			bt_Ok.UseVisualStyleBackColor = false;
 			bt_Ok.Click += bt_Ok_Click;

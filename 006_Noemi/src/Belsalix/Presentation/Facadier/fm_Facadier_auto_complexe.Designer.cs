@@ -1,4 +1,4 @@
-namespace Belsalix.Presentation.Facadier
+namespace Noemi.Presentation.Facadier
 {
     partial class FM_Facadier_auto_complexe
     {

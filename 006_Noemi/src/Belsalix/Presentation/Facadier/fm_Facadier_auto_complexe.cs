@@ -1,8 +1,8 @@
 using System;
 using System.Windows.Forms;
-using Belsalix.Metier.Facadier;
+using Noemi.Metier.Facadier;
 
-namespace Belsalix.Presentation.Facadier
+namespace Noemi.Presentation.Facadier
 {
     public partial class FM_Facadier_auto_complexe : Form
     {

@@ -1,8 +1,8 @@
-using Belsalix.Metier.Facadier;
+using Noemi.Metier.Facadier;
 using System.Linq;
 using System.Windows.Media.Media3D;
 
-namespace Belsalix.Presentation.Facadier
+namespace Noemi.Presentation.Facadier
 {
     public class om_CalculFacadierAuto
     {

@@ -1,16 +1,16 @@
-using Belsalix.Metier;
+using Noemi.Metier;
 using System;
 using System.Linq;
 using System.Resources;
 using System.Windows.Forms;
-using Belsalix.Utilitaires;
+using Noemi.Utilitaires;
 using System.Reflection;
-using Belsalix.Properties;
+using Noemi.Properties;
 using System.ComponentModel;
 using System.Drawing;
 using System.Data;
 
-namespace Belsalix.Presentation.Talsavik
+namespace Noemi.Presentation.Talsavik
 {
     public class Talsavik : Form
     {
@@ -43,7 +43,7 @@ namespace Belsalix.Presentation.Talsavik
 
         public Talsavik(om_Talsavik MaStructure)
         {
-            this.maRM = new ResourceManager("Belsalix.MesTraductions", Assembly.GetExecutingAssembly());
+            this.maRM = new ResourceManager("Noemi.MesTraductions", Assembly.GetExecutingAssembly());
             this.InitializeComponent();
             ToolBox.initSocieteForm((Form)this);
             this.lb_Responsabilite.Text = this.maRM.GetString("InfoResponsabilite");
@@ -118,7 +118,7 @@ namespace Belsalix.Presentation.Talsavik
             }
             catch (Exception ex)
             {
-                BelsalixError belsalixError = new BelsalixError(this.maRM.GetString("Erreur3D"), "\nBelsalix.Présentation.TEC_TourEchaf.bt_Ok_Click()", ex.Message);
+                NoemiError belsalixError = new NoemiError(this.maRM.GetString("Erreur3D"), "\nBelsalix.Présentation.TEC_TourEchaf.bt_Ok_Click()", ex.Message);
                 belsalixError.ShowError();
                 belsalixError.PushError();
                 this.DialogResult = DialogResult.Abort;

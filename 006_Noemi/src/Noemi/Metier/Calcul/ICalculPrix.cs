@@ -1,5 +1,4 @@
 using Noemi.Presentation.Calcul;
-using Noemi.Utilitaires.Log;
 using Noemi.Activation;
 using Noemi.Utilitaires;
 

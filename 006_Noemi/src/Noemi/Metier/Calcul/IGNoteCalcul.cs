@@ -1,8 +1,6 @@
 using Noemi.Activation;
 using Noemi.Presentation.Calcul.Graph;
 using Noemi.Utilitaires;
-using Noemi.Utilitaires.Log;
-using Noemi.Utilitaires.Multi;
 using System.Collections.Generic;
 using DocumentFormat.OpenXml;
 using DocumentFormat.OpenXml.Packaging;

@@ -1,6 +1,5 @@
-using PdfSharp.Drawing;
+using PdfSharpCore.Drawing;
 using Noemi.Controleur;
-using Noemi.Metier.PRACHD;
 using Noemi.Metier.Volume;
 using Noemi.Metier.Calcul;
 using Noemi.Utilitaires;
@@ -10,7 +9,6 @@ using System.Linq;
 using System.Text;
 using DocumentFormat.OpenXml.Wordprocessing;
 using System.Windows;
-using Noemi.Metier.Volume.FacadeVolume;
 using DocumentFormat.OpenXml;
 
 namespace Noemi.Metier.Calcul

@@ -6,8 +6,6 @@ using DocumentFormat.OpenXml;
 using DocumentFormat.OpenXml.Packaging;
 using DocumentFormat.OpenXml.Wordprocessing;
 using A = DocumentFormat.OpenXml.Drawing;
-using Noemi.Metier.Poutre;
-using Noemi.Metier.Chargement;
 
 namespace Noemi.Metier.Calcul
 {

@@ -4,11 +4,8 @@ using DocumentFormat.OpenXml.Packaging;
 
 using DocumentFormat.OpenXml.Wordprocessing;
 
-using Noemi.Metier.TourObj;
 
-using Noemi.Metier.TourObj.Caracteristique;
 
-using Noemi.Metier.TourObj.TourDetail;
 
 using System.Collections.Generic;
 

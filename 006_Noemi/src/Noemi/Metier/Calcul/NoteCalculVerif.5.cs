@@ -5,25 +5,19 @@ using System.Linq;
 using System.Text;
 using DocumentFormat.OpenXml;
 using DocumentFormat.OpenXml.Wordprocessing;
-using PdfiumViewer;
-using MigraDoc.DocumentObjectModel;
-using Document = MigraDoc.DocumentObjectModel.Document;
-using Microsoft.Office.Interop.Excel;
+using MigraDocCore.DocumentObjectModel;
+using Document = MigraDocCore.DocumentObjectModel.Document;
 using System.Reflection.Emit;
-using Graphic = MigraDoc.DocumentObjectModel.Shapes.Graphic;
 using Table = DocumentFormat.OpenXml.Wordprocessing.Table;
 using TableCell = DocumentFormat.OpenXml.Wordprocessing.TableCell;
-using Color = MigraDoc.DocumentObjectModel.Color;
+using Color = MigraDocCore.DocumentObjectModel.Color;
 using DocumentFormat.OpenXml.Packaging;
-using Point = MigraDoc.DocumentObjectModel.Point;
-using Borders = DocumentFormat.OpenXml.Wordprocessing.Borders;
 using Brush = System.Windows.Media.Brush;
 using Brushes = System.Windows.Media.Brushes;
 using BottomBorder = DocumentFormat.OpenXml.Wordprocessing.BottomBorder;
 using Paragraph = DocumentFormat.OpenXml.Wordprocessing.Paragraph;
 using Run = DocumentFormat.OpenXml.Wordprocessing.Run;
 using Text = DocumentFormat.OpenXml.Wordprocessing.Text;
-using TabPosition = MigraDoc.DocumentObjectModel.TabPosition;
 using System.Resources;
 
 namespace Noemi.Metier.Calcul

@@ -13,7 +13,7 @@ namespace Noemi.Metier.Calcul
     /// beams and tower, drawings, special-case tables, failed checks, the conclusion and the
     /// summary tables.
     /// </summary>
-    public class NoteCalculVerif : NoteCalculBase
+    public partial class NoteCalculVerif : NoteCalculBase
     {
         private ResourceManager maRM;
         private ICalculCEP calcCep;

@@ -58,7 +58,7 @@ namespace Noemi.Metier.Circulaire
 				if (compteur == pas)
 				{
 					compteur = 0;
-					positionAmarrage.placerAmarrage(myPlan, pos, hauteur, typeAmarrage, rotation, isDroite: true, distancePlancherFacade, blocCaleButon, isAmarrageDroite, rotationTourCelulle);
+					positionAmarrage.placerAmarrage(myPlan, pos, hauteur, typeAmarrage, rotation, true, distancePlancherFacade, blocCaleButon, isAmarrageDroite, rotationTourCelulle);
 				}
 
 				hauteur -= 2f;
@@ -414,7 +414,7 @@ namespace Noemi.Metier.Circulaire
 		/// <summary>
 		/// Value of typeGC meaning guardrails on both the outer and the inner face.
 		/// </summary>
-		protected string TypeGCIntExt => "GC Ext./Int.";
+		protected internal static string TypeGCIntExt => "GC Ext./Int.";
 
 		public TourCirculaire(double distance, double rotationTour)
 		{

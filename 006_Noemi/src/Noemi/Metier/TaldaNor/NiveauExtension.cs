@@ -1,5 +1,4 @@
 using System;
-using Noemi.Metier.Utilitaires;
 
 namespace Noemi.Metier.TaldaNor
 {
@@ -758,7 +757,7 @@ namespace Noemi.Metier.TaldaNor
         /// plan brace, wall ties, then posts. Absent parts are skipped, so an empty level draws
         /// nothing.
         /// </summary>
-        public override void tracer(Noemi.ACADIntf2.Plan myPlan)
+        public override void tracer(Plan myPlan)
         {
             if(isPlancher)
             {

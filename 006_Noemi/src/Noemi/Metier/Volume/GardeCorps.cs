@@ -112,7 +112,7 @@ namespace Noemi.Metier.Volume
         /// </summary>
         public virtual void tracer(Plan myPlan)
         {
-            Boolean ecrireDxf = myPlan.ecrireDxf;
+            Boolean ecrireDxf = myPlan.ecrireDxf != null;
 
             if (this.isGCMoise)
             {

@@ -1,5 +1,4 @@
 using Noemi.Controleur;
-using Noemi.Metier.Abstracraft.MyGarde_corps;
 using System;
 using System.Collections.Generic;
 using System.Linq;

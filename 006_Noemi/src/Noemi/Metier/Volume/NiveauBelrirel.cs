@@ -4,8 +4,6 @@ using System.Linq;
 using System.Windows.Media.Media3D;
 
 using Noemi.Controleur;
-using Noemi.Metier.Probleme;
-using Noemi.Util;
 
 namespace Noemi.Metier.Volume
 {
@@ -954,7 +952,7 @@ namespace Noemi.Metier.Volume
         /// </summary>
         public override void tracer(Plan myPlan)
         {
-            bool bDxf = myPlan.ecrireDxf;
+            bool bDxf = myPlan.ecrireDxf != null;
 
             tracerMoisePlancherX(myPlan);
             tracerMoisePlancherY(myPlan);

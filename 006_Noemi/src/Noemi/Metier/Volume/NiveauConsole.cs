@@ -562,7 +562,7 @@ namespace Noemi.Metier.Volume
         {
             // Each element is drawn only when its is... flag is set; the flag and the object must
             // agree or a null element will be drawn.
-            bool ecrireDxf = myPlan.ecrireDxf;
+            bool ecrireDxf = myPlan.ecrireDxf != null;
 
             #region traçage éléments du niveaux
             if (isPlancher)

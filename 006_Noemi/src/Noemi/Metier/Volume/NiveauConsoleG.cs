@@ -339,7 +339,7 @@ namespace Noemi.Metier.Volume
         }
         public override void tracer(Plan myPlan)
         {
-            bool ecrireDxf = myPlan.ecrireDxf;
+            bool ecrireDxf = myPlan.ecrireDxf != null;
             tracerMoisePlancherY(myPlan);
 
             if (isPlancher) plancher.tracer(myPlan);

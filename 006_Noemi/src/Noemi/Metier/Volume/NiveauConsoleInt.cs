@@ -1,6 +1,3 @@
-using Noemi.Metier.Dessins;
-using Noemi.Metier.Math;
-using Noemi.Metier.Piece;
 using System;
 using System.Linq;
 
@@ -354,7 +351,7 @@ namespace Noemi.Metier.Volume
         /// </summary>
         public override void tracer(Plan myPlan)
         {
-            bool ecrireDxf = myPlan.ecrireDxf;
+            bool ecrireDxf = myPlan.ecrireDxf != null;
             tracerMoisePlancherY(myPlan);
             tracerMoisePlancherX(myPlan);
 

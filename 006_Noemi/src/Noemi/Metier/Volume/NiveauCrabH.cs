@@ -1,4 +1,3 @@
-using Noemi.ACAD;
 using System;
 
 namespace Noemi.Metier.Volume

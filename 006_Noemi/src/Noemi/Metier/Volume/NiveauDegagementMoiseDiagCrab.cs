@@ -1,5 +1,4 @@
 using Noemi.Metier.Volume.ParamInterface;
-using noemi_act;
 
 namespace Noemi.Metier.Volume
 {

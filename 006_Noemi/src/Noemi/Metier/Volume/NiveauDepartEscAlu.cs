@@ -611,7 +611,7 @@ namespace Noemi.Metier.Volume
         {
             // Ledgers are drawn first, then the floor, diagonals, ties and flight, and the post
             // last.
-            bool ecrireDxf = myPlan.ecrireDxf;
+            bool ecrireDxf = myPlan.ecrireDxf != null;
 
             this.tracerMoisePlancherX(myPlan);
             this.tracerMoisePlancherY(myPlan);

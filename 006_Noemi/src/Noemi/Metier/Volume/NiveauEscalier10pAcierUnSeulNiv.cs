@@ -713,7 +713,7 @@ namespace Noemi.Metier.Volume
         /// </summary>
         public override void tracer(Plan myPlan)
         {
-            bool isDxf = myPlan.ecrireDxf;
+            bool isDxf = myPlan.ecrireDxf != null;
 
            
             tracerMoisePlancherX(myPlan);

@@ -1,4 +1,3 @@
-using Noemi.Metier.Noemi.Metier.Outils;
 using System;
 using System.Linq;
 namespace Noemi.Metier.Volume

@@ -1,18 +1,10 @@
-using Noemi.Controleur.Fabrique;
 using Noemi.Metier.Volume.ParamInterface;
 using System;
 using Noemi.Utilitaires;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Ink;
-using Noemi.Metier.Volume.Render2D;
 using System.Xml.Serialization;
-using Noemi.Metier.AcierRebar;
-using Noemi.Metier.Composants;
-using Noemi.Metier.Composants.Aluminium;
-using Noemi.Metier.Composants.Structure;
-using Noemi.Metier.Devis;
-using Noemi.Metier.Devis.Labels;
 
 namespace Noemi.Metier.Volume
 {

@@ -506,7 +506,7 @@ namespace Noemi.Metier.Volume
         /// </summary>
         public override void tracer(Plan myPlan)
         {
-            bool ecrireDxf = myPlan.ecrireDxf;
+            bool ecrireDxf = myPlan.ecrireDxf != null;
             tracerMoisePlancherX(myPlan);
             tracerMoisePlancherY(myPlan);
             if (myMaille.myFile.myStructure.isMoise1m && myMaille.getUpperNiveau(this) != null)

@@ -1,5 +1,4 @@
 using Noemi.Metier.Volume.ParamInterface;
-using noemi_act;
 using System;
 
 namespace Noemi.Metier.Volume

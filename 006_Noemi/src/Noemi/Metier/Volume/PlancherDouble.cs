@@ -1,4 +1,3 @@
-using Noemi.Controleur.Fabrique;
 using Noemi.Metier.Volume.ParamInterface;
 using Noemi.Utilitaires;
 using System.Xml.Serialization;

@@ -1,4 +1,3 @@
-using BlocAcad;
 
 namespace Noemi.Metier.Volume
 {
@@ -50,7 +49,7 @@ namespace Noemi.Metier.Volume
                 // This overwrites Z on the stored point itself, so the base and anything drawing
                 // this point afterwards sit at 0.
                 point.Z = 0;
-                float cale = configPoteau.Cale;
+                float cale = configPoteau.Cale.hauteur;
                 if (configPoteau.Verin != null)
                 {
                     myPlan.AddEntity(this.blocEmbase, point);

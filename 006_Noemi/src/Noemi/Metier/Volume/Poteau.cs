@@ -1,6 +1,3 @@
-using Noemi.Metier.ACAD;
-using Noemi.Metier.AcierRebar;
-using Noemi.Metier.Composants;
 using System;
 using System.Xml.Serialization;
 

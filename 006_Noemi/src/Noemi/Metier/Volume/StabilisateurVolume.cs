@@ -1,5 +1,4 @@
 using Noemi.Metier.Volume;
-using Noemi.Controleur.Fabrique;
 using System.Xml.Serialization;
 
 namespace Noemi.Metier.Volume

@@ -1,9 +1,7 @@
-using Noemi.Controleur.Fabrique;
 using Noemi.Utilitaires;
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using Noemi.Metier.AcierRebar;
 
 namespace Noemi.Metier.Volume
 {

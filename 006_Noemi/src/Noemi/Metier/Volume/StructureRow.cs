@@ -6,7 +6,6 @@ namespace Noemi.Metier.Volume
     using System.Windows;
     using System.Xml.Serialization;
     using Noemi.Metier;
-    using Noemi.Metier.Enumeration;
     using Noemi.Metier.Volume;
     using Noemi.Metier.TaldaNor;
     using Noemi.Utilitaires;

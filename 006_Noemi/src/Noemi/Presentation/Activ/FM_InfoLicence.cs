@@ -83,12 +83,12 @@ namespace Noemi.Presentation.Activ
 		{
 			if (Constante.societe == "EE")
 			{
-				ToolBox.openFile(Noemi.Persistance.Constante.CheminCommandeContratLicence);
+				ToolBox.openFile(Noemi.Constante.CheminCommandeContratLicence);
 			}
 			else
 			{
 				// On a SCAFF domain this button does nothing.
-				if (ToolBox.isSCAFFDomain())
+				if (ToolBox.isELMERODomain())
 				{
 					return;
 				}

@@ -3628,7 +3628,7 @@ namespace Noemi.Presentation.Calcul
             this.timerResize = new System.Windows.Forms.Timer(this.components);
             this.saveFileDialogNoteCalcul = new System.Windows.Forms.SaveFileDialog();
             this.timerUserDim = new System.Windows.Forms.Timer(this.components);
-            this.panelStruct = new Noemi.Presentation.Calcul.DoubleBufferedPanel();
+            this.panelStruct = new Noemi.Presentation.DoubleBufferedPanel();
             ((System.ComponentModel.ISupportInitialize)(this.pictureBoxMurGauche)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.pictureBoxMurHaut)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.pictureBoxMurDroite)).BeginInit();

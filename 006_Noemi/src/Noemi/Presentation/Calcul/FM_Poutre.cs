@@ -3,7 +3,6 @@ using System.Drawing;
 using System.Windows.Forms;
 
 using Noemi.Metier.Calcul;
-using Noemi.Metier.Exception;
 
 namespace Noemi.Presentation.Calcul
 {

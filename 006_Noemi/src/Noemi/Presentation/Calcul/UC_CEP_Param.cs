@@ -43,7 +43,7 @@ namespace Noemi.Presentation.Calcul
             maRM = new System.Resources.ResourceManager("Noemi.MesTraductions", System.Reflection.Assembly.GetExecutingAssembly());
             InitializeComponent();
             notValidcontrol = new HashSet<Control>();
-            if (ToolBox.isSCAFFDomain() || ToolBox.isSOLTADEXDomain())
+            if (ToolBox.isELMERODomain() || ToolBox.isSOLTADEXDomain())
             {
                 buttonPoutrelleUtilisateur.Visible = true;
             }

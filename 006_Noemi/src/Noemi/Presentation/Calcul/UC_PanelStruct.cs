@@ -198,7 +198,7 @@ namespace Noemi.Presentation.Calcul
         {
             ListMailleCalcul widthList = cep.listWidth;
             ListMailleCalcul heightList = cep.listHeight;
-            ListPoutrelle ppList = cep.listPP;
+            List<Poutrelle> ppList = cep.listPP;
 
             bool shift = false;
 
@@ -271,7 +271,7 @@ namespace Noemi.Presentation.Calcul
         private void addPS(double ratio, int xInit, int yInit)
         {
             ListMailleCalcul widthList = cep.listWidth;
-            ListPoutrelle psList = cep.listPS;
+            List<Poutrelle> psList = cep.listPS;
 
             // e is the spacing read in initCep; it is only refreshed when initCep is called again.
             int pas = (int)Math.Round(e / ratio);

@@ -9,12 +9,10 @@ using System.Text;
 using System.Windows.Forms;
 using System.Globalization;
 using Noemi.Metier;
-using Noemi.Metier.Devis;
 using System.Resources;
 using Noemi.Presentation.Facadier.Graph;
 using Noemi.Utilitaires;
 using Noemi.Properties;
-using Noemi.Utilitaires.Tools;
 using Noemi.Metier.Facadier;
 
 namespace Noemi.Presentation.Facadier
@@ -2271,11 +2269,11 @@ namespace Noemi.Presentation.Facadier
 					{
 						if (e.Clicks == 2)
 						{
-							Console.WriteLine("2 clic");
+							System.Console.WriteLine("2 clic");
 						}
 						else if (e.Clicks == 1)
 						{
-							Console.WriteLine("1 clic");
+							System.Console.WriteLine("1 clic");
 						}
 
 					}
@@ -2925,7 +2923,7 @@ namespace Noemi.Presentation.Facadier
 			this.menuNiveauProfil = new System.Windows.Forms.ContextMenuStrip(this.components);
 			this.labelInfo = new System.Windows.Forms.Label();
 			this.groupBox1 = new System.Windows.Forms.GroupBox();
-			this.panelStruct = new Noemi.Presentation.Facadier.DoubleBufferedPanel();
+			this.panelStruct = new Noemi.Presentation.DoubleBufferedPanel();
 			((System.ComponentModel.ISupportInitialize)(this.splitContainer1)).BeginInit();
 			this.splitContainer1.Panel1.SuspendLayout();
 			this.splitContainer1.Panel2.SuspendLayout();

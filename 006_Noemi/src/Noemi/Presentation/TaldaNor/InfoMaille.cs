@@ -11,7 +11,6 @@ using System.Resources;
 using System.Drawing;
 using System.Windows.Media.Imaging;
 
-using Noemi.Metier.Tools;
 
 namespace Noemi.Presentation.TaldaNor
 {
@@ -468,7 +467,7 @@ namespace Noemi.Presentation.TaldaNor
 		public static readonly int[] cmLiaisonSizes = { 35, 70, 100, 150, 200, 250, 300 };
 		#endregion
 		#region Constructeurs
-		public InfoMaille(InfoRangee width, InfoRangee height,Noemi.Metier.om_Structure _typeStructure, int _decalageY1, int _decalageY2)
+		public InfoMaille(InfoRangee width, InfoRangee height,Noemi.Metier.om_Structure _typeStructure, int _decalageY1 = 0, int _decalageY2 = 0)
 		{
 			this.maRM = new System.Resources.ResourceManager(
 			  "Noemi.MesTraductions",

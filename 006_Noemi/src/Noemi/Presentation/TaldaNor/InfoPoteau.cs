@@ -33,7 +33,7 @@ namespace Noemi.Presentation.TaldaNor
             get { return _isPoteauSimple; }
         }
 
-        public InfoPoteau(int _decalage)
+        public InfoPoteau(int _decalage = 0)
         {
             decalage = _decalage;
         }

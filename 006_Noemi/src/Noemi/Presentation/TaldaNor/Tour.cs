@@ -1,6 +1,5 @@
 using Noemi.Metier;
 using Noemi.Presentation;
-using Noemi.Util;
 
 namespace Noemi.Presentation.TaldaNor
 {

@@ -1,12 +1,10 @@
 namespace Noemi.Presentation.Volume
 {
-    using MigraDoc.DocumentObjectModel;
-    using MigraDoc.DocumentObjectModel.Tables;
-    using MigraDoc.Rendering;
+    using MigraDocCore.DocumentObjectModel;
+    using MigraDocCore.DocumentObjectModel.Tables;
+    using MigraDocCore.Rendering;
     using Noemi.Metier;
-    using Noemi.Metier.Outils;
     using Noemi.Metier.Volume;
-    using Noemi.Presentation.Outils;
     using Noemi.Utilitaires;
     using System;
     using System.Collections.Generic;
@@ -286,7 +284,7 @@ namespace Noemi.Presentation.Volume
             }
             num_NbEchaf.Value = MaStructure.NbStructures;
             // The load-calculation button is shown only inside that domain.
-            if (!ToolBox.isSCAFFDomain())
+            if (!ToolBox.isELMERODomain())
             {
                 this.buttonDescenteDeCharge.Visible = false;
             }

@@ -1,4 +1,3 @@
-using Noemi.Metier.gestions;
 using Noemi.Metier.Volume;
 using Noemi.Utilitaires;
 using System;

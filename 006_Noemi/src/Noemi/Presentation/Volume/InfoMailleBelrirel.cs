@@ -1,4 +1,3 @@
-using Noemi.Generics.Classes.Translate;
 
 namespace Noemi.Presentation.Volume {
     /// <summary>

@@ -47,7 +47,7 @@ namespace Noemi.Views.Alsazo
             maillePage.Background = Brushes.LightSteelBlue;
             maRM = new System.Resources.ResourceManager("Noemi.MesTraductions", System.Reflection.Assembly.GetExecutingAssembly());
             // The load calculation button is shown only in the SCAFF domain.
-            if (!Noemi.Utilitaires.ToolBox.isSCAFFDomain())
+            if (!Noemi.Utilitaires.ToolBox.isELMERODomain())
             {
                 descenteDeCharges.Visibility = Visibility.Hidden;
             }
@@ -63,7 +63,7 @@ namespace Noemi.Views.Alsazo
             colorierButton();
             maillePage.Background = Brushes.LightSteelBlue;
             maRM = new System.Resources.ResourceManager("Noemi.MesTraductions", System.Reflection.Assembly.GetExecutingAssembly());
-            if (!Noemi.Utilitaires.ToolBox.isSCAFFDomain())
+            if (!Noemi.Utilitaires.ToolBox.isELMERODomain())
             {
                 descenteDeCharges.Visibility = Visibility.Hidden;
             }

@@ -1,5 +1,4 @@
 using Noemi.Metier;
-using Noemi.Metier.ChildItem;
 using System.Collections.Generic;
 using System.Windows.Shapes;
 

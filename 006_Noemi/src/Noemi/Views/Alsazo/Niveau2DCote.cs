@@ -5,20 +5,10 @@ using System.Windows.Media;
 using System.Windows.Shapes;
 using Noemi.Metier.Volume.ParamInterface;
 using Noemi.Controleur;
-using Noemi.Metier.Ferrailleur;
 using Noemi.Metier.Volume;
 using Noemi.Utilitaires;
-using Noemi.Metier.Mesure;
-using Noemi.Metier.Volume.Bardage;
-using Noemi.Views.Alsazo.Vue3D;
-using Noemi.Metier.Volume.Bardage.Prime;
 using System.Windows.Input;
-using Noemi.Metier.Volume.Console;
-using Noemi.Metier.Volume.Maille;
-using Noemi.Metier.Volume.PassagePieton;
-using Noemi.Metier.Chiffrage.Etiquette;
-using Noemi.Metier.Volume.Garde_corps;
-using Noemi.Metier.Volume.Amarrage;
+using Noemi.Views.Alsazo.Vue;
 
 namespace Noemi.Views.Alsazo
 {

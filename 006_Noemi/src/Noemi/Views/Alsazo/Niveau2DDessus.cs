@@ -8,6 +8,7 @@ namespace Noemi.Views.Alsazo {
     using Metier.Volume;
     using Metier.Volume.ParamInterface;
     using System;
+    using Noemi.Views.Alsazo.Vue;
 
     /// <summary>
     /// Top view of one level; only the deck and a hidden hit area are drawn, every other create

@@ -1,9 +1,6 @@
 using Noemi.Controleur;
-using Noemi.Metier.GestionAutoProj;
 using Noemi.Metier.Volume;
 using Noemi.Metier.Volume.ParamInterface;
-using Noemi.Metier.Volume.ParamNoemiACAD;
-using Noemi.Models;
 using Noemi.Views.Alsazo.ModelView;
 using System;
 using System.Collections.Generic;
@@ -13,6 +10,7 @@ using System.Windows.Input;
 using System.Windows.Media;
 using System.Windows.Resources;
 using System.Windows.Shapes;
+using Noemi.Views.Alsazo.Vue;
 
 namespace Noemi.Views.Alsazo
 {

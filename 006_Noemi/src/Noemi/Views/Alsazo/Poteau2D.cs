@@ -1,4 +1,3 @@
-using Noemi.Metier.Volume.ParamNoemiACAD;
 using System.Collections.Generic;
 using System.Reflection.Emit;
 using System.Windows;

@@ -1,6 +1,5 @@
 using System.Collections.Generic;
 using System.Windows.Shapes;
-using Noemi.Metier.Alsazo;
 
 namespace Noemi.Views.Alsazo
 {

@@ -1,5 +1,4 @@
 using Noemi.Metier.Volume.ParamInterface;
-using Noemi.Metier.Volume.ParamNoemiACAD;
 using System.Collections.Generic;
 using System.Security.Policy;
 using System.Windows;

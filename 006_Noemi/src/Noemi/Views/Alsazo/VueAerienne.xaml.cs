@@ -1,7 +1,6 @@
 using DocumentFormat.OpenXml.VariantTypes;
 using Noemi.Controleur;
 using System.Text.RegularExpressions;
-using Noemi.Divers;
 using System;
 using System.Collections.Generic;
 using System.Windows.Controls;

@@ -1,6 +1,5 @@
 using Noemi.Controleur;
 using System.Text.RegularExpressions;
-using Noemi.Divers;
 using System;
 using System.Collections.Generic;
 using System.Windows.Controls;

@@ -1,8 +1,8 @@
-using Belsalix.Metier;
+using Noemi.Metier;
 using System;
 using System.Windows.Forms;
 
-namespace Belsalix.Presentation.Volume
+namespace Noemi.Presentation.Volume
 {
     public partial class FM_BelrirelVolume : Form
     {

@@ -4,12 +4,12 @@ using System.Text;
 using System.Windows.Forms;
 using System.Drawing;
 using System.Resources;
-using Belsalix.Metier;
-using Belsalix.Metier.Volume;
-using Belsalix.Presentation;
-using Belsalix.Properties;
+using Noemi.Metier;
+using Noemi.Metier.Volume;
+using Noemi.Presentation;
+using Noemi.Properties;
 
-namespace Belsalix.Presentation.Volume
+namespace Noemi.Presentation.Volume
 {
 	public partial class FM_Volume : Form
 	{
@@ -23,7 +23,7 @@ namespace Belsalix.Presentation.Volume
 		}
 
 
-		public Belsalix.Metier.om_Volume uneStructure {
+		public Noemi.Metier.om_Volume uneStructure {
 			get;
 			set;
 		}
@@ -38,8 +38,8 @@ namespace Belsalix.Presentation.Volume
 
 		private bool isVolume;
 
-		private Image imgPlus = Belsalix.Properties.Resources.plus;
-		private Image imgMoins = Belsalix.Properties.Resources.moins;
+		private Image imgPlus = Noemi.Properties.Resources.plus;
+		private Image imgMoins = Noemi.Properties.Resources.moins;
 		
 		private Control controlMurTop, controlMurBottom, controlMurLeft, controlMurRight;
 		private InfoMaille currentMaille;
@@ -220,12 +220,12 @@ namespace Belsalix.Presentation.Volume
 		private PictureBox pb_InfoGC;
 		
 
-		public FM_Volume(Belsalix.Metier.om_Volume MaStructure, bool isVolume)
+		public FM_Volume(Noemi.Metier.om_Volume MaStructure, bool isVolume)
 		{
-			RM = new ResourceManager("Belsalix.Presentation.Ent_Automatique", System.Reflection.Assembly.GetExecutingAssembly());
-			maRM = new ResourceManager("Belsalix.MesTraductions", System.Reflection.Assembly.GetExecutingAssembly());
+			RM = new ResourceManager("Noemi.Presentation.Ent_Automatique", System.Reflection.Assembly.GetExecutingAssembly());
+			maRM = new ResourceManager("Noemi.MesTraductions", System.Reflection.Assembly.GetExecutingAssembly());
 			InitializeComponent();
-            Belsalix.Utilitaires.ToolBox.initSocieteForm(this);
+            Noemi.Utilitaires.ToolBox.initSocieteForm(this);
             lb_Responsabilite.Text = maRM.GetString("InfoResponsabilite");
 
 			this.isVolume = isVolume;
@@ -254,7 +254,7 @@ namespace Belsalix.Presentation.Volume
 			else
 				num_NbEchaf.Maximum = 1000;
 			num_NbEchaf.Value = MaStructure.NbStructures;
-            if (!Belsalix.Utilitaires.ToolBox.isSCAFFDomain())
+            if (!Noemi.Utilitaires.ToolBox.isELMERODomain())
             {
                 buttonDescenteDeCharge.Visible = false;
             }

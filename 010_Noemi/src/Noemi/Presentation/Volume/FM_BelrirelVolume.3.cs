@@ -6,17 +6,7 @@ using System.Resources;
 using System.Windows.Forms;
 using System.Globalization;
 using Noemi.Utilitaires;
-using Noemi.Metier.Client;
-using Noemi.Metier.Structure;
-using Noemi.Metier.Utilitaires;
-using Noemi.Metier.Configurations;
-using Noemi.Metier.Clients;
-using Noemi.Metier.Agences;
-using Noemi.Metier.Variables;
-using Noemi.Metier.Ent_Automatique;
-using Noemi.Metier.Moise;
 
-using static Noemi.Metier.Variables.ChargesUtiles;
 
 namespace Noemi.Presentation.Volume
 {

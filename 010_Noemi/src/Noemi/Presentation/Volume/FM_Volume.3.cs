@@ -801,7 +801,7 @@ namespace Noemi.Presentation.Volume
             ENT_CompoMontant fm = new ENT_CompoMontant(Convert.ToSingle(this.hauteur));
             // Each array is indexed by its combo box's selection, so the array's length has to
             // match the combo's number of items.
-            fm.hautBase = new float[] { this.val_DP, this.val_base, Convert.ToSingle(-0.25) }[this.cbb_ChoixDepFacade.SelectedIndex];
+            fm.hautBase = new float[] { FM_Volume.val_DP, FM_Volume.val_base, Convert.ToSingle(-0.25) }[this.cbb_ChoixDepFacade.SelectedIndex];
             fm.hautDepExt = new float[] { Convert.ToSingle(0.5), Convert.ToSingle(1.0), Convert.ToSingle(2.0), Convert.ToSingle(3.0) }[this.cbb_DepartExt.SelectedIndex];
             fm.hautDepInt = new float[] { Convert.ToSingle(0.5), Convert.ToSingle(1.0), Convert.ToSingle(2.0), Convert.ToSingle(3.0) }[this.cbb_DepartInt.SelectedIndex];
             fm.hautFinExt = new float[] { Convert.ToSingle(-1.0), Convert.ToSingle(-0.5) }[this.cbb_FinitionExt.SelectedIndex];

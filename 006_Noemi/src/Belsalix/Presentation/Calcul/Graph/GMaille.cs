@@ -2,9 +2,9 @@ using System;
 using System.Linq;
 using System.Drawing;
 
-using Belsalix.Presentation.TaldaNor;
+using Noemi.Presentation.TaldaNor;
 
-namespace Belsalix.Presentation.Calcul.Graph
+namespace Noemi.Presentation.Calcul.Graph
 {
     public class GMaille : IGraphControl
     {

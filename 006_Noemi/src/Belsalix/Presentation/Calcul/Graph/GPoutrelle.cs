@@ -1,9 +1,9 @@
 using System;
 using System.Drawing;
 using System.Linq;
-using Belsalix.Presentation.TaldaNor;
+using Noemi.Presentation.TaldaNor;
 
-namespace Belsalix.Presentation.Calcul.Graph
+namespace Noemi.Presentation.Calcul.Graph
 {
     class GPoutrelle : IGraphControl
     {

@@ -3,7 +3,7 @@ using System;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 
-namespace Belsalix.Presentation.Facadier.Graph
+namespace Noemi.Presentation.Facadier.Graph
 { 
 	/// <summary>
 	/// One level of the elevation: each part is an optional field set by an add method and painted

@@ -1,6 +1,6 @@
 using System.Drawing;
 
-namespace Belsalix.Presentation.Facadier.Graph
+namespace Noemi.Presentation.Facadier.Graph
 {
 	public static class PENS
 	{

@@ -4,10 +4,10 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
 using System.Windows.Media;
-using Belsalix.Controleur;
-using Belsalix.Metier;
+using Noemi.Controleur;
+using Noemi.Metier;
 
-namespace Belsalix.Views.Alsazo.Pages_Outils
+namespace Noemi.Views.Alsazo.Pages_Outils
 {
     /// <summary>
     /// Logique d'interaction pour PageDepart.xaml

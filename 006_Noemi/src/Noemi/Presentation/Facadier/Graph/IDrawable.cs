@@ -1,4 +1,3 @@
-using Noemi.Presentation.Facadier.States;
 using System.Drawing;
 using Noemi.Activation;
 

@@ -1,4 +1,3 @@
-using Noemi.Presentation.TaldaNor.States;
 using System.Drawing;
 using Noemi.Activation;
 using Noemi.Metier.TaldaNor;

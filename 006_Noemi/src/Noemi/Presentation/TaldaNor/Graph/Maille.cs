@@ -1,4 +1,3 @@
-using Noemi.TaldaNor;
 using System.Drawing;
 
 namespace Noemi.Presentation.TaldaNor.Graph

@@ -1,6 +1,4 @@
 using Noemi.Metier.Volume;
-using Noemi.Metier.Volume.ParamNoemiACAD;
-using Noemi.Models;
 using System.ComponentModel.Design;
 using System.Runtime.InteropServices.WindowsRuntime;
 using System.Windows;

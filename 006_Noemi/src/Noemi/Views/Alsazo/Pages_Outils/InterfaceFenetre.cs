@@ -1,5 +1,4 @@
 using Noemi.Metier;
-using Noemi.Metier.ChildItem;
 
 
 namespace Noemi.Views.Alsazo.Pages_Outils

@@ -4,7 +4,7 @@ using Noemi.Controleur;
 
 namespace Noemi.Views.Alsazo.Pages_Outils
 {
-    public partial class PageAcces : Page, ViewAlsazo.InterfaceFenetre
+    public partial class PageAcces : Page, InterfaceFenetre
     {
 
         public AlsazoControleur controleur;

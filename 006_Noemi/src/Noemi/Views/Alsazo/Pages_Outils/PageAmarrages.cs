@@ -8,7 +8,7 @@ namespace Noemi.Views.Alsazo.Pages_Outils
     /// <summary>
     /// Logique d'interaction pour PageAmarrages.xaml
     /// </summary>
-    public partial class PageAmarrages : Page, Noemi.Controleur.InterfaceFenetre
+    public partial class PageAmarrages : Page, InterfaceFenetre
     {
         
         public AlsazoControleur controleur;

@@ -9,7 +9,7 @@ namespace Noemi.Views.Alsazo.Pages_Outils
     /// <summary>
     /// Logique d'interaction pour PageConsoles.xaml
     /// </summary>
-    public partial class PageConsoles : Page, Noemi.Controleur.InterfaceFenetre
+    public partial class PageConsoles : Page, InterfaceFenetre
     {
 
         /// <summary>

@@ -6,7 +6,7 @@ using Noemi.Controleur;
 
 namespace Noemi.Views.Alsazo.Pages_Outils
 {
-    public partial class PageDiagonales : Page, ViewAlsazo.InterfaceFenetre
+    public partial class PageDiagonales : Page, InterfaceFenetre
     {
 
         public AlsazoControleur controleur;

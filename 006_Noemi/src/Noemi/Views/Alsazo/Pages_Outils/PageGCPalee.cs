@@ -5,7 +5,7 @@ using System.Windows.Controls;
 using Noemi.Controleur;
 
 namespace Noemi.Views.Alsazo.Pages_Outils {
-    public partial class PageGC : Page, ViewAlsazo.InterfaceFenetre {
+    public partial class PageGC : Page, InterfaceFenetre {
         /// <summary>
         /// Shared controller; every page reads and writes the structure through it, so it must be
         /// set before remplirComponent runs.

@@ -1,18 +1,12 @@
-using Belsalix.Controleur;
-using Belsalix.Metier.Client;
-using Belsalix.Metier.EchaEst; 
-using Belsalix.Metier.Echelle;
-using Belsalix.Metier.Volume;
-using Belsalix.Metier.IO;
-using Belsalix.Outils;
+using Noemi.Controleur;
+using Noemi.Metier.Volume;
 using System;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Media;
 using System.Resources; 
-using Belsalix.Outils.IO;
 
-namespace Belsalix.Views.Alsazo.Pages_Outils
+namespace Noemi.Views.Alsazo.Pages_Outils
 {
     /// <summary>
     /// Logique d'interaction pour PageFranchissement.xaml

@@ -5,19 +5,17 @@ using System.Windows.Controls;
 using System.Windows.Documents;
 using System.Windows.Input;
 using System.Windows.Media;
-using Belsalix.Controleur;
+using Noemi.Controleur;
 using System.Resources;
 using System.Reflection;
-using Belsalix.Outils;
-using MigraDoc.DocumentObjectModel;
-using Belsalix.Metier.Model;
+using MigraDocCore.DocumentObjectModel;
 
-namespace Belsalix.Views.Alsazo.Pages_Outils
+namespace Noemi.Views.Alsazo.Pages_Outils
 {
     public partial class PagePassagePieton : Page, InterfaceFenetre
     {
         /// <summary>
-        /// Loaded with the executing assembly's "Belsalix.MesTraductions" resources;
+        /// Loaded with the executing assembly's "Noemi.MesTraductions" resources;
         /// remplirComponent reads its labels through this, so it must be set before
         /// remplirComponent runs.
         /// </summary>
@@ -32,7 +30,7 @@ namespace Belsalix.Views.Alsazo.Pages_Outils
                 InitializeComponent();
                 this.controleur.activeTool = AlsazoControleur.Tools.PassagePieton;
                 this.remplirComponent();
-                maRM = new ResourceManager("Belsalix.MesTraductions", Assembly.GetExecutingAssembly());
+                maRM = new ResourceManager("Noemi.MesTraductions", Assembly.GetExecutingAssembly());
                 this.controleur.majAffichageClicOption();
             }
 
@@ -42,7 +40,7 @@ namespace Belsalix.Views.Alsazo.Pages_Outils
 				this.controleur = controleur;
                 // Must come before remplirComponent, which calls maRM.GetString for the combo box
                 // labels.
-                maRM = new ResourceManager("Belsalix.MesTraductions", Assembly.GetExecutingAssembly());
+                maRM = new ResourceManager("Noemi.MesTraductions", Assembly.GetExecutingAssembly());
                 this.remplirComponent();
 				// Marking the active tool before majAffichageClicOption lets the controller
 				// refresh its click options for the pedestrian passage tool.

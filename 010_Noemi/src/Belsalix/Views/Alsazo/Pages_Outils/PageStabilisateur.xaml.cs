@@ -1,10 +1,10 @@
-using Belsalix.Controleur;
+using Noemi.Controleur;
 using System;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Media;
 
-namespace Belsalix.Views.Alsazo.Pages_Outils
+namespace Noemi.Views.Alsazo.Pages_Outils
 {
     /// <summary>
     /// Logique d'interaction pour PageStabilisateur.xaml
