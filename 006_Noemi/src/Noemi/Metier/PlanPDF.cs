@@ -210,7 +210,7 @@ namespace Noemi.Metier
             double aspectRatio;
             // Only the ratio is read here, and the image file is released before MigraDoc opens it
             // again below. A zero-height image would make the ratio infinite.
-            using (var img = System.Drawing.Image.FromFile(cheminImage))
+            using (var img = Noemi.Utilitaires.ToolBox.imageFromFile(cheminImage))
             {
                 aspectRatio = (double)img.Width / img.Height;
             }

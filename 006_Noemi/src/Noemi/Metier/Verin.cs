@@ -125,7 +125,7 @@ namespace Noemi.Metier
             {
                 // Any error, such as a missing file or one that is not an image, makes this return
                 // null instead of throwing.
-                return System.Drawing.Image.FromFile(Constante.CheminResource + "\\TEC\\" + nom);
+                return Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\TEC\\" + nom);
             }
             catch (Exception)
             {

@@ -69,7 +69,7 @@ namespace Noemi.Presentation
             {
                 // If the background image can't be loaded, the error is reported and the form
                 // still opens, without a background.
-                this.panel1.BackgroundImage = Image.FromFile(Constante.CheminResource + @"\EE\mur.gif");
+                this.panel1.BackgroundImage = Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + @"\EE\mur.gif");
             }
             catch (Exception ex)
             {

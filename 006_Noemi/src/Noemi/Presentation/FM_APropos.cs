@@ -55,17 +55,17 @@ public class FM_APropos : Form
             base.Icon = Resources.ico_noemi_EE;
             // Image.FromFile keeps the file open while the image lives and throws if the path is
             // absent, so the dialog fails to open without the image files.
-            pb_noemi.BackgroundImage = Image.FromFile(Constante.CheminResource + "\\EE\\logo_noemiBIM_EE.png");
+            pb_noemi.BackgroundImage = Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\EE\\logo_noemiBIM_EE.png");
         }
         else
         {
             BackgroundImage = null;
             BackColor = Color.FromArgb(242, 243, 245);
             base.Icon = Resources.ico_noemi_MI;
-            pb_noemi.BackgroundImage = Image.FromFile(Constante.CheminResource + "\\MI\\logo_noemiBIM_MI.png");
+            pb_noemi.BackgroundImage = Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\MI\\logo_noemiBIM_MI.png");
             Text = Constante.societe_app3DVersion;
         }
-        pb_logo.BackgroundImage = Image.FromFile(Constante.societe_logo);
+        pb_logo.BackgroundImage = Noemi.Utilitaires.ToolBox.imageFromFile(Constante.societe_logo);
         l_agence.Text = Constante.societe_nomComplet;
         ll_mail.Text = Constante.societe_support;
         // The resource string must hold a {0} placeholder, which receives the full company name.

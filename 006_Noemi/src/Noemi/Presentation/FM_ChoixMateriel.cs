@@ -80,7 +80,7 @@ namespace Noemi.Presentation
             ucMat.ColorMat = color;
             // Image.FromFile throws if the path is missing or is not an image, before the tile is
             // added to the form.
-            ucMat.ImageMat = Image.FromFile(imgPath);
+            ucMat.ImageMat = Noemi.Utilitaires.ToolBox.imageFromFile(imgPath);
             ucMat.ClickMat += new UC_Materiel.ClickMatEventHandler(ucMat_ClickMat);
             ToolTip tt = new ToolTip();
             tt.SetToolTip(ucMat, tooltip);
@@ -119,7 +119,7 @@ namespace Noemi.Presentation
             pb.Width = width;
             pb.Height = height;
             pb.SizeMode = PictureBoxSizeMode.Zoom;
-            pb.Image = Image.FromFile(imgPath);
+            pb.Image = Noemi.Utilitaires.ToolBox.imageFromFile(imgPath);
             pb.Tag = url;
             pb.Cursor = Cursors.Hand;
             pb.Click += new EventHandler(pb_Click);

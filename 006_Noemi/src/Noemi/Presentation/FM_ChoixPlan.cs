@@ -124,7 +124,7 @@ namespace Noemi.Presentation
             // Throws if the file is missing or not an image. This happens before the control is
             // added, so the list and layout stay unchanged. The file stays open while the image is
             // in use.
-            ucPlan.ImagePlan = Image.FromFile(imgPath);
+            ucPlan.ImagePlan = Noemi.Utilitaires.ToolBox.imageFromFile(imgPath);
             ucPlan.ClickPlan += new UC_Plan.ClickPlanEventHandler(this.ucPlan_ClickPlan);
 
             this.groupBox1.Controls.Add(ucPlan);

@@ -35,7 +35,7 @@ namespace Noemi.Presentation
             // caption. Image.FromFile loads the file at once and throws if it is missing, so a
             // missing picture stops the whole menu from being built.
             choixMat.addMat("ALSAZO", maRM.GetString("tt_ALSAZO"), om_Alsazo.color, Constante.CheminResource + "\\EE\\img_Alsazo_EE.jpg",
-                om_Structure.typeStructure.alsazov2, Image.FromFile(Constante.CheminResource + "\\EE\\NT_CRAB_EE.jpg"), new MethodInvoker(delegate
+                om_Structure.typeStructure.alsazov2, Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\EE\\NT_CRAB_EE.jpg"), new MethodInvoker(delegate
             {
                 //ouvrir la notice technique
                 Documentations.ouvrireDocMulti();
@@ -43,56 +43,56 @@ namespace Noemi.Presentation
             
             // Volume shares the Alsazo help picture and opens the same Alsazo notice.
             choixMat.addMat("VOLUME", maRM.GetString("tt_VOLUME"), om_StructureVolume.color, Constante.CheminResource + "\\EE\\img_Volume_EE.jpg",
-                om_Structure.typeStructure.volumeCrab, Image.FromFile(Constante.CheminResource + "\\EE\\NT_CRAB_EE.jpg"), new MethodInvoker(delegate
+                om_Structure.typeStructure.volumeCrab, Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\EE\\NT_CRAB_EE.jpg"), new MethodInvoker(delegate
             {
                 //ouvrir la notice technique
                 Documentations.ouvrireDocMulti();
             }), maRM.GetString("NoticeTechnique"));
 
             choixMat.addMat("HELICRAB", maRM.GetString("tt_HELICRAB"), om_Helicrab.color, Constante.CheminResource + "\\EE\\img_Helicrab_EE.jpg",
-                om_Structure.typeStructure.helicrab, Image.FromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
+                om_Structure.typeStructure.helicrab, Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
                 {
                     //ouvrir la notice technique
                     Documentations.ouvrireDocHelicrab();
                 }), maRM.GetString("NoticeTechnique"));
 
             choixMat.addMat("ESCALIER CHANTIER 10P", maRM.GetString("tt_ESCALIER_CHANTIER_10P"), om_StructureVolume.color, Constante.CheminResource + "\\EE\\img_esc10p_acier.jpg",
-                om_Structure.typeStructure.escalier_chantier10p, Image.FromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
+                om_Structure.typeStructure.escalier_chantier10p, Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
                 {
                     //ouvrir la notice technique
                     Documentations.ouvrireDocEscalierChantier10p();
                 }), maRM.GetString("NoticeTechnique"));
 
             choixMat.addMat("ACCES CHANTIER 4P", maRM.GetString("tt_ACCES_CHANTIER_4P"), om_StructureVolume.color, Constante.CheminResource + "\\EE\\img_esc4p_alu.jpg",
-                om_Structure.typeStructure.escalier_chantier4p_alu, Image.FromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
+                om_Structure.typeStructure.escalier_chantier4p_alu, Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
                 {
                     //ouvrir la notice technique
                     Documentations.ouvrireDocEscalierChantier4pAlu();
                 }), maRM.GetString("NoticeTechnique"));
 
             choixMat.addMat("FACADIER", maRM.GetString("tt_FACADIER"), om_Facadier.color, Constante.CheminResource + "\\EE\\img_Facadier_EE.jpg",
-                om_Structure.typeStructure.facadier, Image.FromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
+                om_Structure.typeStructure.facadier, Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
                 {
                     //ouvrir la notice technique
                     Documentations.ouvrireDocFacadier();
                 }), maRM.GetString("NoticeTechnique"));
 
             choixMat.addMat("CIRCULAIRE", maRM.GetString("tt_CIRCULAIRE"), om_Circulaire.color, Constante.CheminResource + "\\EE\\img_Circulaire_EE.jpg",
-                om_Structure.typeStructure.circulaire, Image.FromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
+                om_Structure.typeStructure.circulaire, Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
                 {
                     //ouvrir la notice technique
                     Documentations.ouvrireDocCirculaire();
                 }), maRM.GetString("NoticeTechnique"));
 
             choixMat.addMat("TOURECHAF", maRM.GetString("tt_TOURECHAF"), om_TaldaNor.color, Constante.CheminResource + "\\EE\\img_TourechafVol_EE.jpg",
-                om_Structure.typeStructure.volumeTec, Image.FromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
+                om_Structure.typeStructure.volumeTec, Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
                 {
                     //ouvrir la notice technique
                     Documentations.ouvrireDocToecEE();
                 }), maRM.GetString("NoticeTechnique"));
             // The CEP tower entry opens the same notice as the plain tower entry.
             choixMat.addMat("TOURECHAF CEP", maRM.GetString("tt_TOURECHAF_CEP"), om_TaldaNorCalcul.color, Constante.CheminResource + "\\EE\\img_CEP_EE.jpg",
-                om_Structure.typeStructure.volumeTecCalcul, Image.FromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
+                om_Structure.typeStructure.volumeTecCalcul, Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\EE\\NT_TEC_EE.jpg"), new MethodInvoker(delegate
                 {
                     //ouvrir la notice technique
                     Documentations.ouvrireDocToecEE();

@@ -319,7 +319,7 @@ namespace Noemi.Presentation
                 ToolBox.loadPictureBox(pb_Logo, Constante.logoPath);
                 // Image.FromFile keeps the file locked for as long as the image is in use, so this
                 // logo file cannot be replaced while the form is open.
-                pb_logo3D.BackgroundImage = Image.FromFile(Constante.CheminResource + "\\EE\\logo_noemiBIM_EE.png");
+                pb_logo3D.BackgroundImage = Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\EE\\logo_noemiBIM_EE.png");
                 MenuStrip_Appli.BackgroundImage = Properties.Resources.degrade_ee;
                 this.BackgroundImage = Properties.Resources.degrade_ee;
                 pb_ouvrir.Image = Properties.Resources.ouvrir_ent;
@@ -378,7 +378,7 @@ namespace Noemi.Presentation
                 {
                     ToolBox.loadPictureBox(pb_Logo, Constante.CheminResource + "\\MI\\logo_noemiBIM_MI.png");
                 }
-                pb_logo3D.BackgroundImage = Image.FromFile(Constante.logoPath);
+                pb_logo3D.BackgroundImage = Noemi.Utilitaires.ToolBox.imageFromFile(Constante.logoPath);
                 this.BackgroundImage = null;
                 this.BackColor = Color.FromArgb(242, 243, 245);
                 pb_ouvrir.Image = Properties.Resources.ouvrir_mills;

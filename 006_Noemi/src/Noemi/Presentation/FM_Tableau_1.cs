@@ -300,7 +300,7 @@ namespace Noemi.Presentation
             double? displayWidth = null;
             try
             {
-                using (System.Drawing.Image src = System.Drawing.Image.FromFile(imgPath))
+                using (System.Drawing.Image src = Noemi.Utilitaires.ToolBox.imageFromFile(imgPath))
                 {
                     // Résolution source (pixels → points : 1 pouce = 72 points)
                     double dpiX = src.HorizontalResolution > 0 ? src.HorizontalResolution : 96;
@@ -504,7 +504,7 @@ namespace Noemi.Presentation
             MigraDocCore.DocumentObjectModel.Shapes.Image img = p.AddImage(imgPath);
             img.LockAspectRatio = true;
 
-            using (System.Drawing.Image src = System.Drawing.Image.FromFile(imgPath))
+            using (System.Drawing.Image src = Noemi.Utilitaires.ToolBox.imageFromFile(imgPath))
             {
                 // The ratio is taken from pixel counts, not from resolution, so non-square DPI
                 // images keep their pixel proportions here. A zero-height image would divide by

@@ -72,7 +72,7 @@ namespace Noemi.Presentation
 
         private Image GetCopyImage(string path)
         {
-            using (Image img = Image.FromFile(path))
+            using (Image img = Noemi.Utilitaires.ToolBox.imageFromFile(path))
             {
                 return new Bitmap(img);
             }

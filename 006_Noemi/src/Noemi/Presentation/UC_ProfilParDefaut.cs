@@ -52,7 +52,7 @@ namespace Noemi.Presentation
             {
                 try
                 {
-                    imageProfil.Image = System.Drawing.Image.FromFile(chemin);
+                    imageProfil.Image = Noemi.Utilitaires.ToolBox.imageFromFile(chemin);
                     imageProfil.SizeMode = PictureBoxSizeMode.StretchImage;
                 }
                 catch (Exception e)

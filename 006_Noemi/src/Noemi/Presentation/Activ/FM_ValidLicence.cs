@@ -31,19 +31,19 @@ namespace Noemi.Presentation.Activ
             InitializeComponent();
             ToolBox.initSocieteForm(this);
 
-            // Any société other than "EE" gets the MI images. Image.FromFile throws if a file is
-            // missing and keeps the file locked while the image is alive.
+            // Any société other than "EE" gets the MI images. imageFromFile throws if a file is
+            // missing.
             if (Constante.societe == "EE")
             {
                 ToolBox.loadPictureBox(pictureBoxLogo, Constante.CheminResource + @"\EE\logo_EE_start.png");
-                pb_3D.BackgroundImage = System.Drawing.Image.FromFile(Constante.CheminResource + @"\EE\logo_noemiBIM_EE.png");
+                pb_3D.BackgroundImage = ToolBox.imageFromFile(Constante.CheminResource + @"\EE\logo_noemiBIM_EE.png");
             }
             else
             {
                 ToolBox.loadPictureBox(pictureBoxLogo, Constante.CheminResource + @"\MI\logo_MI.png");
                 // The width is only set for the MI logo.
                 pictureBoxLogo.Width = 180;
-                pb_3D.BackgroundImage = System.Drawing.Image.FromFile(Constante.CheminResource + @"\MI\logo_noemiBIM_MI_pro.png");
+                pb_3D.BackgroundImage = ToolBox.imageFromFile(Constante.CheminResource + @"\MI\logo_noemiBIM_MI_pro.png");
             }
         }
 

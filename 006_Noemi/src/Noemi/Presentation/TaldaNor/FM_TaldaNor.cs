@@ -165,9 +165,9 @@ namespace Noemi.Presentation.TaldaNor
             ToolBox.loadPictureBox(pb_Legende, Constante.CheminResource + "\\LegendeTecVol.png");
 
             //Image Mode
-            imgVolume = Image.FromFile(Constante.CheminResource + "\\" + Constante.societe + "\\img_TaldaNor-128.jpg");
-            imgClavetage = Image.FromFile(Constante.CheminResource + "\\" + Constante.societe + "\\img_TecClavetage-128.jpg");
-            imgRoulant = Image.FromFile(Constante.CheminResource + "\\" + Constante.societe + "\\img_TecRoulant-128.jpg");
+            imgVolume = Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\" + Constante.societe + "\\img_TaldaNor-128.jpg");
+            imgClavetage = Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\" + Constante.societe + "\\img_TecClavetage-128.jpg");
+            imgRoulant = Noemi.Utilitaires.ToolBox.imageFromFile(Constante.CheminResource + "\\" + Constante.societe + "\\img_TecRoulant-128.jpg");
             this.isVolume = isVolume;
             uneStructure = MaStructure;
             StructureTemp = MaStructure;
