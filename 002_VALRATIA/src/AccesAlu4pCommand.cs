@@ -60,7 +60,7 @@ namespace VALRATIA
 
                 // The original Revit point, not the converted one, is passed as the placement
                 // location.
-                vol.ModalDialogVolume(recs, pt2, Noemi.Metier.om_Structure.typeStructure.ACCESALU4P);
+                vol.ModalDialogVolume(recs, pt2, Noemi.Metier.om_Structure.typeStructure.escalier_chantier4p_alu);
             }
             catch (Autodesk.Revit.Exceptions.OperationCanceledException)
             {

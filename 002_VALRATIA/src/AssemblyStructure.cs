@@ -5,7 +5,6 @@ using System.IO;
 using System.Linq;
 
 using Autodesk.Revit.DB;
-using Noemi.Metier.om_Structure;
 using Microsoft.VisualBasic.FileIO;
 using VALRATIA.Insertion;
 

@@ -5,7 +5,6 @@ using System.Windows;
 using Autodesk.Revit.Attributes;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.UI;
-using VALRATIA.Settings;
 using ALRERIA.ViewModels.FiltreSelection;
 using ALRERIA.Views.FiltreSelection;
 

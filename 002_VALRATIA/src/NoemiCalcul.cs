@@ -6,7 +6,6 @@ using Autodesk.Revit.UI;
 using Noemi.Controleur;
 using Noemi.Export;
 using Noemi.Metier;
-using Noemi.Outils;
 using Noemi.Persistance;
 using Noemi.Presentation;
 using Noemi.Presentation.Calcul;

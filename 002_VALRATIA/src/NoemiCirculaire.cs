@@ -4,7 +4,6 @@ using Autodesk.Revit.DB;
 using Autodesk.Revit.UI;
 using Noemi.Export;
 using Noemi.Metier;
-using Noemi.Outils;
 using Noemi.Persistance;
 using Noemi.Presentation;
 using Noemi.Presentation.Circulaire;

@@ -5,7 +5,6 @@ using Autodesk.Revit.UI;
 using Noemi.Export;
 using Noemi.Metier;
 using Noemi.Metier.Volume;
-using Noemi.Outils;
 using Noemi.Persistance;
 using Noemi.Presentation;
 using Noemi.Presentation.Helicrab;

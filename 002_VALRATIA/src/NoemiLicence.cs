@@ -40,7 +40,7 @@ namespace VALRATIA
                     // Reading the instance creates the proxy before the web check.
                     var a = Noemi.Utilitaires.S_NoemiProxy.Instance;
 
-                    if (!Noemi.Utilitaires.ToolBox.isSCAFFDomain())
+                    if (!Noemi.Utilitaires.ToolBox.isELMERODomain())
                     {
                         // For company "EE" the demo is checked before the local licence; for other
                         // companies, only the licence is checked.
@@ -95,7 +95,7 @@ namespace VALRATIA
                 {
                     var a = Noemi.Utilitaires.S_NoemiProxy.Instance;
 
-                    if (!Noemi.Utilitaires.ToolBox.isSCAFFDomain())
+                    if (!Noemi.Utilitaires.ToolBox.isELMERODomain())
                     {
                         if (Noemi.Constante.societe == "EE")
                         {

@@ -1,4 +1,3 @@
-using VALRATIA.Settings;
 using ALRERIA.Interfaces.FiltreSelection;
 
 namespace VALRATIA

@@ -402,7 +402,7 @@ namespace NOEMI_CAD
                 MaListe.MesStructures.Add(monTecVol);
                 monTecVol.structure.isSol = false;
 
-                using (FM_TaldaNor fm = new FM_TaldaNor(monTecVol, true))
+                using (FM_TaldaNor fm = new FM_TaldaNor(monTecVol, true, true))
                 {
                     if (tmpWidth >= 1 && tmpHeight >= 1)
                         fm.construireStructureAuto(Convert.ToDecimal(tmpWidth), Convert.ToDecimal(tmpHeight));
@@ -522,7 +522,7 @@ namespace NOEMI_CAD
         {
             DialogResult resultLib = DialogResult.Cancel;
 
-            using (FM_CalculVolume hForm = new FM_CalculVolume(myStructure, true, MaListe))
+            using (FM_CalculVolume hForm = new FM_CalculVolume(myStructure, true, MaListe, true))
             {
                 if (isParamVide)
                 {
@@ -609,7 +609,7 @@ namespace NOEMI_CAD
                         Core.Application.ShowAlertDialog("Licence NOEMI invalide");
                     }
                 }
-                catch (Exception exc)
+                catch (System.Exception exc)
                 {
                     Core.Application.ShowAlertDialog(exc.Message);
                 }

@@ -429,7 +429,7 @@ namespace VALRATIA.Bibliotheque
                                             rotationIndex++;
                                             continue;
                                         }
-                                        var familyinsert = new BelsalixFamily(new PartData(adjustedTypeName, newLocation)
+                                        var familyinsert = new NoemiFamily(new PartData(adjustedTypeName, newLocation)
                                         { Psi = newRotationRad, MirrorYZPlaneXScale = part.MirrorYZPlaneXScale , MirrorZXPlaneYScale = part.MirrorZXPlaneYScale});
                                         familyinsert.LoadFamily(doc);
                                         ElementId insertedTriangleId = familyinsert.CreateInstance(doc);

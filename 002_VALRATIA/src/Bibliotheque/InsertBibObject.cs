@@ -7,7 +7,6 @@ using VALRATIA.Snap;
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using System.Windows.Markup;
 
 namespace VALRATIA.Bibliotheque
 {

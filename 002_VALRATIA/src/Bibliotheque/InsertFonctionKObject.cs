@@ -1,5 +1,5 @@
 using Autodesk.Revit.DB;
-using Belsalix.Utilitaires.DAO;
+using Noemi.Utilitaires.DAO;
 using VALRATIA.Insertion;
 using VALRATIA.Snap;
 using System;
@@ -315,7 +315,7 @@ namespace VALRATIA.Bibliotheque
                                 Point3D point3d2 = fctK.scu.getPoint3SCU(pp1, pp2, roundedX, roundedY);
                                 XYZ p3 = new XYZ(point3d2.X / 0.3048, point3d2.Y / 0.3048, pSnap1.Z / 0.3048);
                                 Location3p location3P = new Location3p();
-                                Rec rec = location3P.calculerRec(new Belsalix.Utilitaires.DAO.Point(pSnap1.X, pSnap1.Y), new Belsalix.Utilitaires.DAO.Point(pSnap2.X, pSnap2.Y), new Belsalix.Utilitaires.DAO.Point(p3.X, p3.Y));
+                                Rec rec = location3P.calculerRec(new Noemi.Utilitaires.DAO.Point(pSnap1.X, pSnap1.Y), new Noemi.Utilitaires.DAO.Point(pSnap2.X, pSnap2.Y), new Noemi.Utilitaires.DAO.Point(p3.X, p3.Y));
 
                                 double d1 = Math.Round(ConvertUtils.ConvertFromInternalUnits(rec.D1), 2);
                                 double d2 = Math.Round(ConvertUtils.ConvertFromInternalUnits(rec.D2), 2);
@@ -389,7 +389,7 @@ namespace VALRATIA.Bibliotheque
 
                                     foreach (PartData data in listPartData)
                                     {
-                                        var belsalixFamily = new BelsalixFamily(data);
+                                        var belsalixFamily = new NoemiFamily(data);
                                         belsalixFamily.LoadFamily(doc);
                                         ElementId elementId = belsalixFamily.CreateInstance(doc);
                                         listSelection.Add(elementId);

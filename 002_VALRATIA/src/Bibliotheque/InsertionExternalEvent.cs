@@ -12,7 +12,7 @@ using Autodesk.Revit.DB.Mechanical;
 using Autodesk.Revit.DB.Plumbing;
 using System.Windows.Media.Media3D;
 using VALRATIA.Insertion;
-using Belsalix.Utilitaires.DAO;
+using Noemi.Utilitaires.DAO;
 
 namespace VALRATIA.Bibliotheque
 {

@@ -6,7 +6,6 @@ using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.UI;
 using Autodesk.Revit.UI.Selection;
 using VALRATIA.DescenteDeCharges;
-using VALRATIA.Droit.Permission;
 using ALRERIA.Interfaces.DescenteDeCharges;
 using RevitUnit = Autodesk.Revit.DB.Units;
 using RevitUnitUtils = Autodesk.Revit.DB.UnitUtils;
@@ -905,7 +904,7 @@ namespace VALRATIA.DescenteDeCharges
             return tempPathFileName;
         }
 
-        public List<(string ArtCode, string Name, string Ratio)> listPiecesRatioNom()
+        public List<(string Nom, string Numero, string SurfSelect)> listPiecesRatioNom()
         {
             // Lists only library items whose code appears in the ratio file, in library order.
             var result = new List<(string ArtCode, string Name, string Ratio)>();

@@ -1,6 +1,5 @@
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
-using ScaffRvtUtils;
 using System;
 using System.Collections.Generic;
 

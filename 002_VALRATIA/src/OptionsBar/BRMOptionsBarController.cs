@@ -30,7 +30,7 @@ namespace VALRATIA.OptionsBar
         private static List<Element> _secondSelection; // Deuxième sélection d'éléments Revit
         private static Action<List<Element>, List<Element>, string> _onValidation; // Callback de validation
         private static bool? _hasAtLeastOneParallel = null;
-        private static BelsalixSelectionFilter filter = new BelsalixSelectionFilter();
+        private static NoemiSelectionFilter filter = new NoemiSelectionFilter();
 
         /// <summary>
         /// Détermine si un FamilyInstance est parallèle (même sens ou sens opposé) à la rotation du SCU.

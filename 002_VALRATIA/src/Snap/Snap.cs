@@ -1,5 +1,4 @@
 using Autodesk.Revit.DB;
-using Belsalix;
 using System;
 using System.Globalization;
 

@@ -1,3 +1,4 @@
+using Noemi.Persistance;
 using System.Collections.Generic;
 
 namespace VALRATIA.Snap

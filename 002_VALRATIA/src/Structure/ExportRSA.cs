@@ -2,7 +2,6 @@ using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.UI;
 using Noemi;
-using NoemiEnt;
 using VALRATIA.Snap;
 using System;
 using System.Collections.Generic;

@@ -14,7 +14,7 @@ namespace VALRATIA.Bibliotheque
         /// <summary>
         /// Dictionnaire associant un nom de famille à une liste de types Revit.
         /// </summary>
-        public SerializableDictionnaryBibRevit<string, List<TypeRevit>> dicoFamilleRevit;
+        public Noemi.Persistance.SerializableDictionary<string, List<TypeRevit>> dicoFamilleRevit;
 
         /// <summary>
         /// Initialise une nouvelle instance de la classe <see cref="bd_BibListRevit"/>.
@@ -22,7 +22,7 @@ namespace VALRATIA.Bibliotheque
         public bd_BibListRevit()
         {
             // Starts empty so a new library serialises with an empty dictionary.
-            dicoFamilleRevit = new SerializableDictionnaryBibRevit<string, List<TypeRevit>>();
+            dicoFamilleRevit = new Noemi.Persistance.SerializableDictionary<string, List<TypeRevit>>();
         }
         
 

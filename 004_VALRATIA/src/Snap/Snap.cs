@@ -151,7 +151,7 @@ namespace VALRATIA.Snap
     public class S_BibSnaps
     {
         private static volatile S_BibSnaps instance;
-        private static string paramFilePath = Belsalix.Constante.CheminBase + "\\Snap.nsr";
+        private static string paramFilePath = Noemi.Constante.CheminBase + "\\Snap.nsr";
         private static object syncRoot = new object();
 
         public bd_snap bd_FamilySnaps { get; set; }

@@ -68,6 +68,8 @@ namespace Noemi.Metier
             volumeTecPRE,
             tuto,
             pylone,
+            Plateforme,
+            Blondin,
         }
         #region variables locales
         /// <summary>

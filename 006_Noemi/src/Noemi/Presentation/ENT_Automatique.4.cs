@@ -64,14 +64,14 @@ namespace Noemi.Presentation
 
             InitialisationComboBox();
             remplirLargeursStab();
-            if (uneStructure.loaded)
-            {
-                Chargement_Structure();
-            }
-            else
+            // A new structure starts from its own values (index 0 of each list), then from the
+            // defaults initParam gives.
+            hauteur = uneStructure.HauteurPlancher;
+            MaJHauteurStab();
+            Chargement_Structure();
+            if (!uneStructure.loaded)
             {
                 initParam();
-                lb_NbDegagement.Text = uneStructure.NbDegagements.ToString();
             }
 
             hauteur = uneStructure.HauteurPlancher;
@@ -143,8 +143,8 @@ namespace Noemi.Presentation
         }
 
         /// <summary>
-        /// The stabilisers are fixed at a level: every 2 m from 2 m up to the deck height. The
-        /// chosen level is kept while it still exists.
+        /// The stabilisers are fixed at a level: every 2 m from 2 m up to the deck height (2 m at
+        /// least). The chosen level is kept while it still exists.
         /// </summary>
         private void MaJHauteurStab()
         {
@@ -152,7 +152,7 @@ namespace Noemi.Presentation
             {
                 int index = cbb.SelectedIndex;
                 cbb.Items.Clear();
-                for (float h = 2; h <= hauteur; h += 2)
+                for (float h = 2; h <= Math.Max(hauteur, 2); h += 2)
                 {
                     cbb.Items.Add(h.ToString("0.00"));
                 }

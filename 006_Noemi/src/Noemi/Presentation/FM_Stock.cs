@@ -85,7 +85,7 @@ namespace Noemi.Presentation
             indexLibelle = this.dataGridViewResultats.Columns["Libellé"].Index;
             indexNoemi = this.dataGridViewResultats.Columns["NOEMI"].Index;
             indexLoc = this.dataGridViewResultats.Columns["QuantiteLocation"].Index;
-            indexChantier = this.dataGridViewResultats.Columns["QuantiteCHantier"].Index;
+            indexChantier = this.dataGridViewResultats.Columns["QuantiteChantier"].Index;
             indexVente = this.dataGridViewResultats.Columns["QuantiteVente"].Index;
             this.dataGridViewResultats.Columns[indexChantier].Visible = false;
             this.dataGridViewResultats.Columns[indexVente].Visible = false;

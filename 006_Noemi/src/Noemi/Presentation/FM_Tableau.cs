@@ -459,7 +459,7 @@ namespace Noemi.Presentation
 
             // Type.GetTypeFromProgID returns null when no COM class is registered under that
             // ProgID. Without Outlook, every "send by mail" entry and its separator is hidden.
-            if (Type.GetTypeFromProgID("Outlook.Application") == null)
+            if (ToolBox.typeFromProgID("Outlook.Application") == null)
             {
                 this.m_envoyerParMailToolStripMenuItem.Visible = false;
                 this.envoyerParMailToolStripMenuItem.Visible = false;

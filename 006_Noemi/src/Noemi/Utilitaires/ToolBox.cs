@@ -194,6 +194,24 @@ namespace Noemi.Utilitaires
             }
         }
         
+        /// <summary>
+        /// The COM class registered under a ProgID, or null; where COM is not to be had (Mono), the
+        /// class of a referenced assembly that carries that ProgId (a stand-in).
+        /// </summary>
+        public static Type typeFromProgID(string progID)
+        {
+            try { return Type.GetTypeFromProgID(progID); }
+            catch (NotImplementedException)
+            {
+                foreach (System.Reflection.AssemblyName a in System.Reflection.Assembly.GetExecutingAssembly().GetReferencedAssemblies())
+                    if (a.Name.StartsWith("Microsoft.Office.Interop."))
+                    foreach (Type t in System.Reflection.Assembly.Load(a).GetExportedTypes())
+                        foreach (System.Runtime.InteropServices.ProgIdAttribute p in t.GetCustomAttributes(typeof(System.Runtime.InteropServices.ProgIdAttribute), false))
+                            if (p.Value == progID) return t;
+                return null;
+            }
+        }
+
         public static void openFile(string fileName)
         {
             try

@@ -43,7 +43,7 @@ namespace Noemi.Presentation.Volume
         /// Rebuilds the grid for a width and a depth in metres: as many bays of the default size as
         /// fit, then the largest size that fits in the rest (if one does).
         /// </summary>
-        private void construireStructureAuto(decimal width, decimal height)
+        public void construireStructureAuto(decimal width, decimal height)
         {
             while (widthRangeeList.Count > 0)
             {
@@ -64,7 +64,12 @@ namespace Noemi.Presentation.Volume
             foreach (int idDimension in repartition((int)Math.Round(height * 100), idDefaut))
             {
                 insertHeightLabelMaille(heightRangeeList.Count, idDimension);
-                insertHeightControlM(heightRangeeList.Count - 1, true);
+                // The first row has no row to copy from: its bays are floors; the next rows copy it.
+                insertHeightControlM(heightRangeeList.Count - 1, heightRangeeList.Count > 1);
+                if (heightRangeeList.Count == 1)
+                {
+                    listInfoMaille[0].ForEach(im => im.isPlancher = true);
+                }
                 insertHeightPbMore(heightPbMore.Count);
             }
             updatePanel();

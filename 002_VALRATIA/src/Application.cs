@@ -1,0 +1,189 @@
+using System;
+using System.IO;
+using Autodesk.Revit.ApplicationServices;
+using Autodesk.Revit.DB.Events;
+using Autodesk.Revit.UI;
+using ALRERIA.Resources.Langs;
+using ALRERIA.ViewModels.Bibliotheque;
+using ALRERIA.ViewModels.DescenteDeCharges;
+using ALRERIA.Views.Bibliotheque;
+using ALRERIA.Views.DescenteDeCharges;
+using Noemi;
+using Noemi.Utilitaires;
+using VALRATIA.Bibliotheque;
+using VALRATIA.DescenteDeCharges;
+
+namespace VALRATIA
+{
+    /// <summary>
+    /// The add-in's application, named by the .addin manifest: at start-up it builds the NOEMI
+    /// ribbon tab, creates the external events the panes and commands raise and, once Revit is
+    /// initialised, the library and load-calculation dockable panes. Commands reach it through
+    /// thisApp.
+    /// </summary>
+    public class Application : IExternalApplication
+    {
+        public static Application thisApp;
+
+        public const string TabName = "NOEMI";
+        public static readonly DockablePaneId BibPaneId = new DockablePaneId(new Guid("5C1B7E2A-3D4F-4B8E-9A61-0F2D7C9E4B13"));
+        public static readonly DockablePaneId DDCPaneId = new DockablePaneId(new Guid("A7E3C9D1-6B2F-4E58-8C14-93D0B5F2A6E7"));
+
+        public GestionSCU gestionSCU;
+        public GestionBibliotheque gestionBib;
+        public FonctionK fonctionK;
+        public GestionDescenteDeCharges gestionDescenteDeCharges;
+        public PageInsertionGeneralViewModel pageInsertionGeneralViewModel;
+
+        public InsertionExternalEvent insertionExternalEventHandler;
+        public ExternalEvent insertionExternalEvent;
+        public InsertPartsExternalEvent insertPartsExternalEventHandler;
+        public ExternalEvent insertPartsExternalEvent;
+        public DeleteAndInsertPartsExternalEvent deleteAndInsertPartsHandler;
+        public ExternalEvent deleteAndInsertPartsEvent;
+        public GestionListeExternalEvent gestionListeExternalEventHandler;
+        public ExternalEvent gestionListeExternalEvent;
+
+        public Result OnStartup(UIControlledApplication application)
+        {
+            thisApp = this;
+
+            // Les chemins de NOEMI (bases, fichiers temporaires) sont ceux de l'installation.
+            string noemiPath = S_WinReg.Instance.getSocieteReg("Path");
+            if (!string.IsNullOrEmpty(noemiPath))
+            {
+                Constante.initConstante(noemiPath);
+            }
+
+            insertionExternalEventHandler = new InsertionExternalEvent();
+            insertionExternalEvent = ExternalEvent.Create(insertionExternalEventHandler);
+            insertPartsExternalEventHandler = new InsertPartsExternalEvent();
+            insertPartsExternalEvent = ExternalEvent.Create(insertPartsExternalEventHandler);
+            deleteAndInsertPartsHandler = new DeleteAndInsertPartsExternalEvent();
+            deleteAndInsertPartsEvent = ExternalEvent.Create(deleteAndInsertPartsHandler);
+            gestionListeExternalEventHandler = new GestionListeExternalEvent();
+            gestionListeExternalEvent = ExternalEvent.Create(gestionListeExternalEventHandler);
+
+            // The library needs a UIApplication, which Revit gives once it is initialised.
+            application.ControlledApplication.ApplicationInitialized += OnApplicationInitialized;
+
+            CreateRibbon(application);
+            return Result.Succeeded;
+        }
+
+        public Result OnShutdown(UIControlledApplication application)
+        {
+            application.ControlledApplication.ApplicationInitialized -= OnApplicationInitialized;
+            return Result.Succeeded;
+        }
+
+        private void OnApplicationInitialized(object sender, ApplicationInitializedEventArgs e)
+        {
+            UIApplication uiApplication = new UIApplication(sender as Autodesk.Revit.ApplicationServices.Application);
+            CreateLibrary(uiApplication);
+            CreatePanes(uiApplication);
+        }
+
+        /// <summary>The user coordinate system, the library read from its folder, the quick insertion.</summary>
+        public void CreateLibrary(UIApplication uiApplication)
+        {
+            gestionSCU = new GestionSCU(uiApplication);
+            gestionBib = new GestionBibliotheque(uiApplication, gestionSCU.scu);
+            fonctionK = new FonctionK(uiApplication, gestionSCU.scu);
+        }
+
+        /// <summary>The library pane (insertion pages) and the load-calculation pane.</summary>
+        public void CreatePanes(UIApplication uiApplication)
+        {
+            pageInsertionGeneralViewModel = new PageInsertionGeneralViewModel(gestionSCU, gestionBib, fonctionK, true);
+            var pageBib = new PageInsertionGeneral(pageInsertionGeneralViewModel);
+            uiApplication.RegisterDockablePane(BibPaneId, Lang.RibBibTxt, new PaneProvider(pageBib));
+
+            gestionDescenteDeCharges = new GestionDescenteDeCharges(uiApplication);
+            var pageDDC = new PageDescenteDeCharges(new PageDescenteDeChargesVueModel(gestionDescenteDeCharges));
+            uiApplication.RegisterDockablePane(DDCPaneId, Lang.RibDescenteChargeTxt, new PaneProvider(pageDDC));
+        }
+
+        private static void CreateRibbon(UIControlledApplication application)
+        {
+            application.CreateRibbonTab(TabName);
+
+            RibbonPanel structures = application.CreateRibbonPanel(TabName, Lang.RibPanelStructure);
+            structures.AddItem(UIUtils.CreatePushButton<TecVol2Command>("TecVol2", UIUtils.GetImageNameDef<TecVol2Command>()));
+            structures.AddItem(UIUtils.CreatePushButton<CalculCEP2Command>("CalculCEP2", UIUtils.GetImageNameDef<CalculCEP2Command>()));
+            structures.AddItem(UIUtils.CreatePushButton<AlsazoCommand>("Alsazo", UIUtils.GetImageNameDef<AlsazoCommand>()));
+            structures.AddItem(UIUtils.CreatePushButton<HelicrabCommand>("Helicrab", UIUtils.GetImageNameDef<HelicrabCommand>()));
+            structures.AddItem(UIUtils.CreatePushButton<ImportCommand>("Import", UIUtils.GetImageNameDef<ImportCommand>()));
+            structures.AddItem(UIUtils.CreatePushButton<DescenteDeChargesCommand>("DescenteCharge", UIUtils.GetImageNameDef<DescenteDeChargesCommand>()));
+
+            RibbonPanel noemi = application.CreateRibbonPanel(TabName, Lang.RibPanelNom);
+            noemi.AddItem(UIUtils.CreatePushButton<NoemiAddViewFiltersCommand, GraphicalViewOnlyAvailability>("NoemiAddViewFilters", UIUtils.GetImageNameDef<NoemiAddViewFiltersCommand>()));
+            noemi.AddItem(UIUtils.CreatePushButton<NoemiRmViewFiltersCommand, GraphicalViewOnlyAvailability>("NoemiRmViewFilters", UIUtils.GetImageNameDef<NoemiRmViewFiltersCommand>()));
+            noemi.AddItem(UIUtils.CreatePushButton<NoemiParamFiltersCommand>("NoemiParamFilters", UIUtils.GetImageNameDef<NoemiParamFiltersCommand>()));
+            noemi.AddItem(UIUtils.CreatePushButton<NoemiSelectPhaseCommand>("NoemiSelectPhase", UIUtils.GetImageNameDef<NoemiSelectPhaseCommand>()));
+            noemi.AddItem(UIUtils.CreatePushButton<NoemiNomSelectionCommand>("NoemiNomSelection", UIUtils.GetImageNameDef<NoemiNomSelectionCommand>()));
+            noemi.AddItem(UIUtils.CreatePushButton<NoemiSyncSelectionCommand>("NoemiSyncSelection", UIUtils.GetImageNameDef<NoemiSyncSelectionCommand>()));
+            noemi.AddItem(UIUtils.CreatePushButton<NoemiRSACommand, ProjectOnlyAvailability>("NoemiRSA", UIUtils.GetImageNameDef<NoemiRSACommand>()));
+
+            RibbonPanel snaps = application.CreateRibbonPanel(TabName, Lang.RibPanelSnap);
+            snaps.AddItem(UIUtils.CreatePushButton<BibCommand>("Bib", UIUtils.GetImageNameDef<BibCommand>()));
+            snaps.AddItem(UIUtils.CreatePushButton<FonctionKexternalCommand>("CommandK", UIUtils.GetImageNameDef<FonctionKexternalCommand>()));
+            snaps.AddItem(UIUtils.CreatePushButton<SCUCommand>("SCU", UIUtils.GetImageNameDef<SCUCommand>()));
+            snaps.AddItem(UIUtils.CreatePushButton<BRMCommand>("Brm", UIUtils.GetImageNameDef<BRMCommand>()));
+            snaps.AddItem(UIUtils.CreatePushButton<MjbCommand>("Mjb", UIUtils.GetImageNameDef<MjbCommand>()));
+            snaps.AddItem(UIUtils.CreatePushButton<SymetrieCommand>("Symetrie", UIUtils.GetImageNameDef<SymetrieCommand>()));
+            snaps.AddItem(UIUtils.CreatePushButton<MirrorDiagonalsCommand>("MirrorDiagonals", UIUtils.GetImageNameDef<MirrorDiagonalsCommand>()));
+            snaps.AddItem(UIUtils.CreatePushButton<FiltreSelectionCommand>("FiltreSelection", UIUtils.GetImageNameDef<FiltreSelectionCommand>()));
+        }
+
+        public bool WindowBibIsShown(UIApplication uiApplication)
+        {
+            return uiApplication.GetDockablePane(BibPaneId).IsShown();
+        }
+
+        public void SetWindowBibVisibility(UIApplication uiApplication, bool visible)
+        {
+            SetVisibility(uiApplication.GetDockablePane(BibPaneId), visible);
+        }
+
+        public bool WindowIsDDCShown(UIApplication uiApplication)
+        {
+            return uiApplication.GetDockablePane(DDCPaneId).IsShown();
+        }
+
+        public void SetWindowDDCVisibility(UIApplication uiApplication, bool visible)
+        {
+            SetVisibility(uiApplication.GetDockablePane(DDCPaneId), visible);
+        }
+
+        private static void SetVisibility(DockablePane pane, bool visible)
+        {
+            if (visible)
+            {
+                pane.Show();
+            }
+            else
+            {
+                pane.Hide();
+            }
+        }
+
+        /// <summary>Hands a page to Revit as a dockable pane, docked on the right.</summary>
+        private class PaneProvider : IDockablePaneProvider
+        {
+            private readonly System.Windows.FrameworkElement page;
+
+            public PaneProvider(System.Windows.FrameworkElement page)
+            {
+                this.page = page;
+            }
+
+            public void SetupDockablePane(DockablePaneProviderData data)
+            {
+                data.FrameworkElement = page;
+                data.InitialState = new DockablePaneState { DockPosition = DockPosition.Right };
+                data.VisibleByDefault = false;
+            }
+        }
+    }
+}

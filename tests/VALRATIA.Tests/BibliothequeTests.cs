@@ -1,0 +1,34 @@
+using System.Linq;
+using VALRATIA.Bibliotheque;
+using Xunit;
+
+namespace VALRATIA.Tests
+{
+    /// <summary>
+    /// R15: the library pane and its insertions are WPF (followed through the code); the tree it
+    /// shows is read from the library folder and bib.xml.
+    /// </summary>
+    public class BibliothequeTests
+    {
+        [Fact]
+        public void TheLibraryTreeHasAFolderPerSubfolderAndTheTypesOfBibXml()
+        {
+            Bench.Instance.Open();
+            GestionBibliotheque bib = Application.thisApp.gestionBib;
+
+            var root = (DossierItem)bib.GetRootBib();
+            Assert.Equal("Bibliothèque", root.PathFile);
+            Assert.Equal(new[] { "Cadres", "Diagonales", "Escaliers", "GardeCorps", "Moises", "Montants", "Planchers", "Raccords", "Socles", "Verins" }, root.ListeSousDossier.Select(d => d.Name).OrderBy(n => n).ToArray());
+            var montants = root.ListeSousDossier.Single(d => d.Name == "Montants");
+            var famille = montants.ListeFamille.Single();
+            Assert.Equal("Montant", famille.Name);
+            Assert.Equal(new[] { "25m100", "25m200", "25m300", "25m100sn", "25m50" }, famille.Items.Select(t => t.Name).ToArray());
+
+            // A search keeps the types whose name holds the text or whose code begins with it.
+            var filtered = bib.ExploreDirectory(montants.PathFile, null, "sn");
+            Assert.Equal(new[] { "25m100sn" }, filtered.ListeFamille.Single().Items.Select(t => t.Name).ToArray());
+            filtered = bib.ExploreDirectory(montants.PathFile, null, "M2");
+            Assert.Equal(new[] { "25m200" }, filtered.ListeFamille.Single().Items.Select(t => t.Name).ToArray());
+        }
+    }
+}
