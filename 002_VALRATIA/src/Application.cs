@@ -8,10 +8,18 @@ using ALRERIA.ViewModels.Bibliotheque;
 using ALRERIA.ViewModels.DescenteDeCharges;
 using ALRERIA.Views.Bibliotheque;
 using ALRERIA.Views.DescenteDeCharges;
+using ALRERIA.ViewModels.TourechafIsolee;
+using ALRERIA.Views.TourechafIsolee;
+using Noemi.Metier.Implemente.TourechafIsolee;
 using Noemi;
 using Noemi.Utilitaires;
 using VALRATIA.Bibliotheque;
 using VALRATIA.DescenteDeCharges;
+using VALRATIA.FamilyEdit;
+using VALRATIA.Talsavik;
+using VALRATIA.TourechafIsolee;
+using VALRATIA.Verification;
+using ALRERIA.Verification;
 
 namespace VALRATIA
 {
@@ -28,6 +36,9 @@ namespace VALRATIA
         public const string TabName = "NOEMI";
         public static readonly DockablePaneId BibPaneId = new DockablePaneId(new Guid("5C1B7E2A-3D4F-4B8E-9A61-0F2D7C9E4B13"));
         public static readonly DockablePaneId DDCPaneId = new DockablePaneId(new Guid("A7E3C9D1-6B2F-4E58-8C14-93D0B5F2A6E7"));
+        public static readonly DockablePaneId TourechafPaneId = new DockablePaneId(new Guid("3D8F2B61-9C4E-4A07-B5D2-7E1A6C0F9B48"));
+        public static readonly DockablePaneId VerifCalculPaneId = new DockablePaneId(new Guid("8E4A1C73-2F5B-4D96-A0E8-6B3C9D2F7A15"));
+        public static readonly DockablePaneId VerifResultatPaneId = new DockablePaneId(new Guid("C2B7E9F4-5A1D-4E83-9F60-1D8A4B7C3E26"));
 
         public GestionSCU gestionSCU;
         public GestionBibliotheque gestionBib;
@@ -43,6 +54,15 @@ namespace VALRATIA
         public ExternalEvent deleteAndInsertPartsEvent;
         public GestionListeExternalEvent gestionListeExternalEventHandler;
         public ExternalEvent gestionListeExternalEvent;
+        // The isolated tower: its FamilyEdit events and its pane's configuration.
+        internal InsertPartsIntoFamilyExternalEvent insertPartsIntoFamilyHandler;
+        public ExternalEvent insertPartsIntoFamilyEvent;
+        internal InsertPartsIntoFamilyLocationExternalEvent insertPartsIntoFamilyLocationHandler;
+        public ExternalEvent insertPartsIntoFamilyLocationEvent;
+        public ConfigurationTourechafIsolee configurationTourechaf;
+        public PageTourechafViewModel pageTourechafViewModel;
+        private Elib elib, elibMini;
+        public VerificationCEP verificationCEP;
 
         public Result OnStartup(UIControlledApplication application)
         {
@@ -63,6 +83,12 @@ namespace VALRATIA
             deleteAndInsertPartsEvent = ExternalEvent.Create(deleteAndInsertPartsHandler);
             gestionListeExternalEventHandler = new GestionListeExternalEvent();
             gestionListeExternalEvent = ExternalEvent.Create(gestionListeExternalEventHandler);
+            insertPartsIntoFamilyHandler = new InsertPartsIntoFamilyExternalEvent();
+            insertPartsIntoFamilyEvent = ExternalEvent.Create(insertPartsIntoFamilyHandler);
+            insertPartsIntoFamilyLocationHandler = new InsertPartsIntoFamilyLocationExternalEvent();
+            insertPartsIntoFamilyLocationEvent = ExternalEvent.Create(insertPartsIntoFamilyLocationHandler);
+            // The tower pane's queued work (the copy of a tower's properties) runs when Revit is idle.
+            application.Idling += (sender, e) => pageTourechafViewModel?.IdlingEvents();
 
             // The library needs a UIApplication, which Revit gives once it is initialised.
             application.ControlledApplication.ApplicationInitialized += OnApplicationInitialized;
@@ -90,9 +116,10 @@ namespace VALRATIA
             gestionSCU = new GestionSCU(uiApplication);
             gestionBib = new GestionBibliotheque(uiApplication, gestionSCU.scu);
             fonctionK = new FonctionK(uiApplication, gestionSCU.scu);
+            configurationTourechaf = new ConfigurationTourechafIsolee(uiApplication);
         }
 
-        /// <summary>The library pane (insertion pages) and the load-calculation pane.</summary>
+        /// <summary>The library pane (insertion pages), the load-calculation pane, the isolated tower's pane and the verification panes.</summary>
         public void CreatePanes(UIApplication uiApplication)
         {
             pageInsertionGeneralViewModel = new PageInsertionGeneralViewModel(gestionSCU, gestionBib, fonctionK, true);
@@ -102,6 +129,13 @@ namespace VALRATIA
             gestionDescenteDeCharges = new GestionDescenteDeCharges(uiApplication);
             var pageDDC = new PageDescenteDeCharges(new PageDescenteDeChargesVueModel(gestionDescenteDeCharges));
             uiApplication.RegisterDockablePane(DDCPaneId, Lang.RibDescenteChargeTxt, new PaneProvider(pageDDC));
+
+            pageTourechafViewModel = new PageTourechafViewModel(configurationTourechaf);
+            uiApplication.RegisterDockablePane(TourechafPaneId, Lang.RibTourechafTt, new PaneProvider(new PageTourechaf(pageTourechafViewModel)));
+
+            verificationCEP = new VerificationCEP(uiApplication);
+            uiApplication.RegisterDockablePane(VerifCalculPaneId, Lang.FM_VerifCalcul_Titre, new PaneProvider(new PageTabVerifCalcul(verificationCEP)));
+            uiApplication.RegisterDockablePane(VerifResultatPaneId, Lang.FM_VerifResultat_Titre, new PaneProvider(new PageTabVerifResult(verificationCEP)));
         }
 
         private static void CreateRibbon(UIControlledApplication application)
@@ -115,6 +149,10 @@ namespace VALRATIA
             structures.AddItem(UIUtils.CreatePushButton<HelicrabCommand>("Helicrab", UIUtils.GetImageNameDef<HelicrabCommand>()));
             structures.AddItem(UIUtils.CreatePushButton<ImportCommand>("Import", UIUtils.GetImageNameDef<ImportCommand>()));
             structures.AddItem(UIUtils.CreatePushButton<DescenteDeChargesCommand>("DescenteCharge", UIUtils.GetImageNameDef<DescenteDeChargesCommand>()));
+            structures.AddItem(UIUtils.CreatePushButton<TourechafCommand>("Tourechaf", UIUtils.GetImageNameDef<TourechafCommand>()));
+            structures.AddItem(UIUtils.CreatePushButton<TalsavikCommand>("Talsavik", UIUtils.GetImageNameDef<TalsavikCommand>()));
+            structures.AddItem(UIUtils.CreatePushButton<TalsavikMiniCommand>("TalsavikMini", UIUtils.GetImageNameDef<TalsavikMiniCommand>()));
+            structures.AddItem(UIUtils.CreatePushButton<VerificationCommand>("Verification", UIUtils.GetImageNameDef<VerificationCommand>()));
 
             RibbonPanel noemi = application.CreateRibbonPanel(TabName, Lang.RibPanelNom);
             noemi.AddItem(UIUtils.CreatePushButton<NoemiAddViewFiltersCommand, GraphicalViewOnlyAvailability>("NoemiAddViewFilters", UIUtils.GetImageNameDef<NoemiAddViewFiltersCommand>()));
@@ -154,6 +192,20 @@ namespace VALRATIA
         public void SetWindowDDCVisibility(UIApplication uiApplication, bool visible)
         {
             SetVisibility(uiApplication.GetDockablePane(DDCPaneId), visible);
+        }
+
+        /// <summary>The stair tower's settings, kept from one opening to the next.</summary>
+        public Elib GetElib(bool mini)
+        {
+            if (mini)
+                return elibMini ?? (elibMini = new Elib(true));
+            return elib ?? (elib = new Elib(false));
+        }
+
+        /// <summary>Shows FM_Elib modally; true when the user validates.</summary>
+        public bool? ShowElib(Elib settings)
+        {
+            return new ALRERIA.FM_Elib(settings).ShowDialog();
         }
 
         private static void SetVisibility(DockablePane pane, bool visible)

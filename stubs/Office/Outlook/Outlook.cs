@@ -12,6 +12,7 @@ namespace Microsoft.Office.Interop.Outlook
         olMailItem = 0
     }
 
+    [System.Runtime.InteropServices.ProgId("Outlook.Application")]
     public class Application
     {
         /// <summary>Every draft displayed, as "subject | file; file".</summary>

@@ -427,6 +427,8 @@ namespace Autodesk.Revit.ApplicationServices
             if (!File.Exists(templateFileName))
                 throw new Autodesk.Revit.Exceptions.FileNotFoundException("The template " + templateFileName + " does not exist.");
             var d = new Document(this, "", true);
+            // The template's family lines (its types and parameters) are those of the family saved from it.
+            d.templateLines = File.ReadAllLines(templateFileName);
             log.Add("new family document from " + Path.GetFileName(templateFileName));
             return d;
         }

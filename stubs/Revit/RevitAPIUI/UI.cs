@@ -233,8 +233,13 @@ namespace Autodesk.Revit.UI
                 app.Input.Output.WriteLine("external event: " + e.handler.GetName());
                 e.handler.Execute(app);
             }
+            // Then Revit is idle: the add-ins' Idling handlers run.
+            Idling?.Invoke(app, new Events.IdlingEventArgs());
             return names;
         }
+
+        /// <summary>The handlers of UIControlledApplication.Idling, run at the end of RunPending.</summary>
+        internal static EventHandler<Events.IdlingEventArgs> Idling;
 
         public static void ClearPending() => raised.Clear();
         public void Dispose() => raised.Remove(this);
@@ -379,6 +384,8 @@ namespace Autodesk.Revit.UI
     {
         public UIControlledApplication(ApplicationServices.Application application) { ControlledApplication = new ApplicationServices.ControlledApplication(application); }
         public ApplicationServices.ControlledApplication ControlledApplication { get; }
+        /// <summary>Raised when Revit is idle (in the stand-in, after RunPending).</summary>
+        public event EventHandler<Events.IdlingEventArgs> Idling { add => ExternalEvent.Idling += value; remove => ExternalEvent.Idling -= value; }
         public readonly List<string> Tabs = new List<string>();
         public readonly List<RibbonPanel> Panels = new List<RibbonPanel>();
 

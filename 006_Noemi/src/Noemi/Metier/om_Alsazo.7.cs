@@ -1,4 +1,5 @@
 using System;
+using Noemi.DXF;
 
 namespace Noemi.Metier
 {
@@ -308,6 +309,146 @@ namespace Noemi.Metier
                     mesPlans.AddEntity(blocTole, x, Y0, ZNiveauAuvent, 180);
                     x += mailleSizes[OrdreMailles[i] - 1];
                 }
+            }
+        }
+
+        #endregion
+
+        #region Plan
+
+        /// <summary>
+        /// The plan, in the order the other structures draw theirs: the drawing values, the
+        /// blocks, the bays one by one, the extra parts, then title blocks and views.
+        /// </summary>
+        public override void CreerDocumentDxf()
+        {
+            base.CreerDocumentDxf();
+            InitialisationDessin();
+            ChargementCalquesBlocks();
+            Insertion_Entitees();
+            ajouterPieceSupplementaire();
+            // Portrait only when both plan sides are shorter than the top height with the roofer
+            // guard, as om_AlsazoV2 chooses.
+            ecrireDxf.portrait = LongueurStructure < HauteurCouvreur && LargeurStructure < HauteurCouvreur;
+            Cartouches();
+            Vues();
+            ecrireDxf.lastCodeDXF = Constante.LastCodeDXF;
+        }
+
+        /// <summary>
+        /// Drawing values from the form's choices. Heights of the start, the starters, the post
+        /// finish and the roofer guard follow the Volume posts (om_StructureVolume.getPoteauExt),
+        /// with the sign Insertion_Entitees takes them with. Without an order set bay by bay
+        /// (ENT_MailleMaille, ENT_Degagement), the bays go by length, shortest first, their
+        /// accesses and diagonals spread over them as ENT_MailleMaille does by default.
+        /// </summary>
+        private void InitialisationDessin()
+        {
+            largeurCm = (int)Math.Round(Largeur * 100f);
+            LargeurStructure = Largeur;
+            HauteurEchaf = HauteurTout;
+            isGC_Int = idOrientationGC == 1;
+            X0 = 0f;
+            Y0 = 0f;
+            Y1 = Largeur;
+            Z0 = HauteurPlancher;
+            Bloc_Moise_Y = "lc" + largeurCm;
+            Bloc_MR_Y = "lcr" + largeurCm;
+            Bloc_Plinthe_Y = "pl" + largeurCm;
+            // Flank diagonal across the width, 2 m high; inner diagonals too when Ext./Int.
+            Diago_y = "d" + largeurCm + "200";
+            Diago_Int = indexDiago == 1;
+            haut_base = new float[] { 0.085f, 0.25f, -0.25f }[idTypeDepart];
+            haut_baseEI = new float[] { 0.25f, 0.25f, -0.25f }[idTypeDepart];
+            BlocEmbase = idTypeDepart == 0 ? "25df" : idTypeDepart == 1 ? "25m50" : "";
+            ht_depExt = new float[] { 0.5f, 1f, 2f, 3f }[idMontDepExt];
+            ht_depInt = new float[] { 0.5f, 1f, 2f, 3f }[idMontDepInt];
+            ht_finExt = -new float[] { 1f, 0.5f }[idFinitionExt];
+            ht_finInt = -new float[] { 1f, 0.5f }[idFinitionInt];
+            ht_couv = -new float[] { 0f, 0.5f, 1f }[idProtecCouvreur];
+            GCCouvreur = idProtecCouvreur > 0;
+            // As ENT_MailleMaille starts: counts changed since the order was set give the default
+            // order again, unless clearances hold the order (ENT_Degagement).
+            if (OrdreMailles == null || (isModifiedOrdreMaille && !isDegagement))
+            {
+                OrdreParDefaut();
+            }
+            // The order ends with one slot after the last bay (the -1 end marker).
+            cpt = OrdreMailles.Length - 1;
+        }
+
+        private void OrdreParDefaut()
+        {
+            var mailles = new System.Collections.Generic.List<int>();
+            var acces = new System.Collections.Generic.List<bool>();
+            var diagos = new System.Collections.Generic.List<bool>();
+            for (int type = 0; type < 9; type++)
+            {
+                int n = NbMailles[type];
+                bool[] a = new bool[n];
+                bool[] d = new bool[n];
+                // k marks spread over n bays: the first, then i * (n - 1) / (k - 1).
+                for (int i = 0; i < Math.Min((int)NbAcces[type], n); i++)
+                {
+                    a[i == 0 ? 0 : i * (n - 1) / (NbAcces[type] - 1)] = true;
+                }
+                for (int i = 0; i < Math.Min((int)NbDiago[type], n); i++)
+                {
+                    d[i == 0 ? 0 : i * (n - 1) / (NbDiago[type] - 1)] = true;
+                }
+                for (int i = 0; i < n; i++)
+                {
+                    mailles.Add(type + 1);
+                    acces.Add(a[i]);
+                    diagos.Add(d[i]);
+                }
+            }
+            mailles.Add(-1);
+            acces.Add(false);
+            diagos.Add(false);
+            OrdreMailles = mailles.ToArray();
+            OrdreAcces = acces.ToArray();
+            OrdreDiago = diagos.ToArray();
+        }
+
+        /// <summary>
+        /// Layers and blocks the bays insert: the base with its wedge (SC_Embase), the posts,
+        /// decks, accesses, guard rails, diagonals, ties and the options chosen.
+        /// </summary>
+        private void ChargementCalquesBlocks()
+        {
+            Block unBlock = new Block("SC_Embase");
+            Liste_Imbrik unBlockImb = new Liste_Imbrik("SC_Embase", 0);
+            ecrireDxf.LireFichierSolMur();
+            caleMulti.LireFichierTypeCalage(typeCalage, unBlock, unBlockImb, ecrireDxf);
+            LireFichierTypeBase(idTypeBase, unBlock, unBlockImb);
+            LireFichierDepartFacadeMontant(idTypeDepart);
+            LireFichierBlockMontant();
+            LireFichierPlancher();
+            LireFichierBlocAcces();
+            LireFichierGardeCorps();
+            LireFichierGardeCorpsPlinthe();
+            LireFichierDiagonalePlancherHaut();
+            LireFichierAmarrage();
+            if (isDegagement)
+            {
+                LireFichierDegagement();
+            }
+            if (isConsole)
+            {
+                LireFichierConsole();
+            }
+            if (isPassagePieton)
+            {
+                LireFichierPassagePieton();
+            }
+            if (isAuvent)
+            {
+                LireFichierAuvent();
+            }
+            if (isStabilisateur)
+            {
+                LireFichierStabilisateur();
             }
         }
 

@@ -231,7 +231,6 @@ namespace Noemi.Presentation
             // dgv_Pieces
             // 
             resources.ApplyResources(this.dgv_Pieces, "dgv_Pieces");
-            this.dgv_Pieces.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells;
             this.dgv_Pieces.BackgroundColor = Color.AliceBlue;
             dataGridViewCellStyle1.Alignment = DataGridViewContentAlignment.MiddleCenter;
             dataGridViewCellStyle1.BackColor = Color.FromArgb(153, 220, 255);
@@ -249,6 +248,7 @@ namespace Noemi.Presentation
                 this.Poids,
                 this.TarifVente,
                 this.TarifLoc});
+            this.dgv_Pieces.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells;
             this.dgv_Pieces.Name = "dgv_Pieces";
             this.dgv_Pieces.RowHeadersVisible = false;
             this.dgv_Pieces.SelectionMode = DataGridViewSelectionMode.FullRowSelect;

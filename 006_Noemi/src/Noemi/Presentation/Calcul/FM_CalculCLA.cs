@@ -32,6 +32,8 @@ namespace Noemi.Presentation.Calcul
         private UC_VerifPoutrelles uC_VerifPoutrelles;
         private UC_VerifTour uC_VerifTour;
         private Button bt_Calculer;
+        private Button bt_NoteCalcul;
+        private SaveFileDialog saveFileDialogNoteCalcul;
         private Button bt_Valider;
         private Button bt_Annuler;
 
@@ -89,9 +91,21 @@ namespace Noemi.Presentation.Calcul
                 cla.poutres[i].Largeur = Convert.ToDouble(row.Cells[3].Value);
                 cla.poutres[i].Hauteur = Convert.ToDouble(row.Cells[4].Value);
             }
+            // As the sibling forms: an active beam needs its three dimensions.
+            if (!Array.TrueForAll(cla.poutres, p => p.isValid))
+            {
+                MessageBox.Show("Paramètre incorrect", "Attention");
+                return false;
+            }
             cla.typePoutrelle = omTecCLA.gPoutrelle.bibPoutrelleAll.listPoutrelle[cbb_Poutrelle.SelectedIndex];
             cla.typeTour = omTecCLA.bibTour.listTour[cbb_Tour.SelectedIndex];
             cla.hauteurBD.altPoutres = alt;
+            // The spans are the structure's bays (cm), in metres for the calculation and the plan.
+            var rows = ((Noemi.Metier.TaldaNor.StructureTec)omTecCLA.structure).rows;
+            for (int i = 0; i < cla.listHeight.Count; i++)
+                cla.listHeight[i].Dim = rows[i].cmLargeurMaille / 100.0;
+            for (int i = 0; i < cla.listWidth.Count; i++)
+                cla.listWidth[i].Dim = rows[0].mailles[i].cmLongeurMaille / 100.0;
             cla.calculerHauteur();
             cla.calculer();
             afficherResultat();
@@ -118,6 +132,34 @@ namespace Noemi.Presentation.Calcul
             DialogResult = DialogResult.OK;
         }
 
+        /// <summary>
+        /// The calculation note (.docx from the CLA template), as the sibling forms write theirs.
+        /// </summary>
+        private void bt_NoteCalcul_Click(object sender, EventArgs e)
+        {
+            if (!calculer())
+                return;
+            try
+            {
+                if (saveFileDialogNoteCalcul.ShowDialog() == DialogResult.OK)
+                {
+                    NoteCalculCLA nc = new NoteCalculCLA(cla, omTecCLA.gPoutrelle);
+                    nc.Client = omListe.nom_entreprise;
+                    nc.Chantier = omListe.nom_chantier;
+                    nc.Dossier = omListe.ref_dossier;
+                    nc.Plan = omListe.ref_plan;
+                    nc.NumNC = "NC" + omListe.ref_plan;
+                    nc.creationNoteCalcul(new GNoteCalculDocx(), saveFileDialogNoteCalcul.FileName);
+                }
+            }
+            catch (Exception ex)
+            {
+                NoemiError iError = new NoemiError(ex, "FM_CalculCLA.bt_NoteCalcul_Click()");
+                iError.ShowError();
+                iError.PushError();
+            }
+        }
+
         private void InitializeComponent()
         {
             this.dgv_Poutres = new DataGridView();
@@ -131,6 +173,8 @@ namespace Noemi.Presentation.Calcul
             this.uC_VerifPoutrelles = new UC_VerifPoutrelles();
             this.uC_VerifTour = new UC_VerifTour();
             this.bt_Calculer = new Button();
+            this.bt_NoteCalcul = new Button();
+            this.saveFileDialogNoteCalcul = new SaveFileDialog();
             this.bt_Valider = new Button();
             this.bt_Annuler = new Button();
             ((System.ComponentModel.ISupportInitialize)(this.dgv_Poutres)).BeginInit();
@@ -191,6 +235,13 @@ namespace Noemi.Presentation.Calcul
             this.bt_Calculer.TabIndex = 4;
             this.bt_Calculer.Text = "Calculer";
             this.bt_Calculer.Click += new EventHandler(this.bt_Calculer_Click);
+            this.bt_NoteCalcul.Location = new Point(12, 440);
+            this.bt_NoteCalcul.Size = new Size(120, 23);
+            this.bt_NoteCalcul.TabIndex = 7;
+            this.bt_NoteCalcul.Text = "Note de calcul";
+            this.bt_NoteCalcul.Click += new EventHandler(this.bt_NoteCalcul_Click);
+            this.saveFileDialogNoteCalcul.DefaultExt = "docx";
+            this.saveFileDialogNoteCalcul.Filter = "Word (*.docx)|*.docx";
             this.bt_Valider.Location = new Point(296, 440);
             this.bt_Valider.Size = new Size(75, 23);
             this.bt_Valider.TabIndex = 5;
@@ -217,6 +268,7 @@ namespace Noemi.Presentation.Calcul
             this.Controls.Add(this.uC_VerifPoutrelles);
             this.Controls.Add(this.uC_VerifTour);
             this.Controls.Add(this.bt_Calculer);
+            this.Controls.Add(this.bt_NoteCalcul);
             this.Controls.Add(this.bt_Valider);
             this.Controls.Add(this.bt_Annuler);
             this.Name = "FM_CalculCLA";
