@@ -18,7 +18,7 @@ namespace VALRATIA.Tests
 
             var root = (DossierItem)bib.GetRootBib();
             Assert.Equal("Bibliothèque", root.PathFile);
-            Assert.Equal(new[] { "Cadres", "Diagonales", "Escaliers", "GardeCorps", "Moises", "Montants", "Planchers", "Raccords", "Socles", "Verins" }, root.ListeSousDossier.Select(d => d.Name).OrderBy(n => n).ToArray());
+            Assert.Equal(new[] { "Cadres", "Diagonales", "Escaliers", "GardeCorps", "Moises", "Montants", "Planchers", "Poutrelles", "Raccords", "Socles", "Verins" }, root.ListeSousDossier.Select(d => d.Name).OrderBy(n => n).ToArray());
             var montants = root.ListeSousDossier.Single(d => d.Name == "Montants");
             var famille = montants.ListeFamille.Single();
             Assert.Equal("Montant", famille.Name);

@@ -22,7 +22,7 @@ namespace VALRATIA.Tests
             Assert.Equal("Montant", montant.Famille.Name);
             Assert.Equal("M200", montant.CodeArt);
             Assert.True(File.Exists(montant.PathFile));
-            Assert.Equal(47, app.gestionBib.DicPiecePath.Count);
+            Assert.Equal(70, app.gestionBib.DicPiecePath.Count);
             Assert.Contains("tab NOEMI", bench.Output.ToString());
         }
     }

@@ -1,0 +1,197 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+using Noemi.Metier;
+using Noemi.Metier.Volume;
+using Noemi.Presentation;
+using Noemi.Presentation.Volume;
+using Xunit;
+using static NOEMI_ent.Tests.Editeurs1;
+
+namespace NOEMI_ent.Tests
+{
+    /// <summary>M35 Volume (with its load calculation) and M36 Belrirel, opened from FM_ChoixMateriel.</summary>
+    public class Editors1VolumeTests
+    {
+        [Fact]
+        public void M35_Volume_5x2_50_a_4m_donne_ses_pieces_et_son_plan()
+        {
+            using (var e = new Editeurs1())
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
+                e.Quand<FM_Volume>(f =>
+                {
+                    Champ<NumericUpDown>(f, "numericWidth").Value = 5;
+                    Champ<NumericUpDown>(f, "numericHeight").Value = 2.5m;
+                    Clic(f, "bt_start_Click");
+                    Hauteur(f, "4");
+                    // The default start leaves no room for the screw jack at 4 m: refused.
+                    Clic(f, "bt_Valider_Click");
+                    Assert.Equal(DialogResult.None, f.DialogResult);
+                    Assert.Contains(e.Boites, b => b.Contains("Sortie SR impossible"));
+                    // The guard-rail info button shows its picture beside the form.
+                    Clic(f, "pb_InfoGC_Click");
+                    Assert.NotNull(Champ<PictureBox>(Application.OpenForms.OfType<FM_InfoMurGC>().Single(), "pictureBox1").Image);
+                    // The user then picks a start shown in green, and validates.
+                    DepartVert(f);
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.SansColisage();
+                e.Colonne(0);
+
+                var s = Assert.IsType<om_Volume>(e.Tableau.MaListe.MesStructures[0]);
+                Assert.True(s.loaded);
+                Assert.Empty(e.Exceptions);
+                Assert.Single(e.Boites);
+                // Two bays of 2.50 by one of 2.50: the parts counted by reference (the catalogue here
+                // names no DXF blocks), and the plan's blocks: 3 x 2 posts on their base plates.
+                Assert.Equal(new[] { "023699-2=5", "023705-7=3" }, Pieces(s).Select(p => p.Key + "=" + p.Value).OrderBy(x => x));
+                var blocs = Inserts(e.Dxf(s));
+                Assert.Equal(6, blocs.Count(b => b == "SC_Embase"));
+                Assert.Equal(6, RevitBlocs(e.Entr(s)).Count(b => b == "25srf"));
+            }
+        }
+
+        /// <summary>
+        /// The stair towers open on their default grids (the 10 steps steel stair on 10 posts, the
+        /// aluminium access on one tower) and are raised to 6 m; a wheel height asked is the lower one.
+        /// </summary>
+        [Theory]
+        [InlineData("ESCALIER CHANTIER 10P", "escc10m100", 2, 10)]
+        [InlineData("ACCES CHANTIER 4P", "ESCALU650", 2, 4)]
+        public void M35_escaliers_de_chantier_a_6m(string tuile, string volee, int nbVolees, int nbPoteaux)
+        {
+            using (var e = new Editeurs1())
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, tuile));
+                e.Toujours<ENT_Hauteur_Roues>(f => Clic(f, "lb_hauteurInf_Click"));
+                e.Quand<FM_Volume>(f =>
+                {
+                    Hauteur(f, "6");
+                    DepartVert(f);
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.SansColisage();
+                e.Colonne(0);
+
+                var s = Assert.IsType<om_Volume>(e.Tableau.MaListe.MesStructures[0]);
+                Assert.Empty(e.Boites);
+                var blocs = Inserts(e.Dxf(s));
+                Assert.Equal(nbVolees, blocs.Count(b => b.StartsWith(volee)));
+                Assert.Equal(nbPoteaux, blocs.Count(b => b == "SC_Embase"));
+                var revit = RevitBlocs(e.Entr(s));
+                Assert.Equal(nbVolees, revit.Count(b => b.StartsWith(volee)));
+                Assert.Equal(nbPoteaux, revit.Count(b => b == "25srf"));
+            }
+        }
+
+        /// <summary>
+        /// The load calculation button (FM_Volume.buttonDescenteDeCharge_Click) saves a copy and opens
+        /// ENT_DescenteVolume on it, whose type holds the WPF host (not loadable here): its
+        /// calculDescenteDeChargeVolume is followed step by step on the copy.
+        /// </summary>
+        private static om_Volume Descente(FM_Volume f, om_Volume structure, int charge)
+        {
+            var copie = (om_Volume)structure.copier();
+            f.saveAvantDescenteDeCharge(copie);
+            copie.CreerDocumentDxf();
+            copie.poidsPoteau = new PoidsDetails();
+            copie.poidsPlancher = new PoidsDetails();
+            copie.poidsMoise = new PoidsDetails();
+            foreach (StructureRow ligne in copie.structure.rows)
+                foreach (MailleVolume maille in ligne.mailles)
+                    foreach (INiveau n in maille.niveaux)
+                    {
+                        n.listePetitsPoteauxArriereDroit.descenteDeCharge = new DescenteDeChargePoteaux();
+                        n.listePetitsPoteauxArriereGauche.descenteDeCharge = new DescenteDeChargePoteaux();
+                        n.listePetitsPoteauxAvantDroit.descenteDeCharge = new DescenteDeChargePoteaux();
+                        n.listePetitsPoteauxAvantGauche.descenteDeCharge = new DescenteDeChargePoteaux();
+                        n.moiseD = new PoidsDetails();
+                        n.moiseG = new PoidsDetails();
+                        n.moiseExt = new PoidsDetails();
+                        n.moiseInt = new PoidsDetails();
+                    }
+            copie.calculerDescentePlanchers(charge);
+            copie.calculerDescenteMoise();
+            copie.calculerDescentePoteaux();
+            copie.calculerSecondPassage();
+            copie.trouverMoisePlusCharge();
+            return copie;
+        }
+
+        [Fact]
+        public void M35_descente_de_charge_du_volume()
+        {
+            using (var e = new Editeurs1())
+            {
+                om_Volume a300 = null, a600 = null;
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
+                e.Quand<FM_Volume>(f =>
+                {
+                    Champ<NumericUpDown>(f, "numericWidth").Value = 5;
+                    Champ<NumericUpDown>(f, "numericHeight").Value = 2.5m;
+                    Clic(f, "bt_start_Click");
+                    Hauteur(f, "6");
+                    DepartVert(f);
+                    a300 = Descente(f, f.uneStructure, 300);
+                    a600 = Descente(f, f.uneStructure, 600);
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.SansColisage();
+                e.Colonne(0);
+
+                // A 2.50 x 2.50 deck under 300 daN/m2 carries 1875 daN (no self weight: the parts
+                // catalogue here gives none); its most loaded post takes half, its ledger a fifth.
+                Assert.Equal(1875f, a300.poidsPlancher.calculTotal);
+                Assert.Equal(937.5f, a300.poidsPoteau.calculTotal);
+                Assert.Equal(375f, a300.poidsMoise.calculTotal);
+                Assert.Equal(250f, a300.poidsMoise.getLongueurMoise());
+                Assert.Equal(2 * a300.poidsPoteau.calculTotal, a600.poidsPoteau.calculTotal);
+                // Verdicts as the window colours them: the 2.50 ledger (545 daN) holds 300 daN/m2,
+                // not 600; the post (2444 daN) holds both.
+                Assert.True(a300.poidsMoise.isChargeMoiseOK(a300.poidsMoise.calculTotal, 250));
+                Assert.False(a600.poidsMoise.isChargeMoiseOK(a600.poidsMoise.calculTotal, 250));
+                Assert.True(a600.poidsMoise.isChargePoteauOK(a600.poidsPoteau.calculTotal));
+                Assert.True(e.Tableau.MaListe.MesStructures[0].loaded);
+            }
+        }
+
+        /// <summary>
+        /// MI edition: the Belrirel volume opens on its default grid, the steel stair 4p on its
+        /// tower; the height is typed at 4.50 and raised by the form's up button (one of the
+        /// handlers its designer wires; the stair keeps to its flights' heights), the start picked in green.
+        /// </summary>
+        [Theory]
+        [InlineData(om_Structure.typeStructure.volumeBelrirel, 5, "pla250", "PLA250", 24, 10)]
+        [InlineData(om_Structure.typeStructure.escalier_acier4p_mills, 4.3, "esc150nvol", "ESCACHAN-ESC150VOLEE", 2, 4)]
+        public void M36_Belrirel_a_5m(om_Structure.typeStructure type, double hauteur, string bloc, string blocRevit, int nb, int nbPoteaux)
+        {
+            using (var e = new Editeurs1("MILLS"))
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, type));
+                e.Toujours<ENT_Hauteur_Roues>(f => Clic(f, "lb_hauteurInf_Click"));
+                e.Quand<FM_BelrirelVolume>(f =>
+                {
+                    Hauteur(f, "4,5");
+                    Clic(f, "bt_hauteurUp_Click");
+                    // The stair keeps to the heights its flights reach.
+                    Assert.Equal((decimal)hauteur, Champ<decimal>(f, "hauteur"));
+                    DepartVert(f);
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.SansColisage();
+                e.Colonne(0);
+
+                var s = Assert.IsType<om_BelrirelVolume>(e.Tableau.MaListe.MesStructures[0]);
+                Assert.Empty(e.Boites);
+                Assert.Equal((float)hauteur, s.HauteurPlancher);
+                var blocs = Inserts(e.Dxf(s));
+                Assert.Equal(nb, blocs.Count(b => b.StartsWith(bloc)));
+                Assert.Equal(nbPoteaux, blocs.Count(b => b == "SC_Embase"));
+                var revit = RevitBlocs(e.Entr(s));
+                Assert.Equal(nb, revit.Count(b => b.StartsWith(blocRevit)));
+                Assert.Equal(nbPoteaux, revit.Count(b => b == "VP"));
+            }
+        }
+    }
+}

@@ -1,0 +1,52 @@
+using System.Linq;
+using System.Windows.Forms;
+using Noemi.Metier;
+using Noemi.Presentation;
+using Xunit;
+using static NOEMI_ent.Tests.Editors2;
+
+namespace NOEMI_ent.Tests
+{
+    /// <summary>M44 circular scaffold: FM_ChoixMateriel "CIRCULAIRE" -> FM_Tableau.openCirculaire -> FM_Circulaire -> om_Circulaire.</summary>
+    public class Editors2CirculaireTests
+    {
+        [Fact]
+        public void M44_Circulaire_refuse_un_diametre_trop_petit_puis_compte_et_trace_une_tour_de_10m_de_diametre()
+        {
+            using (FM_Tableau t = Tableau())
+            {
+                Modales m = null;
+                using (m = new Modales(Modales.Choix(om_Structure.typeStructure.circulaire), f =>
+                {
+                    Champ<TextBox>(f, "textBoxDiametre").Text = "5";
+                    Clic(f, "bt_Ok_Click");
+                    // Under the 7.10 m minimum diameter.
+                    Assert.Equal(new[] { "Erreur diametre: Diametre supérieur" }, m.Textes.ToArray());
+                    Champ<TextBox>(f, "textBoxHauteur").Text = "6";
+                    Champ<TextBox>(f, "textBoxDiametre").Text = "10";
+                    Clic(f, "bt_Ok_Click");
+                }))
+                {
+                    Bouton(t, 1).PerformClick();
+                    m.Verifier();
+                }
+                var s = Assert.IsType<om_Circulaire>(t.MaListe.MesStructures[1]);
+                Assert.Single(m.Textes);
+                Assert.Equal(6f, s.HauteurPlancher);
+                Assert.Equal(10.0, s.diametreImplentation);
+                // Bay length and accesses chosen by the configuration table for 10 m.
+                Assert.Equal(1.5, s.longueurMaille);
+                Assert.Equal(2, s.nbAcces);
+                Assert.Equal("270009-4=4", string.Join(" ", Pieces(s).OrderBy(p => p.Key).Select(p => p.Key + "=" + p.Value)));
+                var plan = Inserts(PlanDxf(t, s));
+                // Posts of 6 m made of 3.00, 2.00, 1.00 and 0.50 m uprights.
+                Assert.Equal(24, plan["25m300"]);
+                Assert.Equal(72, plan["25m200"]);
+                Assert.Equal(48, plan["25m100"]);
+                Assert.Equal(48, plan.First(p => p.Key.StartsWith("SC_Embase_")).Value);
+                Assert.Equal(56, plan["TORT4049"]);
+                Assert.Equal(69, plan["pl150"]);
+            }
+        }
+    }
+}
