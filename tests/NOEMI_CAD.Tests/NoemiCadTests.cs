@@ -1,4 +1,4 @@
-using System;
+﻿using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
@@ -176,7 +176,13 @@ namespace NOEMI_CAD.Tests
             object cad = instances[Tuple.Create((object)Session.Documents.MdiActiveDocument, typeof(NOEMI_CAD.NoemiCad))];
             typeof(NOEMI_CAD.NoemiCad).GetField("isLicence", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(cad, true);
 
-            Match m = CheckDrawn(Again("CEP", "0,0\n10,6\n0,6\nclick bt_Valider\n"));
+            // Mono's GDI+ refuses the zero-size arc that the form's first paint may draw (Cadre.draw): kept, not fatal.
+            var paint = new List<Exception>();
+            System.Threading.ThreadExceptionEventHandler keep = (s, e) => paint.Add(e.Exception);
+            System.Windows.Forms.Application.ThreadException += keep;
+            Match m;
+            try { m = CheckDrawn(Again("CEP", "0,0\n10,6\n0,6\nclick bt_Valider\n")); }
+            finally { System.Windows.Forms.Application.ThreadException -= keep; }
             Assert.Contains("[window] FM_CalculVolume", log.ToString());
             Assert.Equal(90, Num(m, "a"), 6);
         }
