@@ -22,9 +22,9 @@ namespace NOEMI_ent.Tests
         }
 
         /// <summary>
-        /// The calculation libraries of the program folder: the repository's holds one generic beam
-        /// with no strengths and a tower with no capacity, and the calculations pick the second
-        /// beam of the primary library, the first of the secondary one. The test gives its own: a
+        /// The calculation libraries of the program folder (the repository's hold placeholder strengths);
+        /// the calculations pick the second beam of the primary library, the first of the secondary
+        /// one. The test gives its own, so that its verdicts rest on known figures: a
         /// timber beam H20 (Mrd 500 daN.m, Vrd 1100 daN, Rrd 2200 daN, E 10000 MPa, I 4610 cm4,
         /// 5.2 daN/m), a beam HT24 (Mrd 1000 daN.m, Vrd 1300 daN, Rrd 2600 daN, I 8000 cm4, 6 daN/m),
         /// then the generic one; the tower at 3000 daN.
