@@ -2331,6 +2331,30 @@ namespace Noemi.Metier
 
 
             newStruct.idTypeBase = this.idTypeBase;
+            newStruct.typEscalier = this.typEscalier;
+            newStruct.isPalee = this.isPalee;
+            newStruct.paleEcartMaille = this.paleEcartMaille;
+            newStruct.demiLongueurMailleContreventement = this.demiLongueurMailleContreventement;
+            newStruct.ecartHauteurContreventement = this.ecartHauteurContreventement;
+            newStruct.idTrappeAcces = this.idTrappeAcces;
+            newStruct.isPlancherTousNiv = this.isPlancherTousNiv;
+            newStruct.idMontDepInt = this.idMontDepInt;
+            newStruct.idMontDepExt = this.idMontDepExt;
+            newStruct.idFinitionInt = this.idFinitionInt;
+            newStruct.idFinitionExt = this.idFinitionExt;
+            newStruct.idTypeDepart = this.idTypeDepart;
+            newStruct.idTypeAmarrage = this.idTypeAmarrage;
+            newStruct.idTypeRaccordAmarrage = this.idTypeRaccordAmarrage;
+            newStruct.nbAmarrage = this.nbAmarrage;
+            newStruct.isLevage = this.isLevage;
+            newStruct.isConfigCorrecte = this.isConfigCorrecte;
+            newStruct.calculVent.paramDescente.couverture = this.calculVent.paramDescente.couverture;
+            newStruct.calculVent.paramDescente.ouvrage = this.calculVent.paramDescente.ouvrage;
+            newStruct.calculVent.paramDescente.regionVent = this.calculVent.paramDescente.regionVent;
+            newStruct.calculVent.paramDescente.coefSaison = this.calculVent.paramDescente.coefSaison;
+            newStruct.calculVent.paramDescente.dureeChantier = this.calculVent.paramDescente.dureeChantier;
+            newStruct.calculVent.paramDescente.catTerrain = this.calculVent.paramDescente.catTerrain;
+            newStruct.calculVent.paramDescente.chargeExploit = this.calculVent.paramDescente.chargeExploit;
             newStruct.typeCalage = this.typeCalage;
             newStruct.NomMateriel = this.NomMateriel;
             return newStruct;

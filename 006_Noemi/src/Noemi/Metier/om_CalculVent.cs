@@ -49,6 +49,7 @@ namespace Noemi.Metier
         /// </summary>
         public void toutCalculer()
         {
+            hauteur = maStruct.structure.getHauteurStructureFacade();
             setVitesseBase();
             setCoefSaison();
             calculVitesseReference();

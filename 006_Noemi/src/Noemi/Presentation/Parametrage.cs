@@ -60,11 +60,11 @@ namespace Noemi.Presentation
             {
                 if (autocad == null)
                     yield break;
-                foreach (string release in autocad.GetSubKeyNames().Where(r => r.StartsWith("R")))
+                foreach (string release in autocad.GetSubKeyNames().Where(r => r.StartsWith("R", StringComparison.OrdinalIgnoreCase)))
                 {
                     using (RegistryKey cleRelease = autocad.OpenSubKey(release))
                     {
-                        foreach (string produit in cleRelease.GetSubKeyNames().Where(p => p.StartsWith("ACAD-")))
+                        foreach (string produit in cleRelease.GetSubKeyNames().Where(p => p.StartsWith("ACAD-", StringComparison.OrdinalIgnoreCase)))
                         {
                             using (RegistryKey profils = cleRelease.OpenSubKey(produit + @"\Profiles"))
                             {

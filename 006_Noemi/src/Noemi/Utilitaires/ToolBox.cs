@@ -219,6 +219,14 @@ namespace Noemi.Utilitaires
                 Process processPDF = new Process();
 
                 processPDF.StartInfo.FileName = fileName;
+                if (Environment.OSVersion.Platform == PlatformID.Unix)
+                {
+                    // Mono looks up the system's opener (xdg-open) for a document but never starts
+                    // it: the opener is started here with the file.
+                    processPDF.StartInfo.FileName = "xdg-open";
+                    processPDF.StartInfo.Arguments = "\"" + fileName.Replace('\\', '/') + "\"";
+                    processPDF.StartInfo.UseShellExecute = false;
+                }
                 processPDF.Start();
             }
             catch (Exception E)

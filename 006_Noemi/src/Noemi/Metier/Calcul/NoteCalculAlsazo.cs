@@ -280,7 +280,7 @@ namespace Noemi.Metier.Calcul
             // compare the unrounded total against the same limit.
             if (Math.Truncate(alsazo.poidsPoteau.calculTotal) > CA)
             {
-                ecrire_signet("valeurMaxMontant", Math.Truncate(alsazo.poidsPoteau.calculTotal).ToString(), "#F50505");
+                ecrire_signet("valeurMaxMontant", Math.Truncate(alsazo.poidsPoteau.calculTotal).ToString(), "F50505");
             }
             else 
             {
@@ -352,7 +352,7 @@ namespace Noemi.Metier.Calcul
 
             if (Math.Truncate(chargeGlobaleMoise) > caMoise)
             {
-                ecrire_signet("valeurMaxMoise", Math.Truncate(chargeGlobaleMoise).ToString(), "#F50505");
+                ecrire_signet("valeurMaxMoise", Math.Truncate(chargeGlobaleMoise).ToString(), "F50505");
             }
             else
             {

@@ -427,6 +427,9 @@ namespace Noemi.Metier.Volume
             result.isMurBottom = this.isMurBottom;
             result.isMurLeft = this.isMurLeft;
             result.isMurRight = this.isMurRight;
+            result.isPassagePieton = this.isPassagePieton;
+            result.emplacementPassagePieton = this.emplacementPassagePieton;
+            result.emplacementDiagPP = this.emplacementDiagPP;
             if (this.poteauExt != null)
             {
                 result.poteauExt = this.poteauExt.copier();

@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using System.Resources;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Media;
@@ -19,12 +18,11 @@ namespace Noemi.Views.Alsazo.Pages_Outils
         public PageDescenteDeChargesException(AlsazoControleur controleur, List<string> erreurs)
         {
             this.controleur = controleur;
-            ResourceManager maRM = new ResourceManager("Noemi.MesTraductions", System.Reflection.Assembly.GetExecutingAssembly());
 
             panelErreurs = new StackPanel { Margin = new Thickness(10) };
             panelErreurs.Children.Add(new TextBlock
             {
-                Text = maRM.GetString("DescenteDeCharges") ?? "Descente de charges",
+                Text = "Descente de charges",
                 FontWeight = FontWeights.Bold,
                 Margin = new Thickness(0, 0, 0, 10)
             });
