@@ -20,6 +20,12 @@ namespace NOEMI_ent.Tests
     /// </summary>
     public class FM_TableauTestsDivers
     {
+        public FM_TableauTestsDivers()
+        {
+            // The service calls below are synchronous on the forms' thread: see StartupTests' constructor.
+            WindowsFormsSynchronizationContext.AutoInstall = false;
+        }
+
         /// <summary>
         /// The system's document opener (xdg-open), first on PATH: it writes each file it is given
         /// to a list, one a line.

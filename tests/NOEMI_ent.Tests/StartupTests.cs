@@ -138,6 +138,10 @@ namespace NOEMI_ent.Tests
         {
             this.service = service;
             Constante.initConstante(Dossier, "EE");
+            // Mono's HttpWebRequest (MyGetResponseAsync) awaits the response without ConfigureAwait(false):
+            // on this thread, blocked in the service's synchronous call, a WinForms context would never run
+            // that continuation, and the call would time out. No form installs one here.
+            WindowsFormsSynchronizationContext.AutoInstall = false;
         }
 
         [Fact]
