@@ -66,49 +66,54 @@ namespace Noemi.Presentation
             this.dgv_Hauteurs = new DataGridView();
             this.bt_Ok = new Button();
             this.bt_Annuler = new Button();
-            ((System.ComponentModel.ISupportInitialize)(this.dgv_Hauteurs)).BeginInit();
-            this.SuspendLayout();
-            this.dgv_Hauteurs.AllowUserToAddRows = false;
-            this.dgv_Hauteurs.AllowUserToDeleteRows = false;
-            this.dgv_Hauteurs.ReadOnly = true;
-            this.dgv_Hauteurs.RowHeadersVisible = false;
-            this.dgv_Hauteurs.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
-            this.dgv_Hauteurs.MultiSelect = false;
-            this.dgv_Hauteurs.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
-            this.dgv_Hauteurs.Columns.Add("ColumnNiveaux", "Niveaux de cadres");
-            this.dgv_Hauteurs.Columns.Add("ColumnMini", "Hauteur mini");
-            this.dgv_Hauteurs.Columns.Add("ColumnMaxi", "Hauteur maxi");
-            this.dgv_Hauteurs.Location = new Point(12, 12);
-            this.dgv_Hauteurs.Name = "dgv_Hauteurs";
-            this.dgv_Hauteurs.Size = new Size(330, 300);
-            this.dgv_Hauteurs.TabIndex = 0;
+            DisposerTableau(this, dgv_Hauteurs, bt_Ok, bt_Annuler, 300, "Tableau des hauteurs", "Niveaux de cadres", "Hauteur mini", "Hauteur maxi");
             this.dgv_Hauteurs.CellDoubleClick += new DataGridViewCellEventHandler(this.dgv_Hauteurs_CellDoubleClick);
-            this.bt_Ok.Location = new Point(186, 322);
-            this.bt_Ok.Name = "bt_Ok";
-            this.bt_Ok.Size = new Size(75, 23);
-            this.bt_Ok.TabIndex = 1;
-            this.bt_Ok.Text = "OK";
             this.bt_Ok.Click += new EventHandler(this.bt_Ok_Click);
-            this.bt_Annuler.DialogResult = DialogResult.Cancel;
-            this.bt_Annuler.Location = new Point(267, 322);
-            this.bt_Annuler.Name = "bt_Annuler";
-            this.bt_Annuler.Size = new Size(75, 23);
-            this.bt_Annuler.TabIndex = 2;
-            this.bt_Annuler.Text = "Annuler";
-            this.AcceptButton = this.bt_Ok;
-            this.CancelButton = this.bt_Annuler;
-            this.ClientSize = new Size(354, 357);
-            this.Controls.Add(this.dgv_Hauteurs);
-            this.Controls.Add(this.bt_Ok);
-            this.Controls.Add(this.bt_Annuler);
-            this.FormBorderStyle = FormBorderStyle.FixedDialog;
-            this.MaximizeBox = false;
-            this.MinimizeBox = false;
-            this.Name = "TEC_TableauHauteur";
-            this.StartPosition = FormStartPosition.CenterParent;
-            this.Text = "Tableau des hauteurs";
-            ((System.ComponentModel.ISupportInitialize)(this.dgv_Hauteurs)).EndInit();
-            this.ResumeLayout(false);
+        }
+
+        /// <summary>
+        /// Lays out a pick table (this one and the Talsavik height and face tables): a read-only grid of
+        /// whole rows with the given column titles, above OK and Annuler.
+        /// </summary>
+        internal static void DisposerTableau(Form form, DataGridView grille, Button ok, Button annuler, int hauteurGrille, string titre, params string[] colonnes)
+        {
+            ((System.ComponentModel.ISupportInitialize)(grille)).BeginInit();
+            form.SuspendLayout();
+            grille.AllowUserToAddRows = false;
+            grille.AllowUserToDeleteRows = false;
+            grille.ReadOnly = true;
+            grille.RowHeadersVisible = false;
+            grille.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
+            grille.MultiSelect = false;
+            grille.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
+            for (int i = 0; i < colonnes.Length; i++)
+                grille.Columns.Add("Column" + i, colonnes[i]);
+            grille.Location = new Point(12, 12);
+            grille.Size = new Size(330, hauteurGrille);
+            grille.TabIndex = 0;
+            ok.Location = new Point(186, hauteurGrille + 22);
+            ok.Size = new Size(75, 23);
+            ok.TabIndex = 1;
+            ok.Text = "OK";
+            annuler.DialogResult = DialogResult.Cancel;
+            annuler.Location = new Point(267, hauteurGrille + 22);
+            annuler.Size = new Size(75, 23);
+            annuler.TabIndex = 2;
+            annuler.Text = "Annuler";
+            form.AcceptButton = ok;
+            form.CancelButton = annuler;
+            form.ClientSize = new Size(354, hauteurGrille + 57);
+            form.Controls.Add(grille);
+            form.Controls.Add(ok);
+            form.Controls.Add(annuler);
+            form.FormBorderStyle = FormBorderStyle.FixedDialog;
+            form.MaximizeBox = false;
+            form.MinimizeBox = false;
+            form.Name = form.GetType().Name;
+            form.StartPosition = FormStartPosition.CenterParent;
+            form.Text = titre;
+            ((System.ComponentModel.ISupportInitialize)(grille)).EndInit();
+            form.ResumeLayout(false);
         }
     }
 }
