@@ -59,6 +59,8 @@ namespace VALRATIA
         public ExternalEvent insertPartsIntoFamilyEvent;
         internal InsertPartsIntoFamilyLocationExternalEvent insertPartsIntoFamilyLocationHandler;
         public ExternalEvent insertPartsIntoFamilyLocationEvent;
+        public InsertPartsIntoListFamilyExternalEvent insertPartsIntoListFamilyHandler;
+        public ExternalEvent insertPartsIntoListFamilyEvent;
         public ConfigurationTourechafIsolee configurationTourechaf;
         public PageTourechafViewModel pageTourechafViewModel;
         private Elib elib, elibMini;
@@ -87,6 +89,8 @@ namespace VALRATIA
             insertPartsIntoFamilyEvent = ExternalEvent.Create(insertPartsIntoFamilyHandler);
             insertPartsIntoFamilyLocationHandler = new InsertPartsIntoFamilyLocationExternalEvent();
             insertPartsIntoFamilyLocationEvent = ExternalEvent.Create(insertPartsIntoFamilyLocationHandler);
+            insertPartsIntoListFamilyHandler = new InsertPartsIntoListFamilyExternalEvent();
+            insertPartsIntoListFamilyEvent = ExternalEvent.Create(insertPartsIntoListFamilyHandler);
             // The tower pane's queued work (the copy of a tower's properties) runs when Revit is idle.
             application.Idling += (sender, e) => pageTourechafViewModel?.IdlingEvents();
 

@@ -43,11 +43,9 @@ namespace VALRATIA.Tests
             Directory.CreateDirectory(Path.Combine(Work, "C:", "temp"));
 
             NoemiPath = Path.Combine(Work, "noemi");
-            // The main program's data (EE, Resources, beside NOEMI_ent.exe in the build), plus the
-            // sample's Snap.nsr, Structure.csv and ratios.
+            // The main program's data (EE, Resources, beside NOEMI_ent.exe in the build).
             Copy(Path.Combine(bin, "EE"), Path.Combine(NoemiPath, "EE"));
             Copy(Path.Combine(bin, "Resources"), Path.Combine(NoemiPath, "Resources"));
-            Copy(Path.Combine(sample, "EE"), Path.Combine(NoemiPath, "EE"));
             // The main program's forms read their images with System.Drawing, to which MONO_IOMAP
             // does not apply: each image is also reachable under its Windows name taken literally.
             Shell("cd \"" + NoemiPath + "\" && find Resources -type f | while read f; do ln -s \"$f\" \"\\\\${f//\\//\\\\}\"; done");

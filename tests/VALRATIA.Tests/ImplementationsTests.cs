@@ -30,19 +30,11 @@ namespace VALRATIA.Tests
             config.majHauteur(true);
         }
 
-        private static void Modele()
-        {
-            // The tower family's template, installed with NOEMI (a stand-in family template here).
-            string template = Path.Combine(Noemi.Constante.CheminBase, "RVT_NOEMI", "ModeleTourechafIsolee26.rft");
-            Directory.CreateDirectory(Path.GetDirectoryName(template));
-            File.WriteAllText(template, "param: MILLS_ETIQUETTE_TXT; Text; type\n");
-        }
-
         [Fact]
         public void AppliedTowerIsBuiltPlacedThenCopiedAndReplaced()
         {
+            // The tower family is built from the template NOEMI installs (EE\RVT_NOEMI\ModeleTourechafIsolee26.rft).
             Bench bench = Bench.Instance;
-            Modele();
             Document doc = bench.Open();
             var config = new ConfigurationTourechafIsolee(bench.Host.UIApplication);
             Niveaux(config, 0, 8.0, 0.4);
@@ -82,6 +74,32 @@ namespace VALRATIA.Tests
             FamilyInstance nouvelle = bench.All<FamilyInstance>().Single();
             Assert.NotEqual(tour.Symbol.Family.Name, nouvelle.Symbol.Family.Name);
             Assert.True(((LocationPoint)nouvelle.Location).Point.IsAlmostEqualTo(new XYZ(10, 20, 0)));
+        }
+
+        [Fact]
+        public void AppliedAfterACopyWithNoTowerSelectedReplacesThePickedTowers()
+        {
+            Bench bench = Bench.Instance;
+            bench.Open();
+            var config = new ConfigurationTourechafIsolee(bench.Host.UIApplication);
+            Niveaux(config, 0, 8.0, 0.4);
+            config.Appliquer();
+            bench.Host.UseInput(new StringReader("10 20 0"));
+            ExternalEvent.RunPending(bench.Host.UIApplication);
+            FamilyInstance tour = bench.All<FamilyInstance>().Single();
+            bench.Host.UIApplication.ActiveUIDocument.Selection.SetElementIds(new[] { tour.Id });
+            config.CopierPropriete();
+            config.IdlingEvents();
+
+            // The selection left, Apply builds the new tower's family, then has the user pick the towers it
+            // replaces until Enter, which it reads from WPF's keyboard: under Mono the picks stop there.
+            bench.Host.UIApplication.ActiveUIDocument.Selection.SetElementIds(new ElementId[0]);
+            Niveaux(config, 0, 9.0, 0.4);
+            config.Appliquer();
+            var e = Assert.ThrowsAny<FileNotFoundException>(() => ExternalEvent.RunPending(bench.Host.UIApplication));
+            Assert.Contains("PresentationCore", e.Message);
+            Assert.Equal(2, new FilteredElementCollector(bench.Document).OfClass(typeof(Family)).Count(f => f.Name.StartsWith("NOEMI_TOEC 4P")));
+            Assert.Same(tour, bench.All<FamilyInstance>().Single());
         }
 
         [Fact]

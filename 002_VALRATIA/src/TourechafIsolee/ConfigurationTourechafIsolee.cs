@@ -176,7 +176,8 @@ namespace Noemi.Metier.Implemente.TourechafIsolee
 
         /// <summary>
         /// Builds the tower family and has it placed by the FamilyEdit events: in place of the
-        /// copied tower's instances, or where the user puts it.
+        /// instances of the selected tower's family once a tower's properties were copied, or of
+        /// the towers the user then picks when no single tower is selected, else where the user puts it.
         /// </summary>
         public void Appliquer()
         {
@@ -187,10 +188,15 @@ namespace Noemi.Metier.Implemente.TourechafIsolee
                 ListPartData = Pieces(),
                 niveauImplantation = 0
             };
-            if (FamilleCopiee != null)
+            if (FamilleCopiee != null && uiApplication.ActiveUIDocument?.Selection.GetElementIds().Count == 1)
             {
                 app.insertPartsIntoFamilyLocationHandler.FamilyEdit = familyEdit;
                 app.insertPartsIntoFamilyLocationEvent.Raise();
+            }
+            else if (FamilleCopiee != null)
+            {
+                app.insertPartsIntoListFamilyHandler.FamilyEdit = familyEdit;
+                app.insertPartsIntoListFamilyEvent.Raise();
             }
             else
             {

@@ -139,7 +139,8 @@ namespace RevitRunner
                             doc.ParameterBindings.Insert(new ExternalDefinitionCreationOptions(f[1], SpecTypeId.String.Text).AsDefinition(), Application.Create.NewInstanceBinding(categories));
                             break;
                         case "param":
-                            Parameter param = doc.GetElement(new ElementId(long.Parse(f[1]))).LookupParameter(f[2]);
+                            Parameter param = doc.GetElement(new ElementId(long.Parse(f[1])))?.LookupParameter(f[2])
+                                ?? throw new InvalidDataException("No element " + f[1] + " with a parameter " + f[2] + " for this line of " + projectFile + ": " + line);
                             string value = string.Join(" ", f.Skip(3));
                             if (param.StorageType == StorageType.String) param.Set(value);
                             else if (param.StorageType == StorageType.Integer) param.Set(int.Parse(value));
@@ -169,9 +170,18 @@ namespace RevitRunner
 
         private static double D(string s) => double.Parse(s, CultureInfo.InvariantCulture);
 
-        public Type FindCommand(string name) =>
-            AddIn.GetTypes().FirstOrDefault(t => typeof(IExternalCommand).IsAssignableFrom(t) && (t.FullName == name || t.Name == name))
-            ?? throw new ArgumentException("No command " + name + " in " + AddIn.GetName().Name);
+        /// <summary>
+        /// The command class of that full name, as Revit finds it (the manifest's and the ribbon's
+        /// FullClassName), or of that short name. Only that class is loaded: under Mono, loading
+        /// every class of the add-in stops at the first that holds a WPF field.
+        /// </summary>
+        public Type FindCommand(string name)
+        {
+            Type type = AddIn.GetType(name, false) ?? AddIn.GetTypes().FirstOrDefault(t => t.Name == name);
+            if (type == null || !typeof(IExternalCommand).IsAssignableFrom(type))
+                throw new ArgumentException("No command " + name + " in " + AddIn.GetName().Name);
+            return type;
+        }
 
         /// <summary>Runs a command as Revit does, lets the external events it raised run, and prints what changed.</summary>
         public Result Run(string commandName)
@@ -267,7 +277,8 @@ namespace RevitRunner
             var host = new Host(Console.Out);
             try { host.Start(addin); }
             catch (Exception e) { Console.WriteLine("start-up failed: " + e.GetType().Name + ": " + e.Message); }
-            host.Open(project);
+            try { host.Open(project); }
+            catch (InvalidDataException e) { Console.WriteLine(e.Message); return 2; }
             if (input != null) host.UseInput(new StreamReader(input));
             Result last = Result.Succeeded;
             foreach (string c in commands) last = host.Run(c);

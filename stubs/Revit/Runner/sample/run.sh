@@ -1,8 +1,7 @@
 #!/usr/bin/env bash
 # Runs the add-in VALRATIA on the Revit stand-in, in a work folder holding the sample library
 # (at C:\ProgramData\NOEMI\Revit\2022\BIB-CONTOSO, which MONO_IOMAP maps to ./C:/ProgramData/...)
-# and a NOEMI installation folder (the main program's data from the build, plus the sample's
-# Snap.nsr, Structure.csv and load ratios).  usage: run.sh [--doc PROJECT.txt] [--input ANSWERS.txt] COMMAND...
+# and a NOEMI installation folder (the main program's data from the build).  usage: run.sh [--doc PROJECT.txt] [--input ANSWERS.txt] COMMAND...
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 root=$(cd "$here/../../../.." && pwd)
@@ -24,7 +23,6 @@ cp -r "$here/BIB-CONTOSO" "$work/C:/ProgramData/NOEMI/Revit/2022/"
 ln -s "C:/ProgramData/NOEMI/Revit/2022/BIB-CONTOSO" "$work/C:\ProgramData\NOEMI\Revit\2022\BIB-CONTOSO"
 addin="$root/002_VALRATIA/src/bin/Release/net48"
 cp -r "$addin/EE" "$addin/Resources" "$work/noemi/"
-cp -r "$here/EE/." "$work/noemi/EE/"
 # The main program's forms read their images with System.Drawing, to which MONO_IOMAP does not
 # apply: each image is also reachable under its Windows name taken literally.
 (cd "$work/noemi" && find Resources -type f | while read -r f; do ln -s "$f" "\\${f//\//\\}"; done)
