@@ -54,7 +54,8 @@ namespace NOEMI_ent.Tests
             dlopen(Path.Combine(Dossier, "pdfium.so"), 2 | 0x100);
         }
 
-        public TableauJeu()
+        /// <param name="options">the options of a licence the start finds (see Licence)</param>
+        public TableauJeu(params string[] options)
         {
             timer.Tick += Tick;
             timer.Start();
@@ -64,6 +65,7 @@ namespace NOEMI_ent.Tests
             Directory.CreateDirectory(Constante.tempPath);
             avant.UnionWith(Application.OpenForms.Cast<Form>());
             var activ = new ActivationChecking();
+            if (options.Length > 0) Options(activ, options);
             new Culture().initCulture(activ.isBR());
             ToolBox.initDecimalSeparator();
             new Logo().initLogo(activ.isLogo());
@@ -95,7 +97,12 @@ namespace NOEMI_ent.Tests
         /// </summary>
         public void Licence(params string[] options)
         {
-            object licence = Champ<object>(Champ<ActivationChecking>(F, "activ"), "activLicence");
+            Options(Champ<ActivationChecking>(F, "activ"), options);
+        }
+
+        private static void Options(ActivationChecking activ, string[] options)
+        {
+            object licence = Champ<object>(activ, "activLicence");
             licence.GetType().GetField("isActivLocal", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(licence, true);
             licence.GetType().GetField("option").SetValue(licence, options);
         }
