@@ -498,7 +498,7 @@ namespace Noemi.Presentation
 
             // A file argument only opens the window directly when the licence is active. Otherwise
             // the normal path below is taken.
-            if (pathKeyName != null && this.activ.isActiv())
+            if ((pathKeyName != null || pathSyncFile != null) && this.activ.isActiv())
             {
                 FM_Tableau fmTableau = new FM_Tableau(this.activ , this.stat , this.update);
                 fmTableau.masquerLigneVide();

@@ -827,9 +827,7 @@ namespace Noemi.Presentation
                 om_Helicrab save = (om_Helicrab)myStructure.copier();
                 Noemi.Presentation.Helicrab.FM_Helicrab fm_Helicrab = new Noemi.Presentation.Helicrab.FM_Helicrab(myStructure);
                 DialogResult dr = fm_Helicrab.ShowDialog();
-                // Only an accepted new structure is filed. Every other close, OK on an already
-                // filed structure included, goes to the restore branch below.
-                if (dr == DialogResult.OK && !myStructure.loaded)
+                if (dr == DialogResult.OK)
                 {
                     if (!myStructure.loaded)
                     {

@@ -103,7 +103,7 @@ namespace Noemi.Utilitaires
         /// Remplit xmlFile avec les cibles de la liste téléchargée dont la version du serveur
         /// diffère de la version locale. Les cibles nommées par un paramètre (id_maj) ne sont
         /// prises que si ce paramètre est vrai ; une cible dont le chemin est dans le registre
-        /// n'est prise que si elle est installée.
+        /// n'est prise que si elle est installée. La liste est téléchargée ici quand elle manque.
         /// </summary>
         public void creerListeTargets(bool install_acad, bool update_acad, bool install_rvt, bool install_skp, bool install_nav)
         {
@@ -114,6 +114,10 @@ namespace Noemi.Utilitaires
             };
 
             xmlFile = new LocalTarget.Local_Ini();
+            if (!File.Exists(cheminFichierServeur))
+            {
+                downloadMajFichierServeur();
+            }
             ServeurTarget.Ini_Maj iniServeur = ServeurTarget.Ini_Maj.lireIni(cheminFichierServeur);
             foreach (ServeurTarget target in iniServeur.target_list)
             {

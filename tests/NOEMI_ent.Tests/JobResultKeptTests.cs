@@ -1,0 +1,154 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using Microsoft.Win32;
+using Noemi;
+using Noemi.Activation;
+using Noemi.Metier;
+using Noemi.Presentation;
+using Noemi.Utilitaires;
+using Xunit;
+using static NOEMI_ent.Tests.TableauJeu;
+
+namespace NOEMI_ent.Tests
+{
+    /// <summary>
+    /// M1, M27: `NOEMI_ent.exe dec FILE` and `sync FILE` (NOEMI_CAD's LANCER_DEC_NOEMI) as
+    /// FM_Start.ChargerNoemi opens them once activation has let the user in (the check refuses
+    /// here, so the test starts behind it): the empty rows hidden, then the file imported.
+    /// </summary>
+    public class StartWithCadFileTests
+    {
+        private const string Fichier = @"<?xml version=""1.0"" encoding=""utf-8""?>
+<dec>
+  <attributs><client>Client CAD</client><chantier>Chantier CAD</chantier><plan>P-19</plan></attributs>
+  <phases>
+    <phase id=""Phase 1""><pieces>
+      <piece><code>023641-4</code><designation>Anneau</designation><quantite>8</quantite><poids>1.5</poids></piece>
+    </pieces><color>-16744448</color></phase>
+    <phase id=""Phase 2""><pieces>
+      <piece><code>023699-2</code><designation>GC 1.30</designation><quantite>5</quantite><poids>2</poids></piece>
+    </pieces><color>-23296</color></phase>
+  </phases>
+</dec>";
+
+        [Theory]
+        [InlineData("dec")]
+        [InlineData("sync")]
+        public void M27_DemarrageAvecUnFichierDeLaCAO(string mode)
+        {
+            string f = Path.Combine(Dir("start-" + mode), "noemi_dec.xml");
+            File.WriteAllText(f, Fichier);
+            Editors2.Init("EE");
+            ActivationChecking activ;
+            using (new Modales()) activ = new ActivationChecking();
+            new Logo().initLogo(activ.isLogo());
+            using (var m = new Modales())
+            using (var t = new FM_Tableau(activ, new StatEE(), new Update()))
+            {
+                t.masquerLigneVide();
+                if (mode == "dec") t.ChargerScaffCadDec(f);
+                else t.ChargerScaffCadSync(f);
+                t.Show();
+                Application.DoEvents();
+                var l = t.MaListe.MesStructures;
+                Assert.Equal(new[] { "Phase 1", "Phase 2" }, l.Take(2).Select(s => s is om_Sync ? ((om_Sync)s).NomPhase : s.Commentaire));
+                Assert.Equal(8, Nb(l[0], "023641-4"));
+                Assert.Equal(5, Nb(l[1], "023699-2"));
+                Assert.Equal(3, l.Count);
+                Assert.Equal("P-19", Champ<TextBox>(t, "tb_Plan").Text);
+                Assert.Empty(m.Textes);
+                t.isSave = true;
+            }
+        }
+    }
+
+    /// <summary>M45: a Helicrab reopened from its column keeps the edit on OK, and Cancel puts the old one back.</summary>
+    public class HelicrabReopenedTests
+    {
+        private static Action<Form> Hauteur(string hauteur, string bouton)
+        {
+            return f =>
+            {
+                Editors2.Champ<TextBox>(f, "textBoxHauteur").Text = hauteur;
+                Editors2.Clic(f, bouton);
+            };
+        }
+
+        [Fact]
+        public void M45_HelicrabRouvertGardeSaNouvelleHauteur()
+        {
+            using (FM_Tableau t = Editors2.Tableau())
+            using (var m = new Modales(Modales.Choix(om_Structure.typeStructure.helicrab), Hauteur("14.35", "bt_Ok_Click"),
+                Hauteur("20.35", "bt_Ok_Click"), Hauteur("8.35", "bt_Annule_Click")))
+            {
+                Editors2.Bouton(t, 1).PerformClick();
+                var pieces14 = Editors2.Pieces(t.MaListe.MesStructures[1]);
+                Editors2.Bouton(t, 1).PerformClick();
+                m.Verifier();
+                Assert.Equal(20.35f, t.MaListe.MesStructures[1].HauteurPlancher, 3);
+                var pieces20 = Editors2.Pieces(t.MaListe.MesStructures[1]);
+                Assert.NotEqual(pieces14, pieces20);
+
+                Editors2.Bouton(t, 1).PerformClick();
+                m.Verifier();
+                Assert.Empty(m.Textes);
+                var s = Assert.IsType<om_Helicrab>(t.MaListe.MesStructures[1]);
+                Assert.Equal(20.35f, s.HauteurPlancher, 3);
+                Assert.Equal(pieces20, Editors2.Pieces(s));
+            }
+        }
+    }
+
+    /// <summary>
+    /// M4, M20: "Forcer la mise à jour" and the AutoCAD plug-in install with no target list saved
+    /// (the start could not fetch it): the list is fetched from the feed's stand-in, and the
+    /// updater is started (NOEMI_MAJ2.exe is not in the repository: its "file not found").
+    /// </summary>
+    public class UpdateWithoutSavedListTests : IClassFixture<ServiceNoemiLocal>
+    {
+        private const string Profil = @"Software\Autodesk\AutoCAD\R24.1\ACAD-5101:40C\Profiles\<<Unnamed Profile>>\General";
+        private readonly ServiceNoemiLocal service;
+
+        public UpdateWithoutSavedListTests(ServiceNoemiLocal service)
+        {
+            this.service = service;
+            // The feed as published: its target list and a NOEMI newer than this one (1.0.0).
+            string publie = ServiceNoemiLocal.Racine("stubs", "ServiceNoemi", "maj2");
+            foreach (string f in Directory.GetFiles(publie, "*", SearchOption.AllDirectories))
+            {
+                string copie = Path.Combine(service.Feed, f.Substring(publie.Length + 1));
+                Directory.CreateDirectory(Path.GetDirectoryName(copie));
+                File.Copy(f, copie, true);
+            }
+        }
+
+        [Theory]
+        [InlineData("forcerLaMiseAJourToolStripMenuItem_Click")]
+        [InlineData("installerACADToolStripMenuItem_Click")]
+        public void M4_M20_ListeDesCiblesRecupereeAvantLaMiseAJour(string menu)
+        {
+            using (new Registre(Profil + @"\ACAD", @"Software\NOEMI\TELTARIX\Path"))
+            using (var j = new TableauJeu())
+            {
+                Registry.CurrentUser.CreateSubKey(Profil).SetValue("ACAD", @"C:\acad\support;");
+                string liste = (Constante.communAppDataPath + "ini_maj.xml").Replace('\\', '/');
+                File.Delete(liste);
+                File.Delete(liste.Replace("ini_maj", "ini_local"));
+                if (menu.StartsWith("installer"))
+                {
+                    j.Licence("VOLUME");
+                    j.Puis(j.Apres<FM_ParamPluginCAD>(f => { Editors2.Clic(f, "BT_install_Click"); f.Close(); }))
+                     .Puis(Dans<Parametrage>(p => Editors2.Clic(p, "bt_Ok_Click")));
+                }
+                int appels = service.Appels.Length;
+                j.Clic(menu);
+                Assert.Contains("GET /maj2/ini_maj.xml", service.Appels.Skip(appels));
+                Assert.True(File.Exists(liste));
+                Assert.Contains("<nom>NOEMI</nom>", File.ReadAllText(liste.Replace("ini_maj", "ini_local")));
+                Assert.Contains(j.Boites, b => b.Contains("Update.lancerMaj()"));
+            }
+        }
+    }
+}
