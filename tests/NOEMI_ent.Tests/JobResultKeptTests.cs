@@ -97,6 +97,8 @@ namespace NOEMI_ent.Tests
                 var s = Assert.IsType<om_Helicrab>(t.MaListe.MesStructures[1]);
                 Assert.Equal(20.35f, s.HauteurPlancher, 3);
                 Assert.Equal(pieces20, Editors2.Pieces(s));
+                // Its parts stay in its own column of the parts grid.
+                Assert.Equal(1, s.indexStruct);
             }
         }
     }

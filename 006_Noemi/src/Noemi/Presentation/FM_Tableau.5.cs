@@ -887,7 +887,9 @@ namespace Noemi.Presentation
                     if (myStructure.loaded)
                     {
                         // The copy's counts are rebuilt before it goes back in the row, and the
-                        // edited object's counts are removed only afterwards.
+                        // edited object's counts are removed only afterwards. The copy keeps the
+                        // row's column (indexStruct), which copier does not carry.
+                        save.indexStruct = idStructure;
                         save.majCompteur();
                         MaListe.MesStructures[idStructure] = (om_Structure)save;
                         myStructure.suppCompteur();
