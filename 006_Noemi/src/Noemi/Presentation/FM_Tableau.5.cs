@@ -827,9 +827,7 @@ namespace Noemi.Presentation
                 om_Helicrab save = (om_Helicrab)myStructure.copier();
                 Noemi.Presentation.Helicrab.FM_Helicrab fm_Helicrab = new Noemi.Presentation.Helicrab.FM_Helicrab(myStructure);
                 DialogResult dr = fm_Helicrab.ShowDialog();
-                // Only an accepted new structure is filed. Every other close, OK on an already
-                // filed structure included, goes to the restore branch below.
-                if (dr == DialogResult.OK && !myStructure.loaded)
+                if (dr == DialogResult.OK)
                 {
                     if (!myStructure.loaded)
                     {
@@ -889,7 +887,9 @@ namespace Noemi.Presentation
                     if (myStructure.loaded)
                     {
                         // The copy's counts are rebuilt before it goes back in the row, and the
-                        // edited object's counts are removed only afterwards.
+                        // edited object's counts are removed only afterwards. The copy keeps the
+                        // row's column (indexStruct), which copier does not carry.
+                        save.indexStruct = idStructure;
                         save.majCompteur();
                         MaListe.MesStructures[idStructure] = (om_Structure)save;
                         myStructure.suppCompteur();
