@@ -112,6 +112,10 @@ namespace Noemi.Metier
                 if ((!documentDxf.blocks.NomBlocs.Contains(nomFichier.ToUpper()) || nomFichier.ToLower() == "panta10060e".ToLower() || nomFichier.ToLower() == "EchTrap".ToLower()))
                 {
                     string fichierDxf = Constante.CheminBase + "\\bibli_dxf\\" + nomFichier + ".dxf";
+                    // Windows finds the file whatever the case of the name (LC150.dxf for "lc150");
+                    // a case-sensitive file system is searched for it.
+                    if (!File.Exists(fichierDxf))
+                        fichierDxf = Array.Find(Directory.GetFiles(Constante.CheminBase + "\\bibli_dxf"), f => string.Equals(Path.GetFileName(f), nomFichier + ".dxf", StringComparison.OrdinalIgnoreCase)) ?? fichierDxf;
                     if (File.Exists(fichierDxf))
                     {
                         try
