@@ -46,8 +46,11 @@ namespace NOEMI_ent.Tests
                 // Two bays of 2.50 by one of 2.50: the parts counted by reference (the catalogue here
                 // names no DXF blocks), and the plan's blocks: 3 x 2 posts on their base plates.
                 Assert.Equal(new[] { "023699-2=5", "023705-7=3" }, Pieces(s).Select(p => p.Key + "=" + p.Value).OrderBy(x => x));
-                var blocs = Inserts(e.Dxf(s));
+                string dxf = e.Dxf(s);
+                var blocs = Inserts(dxf);
                 Assert.Equal(6, blocs.Count(b => b == "SC_Embase"));
+                // Every block the plan inserts is defined in it (the library files and the template).
+                Assert.Empty(MainProgramDataTests.BlocsNonDefinis(dxf));
                 Assert.Equal(6, RevitBlocs(e.Entr(s)).Count(b => b == "25srf"));
             }
         }

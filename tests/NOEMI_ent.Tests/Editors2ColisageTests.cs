@@ -2,7 +2,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using Noemi.Metier;
-using Noemi.Persistance;
 using Noemi.Presentation;
 using Noemi.Presentation.Transport;
 using Xunit;
@@ -36,18 +35,9 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(new[] { "FM_ChoixMateriel", "FM_Circulaire", "FM_DemandeColisage" }, m.Fenetres.ToArray());
                 var colis = Assert.IsType<om_Colisage>(t.MaListe.MesStructures[1]);
 
-                // base_colisage.xml holds no rule here: a crate (011165-8) of 10 parts 270009-4,
-                // 30 % over a full crate before another one.
-                var regle = new Colis
-                {
-                    listPieceColis = new List<Colis.Piece> { new Colis.Piece { reference = "011165-8", designation = "Bac", nombre = 1 } },
-                    pieceColiser = new DicoPieceColiser { { "270009-4", 10 } },
-                    supplement = 0.3m,
-                    maxRepartie = 1m,
-                };
-                Champ<bd_Colisage>(colis, "bdColisage").listColis.Add(regle);
-                Appel(t, "majTableau");
-                // 4 parts 270009-4 in the circular scaffold: 0.4 crate, rounded up to 1.
+                // The shipped rules (base_colisage.xml): a crate (011165-8) of 10 parts 270009-4, 30 %
+                // over a full crate before another one. 4 parts 270009-4 in the circular scaffold:
+                // 0.4 crate, rounded up to 1.
                 Assert.Equal(4, Pieces(t.MaListe.MesStructures[0])["270009-4"]);
                 Assert.Equal("011165-8=1", string.Join(" ", Pieces(colis).Select(p => p.Key + "=" + p.Value)));
 
@@ -70,7 +60,7 @@ namespace NOEMI_ent.Tests
         }
     
         [Theory]
-        // parts 270009-4 (10 a crate, 30 % over a full crate, at most 1 crate spread):
+        // parts 270009-4, by the shipped rule (10 a crate, 30 % over a full crate, at most 1 crate spread):
         [InlineData(35, 1, 3)]  // 3.5 crates: the half crate spreads over the 3 full ones
         [InlineData(15, 1, 2)]  // 1.5 crates: too much for 1 crate, 2
         [InlineData(4, 1, 1)]   // under a crate: 1
@@ -85,13 +75,6 @@ namespace NOEMI_ent.Tests
                 s.addPieceCompteurs("270009-4", "Pièce", nbPieces, 0);
                 s.NbStructures = nbStructures;
                 var colis = new om_Colisage(1, catalogue, decompte);
-                Champ<bd_Colisage>(colis, "bdColisage").listColis.Add(new Colis
-                {
-                    listPieceColis = new List<Colis.Piece> { new Colis.Piece { reference = "011165-8", designation = "Bac", nombre = 1 } },
-                    pieceColiser = new DicoPieceColiser { { "270009-4", 10 } },
-                    supplement = 0.3m,
-                    maxRepartie = 1m,
-                });
                 colis.decompteColisage(new List<om_Structure> { s, colis });
                 Assert.Equal(bacs, Pieces(colis)["011165-8"]);
             }

@@ -53,8 +53,10 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(2.5, s.largeurMaille, 3);
                 Assert.Equal(6.2f, s.hauteurTotale, 3);
                 // 4 bays of 2.50 m, 5 post lines of 2 posts.
-                var plan = Inserts(PlanDxf(t, s));
+                string dxf = PlanDxf(t, s);
+                var plan = Inserts(dxf);
                 Assert.Equal(10, plan["aucun"]);
+                Assert.Empty(MainProgramDataTests.BlocsNonDefinis(dxf));
                 Assert.Equal(15, plan["45MDS250"]);
                 Assert.Equal(11, plan["PLF250"]);
                 Assert.Equal(1, plan["45CT80"]);

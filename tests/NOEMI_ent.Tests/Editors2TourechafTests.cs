@@ -41,8 +41,10 @@ namespace NOEMI_ent.Tests
                 var s = Assert.IsType<om_Tourechaf>(t.MaListe.MesStructures[1]);
                 // 4 frame levels of fork 3: the deck at its highest, 5.46 m.
                 Assert.Equal(5.46f, s.HauteurPlancher, 3);
-                var plan = Inserts(PlanDxf(t, s));
+                string dxf = PlanDxf(t, s);
+                var plan = Inserts(dxf);
                 Assert.Equal(15, plan["TOEC-C150"]);
+                Assert.Empty(MainProgramDataTests.BlocsNonDefinis(dxf));
                 Assert.Equal(4, plan["VerrinPied"]);
                 Assert.Equal(4, plan["TOEC-PT150070"]);
 

@@ -94,8 +94,8 @@ namespace NOEMI_ent.Tests
             {
                 j.DeuxColonnes();
                 j.Colonne(0, "copierContextToolStripMenuItem_Click_1");
-                // A column of no weight is replaced without a question.
-                j.Colonne(1, "collerContextToolStripMenuItem_Click_1");
+                // Column 1 weighs (its typed parts): the user is asked first, and answers yes.
+                j.Puis(Boite(DialogResult.Yes)).Colonne(1, "collerContextToolStripMenuItem_Click_1");
                 var l = j.F.MaListe.MesStructures;
                 Assert.Equal(12, Nb(l[1], "023641-4"));
                 Assert.Equal(4, Nb(l[1], "023699-2"));
