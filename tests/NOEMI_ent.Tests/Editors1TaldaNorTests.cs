@@ -39,7 +39,9 @@ namespace NOEMI_ent.Tests
 
                 var s = Assert.IsType<om_TaldaNor>(e.Tableau.MaListe.MesStructures[0]);
                 Assert.Empty(e.Exceptions);
-                var blocs = Inserts(e.Dxf(s));
+                string dxf = e.Dxf(s);
+                var blocs = Inserts(dxf);
+                Assert.Empty(MainProgramDataTests.BlocsNonDefinis(dxf));
                 // The 0.30 m height was refused once, with the form's own range message.
                 Assert.Contains("La hauteur fond de fourche doit être supérieure", Assert.Single(e.Boites));
                 // Validating closed the jacks window it had opened.

@@ -38,7 +38,9 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(1.5, s.longueurMaille);
                 Assert.Equal(2, s.nbAcces);
                 Assert.Equal("270009-4=4", string.Join(" ", Pieces(s).OrderBy(p => p.Key).Select(p => p.Key + "=" + p.Value)));
-                var plan = Inserts(PlanDxf(t, s));
+                string dxf = PlanDxf(t, s);
+                var plan = Inserts(dxf);
+                Assert.Empty(MainProgramDataTests.BlocsNonDefinis(dxf));
                 // Posts of 6 m made of 3.00, 2.00, 1.00 and 0.50 m uprights.
                 Assert.Equal(24, plan["25m300"]);
                 Assert.Equal(72, plan["25m200"]);

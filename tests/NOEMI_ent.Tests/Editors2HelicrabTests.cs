@@ -38,7 +38,9 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(3, t.MaListe.MesStructures.Count);
                 // Parts of the column and blocks of its plan, from om_Helicrab's drawing.
                 Assert.Equal("190049-7=6 250047-8=1 270009-4=4 NC1001=6 NC1002=6", string.Join(" ", Pieces(s).OrderBy(p => p.Key).Select(p => p.Key + "=" + p.Value)));
-                var plan = Inserts(PlanDxf(t, s));
+                string dxf = PlanDxf(t, s);
+                var plan = Inserts(dxf);
+                Assert.Empty(MainProgramDataTests.BlocsNonDefinis(dxf));
                 Assert.Equal(16, plan["25m200"]);
                 Assert.Equal(4, plan["25m300"]);
                 Assert.Equal(5, plan["cal2020"]);
