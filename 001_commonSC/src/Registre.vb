@@ -72,7 +72,8 @@ Public Class Registre
             ' CreateSubKey creates the subkey if absent; any failure is ignored, so callers cannot
             ' tell whether the value was saved.
             key = Registry.CurrentUser.CreateSubKey(DirName)
-            key.SetValue(name, value, typ)
+            ' Unknown takes the kind from the value, as .NET does (Mono refuses it).
+            If typ = RegistryValueKind.Unknown Then key.SetValue(name, value) Else key.SetValue(name, value, typ)
         Catch
 
         End Try

@@ -15,16 +15,15 @@ Public Class BD_Usine_Esc_Beton
     'Définir la culture pour FR
     maCI = System.Globalization.CultureInfo.CurrentCulture
     maCIclone = maCI.Clone
+    'Séparateur décimal "." avant InitializeComponent, dont les valeurs "1.00"... passent par test_ComboBox
+    maCIclone.NumberFormat.NumberDecimalSeparator = "."
+    'Affectation des paramètres à la culture du Thread
+    System.Threading.Thread.CurrentThread.CurrentCulture = maCIclone
     InitializeComponent()
   End Sub
 #End Region
 
   Private Sub BD_Usine_Esc_Beton_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-    'Séparateur décimal "."
-    maCIclone.NumberFormat.NumberDecimalSeparator = "."
-    'Affectation des paramètres à la culture du Thread
-    System.Threading.Thread.CurrentThread.CurrentCulture = maCIclone
-
     Me.Icon = New Icon(CStr(Registre.GetKeyValueSC("Path") & "Ico\S'C.ico"))
 
     Me.PicEsc.Image = New System.Drawing.Bitmap(CStr(Registre.GetKeyValueSC("Path") & "Ico\Esc_Bat.JPG")) 'affecter l'image dans la picturebox

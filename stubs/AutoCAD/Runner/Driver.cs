@@ -6,10 +6,10 @@
 //   node NAME TEXT     selects the node with that text in a TreeView
 //   show NAME          prints what a control shows
 //   labels             prints the texts of the window's labels, in order
-//   answer RESULT      closes a message box with Yes, No, OK, Cancel, ...
+//   answer RESULT      closes a message box with Yes, No, OK, Cancel, ... (a dialog's own buttons are "click")
 //   close              closes the window, as its close box does
 // Each step acts on the topmost window, on a control that is shown and enabled; at the end of
-// the input the open windows are closed.
+// the input the open windows are closed, and a message box still open ends the run (exit code 3).
 using System;
 using System.Globalization;
 using System.Linq;
@@ -56,6 +56,11 @@ namespace AcadRunner
             string line = Session.ReadLine();
             if (line == null)
             {
+                if (IsMessageBox(form))
+                {
+                    Session.Log("[runner] end of input on a message box: run ended");
+                    Environment.Exit(3);
+                }
                 Session.Log("[runner] end of input: closing " + form.Name);
                 form.Close();
                 return;
@@ -124,6 +129,7 @@ namespace AcadRunner
             }
             if (verb == "answer")
             {
+                if (!IsMessageBox(form)) throw new InvalidOperationException(form.Name + " is no message box: its buttons are clicked");
                 form.DialogResult = (DialogResult)Enum.Parse(typeof(DialogResult), w[1], true);
                 return;
             }
@@ -197,6 +203,8 @@ namespace AcadRunner
                 default: return c.Text;
             }
         }
+
+        private static bool IsMessageBox(Form form) => form.GetType().DeclaringType == typeof(MessageBox);
 
         // The text of a message box, which draws it without a child control.
         private static string MessageText(Form form)
