@@ -133,7 +133,7 @@ Public Class Commandes
         Dim envoye = Lancer("-crabescal_cht", "set TB_HtEsc 5.1", "show RB_Htmini", "show RB_HtMaxi", "click OK_Button", "12.5,4,0")
         Assert.Contains("RB_Htmini = 5 m. (on)", Journal_hote)
         Assert.Contains("RB_HtMaxi = 5.2 m. (off)", Journal_hote)
-        Assert.Equal({"(Prog_crabescal_cht 12.5 4 0 5.1 1.1 ""1"" 1 ""Y"" ""a"" 5 ""10"")"}, envoye)
+        Assert.Equal({"(Prog_crabescal_cht 12.5 4 0 5.1 1.1 ""1"" 1 ""X"" ""a"" 5 ""10"")"}, envoye)
     End Sub
 
     <Fact>
@@ -141,7 +141,7 @@ Public Class Commandes
         Dim envoye = Lancer("-crabescalu", "set CB_Hauteur 5", "click OK_Button", "answer OK", "show CB_Hauteur", "set CB_Hauteur 6", "click OK_Button", "3,2,1")
         Assert.Contains("CB_Hauteur = 2", Journal_hote)
         Assert.Single(envoye)
-        Assert.StartsWith("(Prog_crabescalu 6 3 2 1 ", envoye(0))
+        Assert.Equal("(Prog_crabescalu 6 3 2 1 ""Base"" ""X"" ""a"")", envoye(0))
     End Sub
 
     <Fact>
