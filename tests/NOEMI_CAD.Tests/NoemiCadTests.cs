@@ -150,6 +150,14 @@ namespace NOEMI_CAD.Tests
         }
 
         [Fact]
+        public void AnswerIsNoButtonOfTheEditor()
+        {
+            // "answer" closes message boxes only: the editor stays open, past its own checks, until its button is clicked
+            Assert.Empty(Run("HCRAB", "0,0\n0,10\nanswer OK\nclick bt_Annule\n"));
+            Assert.Contains("FM_Helicrab is no message box", log.ToString());
+        }
+
+        [Fact]
         public void CepRefusedUntilTheLicenceIsChecked()
         {
             Assert.Empty(Run("CEP", "answer OK\n"));
