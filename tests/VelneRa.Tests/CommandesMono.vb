@@ -30,9 +30,10 @@ Public Class CommandesMono
 
     <Fact>
     Public Sub V15_ESC3D_garde_ses_valeurs_sous_la_culture_francaise()
-        ' The runner on a French host (NOEMI_CAD sets fr-FR on the host's thread too), a demo install:
-        ' the designer's "1.00", "0.20", "0.05" still hold.
-        Ecrire("TI", "Ok")
+        ' The runner on a French host (NOEMI_CAD sets fr-FR on the host's thread too), a demo install of a new
+        ' user (no install date yet): the designer's "1.00", "0.20", "0.05" still hold.
+        File.Delete(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\" & commonSC.Commun.MyVersion & ".sys")
+        Ecrire("TDI", Nothing)
         Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AutoCAD.Runner.exe") & """ """ & VelneRa.Location & """ -ESC3D") With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
         info.EnvironmentVariables("LANG") = "fr_FR.UTF-8"
