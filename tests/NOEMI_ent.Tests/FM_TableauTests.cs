@@ -44,16 +44,6 @@ namespace NOEMI_ent.Tests
         private readonly Timer timer = new Timer { Interval = 100 };
         private bool enCours;
 
-        [System.Runtime.InteropServices.DllImport("libdl.so.2")]
-        private static extern IntPtr dlopen(string fichier, int mode);
-
-        static TableauJeu()
-        {
-            // The runner runs shadow copies of the assemblies, away from the pdfium library the
-            // build puts beside them: loaded here by its path, it is found by its name.
-            dlopen(Path.Combine(Dossier, "pdfium.so"), 2 | 0x100);
-        }
-
         public TableauJeu()
         {
             timer.Tick += Tick;
