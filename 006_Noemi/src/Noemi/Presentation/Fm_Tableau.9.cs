@@ -288,8 +288,10 @@ namespace Noemi.Presentation
                 if (nbMoinsZero == 0)
                 {
                     // The current cell is cleared first because DataGridView does not allow the
-                    // row holding the current cell to be made invisible.
+                    // row holding the current cell to be made invisible; Mono's refuses the row at
+                    // the CurrencyManager's position as well, which clearing the cell leaves there.
                     dgv_Pieces.CurrentCell = null;
+                    if (Type.GetType("Mono.Runtime") != null) typeof(CurrencyManager).GetField("listposition", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(dgv_Pieces.BindingContext[dgv_Pieces.DataSource], -1);
                     dgv_Pieces.Rows[i].Visible = false;
                 }
             }

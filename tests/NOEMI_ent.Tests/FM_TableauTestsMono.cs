@@ -1,0 +1,40 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+using Noemi.Metier;
+using Noemi.Presentation;
+using Xunit;
+using static NOEMI_ent.Tests.Editors2;
+
+namespace NOEMI_ent.Tests
+{
+    /// <summary>Paths of the main program that Mono's WinForms ended in an error (issue 18).</summary>
+    public class FM_TableauTestsMono
+    {
+        [Fact]
+        public void PremierHelicrab_montre_sa_colonne_et_la_question_du_colisage()
+        {
+            using (FM_Tableau t = Tableau(colonneEnPlus: false))
+            {
+                Modales m = null;
+                using (m = new Modales(Modales.Choix(om_Structure.typeStructure.helicrab), f =>
+                {
+                    Champ<TextBox>(f, "textBoxHauteur").Text = "10.35";
+                    Clic(f, "bt_Ok_Click");
+                }, f => f.Close()))
+                {
+                    Bouton(t, 0).PerformClick();
+                    m.Verifier();
+                }
+                Assert.Empty(m.Textes);
+                // The packing question follows the column's counts.
+                Assert.Equal(new[] { "FM_ChoixMateriel", "FM_Helicrab", "FM_DemandeColisage" }, m.Fenetres);
+                var g = Champ<DataGridView>(t, "dgv_Pieces");
+                int c = g.Columns["Total"].Index + 1;
+                var visibles = g.Rows.Cast<DataGridViewRow>().Where(r => r.Visible).ToList();
+                Assert.Equal(5, visibles.Count);
+                Assert.All(visibles, r => Assert.NotEqual(0, Convert.ToInt32(r.Cells[c].Value)));
+            }
+        }
+    }
+}
