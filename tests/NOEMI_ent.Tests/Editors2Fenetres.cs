@@ -58,8 +58,8 @@ namespace NOEMI_ent.Tests
                 Application.DoEvents();
                 // A second empty column, as the main window adds after a filed structure: the
                 // list then holds three columns once the editor files its structure, so the
-                // hiding of empty rows on the first structures (masquerLigneVide, a job of the
-                // main window) is not reached: it throws on Mono's DataGridView.
+                // hiding of empty rows and the packing question on the first structures (jobs of
+                // the main window, tested in FM_TableauTestsMono) are not reached.
                 if (colonneEnPlus)
                 {
                     Appel(t, "AjouterColonneVide", 1);

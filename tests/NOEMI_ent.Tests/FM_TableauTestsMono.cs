@@ -36,5 +36,35 @@ namespace NOEMI_ent.Tests
                 Assert.All(visibles, r => Assert.NotEqual(0, Convert.ToInt32(r.Cells[c].Value)));
             }
         }
+
+        /// <summary>
+        /// A file given on the command line, as FM_Start opens it (FM_Start.ChargerNoemi: empty
+        /// rows hidden, then the list loaded), then Appli > Nouvelle liste and a quantity typed.
+        /// </summary>
+        [Fact]
+        public void FichierDonneAuDemarrage_puis_NouvelleListe()
+        {
+            string chemin = System.IO.Path.Combine(TableauJeu.Dir("i18"), "liste.ent");
+            using (var j = new TableauJeu())
+            {
+                j.DeuxColonnes();
+                j.Puis(TableauJeu.Fichier(chemin)).Clic("menu_enregistrer_Click");
+            }
+            using (var j = new TableauJeu())
+            {
+                j.Job(() => { j.F.masquerLigneVide(); j.F.chargerListe(chemin); j.F.isSave = true; });
+                Assert.Empty(j.Boites);
+                var g = TableauJeu.Champ<DataGridView>(j.F, "dgv_Pieces");
+                int c = g.Columns["Total"].Index + 1;
+                var visibles = g.Rows.Cast<DataGridViewRow>().Where(r => r.Visible).Select(r => ((om_Piece)r.DataBoundItem).Reference + "=" + r.Cells[c].Value + "+" + r.Cells[c + 2].Value);
+                Assert.Equal(new[] { "023641-4=12+", "023699-2=4+2", "023705-7=+7" }, visibles.OrderBy(x => x));
+
+                j.Clic("nouvelleListeToolStripMenuItem_Click");
+                Assert.Single(j.F.MaListe.MesStructures);
+                TableauJeu.Quantite(j.F, 0, "023641-4", 3);
+                Assert.Equal(3, TableauJeu.Nb(j.F.MaListe.MesStructures[0], "023641-4"));
+                Assert.Empty(j.Boites);
+            }
+        }
     }
 }
