@@ -257,6 +257,34 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
+        public void M50_Transfert_ferme_ses_fenetres_et_rend_les_menus()
+        {
+            var liste = Liste("240101");
+            bool bloque = false;
+            using (var boites = new Boites())
+            using (FM_Tableau f = FenetrePrincipale())
+            using (var choix = new GAE2_ChoixStruct(liste, true))
+            using (var t = Transfert(liste, true))
+            using (var fin = new Timer { Interval = 15000 })
+            {
+                // The end of bt_OK_Click past the company checks: the transfer over the choice, then Close().
+                choix.Load += (s, e) => choix.BeginInvoke(new Action(() =>
+                {
+                    t.Load += (s2, e2) => t.BeginInvoke(new Action(() => Clic(t, "BT_Transferer_Click")));
+                    t.ShowDialog();
+                    choix.Close();
+                }));
+                fin.Tick += (s, e) => { fin.Stop(); bloque = true; choix.Enabled = true; choix.Close(); };
+                fin.Start();
+                choix.ShowDialog(f);
+                Assert.False(bloque, "the choice stayed open");
+                Assert.True(f.Enabled);
+                Assert.False(t.Visible);
+            }
+            Assert.StartsWith("E75BP", liste.observations.Trim().Split('\n').Last().Trim());
+        }
+
+        [Fact]
         public void M50_Transfert_specif_refuse_un_code_existant_puis_ecrit_la_specif_au_tarif_location()
         {
             var liste = Liste("240101");

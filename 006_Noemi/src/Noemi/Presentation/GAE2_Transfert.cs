@@ -480,7 +480,10 @@ namespace Noemi.Presentation
         private void GAE_Fm_Transfert_NOEMI_FormClosing(object sender, FormClosingEventArgs e)
         {
             // Closing only hides the form, so the same instance and the field values can be shown
-            // again. Close() in the transfer handler also goes through here.
+            // again. Close() in the transfer handler also goes through here. Under Mono a modal
+            // form hidden as it closes leaves the windows under it disabled: there it closes as a
+            // modal form does, hidden and kept.
+            if (Modal && Type.GetType("Mono.Runtime") != null) return;
             e.Cancel = true;
             Hide();
         }
