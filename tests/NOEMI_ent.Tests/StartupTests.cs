@@ -256,5 +256,24 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(12, Nb(j.F.MaListe.MesStructures[0], "023641-4"));
             }
         }
+
+        [Fact]
+        public void M2_CopieDUnAutreDossier_DemarreElleAussi()
+        {
+            string autre = Dir("m2-autre-dossier");
+            Process.Start("cp", "-r \"" + Dossier + "/.\" \"" + autre + "\"").WaitForExit();
+            // The first copy, from the build's folder, listens as Program.Main makes it do under Mono.
+            if (!ecoute)
+            {
+                MethodInfo ecouter = typeof(FM_Tableau).Assembly.GetType("Noemi.Program").GetMethod("ecouterCopies", BindingFlags.NonPublic | BindingFlags.Static);
+                new Thread(() => ecouter.Invoke(null, null)) { IsBackground = true }.Start();
+                ecoute = true;
+                Thread.Sleep(500);
+            }
+            Process copie = Process.Start(new ProcessStartInfo("mono", "\"" + Path.Combine(autre, "NOEMI_ent.exe") + "\" \"" + Path.Combine(autre, "liste.ent") + "\"") { UseShellExecute = false });
+            bool finie = copie.WaitForExit(10000);
+            if (!finie) copie.Kill();
+            Assert.False(finie, "the copy of another folder handed its file over and exited");
+        }
     }
 }

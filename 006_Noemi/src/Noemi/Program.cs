@@ -94,8 +94,12 @@ namespace Noemi {
 
         private static readonly bool isMono = Type.GetType("Mono.Runtime") != null;
 
+        // Mono: the pipe is named after the program's folder, so that copies installed in other
+        // folders do not block each other.
+        private static readonly string nomPipe = "NOEMI_ent_" + BitConverter.ToString(System.Security.Cryptography.MD5.Create().ComputeHash(System.Text.Encoding.UTF8.GetBytes(Path.GetDirectoryName(typeof(Program).Assembly.Location)))).Replace("-", "");
+
         private static NamedPipeClientStream connecterCopie() {
-            NamedPipeClientStream pipe = new NamedPipeClientStream(".", "NOEMI_ent", PipeDirection.Out);
+            NamedPipeClientStream pipe = new NamedPipeClientStream(".", nomPipe, PipeDirection.Out);
             try { pipe.Connect(300); return pipe; } catch { pipe.Dispose(); return null; }
         }
 
@@ -105,7 +109,7 @@ namespace Noemi {
         /// </summary>
         private static void ecouterCopies() {
             while (true) {
-                using (NamedPipeServerStream pipe = new NamedPipeServerStream("NOEMI_ent")) {
+                using (NamedPipeServerStream pipe = new NamedPipeServerStream(nomPipe)) {
                     pipe.WaitForConnection();
                     string msg = new StreamReader(pipe).ReadToEnd();
                     FM_Tableau fmTableau = Application.OpenForms.OfType<FM_Tableau>().FirstOrDefault();
