@@ -188,6 +188,40 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
+        public void M1_PremierDemarrage_LesDialoguesDeLEnregistrementSurLeFilDesFenetres()
+        {
+            using (new Registre(CleNoemi + @"\mail", CleNoemi + @"\codeActivUser", CleNoemi + @"\codelk", CleNoemi + @"\uLastConnection", CleNoemi + @"\dateVerif", CleNoemi + @"\codeli"))
+            {
+                // FM_Start's background worker (Init) asks for the licence, then the registration.
+                var fils = new List<string>();
+                Func<Form, Action<Form>, bool> sur = (d, action) => { fils.Add(d.GetType().Name + (d.InvokeRequired ? " (worker)" : "")); d.BeginInvoke(new Action(() => action(d))); return true; };
+                using (var r = new Repondeur()
+                    .Puis(Dans<FM_ValidLicence>(f => { Champ<CheckBox>(f, "checkBoxLicence").Checked = true; Champ<Button>(f, "buttonOk").PerformClick(); }))
+                    .Puis(d => d is FM_EnregistrementUser && sur(d, f =>
+                    {
+                        foreach (string champ in new[] { "Nom", "Prenom", "Fonction", "Adresse", "CP", "Ville", "Pays", "TelBur" })
+                            Champ<TextBox>(f, "textBox" + champ).Text = champ + " test";
+                        Champ<TextBox>(f, "textBoxSociete").Text = "Echafaudages Test SARL";
+                        Champ<TextBox>(f, "textBoxMail").Text = "jean.test@example.com";
+                        Champ<Button>(f, "BT_Valider").PerformClick();
+                    }))
+                    .Puis(d => d.GetType().FullName.Contains("MessageBox") && sur(d, f => { f.DialogResult = DialogResult.Cancel; f.Close(); })))
+                using (var start = new FM_Start())
+                {
+                    // Application.Run's context, to which the worker hands back its end (the start closes).
+                    var contexte = SynchronizationContext.Current;
+                    SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+                    start.Show();
+                    for (int i = 0; i < 600 && !start.IsDisposed; i++) { Application.DoEvents(); Thread.Sleep(50); }
+                    SynchronizationContext.SetSynchronizationContext(contexte);
+                    Assert.Equal(0, r.Restantes);
+                }
+                Assert.Equal(new[] { "FM_EnregistrementUser", "MessageBoxForm" }, fils);
+                Assert.Contains(service.Appels, a => a.StartsWith("SOAP EnregistrerUser ") && a.Contains("Echafaudages Test SARL"));
+            }
+        }
+
+        [Fact]
         public void M3_CodeRecuParMail_RefuseParLeServeur()
         {
             using (new Registre(CleNoemi + @"\mail", CleNoemi + @"\codeActivUser", CleNoemi + @"\codelk", CleNoemi + @"\uLastConnection", CleNoemi + @"\dateVerif"))

@@ -197,6 +197,16 @@ namespace Noemi.Activation
             }
         }
 
+        /// <summary>
+        /// Under Mono, a dialog asked for from FM_Start's background worker (Init) is shown through
+        /// Invoke on the thread of the start's window, as FM_Start shows its own.
+        /// </summary>
+        private static T surFenetres<T>(Func<T> montrer)
+        {
+            Form start = Application.OpenForms.Count > 0 ? Application.OpenForms[0] : null;
+            return Type.GetType("Mono.Runtime") != null && start != null && start.InvokeRequired ? (T)start.Invoke(montrer) : montrer();
+        }
+
         public bool enregistrerUserCli(NoemiUser user, bool isNewCodeMail)
         {
             bool savedSuccess = false;
@@ -218,7 +228,7 @@ namespace Noemi.Activation
                     if (isNewCodeMail)
                         formTMP.isNewUser = false;
 
-                    test = formTMP.ShowDialog();
+                    test = surFenetres(formTMP.ShowDialog);
                     // When the form reports an existing user, that account is retrieved instead of
                     // a new one being created.
                     isRecup = !formTMP.isNewUser;
@@ -247,7 +257,7 @@ namespace Noemi.Activation
                     }
                     else
                     {
-                        if (MessageBox.Show(maRM.GetString("ErrMail"), maRM.GetString("Activation"), MessageBoxButtons.OKCancel, MessageBoxIcon.Warning) == DialogResult.Cancel)
+                        if (surFenetres(() => MessageBox.Show(maRM.GetString("ErrMail"), maRM.GetString("Activation"), MessageBoxButtons.OKCancel, MessageBoxIcon.Warning)) == DialogResult.Cancel)
                             break;
                     }
                 }
@@ -265,7 +275,7 @@ namespace Noemi.Activation
                     FM_ValiderCodeWeb fmRetour;
                     using (fmRetour = new FM_ValiderCodeWeb())
                     {
-                        DialogResult retour = fmRetour.ShowDialog();
+                        DialogResult retour = surFenetres(fmRetour.ShowDialog);
                         if (retour == DialogResult.OK)
                         {
                             // An empty code restarts the loop and shows the form again.
