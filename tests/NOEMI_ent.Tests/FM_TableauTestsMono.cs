@@ -66,5 +66,19 @@ namespace NOEMI_ent.Tests
                 Assert.Empty(j.Boites);
             }
         }
+
+        /// <summary>Closing the parts manager (M15) after a part is added: ajouterPiece, FocusPieceAjoutee.</summary>
+        [Fact]
+        public void FermerLeGestionnaireDePieces_sans_erreur()
+        {
+            using (var j = new TableauJeu())
+            {
+                j.Puis(j.Apres<FM_GestionPieces>(g => TableauJeu.Appel(g, "bt_AjouterPiece_Click", null, EventArgs.Empty)))
+                 .Puis(j.Apres<FM_AjoutPiece>(a => { a.Ref = "USR-" + DateTime.Now.Ticks; a.Designation = "Console spéciale"; a.Poids = 3m; TableauJeu.Appel(a, "bt_Ok_Click", null, EventArgs.Empty); }))
+                 .Puis(j.Apres<FM_GestionPieces>(g => g.Close()))
+                 .Clic("ajouterPieceToolStripMenuItem_Click");
+                Assert.True(j.Boites.Count == 0, string.Join(" | ", j.Boites));
+            }
+        }
     }
 }

@@ -515,7 +515,9 @@ namespace Noemi.Presentation
 
         private void dgv_Pieces_Scroll(object sender, ScrollEventArgs e)
         {
-            if (e.ScrollOrientation == ScrollOrientation.HorizontalScroll)
+            // Mono's grid hands on its vertical scroll bar's events, which carry no orientation (so
+            // read as horizontal): there a horizontal scroll is one that moved the grid's offset.
+            if (e.ScrollOrientation == ScrollOrientation.HorizontalScroll && (Type.GetType("Mono.Runtime") == null || e.NewValue == dgv_Pieces.HorizontalScrollingOffset))
             {
                 try
                 {
