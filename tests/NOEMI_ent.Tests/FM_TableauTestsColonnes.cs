@@ -19,7 +19,7 @@ namespace NOEMI_ent.Tests
             return Champ<Panel>(j.F, "pan_boutons").Controls.OfType<Button>().First(b => b.Name.StartsWith(prefixe) && (int)b.Tag == index);
         }
 
-        /// <summary>M28: "+" of a new column, a Helicrab tower of 10.35 m chosen and drawn.</summary>
+        /// <summary>M28: "+" of a new column, a Helicrab tower of 10.35 m chosen and drawn (a list's first: no packing list).</summary>
         private static om_Structure Helicrab(TableauJeu j, int index)
         {
             j.Puis(j.Apres<FM_ChoixMateriel>(f => Appel(Tous(f).OfType<UC_Materiel>().First(u => u.TypeMat == om_Structure.typeStructure.helicrab), "pictureBoxMateriel_Click", null, EventArgs.Empty)))
@@ -31,6 +31,7 @@ namespace NOEMI_ent.Tests
                  Champ<TextBox>(f, "textBoxHauteur").Text = "10.35";
                  Appel(f, "bt_Ok_Click", null, EventArgs.Empty);
              }))
+             .Puis(j.Apres<FM_DemandeColisage>(f => f.DialogResult = DialogResult.No))
              .Job(() => Appel(j.F, "bt_nouveau_Click", Bouton(j, "bt_Vert", index), EventArgs.Empty));
             return j.F.MaListe.MesStructures[index];
         }
