@@ -1,0 +1,84 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+using Noemi.Metier;
+using Noemi.Presentation;
+using Xunit;
+using static NOEMI_ent.Tests.Editors2;
+
+namespace NOEMI_ent.Tests
+{
+    /// <summary>Paths of the main program that Mono's WinForms ended in an error (issue 18).</summary>
+    public class FM_TableauTestsMono
+    {
+        [Fact]
+        public void PremierHelicrab_montre_sa_colonne_et_la_question_du_colisage()
+        {
+            using (FM_Tableau t = Tableau(colonneEnPlus: false))
+            {
+                Modales m = null;
+                using (m = new Modales(Modales.Choix(om_Structure.typeStructure.helicrab), f =>
+                {
+                    Champ<TextBox>(f, "textBoxHauteur").Text = "10.35";
+                    Clic(f, "bt_Ok_Click");
+                }, f => f.Close()))
+                {
+                    Bouton(t, 0).PerformClick();
+                    m.Verifier();
+                }
+                Assert.Empty(m.Textes);
+                // The packing question follows the column's counts.
+                Assert.Equal(new[] { "FM_ChoixMateriel", "FM_Helicrab", "FM_DemandeColisage" }, m.Fenetres);
+                var g = Champ<DataGridView>(t, "dgv_Pieces");
+                int c = g.Columns["Total"].Index + 1;
+                var visibles = g.Rows.Cast<DataGridViewRow>().Where(r => r.Visible).ToList();
+                Assert.Equal(5, visibles.Count);
+                Assert.All(visibles, r => Assert.NotEqual(0, Convert.ToInt32(r.Cells[c].Value)));
+            }
+        }
+
+        /// <summary>
+        /// A file given on the command line, as FM_Start opens it (FM_Start.ChargerNoemi: empty
+        /// rows hidden, then the list loaded), then Appli > Nouvelle liste and a quantity typed.
+        /// </summary>
+        [Fact]
+        public void FichierDonneAuDemarrage_puis_NouvelleListe()
+        {
+            string chemin = System.IO.Path.Combine(TableauJeu.Dir("i18"), "liste.ent");
+            using (var j = new TableauJeu())
+            {
+                j.DeuxColonnes();
+                j.Puis(TableauJeu.Fichier(chemin)).Clic("menu_enregistrer_Click");
+            }
+            using (var j = new TableauJeu())
+            {
+                j.Job(() => { j.F.masquerLigneVide(); j.F.chargerListe(chemin); j.F.isSave = true; });
+                Assert.Empty(j.Boites);
+                var g = TableauJeu.Champ<DataGridView>(j.F, "dgv_Pieces");
+                int c = g.Columns["Total"].Index + 1;
+                var visibles = g.Rows.Cast<DataGridViewRow>().Where(r => r.Visible).Select(r => ((om_Piece)r.DataBoundItem).Reference + "=" + r.Cells[c].Value + "+" + r.Cells[c + 2].Value);
+                Assert.Equal(new[] { "023641-4=12+", "023699-2=4+2", "023705-7=+7" }, visibles.OrderBy(x => x));
+
+                j.Clic("nouvelleListeToolStripMenuItem_Click");
+                Assert.Single(j.F.MaListe.MesStructures);
+                TableauJeu.Quantite(j.F, 0, "023641-4", 3);
+                Assert.Equal(3, TableauJeu.Nb(j.F.MaListe.MesStructures[0], "023641-4"));
+                Assert.Empty(j.Boites);
+            }
+        }
+
+        /// <summary>Closing the parts manager (M15) after a part is added: ajouterPiece, FocusPieceAjoutee.</summary>
+        [Fact]
+        public void FermerLeGestionnaireDePieces_sans_erreur()
+        {
+            using (var j = new TableauJeu())
+            {
+                j.Puis(j.Apres<FM_GestionPieces>(g => TableauJeu.Appel(g, "bt_AjouterPiece_Click", null, EventArgs.Empty)))
+                 .Puis(j.Apres<FM_AjoutPiece>(a => { a.Ref = "USR-" + DateTime.Now.Ticks; a.Designation = "Console spéciale"; a.Poids = 3m; TableauJeu.Appel(a, "bt_Ok_Click", null, EventArgs.Empty); }))
+                 .Puis(j.Apres<FM_GestionPieces>(g => g.Close()))
+                 .Clic("ajouterPieceToolStripMenuItem_Click");
+                Assert.True(j.Boites.Count == 0, string.Join(" | ", j.Boites));
+            }
+        }
+    }
+}
