@@ -1,5 +1,6 @@
 using System;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Noemi.Metier;
 using Noemi.Presentation;
@@ -78,6 +79,41 @@ namespace NOEMI_ent.Tests
                  .Puis(j.Apres<FM_GestionPieces>(g => g.Close()))
                  .Clic("ajouterPieceToolStripMenuItem_Click");
                 Assert.True(j.Boites.Count == 0, string.Join(" | ", j.Boites));
+            }
+        }
+
+        /// <summary>
+        /// Ten columns, the parts grid then the plans grid dragged to their far right through their
+        /// scroll bars: the button panel and the other grid follow, no error box.
+        /// </summary>
+        [Fact]
+        public void DefilerLesGrillesAuBout_lesBoutonsSuivent()
+        {
+            using (var j = new TableauJeu())
+            {
+                for (int i = 0; i < 9; i++) j.Colonne(i, "ajoutColManContextToolStripMenuItem_Click");
+                Application.DoEvents();
+                var g = TableauJeu.Champ<DataGridView>(j.F, "dgv_Pieces");
+                var p = TableauJeu.Champ<DataGridView>(j.F, "dgv_Plans");
+                var pan = TableauJeu.Champ<Panel>(j.F, "pan_boutons");
+                Func<DataGridView, int> auBout = d =>
+                {
+                    var barre = (ScrollBar)typeof(DataGridView).GetProperty("HorizontalScrollBar", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(d);
+                    barre.Value = barre.Maximum - barre.LargeChange + 1;
+                    TableauJeu.Appel(barre, "OnScroll", new ScrollEventArgs(ScrollEventType.ThumbPosition, 0, barre.Value, ScrollOrientation.HorizontalScroll));
+                    return barre.Value;
+                };
+                int bout = auBout(g);
+                Assert.True(j.Boites.Count == 0, string.Join(" | ", j.Boites));
+                Assert.Equal(bout, p.HorizontalScrollingOffset);
+                Assert.Equal(bout, pan.HorizontalScroll.Value);
+                // The last column is brought into view.
+                Assert.True(g.GetColumnDisplayRectangle(g.Columns["PiecesU10"].Index, false).X < g.Width);
+
+                auBout(p);
+                Assert.True(j.Boites.Count == 0, string.Join(" | ", j.Boites));
+                Control dernier = pan.Controls["bt_VertJ"];
+                Assert.InRange(dernier.Left, 0, pan.ClientSize.Width - dernier.Width);
             }
         }
     }

@@ -835,7 +835,8 @@ namespace Noemi.Presentation
                 try
                 {
                     dgv_Pieces.HorizontalScrollingOffset = e.NewValue;
-                    pan_boutons.HorizontalScroll.Value = e.NewValue;
+                    // Mono's plans grid counts its row headers in its range: the panel stops at its own end.
+                    pan_boutons.HorizontalScroll.Value = Math.Min(e.NewValue, pan_boutons.HorizontalScroll.Maximum - pan_boutons.HorizontalScroll.LargeChange + 1);
                 }
                 catch (Exception ex)
                 {
