@@ -53,6 +53,7 @@ namespace NOEMI_ent.Tests
                      TableauJeu.Champ<TextBox>(f, "textBoxHauteur").Text = "10.35";
                      TableauJeu.Appel(f, "bt_Ok_Click", null, EventArgs.Empty);
                  }))
+                 .Puis(j.Apres<FM_DemandeColisage>(f => f.DialogResult = DialogResult.No))
                  .Job(() => TableauJeu.Appel(j.F, "bt_nouveau_Click", TableauJeu.Champ<Panel>(j.F, "pan_boutons").Controls.OfType<Button>().First(b => b.Name.StartsWith("bt_Vert") && (int)b.Tag == 0), EventArgs.Empty));
                 var l = j.F.MaListe.MesStructures;
                 om_Structure tour = l[0];
