@@ -119,9 +119,9 @@ namespace Noemi.Presentation
 
             // Navigate to a URL.
             string target = e.Link.LinkData as string;
-            // Only link data starting with "www" is opened. Process.Start hands it to the shell.
+            // Only link data starting with "www" is opened, by the system's opener (which Mono finds but never starts).
             if (target != null && target.StartsWith("www"))
-                System.Diagnostics.Process.Start(target);
+                Noemi.Utilitaires.ToolBox.openFile(target);
 
         }
 
