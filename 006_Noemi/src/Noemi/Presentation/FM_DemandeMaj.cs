@@ -155,7 +155,7 @@ namespace Noemi.Presentation
             // checkBoxMessageMaj
             // 
             this.checkBoxMessageMaj.AutoSize = true;
-            this.checkBoxMessageMaj.Location = new System.Drawing.Point(12, 50);
+            this.checkBoxMessageMaj.Location = new System.Drawing.Point(12, 105);
             this.checkBoxMessageMaj.Name = "checkBoxMessageMaj";
             this.checkBoxMessageMaj.Size = new System.Drawing.Size(330, 17);
             this.checkBoxMessageMaj.TabIndex = 1;
