@@ -115,7 +115,8 @@ namespace PdfiumViewer
             }
             b.UnlockBits(data);
             // pdfium leaves the paper transparent: lay the page on white.
-            Bitmap page = new Bitmap(width, height, PixelFormat.Format24bppRgb);
+            // (32 bits: Mono does not paint a 24-bit image on the screen.)
+            Bitmap page = new Bitmap(width, height, PixelFormat.Format32bppArgb);
             using (Graphics g = Graphics.FromImage(page))
             {
                 g.Clear(Color.White);
