@@ -68,17 +68,20 @@ namespace NOEMI_ent.Tests
             }
         }
 
-        /// <summary>Closing the parts manager (M15) after a part is added: ajouterPiece, FocusPieceAjoutee.</summary>
+        /// <summary>Closing the parts manager (M15) after a part is added: ajouterPiece focuses the chosen part, with no error.</summary>
         [Fact]
         public void FermerLeGestionnaireDePieces_sans_erreur()
         {
+            Noemi.Metier.om_Piece choisie = null;
             using (var j = new TableauJeu())
             {
                 j.Puis(j.Apres<FM_GestionPieces>(g => TableauJeu.Appel(g, "bt_AjouterPiece_Click", null, EventArgs.Empty)))
                  .Puis(j.Apres<FM_AjoutPiece>(a => { a.Ref = "USR-" + DateTime.Now.Ticks; a.Designation = "Console spéciale"; a.Poids = 3m; TableauJeu.Appel(a, "bt_Ok_Click", null, EventArgs.Empty); }))
-                 .Puis(j.Apres<FM_GestionPieces>(g => g.Close()))
+                 .Puis(j.Apres<FM_GestionPieces>(g => { choisie = g.SelectedPiece; g.Close(); }))
                  .Clic("ajouterPieceToolStripMenuItem_Click");
                 Assert.True(j.Boites.Count == 0, string.Join(" | ", j.Boites));
+                // The part chosen in the manager is the grid's current row.
+                Assert.Equal(choisie.Reference, ((Noemi.Metier.om_Piece)TableauJeu.Champ<DataGridView>(j.F, "dgv_Pieces").CurrentRow.DataBoundItem).Reference);
             }
         }
 

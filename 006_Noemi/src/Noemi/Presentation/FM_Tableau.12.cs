@@ -558,7 +558,7 @@ namespace Noemi.Presentation
             //update selection dgv_pieces
             if (formGestionPieces.SelectedPiece != null)
             {
-                int indexPiece = Piece_collec_defaut.Index(formGestionPieces.SelectedPiece.Reference);
+                int indexPiece = SourceTrie.Index(formGestionPieces.SelectedPiece.Reference);
                 FocusPieceAjoutee(indexPiece);
             }
             dgv_Pieces.Focus();
