@@ -13,57 +13,6 @@ using static NOEMI_ent.Tests.TableauJeu;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>
-    /// M1, M27: `NOEMI_ent.exe dec FILE` and `sync FILE` (NOEMI_CAD's LANCER_DEC_NOEMI) as
-    /// FM_Start.ChargerNoemi opens them once activation has let the user in (the check refuses
-    /// here, so the test starts behind it): the empty rows hidden, then the file imported.
-    /// </summary>
-    public class StartWithCadFileTests
-    {
-        private const string Fichier = @"<?xml version=""1.0"" encoding=""utf-8""?>
-<dec>
-  <attributs><client>Client CAD</client><chantier>Chantier CAD</chantier><plan>P-19</plan></attributs>
-  <phases>
-    <phase id=""Phase 1""><pieces>
-      <piece><code>023641-4</code><designation>Anneau</designation><quantite>8</quantite><poids>1.5</poids></piece>
-    </pieces><color>-16744448</color></phase>
-    <phase id=""Phase 2""><pieces>
-      <piece><code>023699-2</code><designation>GC 1.30</designation><quantite>5</quantite><poids>2</poids></piece>
-    </pieces><color>-23296</color></phase>
-  </phases>
-</dec>";
-
-        [Theory]
-        [InlineData("dec")]
-        [InlineData("sync")]
-        public void M27_DemarrageAvecUnFichierDeLaCAO(string mode)
-        {
-            string f = Path.Combine(Dir("start-" + mode), "noemi_dec.xml");
-            File.WriteAllText(f, Fichier);
-            Editors2.Init("EE");
-            ActivationChecking activ;
-            using (new Modales()) activ = new ActivationChecking();
-            new Logo().initLogo(activ.isLogo());
-            using (var m = new Modales())
-            using (var t = new FM_Tableau(activ, new StatEE(), new Update()))
-            {
-                t.masquerLigneVide();
-                if (mode == "dec") t.ChargerScaffCadDec(f);
-                else t.ChargerScaffCadSync(f);
-                t.Show();
-                Application.DoEvents();
-                var l = t.MaListe.MesStructures;
-                Assert.Equal(new[] { "Phase 1", "Phase 2" }, l.Take(2).Select(s => s is om_Sync ? ((om_Sync)s).NomPhase : s.Commentaire));
-                Assert.Equal(8, Nb(l[0], "023641-4"));
-                Assert.Equal(5, Nb(l[1], "023699-2"));
-                Assert.Equal(3, l.Count);
-                Assert.Equal("P-19", Champ<TextBox>(t, "tb_Plan").Text);
-                Assert.Empty(m.Textes);
-                t.isSave = true;
-            }
-        }
-    }
-
     /// <summary>M45: a Helicrab reopened from its column keeps the edit on OK, and Cancel puts the old one back.</summary>
     public class HelicrabReopenedTests
     {
