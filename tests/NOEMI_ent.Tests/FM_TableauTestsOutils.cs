@@ -184,22 +184,35 @@ namespace NOEMI_ent.Tests
             finally { S_WinReg.Instance.setParamReg("Langage", avant ?? "fr-FR"); }
         }
 
+        /// <summary>
+        /// M18: an image chosen as the logo, then a file that is no image: the load error is shown,
+        /// the window keeps its list and the logo box shows its error image (issue 28).
+        /// </summary>
         [Fact]
         public void M18_LogoPersonnel()
         {
-            string png = Path.Combine(Dir("m18"), "logo.png");
+            string dossier = Dir("m18"), png = Path.Combine(dossier, "logo.png"), texte = Path.Combine(dossier, "pasuneimage.png");
             using (var bmp = new System.Drawing.Bitmap(40, 20)) bmp.Save(png, System.Drawing.Imaging.ImageFormat.Png);
+            File.WriteAllText(texte, "pas une image");
             string avant = S_WinReg.Instance.getParamReg("LogoPath");
             try
             {
                 using (var j = new TableauJeu())
                 {
                     j.Licence("LOGO");
+                    j.DeuxColonnes();
                     j.Puis(Fichier(png)).Clic("logoToolStripMenuItem_Click");
                     string copie = Constante.noemiAppDataPath + "\\userLogo";
                     Assert.Equal(copie, S_WinReg.Instance.getParamReg("LogoPath"));
                     Assert.Equal(File.ReadAllBytes(png), File.ReadAllBytes(copie));
-                    Assert.Equal(40, Champ<PictureBox>(j.F, "pb_Logo").Image.Width);
+                    var pb = Champ<PictureBox>(j.F, "pb_Logo");
+                    Assert.Equal(40, pb.Image.Width);
+
+                    j.Puis(Fichier(texte)).Clic("logoToolStripMenuItem_Click");
+                    Assert.Contains(j.Boites, b => b.Contains("loadPictureBox"));
+                    Assert.False(j.F.IsDisposed);
+                    Assert.Equal(12, Nb(j.F.MaListe.MesStructures[0], "023641-4"));
+                    Assert.Same(pb.ErrorImage, pb.Image);
                 }
             }
             finally { S_WinReg.Instance.setParamReg("LogoPath", avant ?? ""); }

@@ -1,5 +1,7 @@
+using System;
 using System.IO;
 using System.Linq;
+using System.Threading;
 using ALRERIA.ViewModels.TourechafIsolee;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.UI;
@@ -30,6 +32,17 @@ namespace VALRATIA.Tests
             config.majHauteur(true);
         }
 
+        /// <summary>
+        /// Apply, as the user clicks it: the new family is named after the time to the millisecond, and a
+        /// user's two applies never fall in the same one, so the click waits for the clock's next millisecond.
+        /// </summary>
+        private static void Appliquer(ConfigurationTourechafIsolee config)
+        {
+            long avant = DateTime.Now.Ticks / TimeSpan.TicksPerMillisecond;
+            while (DateTime.Now.Ticks / TimeSpan.TicksPerMillisecond <= avant) Thread.Sleep(1);
+            config.Appliquer();
+        }
+
         [Fact]
         public void AppliedTowerIsBuiltPlacedThenCopiedAndReplaced()
         {
@@ -48,7 +61,7 @@ namespace VALRATIA.Tests
             Assert.Equal(7.6, ConvertUtils.ConvertFromInternalUnits(pieces[1].Location.Z), 6);
             Assert.Equal(1.5, ConvertUtils.ConvertFromInternalUnits(pieces.Max(p => p.Location.X)), 6);
 
-            config.Appliquer();
+            Appliquer(config);
             bench.Host.UseInput(new StringReader("10 20 0"));
             Assert.Contains("InsertPartsIntoFamilyExternalEvent", ExternalEvent.RunPending(bench.Host.UIApplication));
             FamilyInstance tour = bench.All<FamilyInstance>().Single();
@@ -69,7 +82,7 @@ namespace VALRATIA.Tests
 
             // Applied again, the new tower takes the copied tower's place.
             Niveaux(config, 0, 9.0, 0.4);
-            config.Appliquer();
+            Appliquer(config);
             Assert.Contains("InsertPartsIntoFamilyLocationExternalEvent", ExternalEvent.RunPending(bench.Host.UIApplication));
             FamilyInstance nouvelle = bench.All<FamilyInstance>().Single();
             Assert.NotEqual(tour.Symbol.Family.Name, nouvelle.Symbol.Family.Name);
@@ -83,7 +96,7 @@ namespace VALRATIA.Tests
             bench.Open();
             var config = new ConfigurationTourechafIsolee(bench.Host.UIApplication);
             Niveaux(config, 0, 8.0, 0.4);
-            config.Appliquer();
+            Appliquer(config);
             bench.Host.UseInput(new StringReader("10 20 0"));
             ExternalEvent.RunPending(bench.Host.UIApplication);
             FamilyInstance tour = bench.All<FamilyInstance>().Single();
@@ -95,7 +108,7 @@ namespace VALRATIA.Tests
             // replaces until Enter, which it reads from WPF's keyboard: under Mono the picks stop there.
             bench.Host.UIApplication.ActiveUIDocument.Selection.SetElementIds(new ElementId[0]);
             Niveaux(config, 0, 9.0, 0.4);
-            config.Appliquer();
+            Appliquer(config);
             var e = Assert.ThrowsAny<FileNotFoundException>(() => ExternalEvent.RunPending(bench.Host.UIApplication));
             Assert.Contains("PresentationCore", e.Message);
             Assert.Equal(2, new FilteredElementCollector(bench.Document).OfClass(typeof(Family)).Count(f => f.Name.StartsWith("NOEMI_TOEC 4P")));

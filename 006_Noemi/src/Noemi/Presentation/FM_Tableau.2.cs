@@ -184,6 +184,8 @@ namespace Noemi.Presentation
         public void disposLogo()
         {
             pb_Logo.Image.Dispose();
+            // Mono paints a picture box with no guard: the disposed image is not left in it while a load error shows.
+            if (Type.GetType("Mono.Runtime") != null) pb_Logo.Image = null;
         }
         
         private void pb_Logo_Click(object sender, EventArgs e)
