@@ -10,6 +10,8 @@ src="$(cd "$(dirname "$0")" && pwd)"
 mkdir -p "$1"
 dest="$(cd "$1" && pwd)"
 cp -r "$src/Path" "$src/PathBIB" "$dest/"
+# A new install's own list (bib_perso.xml) is the current one: a newer bib.xml asks to update it.
+touch "$dest/PathBIB"/*/Biblio/bib_perso.xml
 for d in Ico BIB; do
   for f in "$dest/Path/$d"/*; do cp "$f" "$dest/Path/$d\\$(basename "$f")"; done
 done

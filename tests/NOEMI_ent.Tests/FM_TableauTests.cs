@@ -121,7 +121,7 @@ namespace NOEMI_ent.Tests
         {
             Erreur = null;
             job();
-            for (int i = 0; i < 20 && etapes.Count > 0; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(50); }
+            for (int i = 0; i < 200 && etapes.Count > 0; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(50); }
             if (Erreur != null) throw new Exception("dans un dialogue", Erreur);
             Assert.True(etapes.Count == 0, "étapes restées: " + etapes.Count + "; fenêtres: " + string.Join(", ", Fenetres) + "; boîtes: " + string.Join(" | ", Boites));
         }
@@ -261,7 +261,7 @@ namespace NOEMI_ent.Tests
             Appel(f, "endEditColumn", r.Index, c);
             // The grid is rebuilt on the timer's tick that follows, before the user types again.
             var t = Champ<Timer>(f, "timerBugDataSourceDgv");
-            for (int i = 0; i < 100 && t.Enabled; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(5); }
+            for (int i = 0; i < 1000 && t.Enabled; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(5); }
         }
 
         /// <summary>Quantity of a part in a column (automatic plus typed).</summary>

@@ -163,6 +163,8 @@ namespace NOEMI_ent.Tests
             using (var f = new FM_RechercheAffaire(""))
             {
                 Champ<TextBox>(f, "tbAdresse").Text = "rue des arts";
+                // Jobs created since the user's date (three years back by default: the stand-in's rows age).
+                Champ<DateTimePicker>(f, "dt_DateCreation").Value = new DateTime(2025, 1, 1);
                 f.chercherAffaires();
 
                 var lignes = Lignes(f.dataGridViewResultats);
@@ -230,6 +232,9 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void M50_Transfert_BP_ecrit_l_entete_et_les_lignes_du_bon_de_preparation()
         {
+            // A database of its own: the prep order's number is the agency, the date and the second, and the class's
+            // other transfer may write in the same second, before or after this one.
+            using var serveur = new Gae2Serveur();
             var liste = Liste("240101");
             using (var boites = new Boites())
             {
@@ -443,6 +448,7 @@ namespace NOEMI_ent.Tests
                 Champ<ComboBox>(f, "cbSociete").SelectedIndex = 0;
                 Champ<ComboBox>(f, "cbAgence").SelectedIndex = 0;
                 boites.Textes.Clear();
+                Champ<DateTimePicker>(f, "dt_DateCreation").Value = new DateTime(2025, 1, 1);
                 Champ<DateTimePicker>(f, "dtp_DateLivraisonMini").Value = new DateTime(2025, 6, 1);
                 Champ<DateTimePicker>(f, "dtp_DateLivraisonMax").Value = new DateTime(2025, 9, 30);
                 Clic(f, "buttonRechercher_Click");

@@ -184,7 +184,8 @@ Public Class Commandes
 
     <Fact>
     Public Sub V15_ESC3D_escalier_entre_deux_appuis()
-        Dim envoye = Lancer("-ESC3D", "click BTSelec_pts", "0,0,0", "1.5,0,1.2", "check ChGCG on", "click OK_Button")
+        ' Six steps chosen: the dialog stays open in the AutoCAD session, with the step count another test left.
+        Dim envoye = Lancer("-ESC3D", "click BTSelec_pts", "0,0,0", "1.5,0,1.2", "pick CBnbhtMarche 4", "check ChGCG on", "click OK_Button")
         Assert.Equal({"(Prog_esc3d 0 0 0 1.5 0 1.2 0.20 6 1.00 ""Bât"" ""O"" ""G"" 1.00 0.05)"}, envoye)
     End Sub
 
