@@ -86,5 +86,24 @@ namespace VALRATIA.Tests
                 File.WriteAllText(calcul + "BibTour.xml", bibTour);
             }
         }
+
+        /// <summary>
+        /// A beam's point loads as Calculer hands them on (minus ten times the force, at its abscissa): a load
+        /// standing on a support still counts there after another support lifts off and the beam is worked out
+        /// again, and it stays listed among the beam's loads.
+        /// </summary>
+        [Fact]
+        public void LoadOnASupportStaysWhenAnotherSupportLiftsOff()
+        {
+            var type = new Noemi.Metier.Calcul.TypePoutrelle { Id = "T", Nom = "T", Mrd = 1000, Vrd = 1300, Rrd = 2600, E = 10000, I = 80000000, Dimension = new System.Collections.Generic.List<Noemi.Metier.Calcul.DimensionPoutrelle>() };
+            var dda = new Noemi.Metier.Calcul.DistanceDAppuis(new double[] { 4, 1 });
+            var p = new Noemi.Metier.Calcul.PoutrelleMat(0, new double[,] { { 0, 0, dda.DTotal } }, new double[,] { { -10000, 2 }, { -5000, 0 } }, type, dda, 300, 0);
+            p.calculer();
+            // 1000 daN in the middle of the 4 m span lifts the end support at 5 m; 500 daN stand on the first.
+            Assert.Equal(new[] { 5d }, p.getListeAppuisSupprimes());
+            Assert.Equal(new[] { 1000d, 500d }, p.ListValRed.Select(r => Math.Round(r)));
+            Assert.Equal(1000, p.Med);
+            Assert.Contains("(0)=500;", p.StrQ);
+        }
     }
 }

@@ -127,6 +127,7 @@ namespace Noemi.Metier.Calcul
         /// </summary>
         private void TriCharge(double[,] Repartie, double[,] Ponctuelle, ref double[] Coordonnees, ref double[,] ResRep, ref double[,] ResPonc, ref double[] Fext)
         {
+            Ponctuelle = (double[,])Ponctuelle.Clone();
             //Détermine la taille des matrices résultantes
             int first = 1;  //vérifie si c'est la première fois
             int second = 1;
@@ -146,7 +147,7 @@ namespace Noemi.Metier.Calcul
                     // The load starts inside span j and runs past its right support. The resultant
                     // is intensity times covered length, placed at the middle of the covered part.
                     // For example, a span 0–6 loaded from 2 to 6 at q=10 gives 40 at 4.
-                    if ((Repartie[i, 1] > Coordonnees[j]) && (Repartie[i, 2] >= Coordonnees[j + 1]))
+                    if ((Repartie[i, 1] > Coordonnees[j]) && (Repartie[i, 1] < Coordonnees[j + 1]) && (Repartie[i, 2] >= Coordonnees[j + 1]))
                     {
                         if (second == 0) { ResPonc = Array2Resize(ResPonc, 3, ResPonc.GetLength(1) + 1); }
                         ResPonc[0, ResPonc.GetLength(1) - 1] = j;
@@ -157,7 +158,7 @@ namespace Noemi.Metier.Calcul
 
                     // The load starts before span j and ends inside it. The covered part runs from
                     // the left support to the load's end.
-                    if ((Repartie[i, 1] <= Coordonnees[j]) && (Repartie[i, 2] < Coordonnees[j + 1]))
+                    if ((Repartie[i, 1] <= Coordonnees[j]) && (Repartie[i, 2] > Coordonnees[j]) && (Repartie[i, 2] < Coordonnees[j + 1]))
                     {
                         if (second == 0) { ResPonc = Array2Resize(ResPonc, 3, ResPonc.GetLength(1) + 1); }
                         ResPonc[0, ResPonc.GetLength(1) - 1] = j;
@@ -183,7 +184,7 @@ namespace Noemi.Metier.Calcul
                 {
                     if (Repartie[i, 2] < Coordonnees[0])
                     {
-                        Fext[1] = Repartie[i, 0] * (Repartie[i, 2] - Repartie[i, 1]) * (Coordonnees[0] - ((Repartie[i, 2] - Repartie[i, 1]) / 2)) + Fext[1];
+                        Fext[1] = Repartie[i, 0] * (Repartie[i, 2] - Repartie[i, 1]) * (Coordonnees[0] - ((Repartie[i, 2] + Repartie[i, 1]) / 2)) + Fext[1];
                         Fext[0] = Repartie[i, 0] * (Repartie[i, 2] - Repartie[i, 1]) + Fext[0];
                     }
                     else
@@ -215,9 +216,7 @@ namespace Noemi.Metier.Calcul
 
             }
 
-            // The point-load list shares ResPonc with the partial distributed loads. Resetting to
-            // 1 here overwrites the last stored column instead of appending.
-            second = 1;
+            // The point loads are appended to ResPonc after the partial distributed loads.
             // Traitement des charges ponctuelles
             for (int i = 0; i < Ponctuelle.GetLength(0); i++)
             {
@@ -237,8 +236,7 @@ namespace Noemi.Metier.Calcul
                         }
 
                         // A load exactly on a support goes straight into that support's force. The
-                        // force is set to 0 in the caller's array, so later checks and later calls
-                        // no longer see it.
+                        // force is set to 0 in the local copy, so later checks no longer see it.
                         if (Ponctuelle[i, 1] == Coordonnees[j])
                         {
                             Fext[2 * j] = Ponctuelle[i, 0] + Fext[2 * j];
