@@ -67,7 +67,7 @@ namespace Noemi.Presentation.Calcul
                 poutre.Longueur = parseText(this.textBoxLongueur.Text);
             }
             catch
-            { }
+            { throw; }
         }
 
         private void textBoxLargeur_TextChanged(object sender, EventArgs e)

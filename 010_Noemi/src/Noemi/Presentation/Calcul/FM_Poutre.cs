@@ -60,7 +60,7 @@ namespace Noemi.Presentation.Calcul
                 poutre.Hauteur = parseText(textBoxHauteur.Text);
                 poutre.Longueur = parseText(textBoxLongueur.Text);
             }
-            catch { }
+            catch { throw; }
         }
 
         private void textBoxLargeur_TextChanged(object sender, EventArgs e)
