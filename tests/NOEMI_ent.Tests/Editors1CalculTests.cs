@@ -46,7 +46,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M38_CEP_dalle_6x4_50_a_3m()
+        public void CEP_dalle_6x4_50_a_3m()
         {
             using (var e = new Editeurs1("EE", "CALCUL"))
             {
@@ -129,7 +129,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M39_PRE_predalles_6x4_50_a_3m()
+        public void PRE_predalles_6x4_50_a_3m()
         {
             using (var e = new Editeurs1("MILLS", "CALCUL"))
             {
@@ -174,7 +174,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M40_CLA_deux_poutres_a_4m()
+        public void CLA_deux_poutres_a_4m()
         {
             using (var e = new Editeurs1("MILLS", "CALCUL"))
             {

@@ -13,7 +13,7 @@ namespace NOEMI_ent.Tests
     public class Editors1OperationTests
     {
         [Fact]
-        public void M41_Operation_A_moins_B_puis_max()
+        public void Operation_A_moins_B_puis_max()
         {
             using (var e = new Editeurs1())
             {

@@ -68,7 +68,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M38_CEP_poutrelle_utilisateur_creee_enregistree_puis_proposee_et_calculee()
+        public void CEP_poutrelle_utilisateur_creee_enregistree_puis_proposee_et_calculee()
         {
             using (var e = new Editeurs1("EE", "CALCUL"))
             using (new Registre(Cle + @"\mail"))
@@ -132,7 +132,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M38_CEP_poutrelles_utilisateur_modifiee_annulee_puis_validee_et_supprimee()
+        public void CEP_poutrelles_utilisateur_modifiee_annulee_puis_validee_et_supprimee()
         {
             using (var e = new Editeurs1("EE", "CALCUL"))
             using (new Registre(Cle + @"\mail"))

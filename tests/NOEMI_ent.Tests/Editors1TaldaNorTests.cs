@@ -14,7 +14,7 @@ namespace NOEMI_ent.Tests
     public class Editors1TaldaNorTests
     {
         [Fact]
-        public void M37_TaldaNor_tour_4_pieds()
+        public void TaldaNor_tour_4_pieds()
         {
             using (var e = new Editeurs1())
             {

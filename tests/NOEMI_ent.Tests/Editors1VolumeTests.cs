@@ -14,7 +14,7 @@ namespace NOEMI_ent.Tests
     public class Editors1VolumeTests
     {
         [Fact]
-        public void M35_Volume_5x2_50_a_4m_donne_ses_pieces_et_son_plan()
+        public void Volume_5x2_50_a_4m_donne_ses_pieces_et_son_plan()
         {
             using (var e = new Editeurs1())
             {
@@ -62,7 +62,7 @@ namespace NOEMI_ent.Tests
         [Theory]
         [InlineData("ESCALIER CHANTIER 10P", "escc10m100", 2, 10)]
         [InlineData("ACCES CHANTIER 4P", "ESCALU650", 2, 4)]
-        public void M35_escaliers_de_chantier_a_6m(string tuile, string volee, int nbVolees, int nbPoteaux)
+        public void escaliers_de_chantier_a_6m(string tuile, string volee, int nbVolees, int nbPoteaux)
         {
             using (var e = new Editeurs1())
             {
@@ -123,7 +123,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M35_descente_de_charge_du_volume()
+        public void descente_de_charge_du_volume()
         {
             using (var e = new Editeurs1())
             {
@@ -167,7 +167,7 @@ namespace NOEMI_ent.Tests
         [Theory]
         [InlineData(om_Structure.typeStructure.volumeBelrirel, 5, "pla250", "PLA250", 24, 10)]
         [InlineData(om_Structure.typeStructure.escalier_acier4p_mills, 4.3, "esc150nvol", "ESCACHAN-ESC150VOLEE", 2, 4)]
-        public void M36_Belrirel_a_5m(om_Structure.typeStructure type, double hauteur, string bloc, string blocRevit, int nb, int nbPoteaux)
+        public void Belrirel_a_5m(om_Structure.typeStructure type, double hauteur, string bloc, string blocRevit, int nb, int nbPoteaux)
         {
             using (var e = new Editeurs1("MILLS"))
             {

@@ -14,7 +14,7 @@ namespace NOEMI_ent.Tests
     public class Editors2AlsazoV1Tests
     {
         [Fact]
-        public void M34_Alsazo_v1_hauteur_vide_refusee_puis_trop_haute_pour_la_base_refusee_puis_5_mailles_classees()
+        public void Alsazo_v1_hauteur_vide_refusee_puis_trop_haute_pour_la_base_refusee_puis_5_mailles_classees()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -85,7 +85,7 @@ namespace NOEMI_ent.Tests
         }
     
         [Fact]
-        public void M34_Alsazo_v1_ordre_des_mailles_contreventement_et_montants_par_ses_dialogues()
+        public void Alsazo_v1_ordre_des_mailles_contreventement_et_montants_par_ses_dialogues()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -132,7 +132,7 @@ namespace NOEMI_ent.Tests
         }
     
         [Fact]
-        public void M34_Alsazo_v1_degagement_pieton_place_deux_mailles_et_retire_leurs_pieds_du_milieu()
+        public void Alsazo_v1_degagement_pieton_place_deux_mailles_et_retire_leurs_pieds_du_milieu()
         {
             using (FM_Tableau t = Tableau())
             {

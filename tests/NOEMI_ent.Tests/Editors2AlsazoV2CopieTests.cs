@@ -14,7 +14,7 @@ namespace NOEMI_ent.Tests
     public class Editors2AlsazoV2CopieTests
     {
         [Fact]
-        public void M33_colonne_copiee_collee_garde_ses_diagonales_en_zigzag_et_ses_options()
+        public void colonne_copiee_collee_garde_ses_diagonales_en_zigzag_et_ses_options()
         {
             using (var j = new TableauJeu())
             {

@@ -38,7 +38,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M33_amarrages_selon_la_couverture_et_la_protection_couvreur()
+        public void amarrages_selon_la_couverture_et_la_protection_couvreur()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -65,7 +65,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M33_protection_couvreur_rehausse_le_dernier_niveau_et_ses_montants()
+        public void protection_couvreur_rehausse_le_dernier_niveau_et_ses_montants()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -96,7 +96,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M33_diagonales_automatiques_en_palee_ou_en_zigzag()
+        public void diagonales_automatiques_en_palee_ou_en_zigzag()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -123,7 +123,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M33_nombre_de_niveaux_selon_la_hauteur_et_le_passage_pieton()
+        public void nombre_de_niveaux_selon_la_hauteur_et_le_passage_pieton()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -149,7 +149,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M33_descente_de_charges_du_plancher_le_plus_grand_aux_poteaux()
+        public void descente_de_charges_du_plancher_le_plus_grand_aux_poteaux()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -203,7 +203,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M33_vent_selon_ouvrage_filet_saison_et_duree_du_chantier()
+        public void vent_selon_ouvrage_filet_saison_et_duree_du_chantier()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -250,7 +250,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M33_vent_pris_a_la_hauteur_de_la_structure_copiee()
+        public void vent_pris_a_la_hauteur_de_la_structure_copiee()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -269,7 +269,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M33_annuler_rend_la_copie_prise_a_l_ouverture()
+        public void annuler_rend_la_copie_prise_a_l_ouverture()
         {
             using (FM_Tableau t = Tableau())
             {

@@ -17,7 +17,7 @@ namespace NOEMI_ent.Tests
     public class Editors2AlsazoV2Tests
     {
         [Fact]
-        public void M33_Alsazo_v2_structure_neuve_tracee_comme_openCrabv2_la_trace()
+        public void Alsazo_v2_structure_neuve_tracee_comme_openCrabv2_la_trace()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -38,7 +38,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M33_Alsazo_v2_calcul_du_vent_suit_region_terrain_et_couverture()
+        public void Alsazo_v2_calcul_du_vent_suit_region_terrain_et_couverture()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -73,7 +73,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M33_fenetres_du_vent_montrent_leur_carte()
+        public void fenetres_du_vent_montrent_leur_carte()
         {
             Init("EE");
             // The load page opens them modeless (button_InfoVent/CoefSaison/CatTerrain_Click).

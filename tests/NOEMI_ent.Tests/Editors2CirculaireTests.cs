@@ -11,7 +11,7 @@ namespace NOEMI_ent.Tests
     public class Editors2CirculaireTests
     {
         [Fact]
-        public void M44_Circulaire_refuse_un_diametre_trop_petit_puis_compte_et_trace_une_tour_de_10m_de_diametre()
+        public void Circulaire_refuse_un_diametre_trop_petit_puis_compte_et_trace_une_tour_de_10m_de_diametre()
         {
             using (FM_Tableau t = Tableau())
             {

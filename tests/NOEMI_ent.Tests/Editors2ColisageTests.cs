@@ -17,7 +17,7 @@ namespace NOEMI_ent.Tests
     public class Editors2ColisageTests
     {
         [Fact]
-        public void M48_Colisage_demande_apres_la_premiere_structure_compte_les_bacs_et_le_transport()
+        public void Colisage_demande_apres_la_premiere_structure_compte_les_bacs_et_le_transport()
         {
             using (FM_Tableau t = Tableau(colonneEnPlus: false))
             {
@@ -65,7 +65,7 @@ namespace NOEMI_ent.Tests
         [InlineData(15, 1, 2)]  // 1.5 crates: too much for 1 crate, 2
         [InlineData(4, 1, 1)]   // under a crate: 1
         [InlineData(15, 2, 3)]  // two identical structures: 3.0 crates
-        public void M48_Colisage_repartit_les_pieces_en_bacs(int nbPieces, int nbStructures, int bacs)
+        public void Colisage_repartit_les_pieces_en_bacs(int nbPieces, int nbStructures, int bacs)
         {
             Init("EE");
             {

@@ -30,7 +30,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M43_Facadier_auto_simple_refuse_un_pignon_plus_haut_que_le_mur_puis_monte_un_mur_de_10m()
+        public void Facadier_auto_simple_refuse_un_pignon_plus_haut_que_le_mur_puis_monte_un_mur_de_10m()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -64,7 +64,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M43_Facadier_auto_complexe_monte_un_pignon_dissymetrique()
+        public void Facadier_auto_complexe_monte_un_pignon_dissymetrique()
         {
             using (FM_Tableau t = Tableau())
             {

@@ -11,7 +11,7 @@ namespace NOEMI_ent.Tests
     public class Editors2HelicrabTests
     {
         [Fact]
-        public void M45_Helicrab_refuse_30m_puis_compte_et_trace_une_tour_de_10m35()
+        public void Helicrab_refuse_30m_puis_compte_et_trace_une_tour_de_10m35()
         {
             using (FM_Tableau t = Tableau())
             {

@@ -11,7 +11,7 @@ namespace NOEMI_ent.Tests
     public class Editors2PyloneTests
     {
         [Fact]
-        public void M47_Pylone_hauteur_hors_bandes_bloque_OK_puis_pylone_S_0_1_compte_et_plan_PDF()
+        public void Pylone_hauteur_hors_bandes_bloque_OK_puis_pylone_S_0_1_compte_et_plan_PDF()
         {
             using (FM_Tableau t = Tableau(statMI: true))
             {

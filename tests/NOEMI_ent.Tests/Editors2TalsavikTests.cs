@@ -16,7 +16,7 @@ namespace NOEMI_ent.Tests
     public class Editors2TalsavikTests
     {
         [Fact]
-        public void M46_Talsavik_MDS_choisi_dans_les_tableaux_compte_ses_modules_et_sort_son_plan_PDF()
+        public void Talsavik_MDS_choisi_dans_les_tableaux_compte_ses_modules_et_sort_son_plan_PDF()
         {
             using (FM_Tableau t = Tableau(statMI: true))
             {
@@ -52,7 +52,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M46_Talsavik_Hexa_deux_kits_avertit_des_amarrages_et_compte_ses_kits()
+        public void Talsavik_Hexa_deux_kits_avertit_des_amarrages_et_compte_ses_kits()
         {
             using (FM_Tableau t = Tableau(statMI: true))
             {
@@ -77,7 +77,7 @@ namespace NOEMI_ent.Tests
         }
     
         [Fact]
-        public void M46_Talsavik_MDS_hauteur_saisie_donne_le_premier_nombre_de_modules_qui_l_atteint()
+        public void Talsavik_MDS_hauteur_saisie_donne_le_premier_nombre_de_modules_qui_l_atteint()
         {
             using (FM_Tableau t = Tableau(statMI: true))
             {

@@ -14,7 +14,7 @@ namespace NOEMI_ent.Tests
     public class Editors2TourechafTests
     {
         [Fact]
-        public void M42_Tourechaf_hauteur_saisie_donne_les_niveaux_de_cadres_puis_la_tour_est_comptee_et_tracee()
+        public void Tourechaf_hauteur_saisie_donne_les_niveaux_de_cadres_puis_la_tour_est_comptee_et_tracee()
         {
             using (FM_Tableau t = Tableau())
             {
@@ -73,7 +73,7 @@ namespace NOEMI_ent.Tests
         }
     
         [Fact]
-        public void M42_hauteur_atteinte_par_deux_nombres_de_niveaux_fait_choisir_TEC_ChoixHauteur()
+        public void hauteur_atteinte_par_deux_nombres_de_niveaux_fait_choisir_TEC_ChoixHauteur()
         {
             using (FM_Tableau t = Tableau())
             {

@@ -37,7 +37,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M28_ChoisirLeMaterielDUneColonne()
+        public void ChoisirLeMaterielDUneColonne()
         {
             using (var j = new TableauJeu())
             {
@@ -50,7 +50,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M29_SupprimerUneColonne()
+        public void SupprimerUneColonne()
         {
             using (var j = new TableauJeu())
             {
@@ -67,7 +67,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M29_UneColonneVerrouilleeNeSeSupprimeNiNeSeRemplace()
+        public void UneColonneVerrouilleeNeSeSupprimeNiNeSeRemplace()
         {
             using (var j = new TableauJeu())
             {
@@ -89,7 +89,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M29_CopierCollerUneColonneEtSaListe()
+        public void CopierCollerUneColonneEtSaListe()
         {
             using (var j = new TableauJeu())
             {
@@ -110,7 +110,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M29_CollerLaListeDesPiecesDUneStructure()
+        public void CollerLaListeDesPiecesDUneStructure()
         {
             using (var j = new TableauJeu())
             {
@@ -127,7 +127,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M29_InsererLeDecompteDUnAutreProjet()
+        public void InsererLeDecompteDUnAutreProjet()
         {
             string chemin = Path.Combine(Dir("m29"), "autre.ent");
             using (var j = new TableauJeu())
@@ -149,7 +149,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M30_ImporterDesPiecesDepuisExcel()
+        public void ImporterDesPiecesDepuisExcel()
         {
             string xlsx = Path.Combine(Dir("m30"), "pieces.xlsx");
             using (var wb = new ClosedXML.Excel.XLWorkbook())
@@ -181,7 +181,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M12_LeMailJointLesPlansDesStructures()
+        public void LeMailJointLesPlansDesStructures()
         {
             using (var j = new TableauJeu())
             {
@@ -201,7 +201,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M31_M32_PlansDUneColonne()
+        public void PlansDUneColonne()
         {
             string dxf = Path.Combine(Dir("m32"), "plan.dxf");
             using (var k = Registry.ClassesRoot.CreateSubKey(".dxf")) k.SetValue("", "DXF.Viewer");

@@ -49,7 +49,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M21_NoticesEtTutorielParLOuvreurDuSysteme()
+        public void NoticesEtTutorielParLOuvreurDuSysteme()
         {
             string liste = Ouvreur();
             var menus = new Dictionary<string, string>
@@ -88,7 +88,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M22_BonDeCommandeParLOuvreurDuSysteme()
+        public void BonDeCommandeParLOuvreurDuSysteme()
         {
             string liste = Ouvreur();
             using (var j = new TableauJeu())
@@ -102,7 +102,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M26_QuitterGardeLesStatsPuisLesEnvoieEtVideLeTemp()
+        public void QuitterGardeLesStatsPuisLesEnvoieEtVideLeTemp()
         {
             // The date of the last send cleared: the send that follows is the first one.
             using (new Registre(@"Software\NOEMI\TELTARIX\sLastConnection"))
@@ -131,7 +131,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M8_ImprimerDepuisLeVisualiseurSansImprimante()
+        public void ImprimerDepuisLeVisualiseurSansImprimante()
         {
             using (var j = new TableauJeu())
             {
@@ -157,7 +157,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M30_ImporterDepuisExcelAvecLaLigneDEnTete()
+        public void ImporterDepuisExcelAvecLaLigneDEnTete()
         {
             string xlsx = Path.Combine(Dir("m30-entete"), "pieces.xlsx");
             using (var wb = new ClosedXML.Excel.XLWorkbook())
@@ -192,7 +192,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M19_ParametrerLeProxy()
+        public void ParametrerLeProxy()
         {
             var listener = new TcpListener(IPAddress.Loopback, 0);
             listener.Start();

@@ -28,7 +28,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M8_ImprimerOuvreLaListeDansLeVisualiseur()
+        public void ImprimerOuvreLaListeDansLeVisualiseur()
         {
             string pdf = Path.Combine(Dir("m8"), "vue.pdf");
             using (var j = new TableauJeu())
@@ -47,7 +47,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M9_ExporterLaListeEnPdf()
+        public void ExporterLaListeEnPdf()
         {
             string pdf = Path.Combine(Dir("m9"), "liste.pdf");
             using (var j = new TableauJeu())
@@ -62,7 +62,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M10_ExporterLaListeEnExcel()
+        public void ExporterLaListeEnExcel()
         {
             string xlsx = Path.Combine(Dir("m10"), "liste.xlsx");
             using (var j = new TableauJeu())
@@ -87,7 +87,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M11_ExporterVersNoemi2D()
+        public void ExporterVersNoemi2D()
         {
             ExcelInstalle();
             using (var j = new TableauJeu())
@@ -104,7 +104,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M11_OuvrirNoemi2D()
+        public void OuvrirNoemi2D()
         {
             ExcelInstalle();
             using (var j = new TableauJeu())
@@ -117,7 +117,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M11_SansExcelRienNestOuvert()
+        public void SansExcelRienNestOuvert()
         {
             Registry.ClassesRoot.DeleteSubKeyTree("Excel.Application", false);
             using (var j = new TableauJeu())
@@ -130,7 +130,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M12_EnvoyerParMail()
+        public void EnvoyerParMail()
         {
             using (var j = new TableauJeu())
             {

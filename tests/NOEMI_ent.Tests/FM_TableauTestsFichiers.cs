@@ -12,7 +12,7 @@ namespace NOEMI_ent.Tests
     public class FM_TableauTestsFichiers
     {
         [Fact]
-        public void M7_M6_EnregistrerPuisRouvrir()
+        public void EnregistrerPuisRouvrir()
         {
             string d = Dir("m7");
             string chemin = Path.Combine(d, "projet.ent");

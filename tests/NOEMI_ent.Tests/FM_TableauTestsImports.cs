@@ -31,7 +31,7 @@ namespace NOEMI_ent.Tests
 </dec>";
 
         [Fact]
-        public void M6_OuvrirPlusieursFichiersLesFusionne()
+        public void OuvrirPlusieursFichiersLesFusionne()
         {
             string d = Dir("m6");
             string a = Path.Combine(d, "a.ent"), b = Path.Combine(d, "b.ent");
@@ -59,7 +59,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M27_ImporterUnDecompteCAD()
+        public void ImporterUnDecompteCAD()
         {
             string f = Path.Combine(Dir("m27"), "noemi_dec.xml");
             File.WriteAllText(f, Dec);
@@ -84,7 +84,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M27_SynchroniserAvecLaCAO()
+        public void SynchroniserAvecLaCAO()
         {
             string f = Path.Combine(Dir("m27s"), "noemi_sync.xml");
             File.WriteAllText(f, Dec);
@@ -104,7 +104,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M21_NotesDeVersionDansLeVisualiseur()
+        public void NotesDeVersionDansLeVisualiseur()
         {
             using (var j = new TableauJeu())
             {
@@ -117,7 +117,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M25_LongueursDePoutrellesEnObservationsEtEnExcel()
+        public void LongueursDePoutrellesEnObservationsEtEnExcel()
         {
             string xlsx = Path.Combine(Dir("m25"), "poutrelles.xlsx");
             using (var j = new TableauJeu())
@@ -134,7 +134,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M20_M31_SansRevitRienNEstInstalleNiExporte()
+        public void SansRevitRienNEstInstalleNiExporte()
         {
             using (var j = new TableauJeu())
             {

@@ -28,7 +28,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M13_SupprimerEtRestaurerLesPrix()
+        public void SupprimerEtRestaurerLesPrix()
         {
             using (var j = new TableauJeu())
             {
@@ -50,7 +50,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M13_LeMenuDesLignesNeToucheQueLesLignesChoisies()
+        public void LeMenuDesLignesNeToucheQueLesLignesChoisies()
         {
             using (var j = new TableauJeu())
             {
@@ -75,7 +75,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M13_RestaurerLaReference()
+        public void RestaurerLaReference()
         {
             using (var j = new TableauJeu())
             {
@@ -90,7 +90,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M14_CopierLaGrille()
+        public void CopierLaGrille()
         {
             using (var j = new TableauJeu())
             {
@@ -104,7 +104,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M15_AjouterUnePieceUtilisateur()
+        public void AjouterUnePieceUtilisateur()
         {
             using (var j = new TableauJeu())
             {
@@ -120,7 +120,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M15_UneReferenceDejaConnueNestPasAjoutee()
+        public void UneReferenceDejaConnueNestPasAjoutee()
         {
             using (var j = new TableauJeu())
             {
@@ -135,7 +135,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M16_MasquerEtAfficherLesLignesVides()
+        public void MasquerEtAfficherLesLignesVides()
         {
             using (var j = new TableauJeu())
             {
@@ -150,7 +150,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M17_ChangerDeLangue()
+        public void ChangerDeLangue()
         {
             string avant = S_WinReg.Instance.getParamReg("Langage");
             try
@@ -167,7 +167,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M17_LeBresilienDemandeSonOption()
+        public void LeBresilienDemandeSonOption()
         {
             string avant = S_WinReg.Instance.getParamReg("Langage");
             try
@@ -189,7 +189,7 @@ namespace NOEMI_ent.Tests
         /// the window keeps its list and the logo box shows its error image (issue 28).
         /// </summary>
         [Fact]
-        public void M18_LogoPersonnel()
+        public void LogoPersonnel()
         {
             string dossier = Dir("m18"), png = Path.Combine(dossier, "logo.png"), texte = Path.Combine(dossier, "pasuneimage.png");
             using (var bmp = new System.Drawing.Bitmap(40, 20)) bmp.Save(png, System.Drawing.Imaging.ImageFormat.Png);
@@ -219,7 +219,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M19_ParametresAgence()
+        public void ParametresAgence()
         {
             using (var j = new TableauJeu())
             {
@@ -236,7 +236,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M19_ExporterPuisImporterLesFichiersUtilisateur()
+        public void ExporterPuisImporterLesFichiersUtilisateur()
         {
             string zip = Path.Combine(Dir("m19"), "user.zip");
             using (var j = new TableauJeu())
@@ -263,7 +263,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M23_APropos()
+        public void APropos()
         {
             using (var j = new TableauJeu())
             {
@@ -274,7 +274,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M24_NotificationsVuesSaufMiseAJour()
+        public void NotificationsVuesSaufMiseAJour()
         {
             var n = S_Notifications.Instance;
             using (var j = new TableauJeu())
@@ -292,7 +292,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M26_QuitterDemandeDEnregistrer()
+        public void QuitterDemandeDEnregistrer()
         {
             string chemin = Path.Combine(Dir("m26"), "fin.ent");
             using (var j = new TableauJeu())

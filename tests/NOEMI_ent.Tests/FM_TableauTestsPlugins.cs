@@ -58,7 +58,7 @@ namespace NOEMI_ent.Tests
         private static string Chemin(string windows) => windows.Replace('\\', '/');
 
         [Fact]
-        public void M20_InstallerPuisDesinstallerLesPluginsDesHotesPresents()
+        public void InstallerPuisDesinstallerLesPluginsDesHotesPresents()
         {
             Machine("m20", () =>
             {
@@ -108,7 +108,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M31_ExportsRevitEtSketchUpEtPlanPDFDesColonnes()
+        public void ExportsRevitEtSketchUpEtPlanPDFDesColonnes()
         {
             Machine("m31", () =>
             {

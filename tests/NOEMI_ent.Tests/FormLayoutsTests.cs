@@ -37,7 +37,7 @@ namespace NOEMI_ent.Tests
 
         /// <summary>M39: a new PRE draws its plan in its panel (no GDI+ error), then validates.</summary>
         [Fact]
-        public void M39_PRE_dessine_son_plan()
+        public void PRE_dessine_son_plan()
         {
             using (var e = new Editeurs1("MILLS", "CALCUL"))
             {

@@ -157,7 +157,7 @@ namespace NOEMI_ent.Tests
         // ---------- M49 search a job ----------
 
         [Fact]
-        public void M49_RechercheAffaire_remplit_la_grille_et_signale_une_recherche_sans_resultat()
+        public void RechercheAffaire_remplit_la_grille_et_signale_une_recherche_sans_resultat()
         {
             using (var boites = new Boites())
             using (var f = new FM_RechercheAffaire(""))
@@ -230,7 +230,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M50_Transfert_BP_ecrit_l_entete_et_les_lignes_du_bon_de_preparation()
+        public void Transfert_BP_ecrit_l_entete_et_les_lignes_du_bon_de_preparation()
         {
             // A database of its own: the prep order's number is the agency, the date and the second, and the class's
             // other transfer may write in the same second, before or after this one.
@@ -262,7 +262,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M50_Transfert_ferme_ses_fenetres_et_rend_les_menus()
+        public void Transfert_ferme_ses_fenetres_et_rend_les_menus()
         {
             var liste = Liste("240101");
             bool bloque = false;
@@ -290,7 +290,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M50_Transfert_specif_refuse_un_code_existant_puis_ecrit_la_specif_au_tarif_location()
+        public void Transfert_specif_refuse_un_code_existant_puis_ecrit_la_specif_au_tarif_location()
         {
             var liste = Liste("240101");
             using (var boites = new Boites())
@@ -317,7 +317,7 @@ namespace NOEMI_ent.Tests
         // ---------- M51 stock by depot ----------
 
         [Fact]
-        public void M51_Stock_par_magasin_puis_colonnes_inserees_dans_le_tableau()
+        public void Stock_par_magasin_puis_colonnes_inserees_dans_le_tableau()
         {
             var liste = Liste("240101");
             using (var boites = new Boites())
@@ -365,7 +365,7 @@ namespace NOEMI_ent.Tests
         // ---------- M52 stock rotation ----------
 
         [Fact]
-        public void M52_RotationStock_par_agence()
+        public void RotationStock_par_agence()
         {
             var liste = Liste("240101");
             using (var boites = new Boites())
@@ -387,7 +387,7 @@ namespace NOEMI_ent.Tests
         // ---------- M53 site balance ----------
 
         [Fact]
-        public void M53_SoldeChantier_donne_les_quantites_livrees_a_l_affaire_a_la_date()
+        public void SoldeChantier_donne_les_quantites_livrees_a_l_affaire_a_la_date()
         {
             using (var boites = new Boites())
             using (var f = new FM_SoldeChantier("240101"))
@@ -407,7 +407,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M53_SoldeChantier_par_client_et_affaire_introuvable()
+        public void SoldeChantier_par_client_et_affaire_introuvable()
         {
             using (var boites = new Boites())
             using (var f = new FM_SoldeChantier(""))
@@ -438,7 +438,7 @@ namespace NOEMI_ent.Tests
         // ---------- M54 search a prep order ----------
 
         [Fact]
-        public void M54_RechercheBP_liste_les_bons_puis_insere_le_bon_choisi()
+        public void RechercheBP_liste_les_bons_puis_insere_le_bon_choisi()
         {
             using (var boites = new Boites())
             using (var f = new FM_RechercheBP("240101"))
@@ -491,7 +491,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M55_MajTarif_reste_derriere_le_domaine_et_telecharge_les_derniers_prix()
+        public void MajTarif_reste_derriere_le_domaine_et_telecharge_les_derniers_prix()
         {
             var tarifs = new TarifsGAE2();
             tarifs.init();

@@ -26,7 +26,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M45_HelicrabRouvertGardeSaNouvelleHauteur()
+        public void HelicrabRouvertGardeSaNouvelleHauteur()
         {
             using (FM_Tableau t = Editors2.Tableau())
             using (var m = new Modales(Modales.Choix(om_Structure.typeStructure.helicrab), Hauteur("14.35", "bt_Ok_Click"),
@@ -78,7 +78,7 @@ namespace NOEMI_ent.Tests
         [Theory]
         [InlineData("forcerLaMiseAJourToolStripMenuItem_Click")]
         [InlineData("installerACADToolStripMenuItem_Click")]
-        public void M4_M20_ListeDesCiblesRecupereeAvantLaMiseAJour(string menu)
+        public void ListeDesCiblesRecupereeAvantLaMiseAJour(string menu)
         {
             using (new Registre(Profil + @"\ACAD", @"Software\NOEMI\TELTARIX\Path"))
             using (var j = new TableauJeu())

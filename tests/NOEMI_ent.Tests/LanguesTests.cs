@@ -25,7 +25,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M17_AnglaisEtNeerlandaisAuDemarrageSuivant()
+        public void AnglaisEtNeerlandaisAuDemarrageSuivant()
         {
             string avant = S_WinReg.Instance.getParamReg("Langage");
             try
@@ -37,7 +37,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M17_BresilienAvecSonOptionDeLicence()
+        public void BresilienAvecSonOptionDeLicence()
         {
             string avant = S_WinReg.Instance.getParamReg("Langage");
             try

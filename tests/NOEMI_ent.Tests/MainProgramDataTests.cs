@@ -40,7 +40,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M29_une_colonne_comptee_pese_et_se_copie_par_son_menu()
+        public void une_colonne_comptee_pese_et_se_copie_par_son_menu()
         {
             using (var j = new TableauJeu())
             {
@@ -81,7 +81,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M48_un_Circulaire_et_un_Helicrab_avec_colisage_donnent_leurs_colis_et_une_longueur_de_transport()
+        public void un_Circulaire_et_un_Helicrab_avec_colisage_donnent_leurs_colis_et_une_longueur_de_transport()
         {
             using (FM_Tableau t = Editors2.Tableau(colonneEnPlus: false))
             {

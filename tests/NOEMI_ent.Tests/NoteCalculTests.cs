@@ -60,7 +60,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M38_note_CEP_porte_la_dalle_et_ses_verdicts()
+        public void note_CEP_porte_la_dalle_et_ses_verdicts()
         {
             using (var e = new Editeurs1("EE", "CALCUL"))
             {
@@ -97,7 +97,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M39_note_PRE_dit_quelle_piece_ne_tient_pas()
+        public void note_PRE_dit_quelle_piece_ne_tient_pas()
         {
             using (var e = new Editeurs1("MILLS", "CALCUL"))
             {
@@ -126,7 +126,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M40_note_CLA_remplit_les_poutres_presentes()
+        public void note_CLA_remplit_les_poutres_presentes()
         {
             using (var e = new Editeurs1("MILLS", "CALCUL"))
             {
@@ -171,7 +171,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M33_note_Alsazo_porte_le_vent_et_les_elements_specifiques()
+        public void note_Alsazo_porte_le_vent_et_les_elements_specifiques()
         {
             string fichier = Path.Combine(Path.GetTempPath(), "NC-alsazo-" + Guid.NewGuid().ToString("N") + ".docx");
             using (FM_Tableau t = Editors2.Tableau())

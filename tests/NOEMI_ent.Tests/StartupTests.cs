@@ -145,7 +145,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M1_M3_PremierDemarrage_EnregistrementRefuseParLeServeur()
+        public void PremierDemarrage_EnregistrementRefuseParLeServeur()
         {
             using (new Registre(CleNoemi + @"\mail", CleNoemi + @"\codeActivUser", CleNoemi + @"\codelk", CleNoemi + @"\uLastConnection", CleNoemi + @"\dateVerif"))
             {
@@ -188,7 +188,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M1_PremierDemarrage_LesDialoguesDeLEnregistrementSurLeFilDesFenetres()
+        public void PremierDemarrage_LesDialoguesDeLEnregistrementSurLeFilDesFenetres()
         {
             using (new Registre(CleNoemi + @"\mail", CleNoemi + @"\codeActivUser", CleNoemi + @"\codelk", CleNoemi + @"\uLastConnection", CleNoemi + @"\dateVerif", CleNoemi + @"\codeli"))
             {
@@ -222,7 +222,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M3_CodeRecuParMail_RefuseParLeServeur()
+        public void CodeRecuParMail_RefuseParLeServeur()
         {
             using (new Registre(CleNoemi + @"\mail", CleNoemi + @"\codeActivUser", CleNoemi + @"\codelk", CleNoemi + @"\uLastConnection", CleNoemi + @"\dateVerif"))
             {
@@ -239,7 +239,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M1_UtilisateurBloque_CodeInconnuDuServeurEfface()
+        public void UtilisateurBloque_CodeInconnuDuServeurEfface()
         {
             using (new Registre(CleNoemi + @"\mail", CleNoemi + @"\codeActivUser", CleNoemi + @"\codelk", CleNoemi + @"\uLastConnection", CleNoemi + @"\dateVerif"))
             {
@@ -261,7 +261,7 @@ namespace NOEMI_ent.Tests
         private static bool ecoute;
 
         [Fact]
-        public void M2_DeuxiemeCopie_TransmetSonFichierALaPremiere()
+        public void DeuxiemeCopie_TransmetSonFichierALaPremiere()
         {
             string chemin = Path.Combine(Dir("m2"), "liste.ent");
             using (var j = new TableauJeu())
@@ -292,7 +292,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M2_CopieDUnAutreDossier_DemarreElleAussi()
+        public void CopieDUnAutreDossier_DemarreElleAussi()
         {
             string autre = Dir("m2-autre-dossier");
             Process.Start("cp", "-r \"" + Dossier + "/.\" \"" + autre + "\"").WaitForExit();

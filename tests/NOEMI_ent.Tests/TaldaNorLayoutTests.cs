@@ -10,7 +10,7 @@ namespace NOEMI_ent.Tests
     public class TaldaNorLayoutTests
     {
         [Fact]
-        public void M37_TaldaNor_montre_le_panneau_du_mode_choisi()
+        public void TaldaNor_montre_le_panneau_du_mode_choisi()
         {
             using (var e = new Editeurs1())
             {

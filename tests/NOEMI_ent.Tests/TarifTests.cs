@@ -10,7 +10,7 @@ namespace NOEMI_ent.Tests
     public class TarifTests
     {
         [Fact]
-        public void M13_LesPrixDuTarifSontEffacesPuisRestaures()
+        public void LesPrixDuTarifSontEffacesPuisRestaures()
         {
             using (var j = new TableauJeu())
             {

@@ -50,7 +50,7 @@ namespace NOEMI_ent.Tests
         [InlineData("5.2", true)]
         [InlineData("5.3", false)]
         [InlineData(null, true)]
-        public void M4_VersionLocaleCompareeAuServeur(string versionLocale, bool miseAJour)
+        public void VersionLocaleCompareeAuServeur(string versionLocale, bool miseAJour)
         {
             if (versionLocale != null) File.WriteAllText(Path.Combine(app, "version.txt"), versionLocale + "\r\n");
             using (new Registre(CleSociete + @"\Path"))
@@ -58,7 +58,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M4_CibleInstalleeSelonLeRegistre()
+        public void CibleInstalleeSelonLeRegistre()
         {
             File.WriteAllText(Path.Combine(app, "version.txt"), "5.3");
             using (new Registre(CleSociete + @"\Path"))
@@ -76,7 +76,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void M4_AvisDeMiseAJourAuDemarrage()
+        public void AvisDeMiseAJourAuDemarrage()
         {
             File.WriteAllText(Path.Combine(app, "version.txt"), "5.2");
             using (new Registre(CleSociete + @"\Path", CleSociete + @"\MajDispo", CleSociete + @"\isPopUpMajBloquee"))
