@@ -10,7 +10,7 @@ Imports AcadStandIn
 Public Class Commandes
 
     <Fact>
-    Public Sub V1_Lancer_Structure_ACR_corrige_la_hauteur_puis_trace()
+    Public Sub Lancer_Structure_ACR_corrige_la_hauteur_puis_trace()
         Nouvelle_structure("ACR")
         ' 10.30 m on a galet is out of reach: ACAD_Choix_Hauteur offers 9.835 and 10.335.
         Dim envoye = Lancer("Lancer_Structure_ACR", "set M5 2", "set A5 1", "pick Emb 1", "set Haut 10.3",
@@ -23,7 +23,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V1_ACAD_Choix_Struct_ouvre_la_structure_choisie()
+    Public Sub ACAD_Choix_Struct_ouvre_la_structure_choisie()
         Nouvelle_structure("ACR")
         Ecrire("_Structures", "1;2", "\NOEMI_ACR")
         Try
@@ -36,7 +36,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V2_Lancer_Structure_ENT_corrige_la_hauteur_puis_trace()
+    Public Sub Lancer_Structure_ENT_corrige_la_hauteur_puis_trace()
         Nouvelle_structure("ENT")
         ' SR COUPE allows 20 cm of extension: 10.38 m leaves 20.9 cm, out of reach.
         Dim envoye = Lancer("Lancer_Structure_ENT", "set M4 3", "set A4 1", "pick Emb 1", "set Haut 10.38",
@@ -48,7 +48,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V2_hauteur_impossible_sur_verin_refusee()
+    Public Sub hauteur_impossible_sur_verin_refusee()
         Nouvelle_structure("ENT")
         ' On the fixed base jack (26 cm) 10.45 m leaves 27.9 cm: refused, nothing drawn.
         Dim envoye = Lancer("Lancer_Structure_ENT", "set M4 2", "pick Emb 0", "set Haut 10.45", "click Valid_trac", "answer OK", "close")
@@ -57,7 +57,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V3_lancer_bibe_montre_la_bibliotheque_TELTARIX()
+    Public Sub lancer_bibe_montre_la_bibliotheque_TELTARIX()
         Dim envoye = Lancer("lancer_bibe", "close")
         Assert.Contains("[palette] Bibliothèque TELTARIX 1.0", Journal_hote)
         Assert.Contains(envoye, Function(s) s.StartsWith("(afficher_thumbnail """) AndAlso s.Contains("BIBTELTARIX.jpg"))
@@ -66,7 +66,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V4_lancer_bibm_montre_la_bibliotheque_MILLS()
+    Public Sub lancer_bibm_montre_la_bibliotheque_MILLS()
         Dim arbre = Path.Combine(Dossier_installation, "PathBIB/Bibliothèque BE-MILLS/Biblio/Poteaux")
         Directory.CreateDirectory(arbre)
         File.WriteAllText(Path.Combine(arbre, "poteau.dwg"), "")
@@ -77,7 +77,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V5_Start_Img_ScaffCAD_montre_les_versions()
+    Public Sub Start_Img_ScaffCAD_montre_les_versions()
         ' The splash runs no message loop: its texts are read from another thread while it shows.
         Dim vus As New List(Of String)
         Dim fin As Boolean
@@ -107,7 +107,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V6_liens_envoie_la_commande_du_bouton()
+    Public Sub liens_envoie_la_commande_du_bouton()
         Dim envoye = Lancer("-liens", "check OP_Décroissant on", "click Lancer_Scaff_Fleche")
         Assert.Equal({"(Scaff_Fleche ""d"")"}, envoye)
         ' Deleting every link asks first; Cancel sends nothing.
@@ -116,7 +116,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V7_test_synchro_hors_ligne_ne_fait_rien()
+    Public Sub test_synchro_hors_ligne_ne_fait_rien()
         Dim plan = Path.Combine(Dossier_installation, "sc_temp.txt")
         File.WriteAllText(plan, "plan")
         Ecrire("cheminSC", plan)
@@ -128,7 +128,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V8_crabescal_cht_insere_la_tour_au_point()
+    Public Sub crabescal_cht_insere_la_tour_au_point()
         ' 5.10 m: 2 m modules up to 4 m, 1.10 m left; the lower choice (5.00 m) is kept.
         Dim envoye = Lancer("-crabescal_cht", "set TB_HtEsc 5.1", "show RB_Htmini", "show RB_HtMaxi", "click OK_Button", "12.5,4,0")
         Assert.Contains("RB_Htmini = 5 m. (on)", Journal_hote)
@@ -137,7 +137,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V9_crabescalu_hauteur_paire_seulement()
+    Public Sub crabescalu_hauteur_paire_seulement()
         Dim envoye = Lancer("-crabescalu", "set CB_Hauteur 5", "click OK_Button", "answer OK", "show CB_Hauteur", "set CB_Hauteur 6", "click OK_Button", "3,2,1")
         Assert.Contains("CB_Hauteur = 2", Journal_hote)
         Assert.Single(envoye)
@@ -145,14 +145,14 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V10_accechtacier_ouvre_l_acces_acier()
+    Public Sub accechtacier_ouvre_l_acces_acier()
         Dim envoye = Lancer("-accechtacier", "click BAnnuler")
         Assert.Contains("[dialog] BD_Acces_cht_acier ""Accès de chantier acier""", Journal_hote)
         Assert.Empty(envoye)
     End Sub
 
     <Fact>
-    Public Sub V11_PARABOIS_section_standard_et_deux_points()
+    Public Sub PARABOIS_section_standard_et_deux_points()
         Dim envoye = Lancer("-PARABOIS", "click BTSelec_pts", "0,0,0", "4,3,0", "click BTSection", "click Sec_Mad_8x22", "show TBLargeur", "show TBHauteur", "click BTCreer")
         Assert.Contains("1er Point : 0,0,0", Journal_hote)
         Assert.Single(envoye)
@@ -161,7 +161,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V12_PHAL_longueurs_selon_l_entreprise()
+    Public Sub PHAL_longueurs_selon_l_entreprise()
         Ecrire("ID-ENTREPRISE", "ELMERO-TELTARIX")
         Dim envoye = Lancer("-PHAL", "click BTSelec_pts", "0,0,0", "3,0,0", "click BTCreer")
         Assert.Contains("[dialog] BD_Usine_Poutrelles_Alu ""Poutrelle Aluminium TELTARIX - Poutralu""", Journal_hote)
@@ -169,13 +169,13 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V13_PM20_poutrelle_bois()
+    Public Sub PM20_poutrelle_bois()
         Dim envoye = Lancer("-PM20", "click BTSelec_pts", "1,1,0", "1,4.9,0", "click BTCreer")
         Assert.Contains(envoye, Function(s) s.StartsWith("(USINE_PM20 1 1 0 1 4.9 0 "))
     End Sub
 
     <Fact>
-    Public Sub V14_PROF3D_profil_HEA()
+    Public Sub PROF3D_profil_HEA()
         Dim envoye = Lancer("-PROF3D", "check OP_HEA on", "pick CB_SectionProf 0", "show CB_SectionProf", "click BTSelec_pts", "0,0,0", "6,0,0", "click BTCreer")
         Assert.Single(envoye)
         Assert.StartsWith("(Prog_PROF3D  ""HEA", envoye(0))
@@ -183,14 +183,14 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V15_ESC3D_escalier_entre_deux_appuis()
+    Public Sub ESC3D_escalier_entre_deux_appuis()
         ' Six steps chosen: the dialog stays open in the AutoCAD session, with the step count another test left.
         Dim envoye = Lancer("-ESC3D", "click BTSelec_pts", "0,0,0", "1.5,0,1.2", "pick CBnbhtMarche 4", "check ChGCG on", "click OK_Button")
         Assert.Equal({"(Prog_esc3d 0 0 0 1.5 0 1.2 0.20 6 1.00 ""Bât"" ""O"" ""G"" 1.00 0.05)"}, envoye)
     End Sub
 
     <Fact>
-    Public Sub V16_cartouche_enregistre_et_met_a_jour()
+    Public Sub cartouche_enregistre_et_met_a_jour()
         Dim envoye = Lancer("-cartouche", "set TB_Client Client A", "set TB_Chantier Chantier B", "click MAJ_Attribut")
         Assert.Equal({"(maj_CSC)"}, envoye)
         Assert.Equal("Client A", Valeur("CSC_Client"))
@@ -198,7 +198,7 @@ Public Class Commandes
     End Sub
 
     <Fact>
-    Public Sub V17_nomenclature_NOEMI_et_Excel()
+    Public Sub nomenclature_NOEMI_et_Excel()
         Dim envoye = Lancer("-nomenclaturee", "check CHStockage on", "click CB_noemi3D", "close")
         Assert.Equal("(lancer_NOEMI ""EE"" ""3D"" T)", envoye.Last())
         envoye = Lancer("-nomenclaturem", "check CHStockage off", "click CBExcel")

@@ -6,7 +6,7 @@
 Public Class CommandesMono
 
     <Fact>
-    Public Sub V8_V9_tour_tournee_une_fois_orientee_Y()
+    Public Sub tour_tournee_une_fois_orientee_Y()
         ' Unrotated both send "X" (V8, V9); a click on the picture turns the tower a quarter.
         Dim envoye = Lancer("-crabescal_cht", "set TB_HtEsc 4.3", "click Pic_Esc", "click OK_Button", "0,0,0")
         Assert.Equal({"(Prog_crabescal_cht 0 0 0 4.3 0.3 ""1"" 1 ""Y"" ""a"" 4.289 ""10"")"}, envoye)
@@ -15,7 +15,7 @@ Public Class CommandesMono
     End Sub
 
     <Fact>
-    Public Sub V16_options_oui_non_enregistrees_et_relues()
+    Public Sub options_oui_non_enregistrees_et_relues()
         ' Written with RegistryValueKind.Unknown (so are the palette's MirX, Rot, InserMult): stored as chosen,
         ' where a missing value would read back ticked.
         Ecrire("CSC_Port", Nothing)
@@ -29,7 +29,7 @@ Public Class CommandesMono
     End Sub
 
     <Fact>
-    Public Sub V15_ESC3D_garde_ses_valeurs_sous_la_culture_francaise()
+    Public Sub ESC3D_garde_ses_valeurs_sous_la_culture_francaise()
         ' The runner on a French host (NOEMI_CAD sets fr-FR on the host's thread too), a demo install of a new
         ' user (no install date yet): the designer's "1.00", "0.20", "0.05" still hold.
         File.Delete(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\" & commonSC.Commun.MyVersion & ".sys")
