@@ -11,7 +11,7 @@ using static NOEMI_ent.Tests.Editeurs1;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>M38-M40: the slab shoring calculations (CEP, PRE, CLA), opened from FM_ChoixMateriel behind the calculation licence.</summary>
+    /// <summary>The slab shoring calculations (CEP, PRE, CLA), opened from FM_ChoixMateriel behind the calculation licence.</summary>
     public class Editors1CalculTests
     {
         /// <summary>Types into a TextBoxNum of a parameters control and lets its timer read it.</summary>

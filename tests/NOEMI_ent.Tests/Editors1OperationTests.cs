@@ -9,7 +9,7 @@ using static NOEMI_ent.Tests.Editeurs1;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>M41 Operation on structures: a column computed from other columns.</summary>
+    /// <summary>Operation on structures: a column computed from other columns.</summary>
     public class Editors1OperationTests
     {
         [Fact]

@@ -13,7 +13,7 @@ using static NOEMI_ent.Tests.Editeurs1;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// M38: the user beams of the CEP calculation (FM_PoutrelleUtilisateur, FM_PoutrelleParam and the
+    /// The user beams of the CEP calculation (FM_PoutrelleUtilisateur, FM_PoutrelleParam and the
     /// user library user_BibPoutrelle.xml), opened from FM_CalculVolume's beam button as a user of the
     /// group has it (the registered mail of the group: ToolBox.isSOLTADEXDomain).
     /// </summary>

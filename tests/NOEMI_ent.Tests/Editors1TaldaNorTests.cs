@@ -10,7 +10,7 @@ using static NOEMI_ent.Tests.Editeurs1;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>M37 TaldaNor tower volume (free drawing), opened from FM_ChoixMateriel.</summary>
+    /// <summary>TaldaNor tower volume (free drawing), opened from FM_ChoixMateriel.</summary>
     public class Editors1TaldaNorTests
     {
         [Fact]

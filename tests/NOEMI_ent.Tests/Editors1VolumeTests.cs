@@ -10,7 +10,7 @@ using static NOEMI_ent.Tests.Editeurs1;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>M35 Volume (with its load calculation) and M36 Belrirel, opened from FM_ChoixMateriel.</summary>
+    /// <summary>Volume (with its load calculation) and Belrirel, opened from FM_ChoixMateriel.</summary>
     public class Editors1VolumeTests
     {
         [Fact]

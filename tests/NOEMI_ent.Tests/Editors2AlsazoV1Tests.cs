@@ -8,7 +8,7 @@ using static NOEMI_ent.Tests.Editors2;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// M34 Alsazo v1, old files: FM_Tableau.openCrab (the alsazo branch of bt_nouveau_Click, and the
+    /// Alsazo v1, old files: FM_Tableau.openCrab (the alsazo branch of bt_nouveau_Click, and the
     /// reopening of a filed one) -> ENT_Automatique and its ENT_* dialogs -> om_Alsazo.
     /// </summary>
     public class Editors2AlsazoV1Tests

@@ -7,7 +7,7 @@ using static NOEMI_ent.Tests.TableauJeu;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// M33 Alsazo v2 and M29: a column's copy/paste (FM_Tableau.copier/coller) and the cancel of
+    /// Alsazo v2: a column's copy/paste (FM_Tableau.copier/coller) and the cancel of
     /// a reopened editor (openCrabv2 puts back the copy taken at opening) both go through
     /// om_AlsazoV2.copier, and the copy is drawn again from its settings.
     /// </summary>

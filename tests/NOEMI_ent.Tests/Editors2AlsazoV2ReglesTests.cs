@@ -9,7 +9,7 @@ using static NOEMI_ent.Tests.Editors2;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// M33 Alsazo v2, the rules of om_AlsazoV2 and of its load and wind calculation that the
+    /// Alsazo v2, the rules of om_AlsazoV2 and of its load and wind calculation that the
     /// column's count, its plan and the load page rest on. The editor's controller
     /// (AlsazoControleur) does not load under Mono: its field fenetre is of the WPF type Alsazo
     /// (PresentationFramework is missing), so no member of it can run, and once its load has

@@ -8,7 +8,7 @@ using static NOEMI_ent.Tests.Editors2;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// M33 Alsazo v2: FM_Tableau.openCrabv2 builds an AlsazoControleur over the om_AlsazoV2 that
+    /// Alsazo v2: FM_Tableau.openCrabv2 builds an AlsazoControleur over the om_AlsazoV2 that
     /// bt_nouveau_Click makes and shows FM_Alsazo, which hosts the WPF editor: neither loads under
     /// Mono (the controller holds the WPF window). On OK openCrabv2 draws the structure
     /// (CreerDocumentDxf): that part, the wind calculation of the load page (om_CalculVent) and

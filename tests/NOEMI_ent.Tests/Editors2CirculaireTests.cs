@@ -7,7 +7,7 @@ using static NOEMI_ent.Tests.Editors2;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>M44 circular scaffold: FM_ChoixMateriel "CIRCULAIRE" -> FM_Tableau.openCirculaire -> FM_Circulaire -> om_Circulaire.</summary>
+    /// <summary>Circular scaffold: FM_ChoixMateriel "CIRCULAIRE" -> FM_Tableau.openCirculaire -> FM_Circulaire -> om_Circulaire.</summary>
     public class Editors2CirculaireTests
     {
         [Fact]

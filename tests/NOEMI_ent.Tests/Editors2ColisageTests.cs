@@ -10,7 +10,7 @@ using static NOEMI_ent.Tests.Editors2;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// M48 packing and transport: after the first structure FM_Tableau.msgNewColisage asks
+    /// Packing and transport: after the first structure FM_Tableau.msgNewColisage asks
     /// (FM_DemandeColisage) and files an om_Colisage; its plan button shows FM_Transport, its "+"
     /// button FM_InfoColisage.
     /// </summary>

@@ -8,7 +8,7 @@ using static NOEMI_ent.Tests.Editors2;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// M43 Facadier: FM_ChoixMateriel "FACADIER" -> FM_Tableau.openFacadier -> FM_Facadier, its
+    /// Facadier: FM_ChoixMateriel "FACADIER" -> FM_Tableau.openFacadier -> FM_Facadier, its
     /// automatic generation (FM_Facadier_auto_simple / _complexe, om_CalculFacadierAuto) -> om_Facadier.
     /// </summary>
     public class Editors2FacadierTests

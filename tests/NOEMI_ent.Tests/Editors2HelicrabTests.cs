@@ -7,7 +7,7 @@ using static NOEMI_ent.Tests.Editors2;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>M45 Helicrab: FM_ChoixMateriel "HELICRAB" -> FM_Tableau.openHelicrab -> FM_Helicrab -> om_Helicrab.</summary>
+    /// <summary>Helicrab: FM_ChoixMateriel "HELICRAB" -> FM_Tableau.openHelicrab -> FM_Helicrab -> om_Helicrab.</summary>
     public class Editors2HelicrabTests
     {
         [Fact]

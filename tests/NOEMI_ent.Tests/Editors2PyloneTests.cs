@@ -7,7 +7,7 @@ using static NOEMI_ent.Tests.Editors2;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>M47 Pylone (MI edition): FM_Tableau.openPylone -> FM_Pylone -> om_Pylone, its PDF plan.</summary>
+    /// <summary>Pylone (MI edition): FM_Tableau.openPylone -> FM_Pylone -> om_Pylone, its PDF plan.</summary>
     public class Editors2PyloneTests
     {
         [Fact]

@@ -9,7 +9,7 @@ using static NOEMI_ent.Tests.Editors2;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// M46 Talsavik MDS / Mini (MI edition): FM_ChoixMateriel -> FM_Tableau.openElib -> Talsavik with
+    /// Talsavik MDS / Mini (MI edition): FM_ChoixMateriel -> FM_Tableau.openElib -> Talsavik with
     /// its pick tables TableauHauteur and TableauFace -> om_Talsavik_MDS; Talsavik Hexa
     /// (FM_TalsavikHexa, om_TalsavikHexa); their PDF plan (PlanPDF).
     /// </summary>

@@ -8,7 +8,7 @@ using static NOEMI_ent.Tests.Editors2;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// M42 Tourechaf, old files: FM_Tableau.openTec (the tourechaf branch of bt_nouveau_Click, and
+    /// Tourechaf, old files: FM_Tableau.openTec (the tourechaf branch of bt_nouveau_Click, and
     /// the reopening of a filed one) -> TEC_TourEchaf with TEC_HauteurTourechaf -> om_Tourechaf.
     /// </summary>
     public class Editors2TourechafTests

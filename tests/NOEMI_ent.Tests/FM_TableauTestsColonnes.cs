@@ -11,7 +11,7 @@ using static NOEMI_ent.Tests.TableauJeu;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>Jobs M28-M32: the columns' "+", "-" and plan buttons and their right-click menu.</summary>
+    /// <summary>The columns' "+", "-" and plan buttons and their right-click menu.</summary>
     public class FM_TableauTestsColonnes
     {
         private static Button Bouton(TableauJeu j, string prefixe, int index)
@@ -19,7 +19,7 @@ namespace NOEMI_ent.Tests
             return Champ<Panel>(j.F, "pan_boutons").Controls.OfType<Button>().First(b => b.Name.StartsWith(prefixe) && (int)b.Tag == index);
         }
 
-        /// <summary>M28: "+" of a new column, a Helicrab tower of 10.35 m chosen and drawn (a list's first: no packing list).</summary>
+        /// <summary>"+" of a new column, a Helicrab tower of 10.35 m chosen and drawn (a list's first: no packing list).</summary>
         private static om_Structure Helicrab(TableauJeu j, int index)
         {
             j.Puis(j.Apres<FM_ChoixMateriel>(f => Appel(Tous(f).OfType<UC_Materiel>().First(u => u.TypeMat == om_Structure.typeStructure.helicrab), "pictureBoxMateriel_Click", null, EventArgs.Empty)))

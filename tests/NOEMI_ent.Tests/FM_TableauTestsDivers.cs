@@ -15,8 +15,8 @@ using static NOEMI_ent.Tests.TableauJeu;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// Jobs M21, M22 (documents through the system's opener), M26 (stats and temp files on quit),
-    /// M8 (the viewer's print), M30 (import in header mode), M19 (proxy settings).
+    /// The notices and the order form (documents through the system's opener), the quit (stats and temp
+    /// files), the viewer's print, the Excel import in header mode, the proxy settings.
     /// </summary>
     public class FM_TableauTestsDivers
     {

@@ -12,7 +12,7 @@ using Outlook = Microsoft.Office.Interop.Outlook;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>Jobs M8-M12: print, PDF and Excel exports, the NOEMI 2D workbook, the mail.</summary>
+    /// <summary>Print, PDF and Excel exports, the NOEMI 2D workbook, the mail.</summary>
     public class FM_TableauTestsExports
     {
         private static Func<Form, bool> ValiderImpression(TableauJeu j)

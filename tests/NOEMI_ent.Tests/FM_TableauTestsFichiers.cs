@@ -8,7 +8,7 @@ using static NOEMI_ent.Tests.TableauJeu;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>Jobs M5-M7: new list, open (several files merge), save (project files .ent).</summary>
+    /// <summary>New list, open (several files merge), save (project files .ent).</summary>
     public class FM_TableauTestsFichiers
     {
         [Fact]

@@ -11,8 +11,8 @@ using static NOEMI_ent.Tests.TableauJeu;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// Jobs M6 (several files merged), M20, M21, M25, M27 (CAD count and sync imports) and the
-    /// Revit export of M31.
+    /// Several files opened (merged), the plug-in install, the release notes, the beam lengths in the
+    /// observations, the CAD count and sync imports and the Revit export.
     /// </summary>
     public class FM_TableauTestsImports
     {

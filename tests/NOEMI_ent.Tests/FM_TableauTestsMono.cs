@@ -68,7 +68,7 @@ namespace NOEMI_ent.Tests
             }
         }
 
-        /// <summary>Closing the parts manager (M15) after a part is added: ajouterPiece focuses the chosen part, with no error.</summary>
+        /// <summary>Closing the parts manager after a part is added: ajouterPiece focuses the chosen part, with no error.</summary>
         [Fact]
         public void FermerLeGestionnaireDePieces_sans_erreur()
         {

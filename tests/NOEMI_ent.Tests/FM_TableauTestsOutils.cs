@@ -12,7 +12,7 @@ using static NOEMI_ent.Tests.TableauJeu;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>Jobs M13-M19 and M22-M26: prices, clipboard, user parts, rows, language, logo, settings, about, quit.</summary>
+    /// <summary>Prices, clipboard, user parts, rows, language, logo, settings, about, quit.</summary>
     public class FM_TableauTestsOutils
     {
         private static om_Piece Piece(TableauJeu j, string reference)
@@ -185,7 +185,7 @@ namespace NOEMI_ent.Tests
         }
 
         /// <summary>
-        /// M18: an image chosen as the logo, then a file that is no image: the load error is shown,
+        /// An image chosen as the logo, then a file that is no image: the load error is shown,
         /// the window keeps its list and the logo box shows its error image (issue 28).
         /// </summary>
         [Fact]

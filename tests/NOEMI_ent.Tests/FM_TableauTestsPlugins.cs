@@ -15,7 +15,7 @@ using static NOEMI_ent.Tests.TableauJeu;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// Jobs M20 (install/uninstall of the CAD and BIM plug-ins) and M31 (Revit and SketchUp exports,
+    /// The install/uninstall of the CAD and BIM plug-ins and the Revit and SketchUp exports (and the
     /// PDF plan) with the hosts present, as the code finds them: AutoCAD's profiles in the registry,
     /// Revit's and SketchUp's program folders (the code's "C:\Program Files\..." paths, which Mono
     /// takes relative to the current folder: the test's own), their user folders under the
@@ -114,7 +114,7 @@ namespace NOEMI_ent.Tests
             {
                 using (var j = new TableauJeu())
                 {
-                    // The plug-ins as their install leaves them (M20): what the exports check for.
+                    // The plug-ins as their install leaves them: what the exports check for.
                     Directory.CreateDirectory(Chemin(new VersionRVT().getPathFileInstallPlugin("2023")));
                     string skp = Chemin(new VersionSKP().getPathFileInstallPlugin("2024"));
                     Directory.CreateDirectory(Path.GetDirectoryName(skp));

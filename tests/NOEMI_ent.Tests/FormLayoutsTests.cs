@@ -35,7 +35,7 @@ namespace NOEMI_ent.Tests
             }
         }
 
-        /// <summary>M39: a new PRE draws its plan in its panel (no GDI+ error), then validates.</summary>
+        /// <summary>A new PRE draws its plan in its panel (no GDI+ error), then validates.</summary>
         [Fact]
         public void PRE_dessine_son_plan()
         {

@@ -83,7 +83,7 @@ namespace NOEMI_ent.Tests
     }
 
     /// <summary>
-    /// Jobs M49-M55 (company network, GAE2 database) run behind the company checks
+    /// The company network's features (GAE2 database) run behind the company checks
     /// (ToolBox.isSCAFFDomain, pingAlaska, the company address test of GAE2_ChoixStruct), against the
     /// stand-in's rows: agencies E75 TOULOUSE and E70 BORDEAUX of company E, jobs 240101 (client
     /// C1001, delivered by BP240001 and BP240002) and 240102 (client C2002, BP240003).
@@ -154,7 +154,7 @@ namespace NOEMI_ent.Tests
             public void Dispose() { timer.Dispose(); }
         }
 
-        // ---------- M49 search a job ----------
+        // ---------- search a job ----------
 
         [Fact]
         public void RechercheAffaire_remplit_la_grille_et_signale_une_recherche_sans_resultat()
@@ -212,7 +212,7 @@ namespace NOEMI_ent.Tests
             return s.mesCompteursPiece.Where(x => x.piece.Reference == reference).Sum(x => x.nombreAuto + x.nombreUser);
         }
 
-        // ---------- M50 transfer to GAE2 ----------
+        // ---------- transfer to GAE2 ----------
 
         /// <summary>What GAE2_ChoixStruct.bt_OK_Click makes once its company address test has passed.</summary>
         private static GAE2_Transfert Transfert(om_Liste liste, bool prepa)
@@ -314,7 +314,7 @@ namespace NOEMI_ent.Tests
             Assert.Equal(new[] { "000040=10", "011102=2", "250203=4", "NC5000=3" }, lignes.Select(l => l["Art_Cod"] + "=" + l["Sp_Qte"]).ToArray());
         }
 
-        // ---------- M51 stock by depot ----------
+        // ---------- stock by depot ----------
 
         [Fact]
         public void Stock_par_magasin_puis_colonnes_inserees_dans_le_tableau()
@@ -362,7 +362,7 @@ namespace NOEMI_ent.Tests
             }
         }
 
-        // ---------- M52 stock rotation ----------
+        // ---------- stock rotation ----------
 
         [Fact]
         public void RotationStock_par_agence()
@@ -384,7 +384,7 @@ namespace NOEMI_ent.Tests
             }
         }
 
-        // ---------- M53 site balance ----------
+        // ---------- site balance ----------
 
         [Fact]
         public void SoldeChantier_donne_les_quantites_livrees_a_l_affaire_a_la_date()
@@ -435,7 +435,7 @@ namespace NOEMI_ent.Tests
             }
         }
 
-        // ---------- M54 search a prep order ----------
+        // ---------- search a prep order ----------
 
         [Fact]
         public void RechercheBP_liste_les_bons_puis_insere_le_bon_choisi()
@@ -479,7 +479,7 @@ namespace NOEMI_ent.Tests
             }
         }
 
-        // ---------- M55 update tariffs ----------
+        // ---------- update tariffs ----------
 
         /// <summary>Prices (sale/rental) per reference in the XML the tariff download builds.</summary>
         private static Dictionary<string, string> Prix(string xml)

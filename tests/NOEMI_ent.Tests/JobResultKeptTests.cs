@@ -13,7 +13,7 @@ using static NOEMI_ent.Tests.TableauJeu;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>M45: a Helicrab reopened from its column keeps the edit on OK, and Cancel puts the old one back.</summary>
+    /// <summary>A Helicrab reopened from its column keeps the edit on OK, and Cancel puts the old one back.</summary>
     public class HelicrabReopenedTests
     {
         private static Action<Form> Hauteur(string hauteur, string bouton)
@@ -53,7 +53,7 @@ namespace NOEMI_ent.Tests
     }
 
     /// <summary>
-    /// M4, M20: "Forcer la mise à jour" and the AutoCAD plug-in install with no target list saved
+    /// "Forcer la mise à jour" and the AutoCAD plug-in install with no target list saved
     /// (the start could not fetch it): the list is fetched from the feed's stand-in, and the
     /// updater is started (NOEMI_MAJ2.exe is not in the repository: its "file not found").
     /// </summary>

@@ -6,7 +6,7 @@ using static NOEMI_ent.Tests.TableauJeu;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// Job M17: the language chosen in the menu, once the program is started again, in the main
+    /// The language chosen in the menu, once the program is started again, in the main
     /// window's menus and in the program's messages (the satellite assemblies en, nl, pt-BR).
     /// </summary>
     public class LanguesTests

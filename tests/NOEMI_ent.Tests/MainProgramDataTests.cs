@@ -12,7 +12,7 @@ namespace NOEMI_ent.Tests
 {
     /// <summary>
     /// The data that the jobs rest on, as the build ships it: the parts' weights (copy of a
-    /// column, M29), the packing rules (M48) and the plan blocks (M31, M32).
+    /// column), the packing rules and the plan blocks.
     /// </summary>
     public class MainProgramDataTests
     {

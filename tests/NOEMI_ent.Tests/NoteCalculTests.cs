@@ -16,7 +16,7 @@ using static NOEMI_ent.Tests.Editeurs1;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// M33, M38-M40: the calculation notes (.docx). The note writers (NoteCalculCEP, NoteCalculPRE,
+    /// The calculation notes (.docx). The note writers (NoteCalculCEP, NoteCalculPRE,
     /// NoteCalculCLA, NoteCalculAlsazo) hold the WPF beam drawing (FM_DessinPoutrelle) or the WPF
     /// Alsazo controller in their fields, so Mono cannot load them, nor the buttons that make them:
     /// their bookmark values are followed through the code. What runs here is the part that fills

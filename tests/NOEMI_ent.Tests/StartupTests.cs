@@ -126,8 +126,8 @@ namespace NOEMI_ent.Tests
     }
 
     /// <summary>
-    /// Jobs M1-M3: the start's activation against the licence server's stand-in, which refuses,
-    /// and M2: a second copy hands its file to the first.
+    /// The start's activation against the licence server's stand-in, which refuses, and a second
+    /// copy that hands its file to the first.
     /// </summary>
     public class StartupTests : IClassFixture<ServiceNoemiLocal>
     {

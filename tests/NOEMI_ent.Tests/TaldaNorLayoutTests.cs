@@ -6,7 +6,7 @@ using static NOEMI_ent.Tests.Editeurs1;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>M37: FM_TaldaNor's layout shows the panel of the mode chosen, and only that one, over the volume panel.</summary>
+    /// <summary>FM_TaldaNor's layout shows the panel of the mode chosen, and only that one, over the volume panel.</summary>
     public class TaldaNorLayoutTests
     {
         [Fact]

@@ -6,7 +6,7 @@ using static NOEMI_ent.Tests.TableauJeu;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>The company tariff (EE\Tarif.xml) the main window reads, and M13 on its prices.</summary>
+    /// <summary>The company tariff (EE\Tarif.xml) the main window reads, and its prices cleared and restored.</summary>
     public class TarifTests
     {
         [Fact]

@@ -11,7 +11,7 @@ using static NOEMI_ent.Tests.TableauJeu;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// Job M4: the update check against the feed's stand-in (ServiceNoemiLocal serves the feed
+    /// The update check against the feed's stand-in (ServiceNoemiLocal serves the feed
     /// folder; its target list is written here through the program's own model).
     /// </summary>
     public class UpdateTests : IClassFixture<ServiceNoemiLocal>
