@@ -4,7 +4,7 @@ using Xunit;
 
 namespace ALRERIA.Tests
 {
-    // R15 library pane. PageBibliothequeViewModel (search) and PageInsertionGeneralViewModel (SCU) hold
+    // The library pane. PageBibliothequeViewModel (search) and PageInsertionGeneralViewModel (SCU) hold
     // WPF fields (BitmapImage, Page) that Mono cannot load, so the tree view models they build and the
     // quick-insert view model are tested here.
     public class BibliothequeTests

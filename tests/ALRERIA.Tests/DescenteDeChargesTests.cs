@@ -4,7 +4,7 @@ using Xunit;
 
 namespace ALRERIA.Tests
 {
-    // R18 load calculation pane and its ratio window.
+    // The load calculation pane and its ratio window.
     public class DescenteDeChargesTests
     {
         [Fact]

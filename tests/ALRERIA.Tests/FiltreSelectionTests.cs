@@ -5,7 +5,7 @@ using Xunit;
 
 namespace ALRERIA.Tests
 {
-    // R19 selection filter window.
+    // The selection filter window.
     public class FiltreSelectionTests
     {
         static (FenetreFiltreSelectionViewModel vm, FamilyTypeInfo famille) Filtre()

@@ -3,7 +3,7 @@ using Xunit;
 
 namespace ALRERIA.Tests
 {
-    // R20 isolated tower. PageTourechaf/PageTypeTour/PageReglageFourche view models hold WPF Page and
+    // The isolated tower. PageTourechaf/PageTypeTour/PageReglageFourche view models hold WPF Page and
     // UserControl fields that Mono cannot load; the jack, tower plan and option view models they build
     // are tested here.
     public class TourechafIsoleeTests

@@ -12,7 +12,7 @@ using Xunit;
 
 namespace NOEMI_CAD.Tests
 {
-    // Jobs A1-A8: the add-in's commands run as the host runs them (the runner's Host.Run), on a fresh drawing,
+    // The add-in's commands run as the host runs them (the runner's Host.Run), on a fresh drawing,
     // the points and the main program's editors answered by the input, as a user would.
     public class NoemiCadTests
     {

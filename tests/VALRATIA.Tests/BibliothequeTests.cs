@@ -5,7 +5,7 @@ using Xunit;
 namespace VALRATIA.Tests
 {
     /// <summary>
-    /// R15: the library pane and its insertions are WPF (followed through the code); the tree it
+    /// The library pane and its insertions are WPF (followed through the code); the tree it
     /// shows is read from the library folder and bib.xml.
     /// </summary>
     public class BibliothequeTests

@@ -10,7 +10,7 @@ using Xunit;
 namespace VALRATIA.Tests
 {
     /// <summary>
-    /// R18: the load-calculation pane is WPF (followed through the code); its event hides and shows
+    /// The load-calculation pane is WPF (followed through the code); its event hides and shows
     /// the parts of a list in the view, and its export writes the Excel sheet.
     /// </summary>
     public class DescenteDeChargesTests

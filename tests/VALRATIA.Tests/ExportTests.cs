@@ -7,7 +7,7 @@ using Xunit;
 
 namespace VALRATIA.Tests
 {
-    /// <summary>R13: the selection's parts sent to the main program as a take-off file (bill of materials; phases).</summary>
+    /// <summary>The selection's parts sent to the main program as a take-off file (bill of materials; phases).</summary>
     public class ExportTests
     {
         private static XDocument Read(string fileName) =>

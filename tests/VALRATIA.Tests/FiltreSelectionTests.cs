@@ -7,7 +7,7 @@ using Xunit;
 namespace VALRATIA.Tests
 {
     /// <summary>
-    /// R19: the selection filter window is WPF (followed through the code); the families and types
+    /// The selection filter window is WPF (followed through the code); the families and types
     /// it lists come from the selected instances, and unchecking a type unchecks its family.
     /// </summary>
     public class FiltreSelectionTests

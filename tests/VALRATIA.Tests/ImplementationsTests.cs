@@ -13,7 +13,7 @@ using Xunit;
 namespace VALRATIA.Tests
 {
     /// <summary>
-    /// R20 isolated tower and R22 stair tower settings, through the implementations the application
+    /// Isolated tower and stair tower settings, through the implementations the application
     /// hands ALRERIA's view models. The tower page, the type page and FM_Elib are WPF, which Mono cannot
     /// load: the model is driven as those pages drive it, and the view models that load under Mono
     /// (jack settings, tower plan, options) are built over it.

@@ -7,7 +7,7 @@ using Xunit;
 
 namespace VALRATIA.Tests
 {
-    /// <summary>R9: the structure exported by the main program becomes an assembly at the picked point.</summary>
+    /// <summary>The structure exported by the main program becomes an assembly at the picked point.</summary>
     public class ImportTests
     {
         private static void Export(params string[] lines)

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace VALRATIA.Tests
 {
-    /// <summary>R10: mirrors of the selection (diagonals in place; Symetrie and Symetrie2 make mirrored copies, frames rebuilt).</summary>
+    /// <summary>Mirrors of the selection (diagonals in place; Symetrie and Symetrie2 make mirrored copies, frames rebuilt).</summary>
     public class MirrorTests
     {
         [Fact]

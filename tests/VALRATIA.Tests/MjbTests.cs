@@ -5,7 +5,7 @@ using Xunit;
 
 namespace VALRATIA.Tests
 {
-    /// <summary>R16: the families of the NOEMI parts are reloaded from the library.</summary>
+    /// <summary>The families of the NOEMI parts are reloaded from the library.</summary>
     public class MjbTests
     {
         [Fact]

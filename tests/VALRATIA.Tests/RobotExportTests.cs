@@ -8,7 +8,7 @@ using Xunit;
 
 namespace VALRATIA.Tests
 {
-    /// <summary>R14: the bars of the selection written for Robot (C:\temp\RevitRobot.csv), then built in the running Robot.</summary>
+    /// <summary>The bars of the selection written for Robot (C:\temp\RevitRobot.csv), then built in the running Robot.</summary>
     public class RobotExportTests
     {
         private static void OpenBay(Bench bench)

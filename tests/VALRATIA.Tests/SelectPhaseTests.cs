@@ -7,7 +7,7 @@ using Xunit;
 
 namespace VALRATIA.Tests
 {
-    /// <summary>R12: the phase chosen among the filters' codes is written in the NOEMI parameter of the selection.</summary>
+    /// <summary>The phase chosen among the filters' codes is written in the NOEMI parameter of the selection.</summary>
     public class SelectPhaseTests
     {
         [Fact]

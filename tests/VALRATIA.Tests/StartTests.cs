@@ -3,7 +3,7 @@ using Xunit;
 
 namespace VALRATIA.Tests
 {
-    /// <summary>R1: the manifest names the application; its start-up reads the library and makes the external events.</summary>
+    /// <summary>The manifest names the application; its start-up reads the library and makes the external events.</summary>
     public class StartTests
     {
         [Fact]

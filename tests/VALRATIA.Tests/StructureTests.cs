@@ -16,7 +16,8 @@ using Xunit;
 namespace VALRATIA.Tests
 {
     /// <summary>
-    /// R2, R3, R4, R5, R7, R8: behind the licence check (refused here, so the tests start after it),
+    /// The structure commands (Volume2/3, TecVol2/3, CalculCEP2/3, AccesAlu4p, Circulaire, Helicrab):
+    /// behind the licence check (refused here, so the tests start after it),
     /// the picked rectangle goes to the main program's editor and what it validates is built as one
     /// assembly at the point.
     /// </summary>

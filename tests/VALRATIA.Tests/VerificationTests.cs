@@ -11,7 +11,7 @@ using Xunit;
 namespace VALRATIA.Tests
 {
     /// <summary>
-    /// R21 verification: the pages (WPF, followed through the code) show the VerificationCEP the
+    /// Verification: the pages (WPF, followed through the code) show the VerificationCEP the
     /// application hands them; here it checks a small model of beams on towers with a beam and a
     /// tower library of the user's.
     /// </summary>

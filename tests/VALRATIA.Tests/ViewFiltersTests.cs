@@ -7,7 +7,7 @@ using Xunit;
 
 namespace VALRATIA.Tests
 {
-    /// <summary>R11: the NOEMI view filters (one per phase code of the NOEMI parameter), edited, then put on and taken off the view.</summary>
+    /// <summary>The NOEMI view filters (one per phase code of the NOEMI parameter), edited, then put on and taken off the view.</summary>
     public class ViewFiltersTests
     {
         internal static Document OpenPhasedProject(Bench bench)

@@ -3,7 +3,7 @@ Imports System.Threading
 Imports AcadStandIn
 
 ''' <summary>
-''' One test per VelneRa command (jobs V1-V17), run as the host runs it once the licence check has
+''' One test per VelneRa command, run as the host runs it once the licence check has
 ''' passed: the lines answer the command's dialogs and point prompts; what it sends is checked.
 ''' </summary>
 <Collection("host")>

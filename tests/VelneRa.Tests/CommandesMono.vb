@@ -7,7 +7,7 @@ Public Class CommandesMono
 
     <Fact>
     Public Sub tour_tournee_une_fois_orientee_Y()
-        ' Unrotated both send "X" (V8, V9); a click on the picture turns the tower a quarter.
+        ' Unrotated both send "X" (-crabescal_cht, -crabescalu); a click on the picture turns the tower a quarter.
         Dim envoye = Lancer("-crabescal_cht", "set TB_HtEsc 4.3", "click Pic_Esc", "click OK_Button", "0,0,0")
         Assert.Equal({"(Prog_crabescal_cht 0 0 0 4.3 0.3 ""1"" 1 ""Y"" ""a"" 4.289 ""10"")"}, envoye)
         envoye = Lancer("-crabescalu", "set CB_Hauteur 6", "click Pic_Escalu", "click OK_Button", "3,2,1")

@@ -1,6 +1,6 @@
 Imports commonSC
 
-' C4: network test (Commun.isConnected against the update site stand-in) and error report.
+' Network test (Commun.isConnected against the update site stand-in) and error report.
 Public Class CommunTests
     Inherits CommonSCTest
 

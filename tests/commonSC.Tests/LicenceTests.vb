@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports commonSC
 Imports Microsoft.Win32
 
-' C1: the licence check TestLicence.test_licence, as the LISP function TestLicence calls it, on an install
+' The licence check TestLicence.test_licence, as the LISP function TestLicence calls it, on an install
 ' as the installer (TI, Path) and the registration program (Serial, Register) leave it.
 Public Class LicenceTests
     Inherits CommonSCTest

@@ -2,7 +2,7 @@ Imports System.Net
 Imports commonSC
 Imports ICSharpCode.SharpZipLib.Zip
 
-' C3: update check against the update site (stand-in), download and unzip of majSC.zip, shortcuts.
+' Update check against the update site (stand-in), download and unzip of majSC.zip, shortcuts.
 Public Class MajTests
     Inherits CommonSCTest
 

@@ -1,7 +1,7 @@
 Imports commonSC
 Imports Microsoft.Win32
 
-' C2: registry read/write (Registre), under HKCU/HKLM Software\Scaff'CAD\SC10.
+' Registry read/write (Registre), under HKCU/HKLM Software\Scaff'CAD\SC10.
 Public Class RegistreTests
     Inherits CommonSCTest
 

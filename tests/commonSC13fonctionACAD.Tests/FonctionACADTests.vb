@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Microsoft.Win32
 
-' A9: the LISP functions of commonSC13.fonctionACAD, called as the host calls them (the runner's Host.Run),
+' The LISP functions of commonSC13.fonctionACAD, called as the host calls them (the runner's Host.Run),
 ' on an install as the installer leaves it (TI, Path). Each answers a ResultBuffer of one text value.
 Public Class FonctionACADTests
 
