@@ -14,7 +14,7 @@ using Xunit;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// Helpers of the structure editor tests (issue 8): the main window as the program makes it
+    /// Helpers of the structure editor tests: the main window as the program makes it
     /// after the licence check, its "+" button, and the answers to the modal forms it opens.
     /// </summary>
     internal static class Editors2

@@ -129,7 +129,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void InsererLeDecompteDUnAutreProjet()
         {
-            string chemin = Path.Combine(Dir("m29"), "autre.ent");
+            string chemin = Path.Combine(Dir("decompte-autre-projet"), "autre.ent");
             using (var j = new TableauJeu())
             {
                 j.DeuxColonnes();
@@ -151,7 +151,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void ImporterDesPiecesDepuisExcel()
         {
-            string xlsx = Path.Combine(Dir("m30"), "pieces.xlsx");
+            string xlsx = Path.Combine(Dir("import-excel"), "pieces.xlsx");
             using (var wb = new ClosedXML.Excel.XLWorkbook())
             {
                 var ws = wb.AddWorksheet("Commande");
@@ -203,7 +203,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void PlansDUneColonne()
         {
-            string dxf = Path.Combine(Dir("m32"), "plan.dxf");
+            string dxf = Path.Combine(Dir("plans-colonne"), "plan.dxf");
             using (var k = Registry.ClassesRoot.CreateSubKey(".dxf")) k.SetValue("", "DXF.Viewer");
             using (var j = new TableauJeu())
             {

@@ -112,8 +112,8 @@ namespace NOEMI_ent.Tests
                 string dxf, pdf;
                 using (var j = new TableauJeu())
                 {
-                    dxf = Path.Combine(Constante.tempPath, "plan-m26.dxf");
-                    pdf = Path.Combine(Constante.tempPath, "liste-m26.pdf");
+                    dxf = Path.Combine(Constante.tempPath, "plan-quitter.dxf");
+                    pdf = Path.Combine(Constante.tempPath, "liste-quitter.pdf");
                     File.WriteAllText(dxf, "0\nEOF\n");
                     File.WriteAllText(pdf, "%PDF");
                     j.Clic("menu_Quitter_Click");
@@ -159,7 +159,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void ImporterDepuisExcelAvecLaLigneDEnTete()
         {
-            string xlsx = Path.Combine(Dir("m30-entete"), "pieces.xlsx");
+            string xlsx = Path.Combine(Dir("import-excel-entete"), "pieces.xlsx");
             using (var wb = new ClosedXML.Excel.XLWorkbook())
             {
                 var ws = wb.AddWorksheet("Commande");

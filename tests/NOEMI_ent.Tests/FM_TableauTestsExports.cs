@@ -30,7 +30,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void ImprimerOuvreLaListeDansLeVisualiseur()
         {
-            string pdf = Path.Combine(Dir("m8"), "vue.pdf");
+            string pdf = Path.Combine(Dir("imprimer"), "vue.pdf");
             using (var j = new TableauJeu())
             {
                 j.DeuxColonnes();
@@ -49,7 +49,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void ExporterLaListeEnPdf()
         {
-            string pdf = Path.Combine(Dir("m9"), "liste.pdf");
+            string pdf = Path.Combine(Dir("export-pdf"), "liste.pdf");
             using (var j = new TableauJeu())
             {
                 j.DeuxColonnes();
@@ -64,7 +64,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void ExporterLaListeEnExcel()
         {
-            string xlsx = Path.Combine(Dir("m10"), "liste.xlsx");
+            string xlsx = Path.Combine(Dir("export-excel"), "liste.xlsx");
             using (var j = new TableauJeu())
             {
                 j.DeuxColonnes();

@@ -14,7 +14,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void EnregistrerPuisRouvrir()
         {
-            string d = Dir("m7");
+            string d = Dir("enregistrer");
             string chemin = Path.Combine(d, "projet.ent");
             using (var j = new TableauJeu())
             {

@@ -33,7 +33,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void OuvrirPlusieursFichiersLesFusionne()
         {
-            string d = Dir("m6");
+            string d = Dir("fusion");
             string a = Path.Combine(d, "a.ent"), b = Path.Combine(d, "b.ent");
             using (var j = new TableauJeu())
             {
@@ -61,7 +61,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void ImporterUnDecompteCAD()
         {
-            string f = Path.Combine(Dir("m27"), "noemi_dec.xml");
+            string f = Path.Combine(Dir("decompte-cad"), "noemi_dec.xml");
             File.WriteAllText(f, Dec);
             using (var j = new TableauJeu())
             {
@@ -119,7 +119,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void LongueursDePoutrellesEnObservationsEtEnExcel()
         {
-            string xlsx = Path.Combine(Dir("m25"), "poutrelles.xlsx");
+            string xlsx = Path.Combine(Dir("longueurs-poutrelles"), "poutrelles.xlsx");
             using (var j = new TableauJeu())
             {
                 j.DeuxColonnes();

@@ -9,7 +9,7 @@ using static NOEMI_ent.Tests.Editors2;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>Paths of the main program that Mono's WinForms ended in an error (issue 18).</summary>
+    /// <summary>Paths of the main program that Mono's WinForms ended in an error.</summary>
     public class FM_TableauTestsMono
     {
         [Fact]
@@ -45,7 +45,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void FichierDonneAuDemarrage_puis_NouvelleListe()
         {
-            string chemin = System.IO.Path.Combine(TableauJeu.Dir("i18"), "liste.ent");
+            string chemin = System.IO.Path.Combine(TableauJeu.Dir("mono"), "liste.ent");
             using (var j = new TableauJeu())
             {
                 j.DeuxColonnes();

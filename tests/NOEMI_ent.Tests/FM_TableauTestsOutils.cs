@@ -186,12 +186,12 @@ namespace NOEMI_ent.Tests
 
         /// <summary>
         /// An image chosen as the logo, then a file that is no image: the load error is shown,
-        /// the window keeps its list and the logo box shows its error image (issue 28).
+        /// the window keeps its list and the logo box shows its error image.
         /// </summary>
         [Fact]
         public void LogoPersonnel()
         {
-            string dossier = Dir("m18"), png = Path.Combine(dossier, "logo.png"), texte = Path.Combine(dossier, "pasuneimage.png");
+            string dossier = Dir("logo"), png = Path.Combine(dossier, "logo.png"), texte = Path.Combine(dossier, "pasuneimage.png");
             using (var bmp = new System.Drawing.Bitmap(40, 20)) bmp.Save(png, System.Drawing.Imaging.ImageFormat.Png);
             File.WriteAllText(texte, "pas une image");
             string avant = S_WinReg.Instance.getParamReg("LogoPath");
@@ -238,7 +238,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void ExporterPuisImporterLesFichiersUtilisateur()
         {
-            string zip = Path.Combine(Dir("m19"), "user.zip");
+            string zip = Path.Combine(Dir("fichiers-utilisateur"), "user.zip");
             using (var j = new TableauJeu())
             {
                 string fichier = Path.Combine(Constante.noemiAppDataPath, "user_print_parameters.xml");
@@ -294,7 +294,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void QuitterDemandeDEnregistrer()
         {
-            string chemin = Path.Combine(Dir("m26"), "fin.ent");
+            string chemin = Path.Combine(Dir("quitter"), "fin.ent");
             using (var j = new TableauJeu())
             {
                 j.DeuxColonnes();

@@ -60,7 +60,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void InstallerPuisDesinstallerLesPluginsDesHotesPresents()
         {
-            Machine("m20", () =>
+            Machine("plugins", () =>
             {
                 using (new Registre(Profil + @"\ACAD"))
                 using (var j = new TableauJeu())
@@ -110,7 +110,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void ExportsRevitEtSketchUpEtPlanPDFDesColonnes()
         {
-            Machine("m31", () =>
+            Machine("exports-revit-sketchup", () =>
             {
                 using (var j = new TableauJeu())
                 {

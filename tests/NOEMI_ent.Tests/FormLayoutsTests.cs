@@ -10,7 +10,7 @@ using static NOEMI_ent.Tests.Editeurs1;
 
 namespace NOEMI_ent.Tests
 {
-    /// <summary>Issue 20: what the forms' layouts (.resx) must hold for their jobs.</summary>
+    /// <summary>What the forms' layouts (.resx) must hold for their jobs.</summary>
     public class FormLayoutsTests
     {
         /// <summary>The licence acceptance (FM_Start.ShowFmLicence): Ok stays greyed until the box is ticked.</summary>

@@ -263,7 +263,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void DeuxiemeCopie_TransmetSonFichierALaPremiere()
         {
-            string chemin = Path.Combine(Dir("m2"), "liste.ent");
+            string chemin = Path.Combine(Dir("deuxieme-copie"), "liste.ent");
             using (var j = new TableauJeu())
             {
                 Quantite(j.F, 0, "023641-4", 12);
@@ -294,7 +294,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void CopieDUnAutreDossier_DemarreElleAussi()
         {
-            string autre = Dir("m2-autre-dossier");
+            string autre = Dir("deuxieme-copie-autre-dossier");
             Process.Start("cp", "-r \"" + Dossier + "/.\" \"" + autre + "\"").WaitForExit();
             // The first copy, from the build's folder, listens as Program.Main makes it do under Mono.
             if (!ecoute)
