@@ -69,14 +69,14 @@ namespace VALRATIA
                         }
 
                         Category panels = doc.Settings.Categories.get_Item(BuiltInCategory.OST_SpecialityEquipment);
-                        Category roominfo = doc.Settings.Categories.get_Item(BuiltInCategory.OST_GenericModel);
-                        Category ventinfo = doc.Settings.Categories.get_Item(BuiltInCategory.OST_StructuralFraming);
-                        Category windowinfo = doc.Settings.Categories.get_Item(BuiltInCategory.OST_StructuralColumns);
+                        Category genericModels = doc.Settings.Categories.get_Item(BuiltInCategory.OST_GenericModel);
+                        Category structuralFraming = doc.Settings.Categories.get_Item(BuiltInCategory.OST_StructuralFraming);
+                        Category structuralColumns = doc.Settings.Categories.get_Item(BuiltInCategory.OST_StructuralColumns);
                         CategorySet catSet = app.Create.NewCategorySet();
                         catSet.Insert(panels);
-                        catSet.Insert(roominfo);
-                        catSet.Insert(ventinfo);
-                        catSet.Insert(windowinfo);
+                        catSet.Insert(genericModels);
+                        catSet.Insert(structuralFraming);
+                        catSet.Insert(structuralColumns);
 
                         InstanceBinding insBinding = app.Create.NewInstanceBinding(catSet);
                         // Binds the parameter to the same four categories that

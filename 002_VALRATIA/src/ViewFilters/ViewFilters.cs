@@ -42,8 +42,8 @@ namespace VALRATIA.ViewFilters
         public bool isNoemiFilter(View view)
         {
             foreach (string key in m_dictFilters.Keys) {
-                ElementId fchzaid = m_dictFilters[key].Id;
-                if (view.IsFilterApplied(fchzaid)) return true;
+                ElementId filterId = m_dictFilters[key].Id;
+                if (view.IsFilterApplied(filterId)) return true;
             }
             return false;
         }
@@ -93,10 +93,10 @@ namespace VALRATIA.ViewFilters
         /// </summary>
         public void modifNoemiFilter(string filterName, string ruleValue, Color color)
         {
-            var fchza = m_dictFilters[filterName];
+            var filter = m_dictFilters[filterName];
             // Clearing first leaves exactly one rule, which GetFilterParam reads at index 0.
-            fchza.RuleData.Clear();
-            var fnew = fchza;
+            filter.RuleData.Clear();
+            var fnew = filter;
             fnew.RuleData.Add(CreateNewFilterRule("equals", ruleValue, true));
             fnew.FColor = color;                
         }
@@ -229,21 +229,21 @@ namespace VALRATIA.ViewFilters
 
                 // Names recorded in the first loop are skipped, so an existing element is never
                 // created a second time under the same name.
-                foreach (var fchzaVal in m_dictFilters)
+                foreach (var filterVal in m_dictFilters)
                 {
-                    if (!filtersNamesAlreadyProcessed.Contains(fchzaVal.Key))
+                    if (!filtersNamesAlreadyProcessed.Contains(filterVal.Key))
                     {
                         // then filterRules
                         IList<FilterRule> newFilterRules = new List<FilterRule>();
-                        foreach (var rb in fchzaVal.Value.RuleData)
+                        foreach (var rb in filterVal.Value.RuleData)
                         {
                             newFilterRules.Add(rb.AsFilterRule());
                         }
-                        var pfe = ParameterFilterElement.Create(m_doc, fchzaVal.Key, fchzaVal.Value.GetCategoryIds(), GetFilter(newFilterRules));
+                        var pfe = ParameterFilterElement.Create(m_doc, filterVal.Key, filterVal.Value.GetCategoryIds(), GetFilter(newFilterRules));
                         // The new Id is stored so AddViewFilters can apply the filter in this
                         // session.
-                        fchzaVal.Value.Id = pfe.Id;
-                        storageColor.setDataInDocument(pfe, fchzaVal.Value.FColor);
+                        filterVal.Value.Id = pfe.Id;
+                        storageColor.setDataInDocument(pfe, filterVal.Value.FColor);
 
                     }
                 }
@@ -342,21 +342,21 @@ namespace VALRATIA.ViewFilters
 
                 foreach (var key in m_dictFilters.Keys)
                 {
-                    ElementId fchzaid = m_dictFilters[key].Id;
+                    ElementId filterId = m_dictFilters[key].Id;
                     Color color = m_dictFilters[key].FColor;
                     // verif id filtre et couleur
-                    if (fchzaid == ElementId.InvalidElementId || !color.IsValid) continue;
+                    if (filterId == ElementId.InvalidElementId || !color.IsValid) continue;
 
-                    if (!view.IsFilterApplied(fchzaid))
+                    if (!view.IsFilterApplied(filterId))
                     {
-                        view.AddFilter(fchzaid);
+                        view.AddFilter(filterId);
                     }
 
                     // A fresh OverrideGraphicSettings replaces any earlier overrides this view had
                     // for the filter.
                     OverrideGraphicSettings ogs = new OverrideGraphicSettings();
                     ogs.SetProjectionLineColor(color);
-                    view.SetFilterOverrides(fchzaid, ogs);
+                    view.SetFilterOverrides(filterId, ogs);
 
                 }
 
@@ -384,10 +384,10 @@ namespace VALRATIA.ViewFilters
 
                 foreach (var key in m_dictFilters.Keys)
                 {
-                    ElementId fchzaid = m_dictFilters[key].Id;
-                    if (view.IsFilterApplied(fchzaid))
+                    ElementId filterId = m_dictFilters[key].Id;
+                    if (view.IsFilterApplied(filterId))
                     {
-                        view.RemoveFilter(fchzaid);
+                        view.RemoveFilter(filterId);
                     }
                 }
 
