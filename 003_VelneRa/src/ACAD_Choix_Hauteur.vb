@@ -9,22 +9,22 @@ Public Class ACAD_Choix_Hauteur
     Private Sub L_Ht1_Click(sender As System.Object, e As System.EventArgs) Handles L_Ht1.Click
         Me.Hide()
         ' Only "ENT" and "ACR" send the height back; any other value just hides the window.
-        Select Case ElvaRixmun.Typ_NOEMI
+        Select Case Commun.Typ_NOEMI
             Case Is = "ENT"
-                ElvaRixmun.myFormNOEMI_ENT.Haut.Text = L_Ht1.Text
+                Commun.myFormNOEMI_ENT.Haut.Text = L_Ht1.Text
             Case Is = "ACR"
-                ElvaRixmun.myFormNOEMI_ACR.Haut.Text = L_Ht1.Text
+                Commun.myFormNOEMI_ACR.Haut.Text = L_Ht1.Text
         End Select
 
     End Sub
 
     Private Sub L_Ht2_Click(sender As System.Object, e As System.EventArgs) Handles L_Ht2.Click
         Me.Hide()
-        Select Case ElvaRixmun.Typ_NOEMI
+        Select Case Commun.Typ_NOEMI
             Case Is = "ENT"
-                ElvaRixmun.myFormNOEMI_ENT.Haut.Text = L_Ht2.Text
+                Commun.myFormNOEMI_ENT.Haut.Text = L_Ht2.Text
             Case Is = "ACR"
-                ElvaRixmun.myFormNOEMI_ACR.Haut.Text = L_Ht2.Text
+                Commun.myFormNOEMI_ACR.Haut.Text = L_Ht2.Text
         End Select
 
 

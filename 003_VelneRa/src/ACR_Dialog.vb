@@ -22,15 +22,15 @@ Public Class ACR_Dialog
         Calcul_SortieSR()
     End Sub
     Private Sub B_CompoMontant_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles B_CompoMontant.Click
-        Dim ElvaRixpoMontant As New ElvaRixposition
-        Application.ShowModalDialog(ElvaRixpoMontant)
+        Dim CompoMontant As New Composition
+        Application.ShowModalDialog(CompoMontant)
     End Sub
     Private Sub Direction_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Direction.Enter
         ' The text on entry is kept for test_numeric_CB.
         save_text = Direction.Text
     End Sub
     Private Sub Direction_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Direction.TextChanged
-        ElvaRixmun.test_numeric_CB(Direction, save_text)
+        Commun.test_numeric_CB(Direction, save_text)
     End Sub
     Private Sub DPAuc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DPAuc.Click
         Cal.SelectedIndex = 0

@@ -80,7 +80,7 @@ Public Class BD_CrabEscal_Cht
     save_text = sender.Text
   End Sub
   Private Sub TB_HtEsc_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TB_HtEsc.TextChanged
-    ElvaRixmun.test_numeric_TB(TB_HtEsc, save_text)
+    Commun.test_numeric_TB(TB_HtEsc, save_text)
 
     ' Empty entries and heights up to 2.28 offer no choice and keep Insérer disabled.
     If TB_HtEsc.Text = "" OrElse CDbl(TB_HtEsc.Text) <= 2.28 Then

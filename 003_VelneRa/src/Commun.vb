@@ -8,7 +8,7 @@ Imports Microsoft.Win32
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.ApplicationServices
 
-Module ElvaRixmun
+Module Commun
     Public M(6), A(6), D(6), FAc(6), FPo(6), FMD(6), FAl(5), FCh(5), Csl(4) As Byte, OrdC(4) As Byte
     Public Csl_Ok(4), OrdFAc(6), OrdFAl(6), OrdFPo(6), OrdFMD(6), OrdFCh(6), Pot_1m, Pot_2m As Byte
     Public Const ep_CP = 0.018, ep_Madrier = 0.07, ep_Camarteau = 0.14, ht_maneton = 0.03

@@ -1,10 +1,10 @@
 Imports System.IO
 Imports commonSC.Registre
-Imports VelneRa.ElvaRixmun
+Imports VelneRa.Commun
 Imports System.Math
 
 
-Public Class ElvaRixposition
+Public Class Composition
     ''' <summary>
     ''' Offset added to the X of every piece and label. copy_bloc flips its sign after each call, so
     ''' it must keep its value between calls.
@@ -14,7 +14,7 @@ Public Class ElvaRixposition
     ''' Builds the whole drawing once. Load runs only on first display, so a hidden instance shown
     ''' again keeps its old pieces.
     ''' </summary>
-    Private Sub ElvaRixposition_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Composition_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim Y_Bas As Int32
 
         ' GetKeyValueSC("Path") must end with a path separator. A missing image file makes the

@@ -13,7 +13,7 @@ Public Class ENT_Dialog
     End Sub
 
     Private Sub B_CompoMontant_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles B_CompoMontant.Click
-        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New ElvaRixposition())
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New Composition())
     End Sub
 
     Private Sub Direction_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Direction.Enter
@@ -21,7 +21,7 @@ Public Class ENT_Dialog
     End Sub
 
     Private Sub Direction_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Direction.TextChanged
-        ElvaRixmun.test_numeric_CB(Direction, save_text)
+        Commun.test_numeric_CB(Direction, save_text)
     End Sub
 
     Private Sub DPAuc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DPAuc.Click
@@ -124,7 +124,7 @@ Public Class ENT_Dialog
             End If
             ' The height dialog receives Haut. A new value goes through Haut_TextChanged and
             ' recolours SortieSR, which is tested again below.
-            ElvaRixmun.Champ_Haut = Haut
+            Commun.Champ_Haut = Haut
             Dim ATCHauteur As New ACAD_Choix_Hauteur
             ATCHauteur.L_Ht1.Text = Ht_Inf.Text
             ATCHauteur.L_Ht2.Text = Ht_Sup.Text
@@ -415,7 +415,7 @@ Public Class ENT_Dialog
     End Sub
 
     Private Sub Haut_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Haut.TextChanged
-        ElvaRixmun.test_numeric_TB(Haut, save_text)
+        Commun.test_numeric_TB(Haut, save_text)
         Modifier_L_H_S()
         Calcul_SortieSR()
     End Sub
