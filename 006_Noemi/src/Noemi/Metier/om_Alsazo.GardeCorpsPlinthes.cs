@@ -415,7 +415,7 @@ namespace Noemi.Metier
                     // and the 25 blocks are added; this stays set for every later bay.
                     if (LargeurStructure > 1.50f)
                     {
-                        plintheY = Y1 - 0.7f; // #9177 autre plinthe avec bord arrondi en hauteur (70) - 
+                        plintheY = Y1 - 0.7f; // autre plinthe avec bord arrondi en hauteur (70) - 
                         E_4m = "lc70";
                         // The 70 toe board block name depends on the company code.
                         if (Constante.societe == "EE")
