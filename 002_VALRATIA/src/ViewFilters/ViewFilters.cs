@@ -96,9 +96,8 @@ namespace VALRATIA.ViewFilters
             var filter = m_dictFilters[filterName];
             // Clearing first leaves exactly one rule, which GetFilterParam reads at index 0.
             filter.RuleData.Clear();
-            var fnew = filter;
-            fnew.RuleData.Add(CreateNewFilterRule("equals", ruleValue, true));
-            fnew.FColor = color;                
+            filter.RuleData.Add(CreateNewFilterRule("equals", ruleValue, true));
+            filter.FColor = color;                
         }
         public void rmNoemiFilter(string filterName)
         {
