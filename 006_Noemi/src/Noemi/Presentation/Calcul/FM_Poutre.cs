@@ -60,14 +60,9 @@ namespace Noemi.Presentation.Calcul
         /// </summary>
         private void saveCharge()
         {
-            try
-            {
-                poutre.Largeur = parseText(this.textBoxLargeur.Text);
-                poutre.Hauteur = parseText(this.textBoxHauteur.Text);
-                poutre.Longueur = parseText(this.textBoxLongueur.Text);
-            }
-            catch
-            { throw; }
+            poutre.Largeur = parseText(this.textBoxLargeur.Text);
+            poutre.Hauteur = parseText(this.textBoxHauteur.Text);
+            poutre.Longueur = parseText(this.textBoxLongueur.Text);
         }
 
         private void textBoxLargeur_TextChanged(object sender, EventArgs e)

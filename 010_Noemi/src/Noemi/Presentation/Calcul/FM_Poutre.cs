@@ -54,13 +54,9 @@ namespace Noemi.Presentation.Calcul
         /// </summary>
         private void saveCharge()
         {
-            try
-            {
-                poutre.Largeur = parseText(textBoxLargeur.Text);
-                poutre.Hauteur = parseText(textBoxHauteur.Text);
-                poutre.Longueur = parseText(textBoxLongueur.Text);
-            }
-            catch { throw; }
+            poutre.Largeur = parseText(textBoxLargeur.Text);
+            poutre.Hauteur = parseText(textBoxHauteur.Text);
+            poutre.Longueur = parseText(textBoxLongueur.Text);
         }
 
         private void textBoxLargeur_TextChanged(object sender, EventArgs e)
