@@ -811,7 +811,7 @@ namespace VALRATIA.Bibliotheque
                     else if (typeName.EndsWith("0"))
                     {
                         string prefix = namePart.Substring(0, 3);
-                        string suffix = namePart.Substring(typeName.Length - 1);
+                        string suffix = namePart.Substring(zeroPosition + 1);
                         string newTypeName = newFamilyname + lengthInCm + suffix + lastLetter;  // Return adjusted name without '-'
                         return newTypeName;
 
@@ -871,7 +871,7 @@ namespace VALRATIA.Bibliotheque
                     else if (typeName.EndsWith("0"))
                     {
                         string prefix = namePart.Substring(0, 3);
-                        string suffix = namePart.Substring(typeName.Length - 1);
+                        string suffix = namePart.Substring(zeroPosition + 1);
                         string newTypeName = newFamilyname + lengthInCm + suffix + lastLetter;  // Return adjusted name without '-'
                         return newTypeName;
 
@@ -959,7 +959,7 @@ namespace VALRATIA.Bibliotheque
             string prefix = typeName.Substring(0, 2);
             string namePart = typeName.Substring(2);
             // Determine the prefix and remove it
-            if (prefix == "lc" && double.TryParse(namePart, NumberStyles.Any, CultureInfo.InvariantCulture, out double lcLength))
+            if (prefix == "lc" && double.TryParse(namePart.TrimStart('r', 'e'), NumberStyles.Any, CultureInfo.InvariantCulture, out double lcLength))
             {
                 return lcLength;  // Return length for "lc" prefix
             }
@@ -995,6 +995,10 @@ namespace VALRATIA.Bibliotheque
                         // Use the extracted length for "pl" prefix
                         return plLength;  // Return length for "pl" prefix
                     }
+                }
+                if (typeName == "pl35")
+                {
+                    return 35;
                 }
             }
 
@@ -1042,14 +1046,14 @@ namespace VALRATIA.Bibliotheque
         }
 
         /// <summary>
-        /// A basis axis close to its negative unit vector (below -0.99) is taken as mirroring. A
-        /// plain 180-degree rotation flips both axes and is also caught by this test.
+        /// The transform is taken as mirroring when it contains a reflection. A plain 180-degree
+        /// rotation is not counted.
         /// </summary>
         private bool IsReflected(Transform t)
         {
             if (t == null) return false;
 
-            return t.BasisX.X < -0.99 || t.BasisY.Y < -0.99;
+            return t.HasReflection;
         }
     }
 }
