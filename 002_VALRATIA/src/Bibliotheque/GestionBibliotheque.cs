@@ -71,9 +71,8 @@ namespace VALRATIA.Bibliotheque
                     string fileName = Path.GetFileNameWithoutExtension(nextPath);
                     FamilleItem fi = new FamilleItem();
                     fi.PathFile = nextPath;
-                    // The family's Parent is set to the caller's parent, not to the folder that
-                    // contains it.
-                    fi.Parent = parent;
+                    // The family's Parent is the folder that contains it.
+                    fi.Parent = root;
                     fi.PathImage = rootDirectoryPath + "\\bibImage\\" + fileName;
                     fi.Items = new List<ITypeItem>();
                     fi.IsVisible = true;
@@ -108,9 +107,9 @@ namespace VALRATIA.Bibliotheque
                     // preview images, not families.
                     if (!nextPath.Contains("bibImage"))
                     {
-                        // The recursive call gets no filter, so a filter applies only to the top
-                        // folder.
-                        root.ListeSousDossier.Add(this.ExploreDirectory(nextPath, root));
+                        // The recursive call gets the same filter, so it applies to every
+                        // subfolder too.
+                        root.ListeSousDossier.Add(this.ExploreDirectory(nextPath, root, filtre));
                     }
                 }
 
