@@ -671,7 +671,7 @@ namespace VALRATIA.DescenteDeCharges
 
                     foreach (Autodesk.Revit.DB.Element element in liste)
                     {
-                        if (element is FamilyInstance instance)
+                        if (element is FamilyInstance instance && !parentOnTheList(instance, liste))
                         {
                             Element element1 = instance.Symbol as Element;
                             Parameter productParam = element1.LookupParameter("supplier_weight");
@@ -694,6 +694,17 @@ namespace VALRATIA.DescenteDeCharges
             }
 
         }
+        private bool parentOnTheList(FamilyInstance instance, List<Autodesk.Revit.DB.Element> liste)
+        {
+            Element parent = instance.SuperComponent;
+            while (parent != null)
+            {
+                if (elementOnTheList(parent.Id, liste)) return true;
+                parent = (parent as FamilyInstance)?.SuperComponent;
+            }
+            return false;
+        }
+
         /// <summary>
         /// Méthode qui permet de calculer de façon recursive le total d'une liste
         /// </summary>
