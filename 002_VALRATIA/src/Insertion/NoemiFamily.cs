@@ -284,12 +284,12 @@ namespace VALRATIA.Insertion
                 // paramètre en mètre carré (aire)
                 else if (parameter.Definition.GetDataType() == SpecTypeId.Area)
                 {
-                    value = ConvertUtils.ConvertToInternalUnits((double)value);
+                    value = UnitUtils.ConvertToInternalUnits((double)value, UnitTypeId.SquareMeters);
                 }
                 // paramètre en mètre cube (volume)
                 else if (parameter.Definition.GetDataType() == SpecTypeId.Volume)
                 {
-                    value = ConvertUtils.ConvertToInternalUnits((double)value);
+                    value = UnitUtils.ConvertToInternalUnits((double)value, UnitTypeId.CubicMeters);
                 }
                 // paramètre monétaire
                 else if (parameter.Definition.GetDataType() == SpecTypeId.Currency)

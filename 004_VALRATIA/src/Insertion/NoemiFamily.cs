@@ -269,9 +269,9 @@ namespace VALRATIA.Insertion
                 if (parameter.Definition.GetDataType() == SpecTypeId.Length)
                     value = ((double)value).ConvertToInternalUnits();
                 else if (parameter.Definition.GetDataType() == SpecTypeId.Area)
-                    value = ((double)value).ConvertToInternalUnits();
+                    value = UnitUtils.ConvertToInternalUnits((double)value, UnitTypeId.SquareMeters);
                 else if (parameter.Definition.GetDataType() == SpecTypeId.Volume)
-                    value = ((double)value).ConvertToInternalUnits();
+                    value = UnitUtils.ConvertToInternalUnits((double)value, UnitTypeId.CubicMeters);
                 else if (parameter.Definition.GetDataType() == SpecTypeId.Currency)
                 { }
                 else if (parameter.Definition.GetDataType() == SpecTypeId.Angle)
