@@ -203,7 +203,7 @@ namespace VALRATIA
                 // This is the distance from the structure origin to the opening corner: the
                 // previous width plus half of the margin left in the middle cell; beam widths are
                 // divided by 100 to match the units of Dim.
-                var x = myStructure.cla.listWidth[2].Dim + (myStructure.cla.listWidth[1].Dim - (myStructure.cla.poutres[0].Largeur / 100)) / 2;
+                var x = myStructure.cla.listWidth[0].Dim + (myStructure.cla.listWidth[1].Dim - (myStructure.cla.poutres[0].Largeur / 100)) / 2;
                 var y = myStructure.cla.listHeight[0].Dim + (myStructure.cla.listHeight[1].Dim - (myStructure.cla.poutres[1].Largeur / 100)) / 2;
 
                 var xCotes = ConvertUtils.ConvertToInternalUnits(x);
