@@ -147,13 +147,14 @@ namespace VALRATIA.Snap
             double paramZ = GetParam(fi, ParamZ);
 
             // Only the rotation and scale of the transform are used, through OfVector. The
-            // translation comes from the LocationPoint further down.
+            // translation comes from the LocationPoint further down, or from the transform origin
+            // when the instance has no LocationPoint.
             var transform = fi.GetTransform();
 
             XYZ location = new XYZ(paramX, paramY, paramZ);
 
             // Localisation propre de l'élément (centre ou point insertion)
-            XYZ pLoc = GetElementLocation(fi);
+            XYZ pLoc = GetElementLocation(fi) ?? transform.Origin;
 
             // Localisation du snap tenant compte des paramètres, puis application des transformées de l'instance
             var loc = transform.OfVector(Loc + location);
