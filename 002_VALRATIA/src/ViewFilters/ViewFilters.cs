@@ -121,7 +121,7 @@ namespace VALRATIA.ViewFilters
                     var filterElems = vFilter.GetElementFilterParameters();
                     var filterRules = GetRules(vFilter);
 
-                    if (filterElems.Count != filterRules.Count) return;
+                    if (filterElems.Count != filterRules.Count) continue;
                     var filterRuleBuilders = new List<FilterRuleBuilder>();
 
                     // Rules are paired with parameter ids by position, which relies on both lists
