@@ -79,7 +79,11 @@ namespace VALRATIA.ExtensibleStorage
             if (schema == null)
                 return null;
             
-            return e.GetEntity(schema).Get<string>(schema.GetField(this.FieldName));
+            Entity entity = e.GetEntity(schema);
+            if (!entity.IsValid())
+                return null;
+
+            return entity.Get<string>(schema.GetField(this.FieldName));
         }
         
         /// <summary>
