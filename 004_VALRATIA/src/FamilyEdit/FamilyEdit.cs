@@ -319,10 +319,9 @@ namespace VALRATIA.FamilyEdit
                         // new family is ignored.
                         if (symbol.Name.Contains("NOEMI_TOEC") && fam0.Name != fam.Name)
                         {
-                            string symbolName = symbol.Name;
-                            // The instance's Name is the type name, used here as a family name, so
-                            // the lookup and the delete only find something when the two names are
-                            // equal.
+                            string symbolName = fam0.Name;
+                            // The family name of the picked instance drives both the lookup and
+                            // the delete.
                             var listInstance = getListFamilyInstances(doc, symbolName);
                             var listLocations = getListLocations(listInstance);
                             var listDirections = getListDirections(listInstance);
@@ -354,15 +353,16 @@ namespace VALRATIA.FamilyEdit
                                     }
                                     // The four lists share one index, so instance i is recreated
                                     // at its old point, facing and level; a failed placement is
-                                    // silently skipped.
+                                    // recorded in err.
                                     for (int i = 0; i < listInstance.Count; i++)
                                     {
                                         try
                                         {
                                             doc.Create.NewFamilyInstance(listLocations[i], SymbolID, listDirections[i], listLvl[i], Autodesk.Revit.DB.Structure.StructuralType.NonStructural);
                                         }
-                                        catch (Exception)
+                                        catch (Exception ex)
                                         {
+                                            err.Add(ex.Message);
                                         }
                                     }
 
@@ -419,9 +419,9 @@ namespace VALRATIA.FamilyEdit
             List<XYZ> listRes = new List<XYZ>();
             foreach (var instance in listFamilyInstance)
             {
-                // A null entry is kept for instances without a point location, keeping the lists
-                // aligned.
-                listRes.Add((instance?.Location as LocationPoint)?.Point);
+                // An instance without a point location gives its transform origin, so it can be
+                // placed again.
+                listRes.Add((instance?.Location as LocationPoint)?.Point ?? instance?.GetTransform().Origin);
             }
             return listRes;
 
@@ -441,7 +441,8 @@ namespace VALRATIA.FamilyEdit
             List<Level> listRes = new List<Level>();
             foreach (var instance in listFamilyInstance)
             {
-                var level = doc.GetElement(instance.LevelId) as Level;
+                // An instance with no level is placed again on the first level of the document.
+                var level = doc.GetElement(instance.LevelId) as Level ?? new FilteredElementCollector(doc).OfClass(typeof(Level)).FirstElement() as Level;
                 listRes.Add(level);
             }
             return listRes;
@@ -494,8 +495,9 @@ namespace VALRATIA.FamilyEdit
                         {
                             doc.Create.NewFamilyInstance(listLocations[i], SymbolID, listDirections[i], listLvl[i], Autodesk.Revit.DB.Structure.StructuralType.NonStructural);
                         }
-                        catch (Exception)
+                        catch (Exception ex)
                         {
+                            err.Add(ex.Message);
                         }
                     }
 
