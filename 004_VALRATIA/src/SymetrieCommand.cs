@@ -64,8 +64,8 @@ namespace VALRATIA
                 XYZ pointC = new XYZ(pointA.X, pointA.Y, pointA.Z + 1);
                 Plane plane = Plane.CreateByThreePoints(pointA, pointB, pointC);
 
-                // Line AB is written as y = m·x + b. MirrorCadre uses it for the signed distance
-                // from a frame's hook point to the line.
+                // Line AB is written as y = m·x + b. MirrorCadre receives it but measures the
+                // distance from a frame's hook point to the line from A, B and lgAB.
                 double m = (pointB.Y - pointA.Y) / (pointB.X - pointA.X);
                 double b = (pointA.Y) - (m * pointA.X);
                 XYZ fct = (pointB - pointA);
@@ -149,7 +149,7 @@ namespace VALRATIA
             double z = positionElem.Z;
             XYZ posAccroche = new XYZ(x, y, z);
             //Calcul position image par rapport à la droite de symétrie
-            lg = (m * posAccroche.X - posAccroche.Y + b) / System.Math.Sqrt(m * m + 1);
+            lg = ((pointB.X - pointA.X) * (posAccroche.Y - pointA.Y) - (pointB.Y - pointA.Y) * (posAccroche.X - pointA.X)) / lgAB;
             // By Pythagoras, this is the distance along AB from A to the foot of the perpendicular
             // through the hook.
             double lgAM = System.Math.Sqrt((posAccroche.X - pointA.X) * (posAccroche.X - pointA.X) + (posAccroche.Y - pointA.Y) * (posAccroche.Y - pointA.Y) - lg * lg);
