@@ -24,7 +24,7 @@ namespace Noemi.DXF
             get { return (string)GetDataFor(8).value; }
             set
             {
-                AddReplace(8, s);
+                AddReplace(8, value);
             }
         }
     }
