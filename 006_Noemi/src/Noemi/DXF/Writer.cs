@@ -176,8 +176,8 @@ namespace Noemi.DXF
 
             for (int i = 0; i < e.ElementCount(); ++i)
             {
-                // Children recurse through this method, so nested end tags also get the block-end
-                // markers.
+                // Children recurse through this method, so nested ENDBLK end tags also get the
+                // block-end markers.
                 WriteBlocksElements(e.GetElement(i), sw);
             }
             
@@ -191,9 +191,12 @@ namespace Noemi.DXF
                     }
                 }
                 WriteData(e.endTag, sw);
-                // After the end tag, this writes a new handle from getCode5 and the block-end
-                // subclass markers. Each closed element gets its own handle.
-                sw.WriteLine("5\n" + ToolBox.getCode5() + "\n100\nAcDbEntity\n8\n0\n100\nAcDbBlockEnd");
+                // After the ENDBLK end tag, this writes a new handle from getCode5 and the block-end
+                // subclass markers. Each closed block gets its own handle.
+                if(e.endTag.value.Equals("ENDBLK"))
+                {
+                    sw.WriteLine("5\n" + ToolBox.getCode5() + "\n100\nAcDbEntity\n8\n0\n100\nAcDbBlockEnd");
+                }
             }
         }
 
