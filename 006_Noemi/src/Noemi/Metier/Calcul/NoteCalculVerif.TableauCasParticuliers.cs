@@ -198,7 +198,7 @@ namespace Noemi.Metier.Calcul
 
             // The design moment value gets its own run so that it can be coloured blue. The M and
             // the Ed subscript stay in the default colour.
-            TableCell toprowtablecell1tablerow4 = new TableCell(new Paragraph(new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("M")), new Run(new RunProperties(new VerticalTextAlignment() { Val = VerticalPositionValues.Subscript }), new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("Ed")), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(" = ") { Space = SpaceProcessingModeValues.Preserve }), new Run(new RunProperties(color_med, new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(p.StrMed)))));
+            TableCell toprowtablecell1tablerow4 = new TableCell(new Paragraph(new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("M")), new Run(new RunProperties(new VerticalTextAlignment() { Val = VerticalPositionValues.Subscript }), new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("Ed")), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(" = ") { Space = SpaceProcessingModeValues.Preserve }), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }, color_med), new Text(p.StrMed))));
 
             toprowtablecell1tablerow4.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }));
 
@@ -223,9 +223,9 @@ namespace Noemi.Metier.Calcul
 
             // The colour and the text both come from the same VerifMrd flag, so the label from
             // StrVerif and its colour always agree.
-            toprowtablecell4tablerow4.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }), new Paragraph(new ParagraphProperties(new Justification() { Val = JustificationValues.Center }), new Run(new RunProperties(color_split_mdr, new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(StrVerif(p.VerifMrd))))));
+            toprowtablecell4tablerow4.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }), new Paragraph(new ParagraphProperties(new Justification() { Val = JustificationValues.Center }), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }, color_split_mdr), new Text(StrVerif(p.VerifMrd)))));
 
-            TableCell toprowtablecell1tablerow5 = new TableCell(new Paragraph(new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("V")), new Run(new RunProperties(new VerticalTextAlignment() { Val = VerticalPositionValues.Subscript }), new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("Ed")), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(" = ") { Space = SpaceProcessingModeValues.Preserve }), new Run(new RunProperties(color_ved, new RunProperties(new RunFonts() { Ascii = "Calibri Light" }, new Text(p.StrVed))))));
+            TableCell toprowtablecell1tablerow5 = new TableCell(new Paragraph(new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("V")), new Run(new RunProperties(new VerticalTextAlignment() { Val = VerticalPositionValues.Subscript }), new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("Ed")), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(" = ") { Space = SpaceProcessingModeValues.Preserve }), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }, color_ved), new Text(p.StrVed))));
 
             toprowtablecell1tablerow5.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }));
 
@@ -248,11 +248,11 @@ namespace Noemi.Metier.Calcul
             else
                 color_split_vrd = new Color() { Val = "FF0000" };
 
-            toprowtablecell4tablerow5.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }), new Paragraph(new ParagraphProperties(new Justification() { Val = JustificationValues.Center }), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new RunProperties(color_split_vrd, new Text(StrVerif(p.VerifVrd))))));
+            toprowtablecell4tablerow5.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }), new Paragraph(new ParagraphProperties(new Justification() { Val = JustificationValues.Center }), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }, color_split_vrd), new Text(StrVerif(p.VerifVrd)))));
 
             // The reaction value is prefixed with a space, as is the deflection value in row 7.
             // The moment and shear values are not.
-            TableCell toprowtablecell1tablerow6 = new TableCell(new Paragraph(new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("R")), new Run(new RunProperties(new VerticalTextAlignment() { Val = VerticalPositionValues.Subscript }), new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("Ed ")), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(" = ") { Space = SpaceProcessingModeValues.Preserve }), new Run(new RunProperties(color_red, new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(" " + p.StrRed)))));
+            TableCell toprowtablecell1tablerow6 = new TableCell(new Paragraph(new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("R")), new Run(new RunProperties(new VerticalTextAlignment() { Val = VerticalPositionValues.Subscript }), new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("Ed ")), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(" = ") { Space = SpaceProcessingModeValues.Preserve }), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }, color_red), new Text(" " + p.StrRed))));
 
             toprowtablecell1tablerow6.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }));
 
@@ -274,9 +274,9 @@ namespace Noemi.Metier.Calcul
             else
                 color_split_rrd = new Color() { Val = "FF0000" };
 
-            toprowtablecell4tablerow6.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }), new Paragraph(new ParagraphProperties(new Justification() { Val = JustificationValues.Center }), new Run(new RunProperties(color_split_rrd, new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(StrVerif(p.VerifRrd))))));
+            toprowtablecell4tablerow6.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }), new Paragraph(new ParagraphProperties(new Justification() { Val = JustificationValues.Center }), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }, color_split_rrd), new Text(StrVerif(p.VerifRrd)))));
 
-            TableCell toprowtablecell1tablerow7 = new TableCell(new Paragraph(new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("δ")), new Run(new RunProperties(new VerticalTextAlignment() { Val = VerticalPositionValues.Subscript }), new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("max ")), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(" = ") { Space = SpaceProcessingModeValues.Preserve }), new Run(new RunProperties(color_f, new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(" " + p.StrF)))));
+            TableCell toprowtablecell1tablerow7 = new TableCell(new Paragraph(new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("δ")), new Run(new RunProperties(new VerticalTextAlignment() { Val = VerticalPositionValues.Subscript }), new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text("max ")), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new Text(" = ") { Space = SpaceProcessingModeValues.Preserve }), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }, color_f), new Text(" " + p.StrF))));
 
             toprowtablecell1tablerow7.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }));
 
@@ -300,7 +300,7 @@ namespace Noemi.Metier.Calcul
             else
                 color_split_flech = new Color() { Val = "FF0000" };
 
-            toprowtablecell4tablerow7.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }), new Paragraph(new ParagraphProperties(new Justification() { Val = JustificationValues.Center }), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }), new RunProperties(color_split_flech, new Text(StrVerif(p.VerifF))))));
+            toprowtablecell4tablerow7.Append(new TableCellProperties(new TableCellVerticalAlignment() { Val = TableVerticalAlignmentValues.Center }), new Paragraph(new ParagraphProperties(new Justification() { Val = JustificationValues.Center }), new Run(new RunProperties(new RunFonts() { Ascii = "Calibri Light" }, color_split_flech), new Text(StrVerif(p.VerifF)))));
 
             // The grey E7E6E6 shading goes on the load and reaction title cells and on the four
             // header cells of row 3. Each cell gets its own properties and shading instances for
