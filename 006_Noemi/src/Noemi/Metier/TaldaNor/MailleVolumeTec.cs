@@ -475,6 +475,7 @@ namespace Noemi.Metier.TaldaNor
                 isLiaisonExt = this.isLiaisonExt,
                 isLiaisonG = this.isLiaisonG,
                 isLiaisonD = this.isLiaisonD,
+                isLiaisonTubeCollier = this.isLiaisonTubeCollier,
                 isExtensionInt = this.isExtensionInt,
                 isExtensionExt = this.isExtensionExt,
                 isExtensionG = this.isExtensionG,
