@@ -997,7 +997,8 @@ namespace Noemi.Metier.TaldaNor
         /// A front or back ledger is drawn when the neighbour is missing, a wall or empty. For a
         /// neighbouring connecting level, the front side also draws when this floor spans X or the
         /// neighbour does not, while the back side draws only when this floor spans X and the
-        /// neighbour does not. This keeps a ledger shared by two floors from being drawn twice.
+        /// neighbour does not, or when the neighbour has no floor. This keeps a ledger shared by
+        /// two floors from being drawn twice.
         /// </summary>
         private void tracerMoisePlancherX(Plan myPlan)
         {
@@ -1019,7 +1020,7 @@ namespace Noemi.Metier.TaldaNor
             if (nivResultat == null || nivResultat is NiveauMur ||
                 nivResultat is NiveauVide ||
                 (nivResultat is NiveauLiaison &&
-                this.isPorteeX && !nivResultat.isPorteeX))
+                (!nivResultat.isPlancher || (this.isPorteeX && !nivResultat.isPorteeX))))
             {
                 isMoiseRenforcee = isMoiseRenforceeX(nivResultat);
                 myPlan.AddEntity(isMoiseRenforcee ? myMaille.BlocMoiseR_X : myMaille.BlocMoise_X,
@@ -1030,9 +1031,9 @@ namespace Noemi.Metier.TaldaNor
             }
         }
         /// <summary>
-        /// The same sharing rule applies along Y. The left side draws unless this floor spans Y and
-        /// the neighbour spans X, and the right side draws only when this floor spans Y and the
-        /// neighbour spans X.
+        /// The same sharing rule applies along Y. The left side draws unless this floor spans X and
+        /// the neighbour does not, and the right side draws only when this floor spans Y and the
+        /// neighbour spans X; both also draw when the neighbour has no floor.
         /// </summary>
         private void tracerMoisePlancherY(Plan myPlan)
         {
@@ -1042,7 +1043,7 @@ namespace Noemi.Metier.TaldaNor
             if (nivResultat == null || nivResultat is NiveauMur ||
                 nivResultat is NiveauVide ||
                 (nivResultat is NiveauLiaison &&
-                (!this.isPorteeX || nivResultat.isPorteeX)))
+                (!nivResultat.isPlancher || !this.isPorteeX || nivResultat.isPorteeX)))
             {
                 isMoiseRenforcee = isMoiseRenforceeY(nivResultat);
                 myPlan.AddEntity(isMoiseRenforcee ? myMaille.myFile.BlocMoiseR_Y : myMaille.myFile.BlocMoise_Y,
@@ -1055,7 +1056,7 @@ namespace Noemi.Metier.TaldaNor
             if (nivResultat == null || nivResultat is NiveauMur ||
                 nivResultat is NiveauVide ||
                 (nivResultat is NiveauLiaison &&
-                !this.isPorteeX && nivResultat.isPorteeX))
+                (!nivResultat.isPlancher || (!this.isPorteeX && nivResultat.isPorteeX))))
             {
                 isMoiseRenforcee = isMoiseRenforceeY(nivResultat);
                 myPlan.AddEntity(isMoiseRenforcee ? myMaille.myFile.BlocMoiseR_Y : myMaille.myFile.BlocMoise_Y,
