@@ -773,6 +773,8 @@ namespace Noemi.Metier.Volume
             else//sur les niveaux ou il n'y a pas de plancher on force le calcul du plancher
             {
                 addPlancher(isAcces, isPorteeX);
+                if (plancher == null)
+                    return;
                 plancher.isAcces = !plancher.isAcces;
             }
             // on check si une maille adjacente a un acces, 
@@ -820,6 +822,8 @@ namespace Noemi.Metier.Volume
             else//sur les niveaux ou il n'y a pas de plancher on force le calcul du plancher
             {
                 addPlancher(isAcces, isPorteeX);
+                if (plancher == null)
+                    return;
                 plancher.isAcces = myMaille.isAcces;
             }
             // on check si une maille adjacente a un acces, 
