@@ -711,10 +711,9 @@ public class NiveauDepartEscalier4pAcierMI : NiveauBelrirelDepart
         }
 
         // A flight turned 90 or 270 degrees on a level at least 200 long forces a reinforced
-        // ledger on the front or back side respectively. This requires voleeMarche to be set
-        // before tracing.
-        bool isRenfDiagVoleeForce = voleeMarche.point.angle == 90 && longueurNiv >= 200;
-        bool isRenfDiagVoleeForce2 = voleeMarche.point.angle == 270 && longueurNiv >= 200;
+        // ledger on the front or back side respectively. Without a flight, neither is forced.
+        bool isRenfDiagVoleeForce = isVoleeMarche && voleeMarche.point.angle == 90 && longueurNiv >= 200;
+        bool isRenfDiagVoleeForce2 = isVoleeMarche && voleeMarche.point.angle == 270 && longueurNiv >= 200;
         myPlan.AddEntity(isRenforcee || isRenfDiagVoleeForce ? myMaille.BlocMoiseR_X : myMaille.BlocMoise_X, myMaille.X1,
             myMaille.myFile.Y1, Z1);
         INiveau niveauAvant = myMaille.getBeforeNiveau(this);
@@ -763,8 +762,8 @@ public class NiveauDepartEscalier4pAcierMI : NiveauBelrirelDepart
 
         // Flights at 180 and 0 degrees force reinforcement on the right and left Y ledgers once
         // the width reaches 200.
-        bool isRenfDiagVoleeForce = voleeMarche.point.angle == 180 && largeurNiv >= 200;
-        bool isRenfDiagVoleeForce2 = voleeMarche.point.angle == 0 && largeurNiv >= 200;
+        bool isRenfDiagVoleeForce = isVoleeMarche && voleeMarche.point.angle == 180 && largeurNiv >= 200;
+        bool isRenfDiagVoleeForce2 = isVoleeMarche && voleeMarche.point.angle == 0 && largeurNiv >= 200;
         myPlan.AddEntity(isRenforcee || isRenfDiagVoleeForce2 ? myMaille.myFile.BlocMoiseR_Y : myMaille.myFile.BlocMoise_Y,
             myMaille.X1, myMaille.myFile.Y1, Z1, 90);
         INiveau niveauAvant = myMaille.getNextNiveau(this);
