@@ -228,12 +228,11 @@ namespace Noemi.Metier.Volume
             float decalage2 = plus;
             float decalage3 = plus;
             float decalage4 = plus;
-            // With a lower level, the front and back posts both take that level's back-left and
-            // back-right offsets.
+            // With a lower level, each post takes the offset that level left at the same corner.
             if (myMaille.getLowerNiveau(this) != null)
             {
-                decalage0 = myMaille.getLowerNiveau(this).decalageArG;
-                decalage2 = myMaille.getLowerNiveau(this).decalageArD;
+                decalage0 = myMaille.getLowerNiveau(this).decalageAvG;
+                decalage2 = myMaille.getLowerNiveau(this).decalageAvD;
                 decalage3 = myMaille.getLowerNiveau(this).decalageArG;
                 decalage4 = myMaille.getLowerNiveau(this).decalageArD;
             }
@@ -244,6 +243,11 @@ namespace Noemi.Metier.Volume
             {
                 // decalageFutur is passed as 1 for all four corners.
                 float decalageFutur = 1f;
+
+                listePetitsPoteauxMilieuGauche.Clear();
+                listePetitsPoteauxMilieuDroit.Clear();
+                listePetitsPoteauxMilieuHaut.Clear();
+                listePetitsPoteauxMilieuBas.Clear();
 
                 //AVANT GAUCHE
 
