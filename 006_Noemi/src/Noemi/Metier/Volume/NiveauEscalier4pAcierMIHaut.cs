@@ -541,7 +541,7 @@ namespace Noemi.Metier.Volume
                         pescaV.angle = 90;
                         sortieDroite = new SortieEscalierAcierCote(pescaV);
                     }
-                    if (isNivPrecGauche)
+                    if (isNivPrecAvant)
                     {
                         if (!isNivPrecDroite)
                             myPlan.AddEntity(blocGCEsc150_CoteBas, myMaille.X2, myMaille.myFile.Y1, Z1, 270, true);
@@ -587,7 +587,7 @@ namespace Noemi.Metier.Volume
                     if (isNivPrecArriere)
                     {
                         if (!isNivPrecAvant)
-                            myPlan.AddEntity(blocGCEsc150_CoteHaut, myMaille.X1, myMaille.myFile.Y1, Z1, 0, true);
+                            myPlan.AddEntity(blocGCEsc150_CoteBas, myMaille.X1, myMaille.myFile.Y1, Z1, 0, true);
                         PointInsert pescaV = new PointInsert();
                         pescaV.X = myMaille.X1;
                         pescaV.Y = myMaille.myFile.Y2;
@@ -614,7 +614,7 @@ namespace Noemi.Metier.Volume
                     bool isGCGDeploye = isNivPrecDroite;
                     gcD = gcD - 0.5f;
                     myPlan.AddEntity(blocGCEsc150_CoteHaut, myMaille.X2, myMaille.myFile.Y1 + decalageNonMDS + myMaille.myFile.largeur / 2, Z1, 180, true);
-                    if (!isNivPrecAvant && !isGCGDeploye)
+                    if (!isNivPrecGauche && !isGCGDeploye)
                     {
                         sortieArriere = new SortieEscalier(r);
                     }
@@ -748,12 +748,12 @@ namespace Noemi.Metier.Volume
         {
             if (this.isSortieCoteArriere || this.isSortieCoteDroite)
             {
-                this.addPoteauListe("ap200", this.listePetitsPoteauxAvantGauche, this.Z1 + decalage, this.myMaille.X2, this.myMaille.myFile.Y2, Mirror.none);
+                this.addPoteauListe("ap200", this.listePetitsPoteauxArriereDroit, this.Z1 + decalage, this.myMaille.X2, this.myMaille.myFile.Y2, Mirror.none);
             }
             if (this.isSortieCoteGauche || this.isSortieCoteAvant)
             {
                 if (myMaille.myFile.myStructure.idTypeGC == 2)
-                    this.addPoteauListe("ap200", this.listePetitsPoteauxAvantGauche, this.Z1 + decalage, this.myMaille.X2, this.myMaille.myFile.Y2, Mirror.none);
+                    this.addPoteauListe("ap200", this.listePetitsPoteauxArriereDroit, this.Z1 + decalage, this.myMaille.X2, this.myMaille.myFile.Y2, Mirror.none);
                 else
                 {
                     var nivBefore = myMaille.getBeforeNiveau(this);
@@ -761,12 +761,12 @@ namespace Noemi.Metier.Volume
                     {
                         var nivPrev = myMaille.getNextNiveau(this);
                         if (nivPrev == null || nivPrev is NiveauVide)
-                            this.addPoteauListe("ap100", this.listePetitsPoteauxAvantGauche, this.Z1 + decalage, this.myMaille.X2, this.myMaille.myFile.Y2, Mirror.none);
+                            this.addPoteauListe("ap100", this.listePetitsPoteauxArriereDroit, this.Z1 + decalage, this.myMaille.X2, this.myMaille.myFile.Y2, Mirror.none);
                         else
-                            this.addPoteauListe("ap200", this.listePetitsPoteauxAvantGauche, this.Z1 + decalage, this.myMaille.X2, this.myMaille.myFile.Y2, Mirror.none);
+                            this.addPoteauListe("ap200", this.listePetitsPoteauxArriereDroit, this.Z1 + decalage, this.myMaille.X2, this.myMaille.myFile.Y2, Mirror.none);
                     }
                     else
-                        this.addPoteauListe("ap200", this.listePetitsPoteauxAvantGauche, this.Z1 + decalage, this.myMaille.X2, this.myMaille.myFile.Y2, Mirror.none);
+                        this.addPoteauListe("ap200", this.listePetitsPoteauxArriereDroit, this.Z1 + decalage, this.myMaille.X2, this.myMaille.myFile.Y2, Mirror.none);
                 }
             }
             this.setPetitsPoteauxMaillesAdjacentes("poteauArriereDroit");
