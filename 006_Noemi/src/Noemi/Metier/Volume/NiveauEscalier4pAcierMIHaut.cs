@@ -511,7 +511,7 @@ namespace Noemi.Metier.Volume
                     }
                     else
                     {
-                        addGardeCorpsD(gcInt, false, false);
+                        addGardeCorpsInt(gcInt, false, false);
                         myPlan.AddEntity(this.blocGCEsc150_FaceHaut, myMaille.X1, myMaille.myFile.Y2, this.Z1, 270, true);
                     }
                 }
@@ -554,7 +554,7 @@ namespace Noemi.Metier.Volume
                     }
                     else
                     {
-                        addGardeCorpsD(gcExt, false, false);
+                        addGardeCorpsExt(gcExt, false, false);
                         myPlan.AddEntity(blocGCEsc150_FaceHaut, myMaille.X2, myMaille.myFile.Y1, Z1, 90, true);
                     }
                 }

@@ -318,7 +318,7 @@ namespace Noemi.Metier.Volume
         }
 
         /// <summary>
-        /// Places the back-right post at X2,Y2. It adds to the front-left post list and returns
+        /// Places the back-right post at X2,Y2. It adds to the back-right post list and returns
         /// decalage plus decalageFutur.
         /// </summary>
         public override float addPoteauArriereDroit(string embase, float decalage, MontantDepart premierMontantListe,
@@ -331,14 +331,14 @@ namespace Noemi.Metier.Volume
             {
                 if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1)
                 {
-                    addPoteauListe(poteauExt, listePetitsPoteauxAvantGauche, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
-                    addPoteauListe("25m100", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
-                    addPoteauListe("25m50", listePetitsPoteauxAvantGauche, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                    addPoteauListe(poteauExt, listePetitsPoteauxArriereDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                    addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                    addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 
                 }
                 else
                 {
-                    addPoteauListe("25m200", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                    addPoteauListe("25m200", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
                 }
             }
 
@@ -351,25 +351,25 @@ namespace Noemi.Metier.Volume
                     {
                         if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1)
                         {
-                            addPoteauListe(poteauExt, listePetitsPoteauxAvantGauche, Z1 + decalage + 0.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
-                            addPoteauListe("25m50", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                            addPoteauListe(poteauExt, listePetitsPoteauxArriereDroit, Z1 + decalage + 0.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                            addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
                         }
                         else
                         {
-                            addPoteauListe("25m100", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                            addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
                         }
                     }
                     else
                     {
                         if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1)
                         {
-                            addPoteauListe(poteauExt, listePetitsPoteauxAvantGauche, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
-                            addPoteauListe("25m100", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
-                            addPoteauListe("25m50", listePetitsPoteauxAvantGauche, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                            addPoteauListe(poteauExt, listePetitsPoteauxArriereDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                            addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                            addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
                         }
                         else
                         {
-                            addPoteauListe("25m200", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                            addPoteauListe("25m200", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
                         }
                     }
                 }
@@ -377,14 +377,14 @@ namespace Noemi.Metier.Volume
                 {
                     if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1)
                     {
-                        addPoteauListe(poteauExt, listePetitsPoteauxAvantGauche, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
-                        addPoteauListe("25m100", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
-                        addPoteauListe("25m50", listePetitsPoteauxAvantGauche, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                        addPoteauListe(poteauExt, listePetitsPoteauxArriereDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                        addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                        addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 
                     }
                     else
                     {
-                        addPoteauListe("25m200", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+                        addPoteauListe("25m200", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
                     }
                 }
             }
@@ -528,8 +528,8 @@ namespace Noemi.Metier.Volume
                     else
                     {
                         // On the inner exit side with no floor below, the rail is placed through
-                        // addGardeCorpsD, not addGardeCorpsInt.
-                        addGardeCorpsD(quantiteGCSupIntG, false, true);
+                        // addGardeCorpsInt.
+                        addGardeCorpsInt(quantiteGCSupIntG, false, true);
                     }
                 }
                 else if (plancherDown)
@@ -552,7 +552,7 @@ namespace Noemi.Metier.Volume
                         pIraposeGardecorps.angle = 90;
                         this.sortieDroite = new SortieEscalierAlu4PCote(pIraposeGardecorps);
                     }
-                    if (plancherDown)
+                    if (plancherDroite)
                     {
                         PointInsert pIraposeGardecorps = new PointInsert();
                         pIraposeGardecorps.X = myMaille.X1;
@@ -563,7 +563,7 @@ namespace Noemi.Metier.Volume
                     }
                     else
                     {
-                        addGardeCorpsD(quantiteGCSupExtD, false, true);
+                        addGardeCorpsExt(quantiteGCSupExtD, false, true);
                     }
                 }
                 else if (plancherDroite)
