@@ -70,7 +70,7 @@ namespace Noemi.Metier.Volume
 
             if (isPlancher)
             {
-                niv.plancher = new Plancher(plancher.point, plancher.bloc, plancher.isAcces,
+                niv.plancher = new Plancher(plancher.point.copier(), plancher.bloc, plancher.isAcces,
                     plancher.isInverse, plancher.isPorteeX);
             }
         }
