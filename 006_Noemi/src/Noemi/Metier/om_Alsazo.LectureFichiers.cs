@@ -954,9 +954,8 @@ namespace Noemi.Metier
 
                 case 3:
                     embase = "25srip";
-                    // Type 3 sets no maneton, so Bloc_Embase is overwritten with an empty string a
-                    // few lines down.
-                    mesPlans.Bloc_Embase = "25sri";
+                    // Type 3 sets its maneton, which becomes Bloc_Embase a few lines down.
+                    maneton = "25sri";
                     maneton49 = "25sriv";
                     // Types 3, 4, 6 and 7 raise the shared Z_VP permanently. Calling this again
                     // stacks the offset.
