@@ -1854,7 +1854,7 @@ namespace Noemi.Metier
             float yVuePlan = structure.getLargeurStructure() / 2;
             if (!isElementOnRow(structure.rows[0]))
             {
-                yVuePlan = structure.getLargeurStructure() / 2 + structure.rows[0].getLargeurMaxRow();
+                yVuePlan = structure.getLargeurStructure() / 2 + structure.rows[0].getLargeurMaxRow() / 100f;
             }
             float zVuePlan = (HauteurPlancher + 1f) / 2;
             float CcadreXVue;
@@ -2626,7 +2626,7 @@ namespace Noemi.Metier
             string nomBlock = "";
             if (typeEscalier.Equals(escalier4pAcierMI))
             {
-                if (longueur == 200 || largeur == 200)
+                if (longueur == 2 || largeur == 2)
                 {
                     nomBlock = "esc200nGC-sg";
                 }
@@ -2643,7 +2643,7 @@ namespace Noemi.Metier
             string nomBlock = "";
             if (typeEscalier.Equals(escalier4pAcierMI))
             {
-                if (longueur == 200 || largeur == 200)
+                if (longueur == 2 || largeur == 2)
                 {
                     nomBlock = "esc200nGC-eav";
                 }
@@ -2677,7 +2677,7 @@ namespace Noemi.Metier
             string nomBlock = "";
             if (typeEscalier.Equals(escalier4pAcierMI))
             {
-                if (longueur == 200 || largeur == 200)
+                if (longueur == 2 || largeur == 2)
                 {
                     nomBlock = "esc200nGC-sav";
                 }
@@ -2698,7 +2698,7 @@ namespace Noemi.Metier
             }
             else if (typeEscalier.Equals(escalier4pAcierMI))
             {
-                if (longueur == 200 || largeur == 200)
+                if (longueur == 2 || largeur == 2)
                 {
                     nomBlock = "esc200volee200-haut";
                 }
