@@ -630,8 +630,8 @@ namespace Noemi.Metier
             string plancherPlus50 = "TORT2b4049";
 
             // raccord2 uses a slightly larger tie offset and the TORT4049 floor block; every other
-            // type uses TORT2b4049.
-            if (typeRaccord.idp == "raccord2")
+            // type uses TORT2b4049, following the same rule as LireFichierAmarrage.
+            if (amarrage.typeRaccord.idp == "raccord2")
             {
                 distAmarrageFacade = 0.053f;
                 plancherPlus50 = "TORT4049";
@@ -716,6 +716,7 @@ namespace Noemi.Metier
                 // be determined.
                 if (amarrage.typeBache.idp == "aDeterminer") // Si est non determiné, on met les pieces
                 {
+                    float distanceFacade = (float)mailleChoisie.affichageMontantFacade;
                     if(amarrage.typeAmarrage.idp == "demiMoise")
                     {
                         addPieceCompteurs("SC_Amarrage_court", "", nbAmarrageCHoixUser, 0);
@@ -723,14 +724,13 @@ namespace Noemi.Metier
                     else if(amarrage.typeAmarrage.idp == "buteEmbase")
                     {
                         string dimenssion = "150";
-                        // These thresholds compare distancePlancherFacade, which is in metres
-                        // elsewhere (0.07415 by default), against 10, 25 and 35, unlike
-                        // LireFichierAmarrage, which uses affichageMontantFacade.
-                        if (distancePlancherFacade > 10 && distancePlancherFacade < 25)
+                        // These thresholds compare affichageMontantFacade against 10, 25 and 35,
+                        // like LireFichierAmarrage.
+                        if (distanceFacade > 10 && distanceFacade < 25)
                         {
                             dimenssion = "300";
                         }
-                        else if (distancePlancherFacade >= 25)
+                        else if (distanceFacade >= 25)
                         {
                             dimenssion = "600";
                         }
@@ -739,15 +739,15 @@ namespace Noemi.Metier
                     else if(amarrage.typeAmarrage.idp == "buteCale")
                     {
                         string dimenssion = "015";
-                        if (distancePlancherFacade > 10 && distancePlancherFacade < 25)
+                        if (distanceFacade > 10 && distanceFacade < 25)
                         {
                             dimenssion = "030";
                         }
-                        else if (distancePlancherFacade > 25 && distancePlancherFacade < 35)
+                        else if (distanceFacade > 25 && distanceFacade < 35)
                         {
                             dimenssion = "040";
                         }
-                        else if (distancePlancherFacade >= 35)
+                        else if (distanceFacade >= 35)
                         {
                             dimenssion = "060";
                         }
@@ -1178,9 +1178,9 @@ namespace Noemi.Metier
             Boolean TORT4049 = true;
 
             float ecaisseurSol = ConstEpaisseurSol;
-            // raccord1 selects TORT4049 and clears the flag passed to mesPlans; any other type
+            // raccord2 selects TORT4049 and clears the flag passed to mesPlans; any other type
             // uses TORT2B4049.
-            if (amarrage.typeRaccord.idp == "raccord1")
+            if (amarrage.typeRaccord.idp == "raccord2")
             {
                 ecrireDxf.CopierFichier("TORT4049", false);
                 resultat = "TORT4049";
@@ -1242,8 +1242,8 @@ namespace Noemi.Metier
             {
                 string dimenssion = "015";
                 float distanceFacade = (float)mailleChoisie.affichageMontantFacade;
-                // Here the wedge size follows affichageMontantFacade, while Insertion_Entitees
-                // counts pieces from distancePlancherFacade, so the two can pick different sizes.
+                // Here the wedge size follows affichageMontantFacade, as in Insertion_Entitees
+                // when it counts pieces.
                 if (distanceFacade > 10 && distanceFacade < 25)
                 {
                     dimenssion = "030";
