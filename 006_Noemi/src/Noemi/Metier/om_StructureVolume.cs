@@ -91,7 +91,7 @@ namespace Noemi.Metier
                 {
                     _idTypeGCExt = getOldGc();
                 }
-                else if (_idTypeGCExt > 1)
+                if (_idTypeGCExt > 1)
                 {
                     _idTypeGCExt = 1;
                 }
@@ -113,7 +113,7 @@ namespace Noemi.Metier
                 {
                     _idTypeGCInt = getOldGc();
                 }
-                else if (_idTypeGCInt > 1)
+                if (_idTypeGCInt > 1)
                 {
                     _idTypeGCInt = 1;
                 }
