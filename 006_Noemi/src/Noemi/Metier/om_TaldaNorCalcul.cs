@@ -894,7 +894,7 @@ namespace Noemi.Metier
           }
           string layer = "YPoutrellesSecondaires";
 
-          DessinerPoutrelle(MP1, MP1.Dimension.First(), layer, millsView, yEnd - dec2 + longdxf / 2, yStart + widthMP1 / 2, cep.HauteurPS, 0);
+          DessinerPoutrelle(MP1, MP1.Dimension.First(), layer, millsView, (poutrelle == cep.listPS.First()) ? xInit + longdxf / 2 : (poutrelle == cep.listPS.Last()) ? xInit + cep.width - longdxf / 2 : yEnd - dec2 + longdxf / 2, yStart + widthMP1 / 2, cep.HauteurPS, 0);
 
           xStart += cep.cp.Entraxe_m;
 
