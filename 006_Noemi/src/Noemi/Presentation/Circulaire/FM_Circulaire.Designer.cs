@@ -230,7 +230,7 @@ namespace Noemi.Presentation.Circulaire
 			}
 			else
 			{
-				diam = (double.Parse(textBoxDiametre.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) >= DMIN);
+				diam = (double.Parse(textBoxDiametre.Text.Replace(".", Separateur).Replace(",", Separateur)) >= DMIN);
 			}
 			if (!angle)
 			{
@@ -325,7 +325,7 @@ namespace Noemi.Presentation.Circulaire
 			{
 				textBoxAngleRotation.Text = "90";
 			}
-			if (int.Parse(textBoxAngleRotation.Text) > 360)
+			if (double.Parse(textBoxAngleRotation.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) > 360.0)
 			{
 				textBoxAngleRotation.Text = "360";
 			}
@@ -644,7 +644,7 @@ namespace Noemi.Presentation.Circulaire
 			resources.ApplyResources(textBoxAngleRotation, "textBoxAngleRotation");
 			textBoxAngleRotation.Name = "textBoxAngleRotation";
 			textBoxAngleRotation.TextChanged += onChangeAngleRotation_refresh_table;
-			textBoxAngleRotation.KeyPress += textBoxHauteur_KeyPress;
+			textBoxAngleRotation.KeyPress += textBoxAngleRotation_KeyPress;
 			resources.ApplyResources(textBoxDistancePlancherFacade, "textBoxDistancePlancherFacade");
 			textBoxDistancePlancherFacade.Name = "textBoxDistancePlancherFacade";
 			textBoxDistancePlancherFacade.TextChanged += onChange_refresh_table;

@@ -118,7 +118,7 @@ namespace Noemi.Presentation.Circulaire
             resources.ApplyResources(this.textBoxAngleRotation, "textBoxAngleRotation");
             this.textBoxAngleRotation.Name = "textBoxAngleRotation";
             this.textBoxAngleRotation.TextChanged += new System.EventHandler(this.onChangeAngleRotation_refresh_table);
-            this.textBoxAngleRotation.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.textBoxHauteur_KeyPress);
+            this.textBoxAngleRotation.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.textBoxAngleRotation_KeyPress);
             // 
             // textBoxDistancePlancherFacade
             // 

@@ -230,7 +230,7 @@ namespace Noemi.Presentation.Circulaire
             // then fails the 1.5–50 range below.
             if (!lgHauteur) textBoxHauteur.Text = "0";
             if (!lgDiametre) textBoxDiametre.Text = "0";
-            else lgDiametre = double.Parse(textBoxDiametre.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) >= DMIN;
+            else lgDiametre = double.Parse(textBoxDiametre.Text.Replace(".", Separateur).Replace(",", Separateur)) >= DMIN;
             if (!lgAngle) textBoxAngleRotation.Text = "360";
             // With no access count typed, the grid computes one and writes it back through
             // refreshNbAcces.
