@@ -88,8 +88,8 @@ namespace Noemi.Presentation
             this.pathXMLDataFileBase = cheminBddProfil;
             this.pathXMLDataFileUser = Constante.noemiAppDataPath + "\\user_profil_parameters.xml";
             this.listeProfilsBase = ListeProfil.lireProfils(pathXMLDataFileBase);
-            // Starts as the built-in list alone. When a user file is read it is replaced by the
-            // union, so later additions to listeProfils do not reach listeProfilsBase.
+            // Starts as the built-in list alone. It is then replaced by the union with the user
+            // list, so later additions to listeProfils do not reach listeProfilsBase.
             this.listeProfils = listeProfilsBase;
             if (System.IO.File.Exists(pathXMLDataFileUser))
             {
@@ -105,6 +105,7 @@ namespace Noemi.Presentation
                 // With no user file, an empty list is used, so saveProfils always has a list to
                 // write and the Add and delete calls never see null.
                 listeProfilsUser = new ListeProfil();
+                this.listeProfils = listeProfilsBase.union(listeProfilsUser);
             }
 
             // The tiles are built before the first selection is assigned, because the profilSelect
