@@ -327,9 +327,8 @@ namespace Noemi.Presentation.Facadier.Graph
 
 		public void addAccesDGArrive()
 		{
-			// This stores into _AccesGD, so it replaces any ladder set by addAccesGDArrive or
-			// addAccesGD.
-			_AccesGD = new Acces(_rectangle.X,
+			// This stores into _AccesDG, so it replaces any ladder set by addAccesDG.
+			_AccesDG = new Acces(_rectangle.X,
 								_rectangle.Y + (_rectangle.Height / 2) + 100 / ratio,
 								_rectangle.X + (_rectangle.Width / 4),
 								_rectangle.Y + (3 * _rectangle.Height / 2) + 100 / ratio,
@@ -515,17 +514,17 @@ namespace Noemi.Presentation.Facadier.Graph
 
 		public void addDiagDepartInverse()
 		{
-			// Ends at Y - Height, one cell above the top, so it spans two cell heights.
+			// Ends at Y, the top of the cell, so it spans one cell height like addDiagDepart.
 			_Diag = new Diago(_rectangle.X + _rectangle.Width,
 						   _rectangle.Y + _rectangle.Height,
 						   _rectangle.X,
-						   _rectangle.Y - _rectangle.Height);
+						   _rectangle.Y);
 		}
 
 		#region retirer la presence d'un montant
 		public void rmRight()
 		{
-			_MontantLeft = null;
+			_MontantRight = null;
 		}
 
 		public void rmLeft()
