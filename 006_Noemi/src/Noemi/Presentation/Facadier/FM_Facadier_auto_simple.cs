@@ -91,9 +91,9 @@ namespace Noemi.Presentation.Facadier
                 if (num_HauteurBase.Value <= num_HauteurTotale.Value)
                 {
                     // This takes the first three characters of the chosen item, for example "2,5m"
-                    // becomes "2,5" and then 2.5. Parsing uses the current culture, so the comma
-                    // only reads as a decimal separator where that culture uses it.
-                    float largeurMaille = (float)(Convert.ToDouble(this.cb_LargeurMaille.Text.Substring(0, 3)));
+                    // becomes "2,5" and then 2.5, with the comma read as a decimal separator
+                    // whatever the current culture.
+                    float largeurMaille = (float)(Convert.ToDouble(this.cb_LargeurMaille.Text.Substring(0, 3).Replace(',', '.'), System.Globalization.CultureInfo.InvariantCulture));
 
                     this.calcul = new om_CalculFacadierAuto(largeurMaille, (float)this.num_HauteurBase.Value, (float)this.num_LargeurMur.Value, (float)this.num_HauteurTotale.Value, this.configDepart, configDepart.isPassagePieton);
 

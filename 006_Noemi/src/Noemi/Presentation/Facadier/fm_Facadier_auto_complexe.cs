@@ -114,10 +114,9 @@ namespace Noemi.Presentation.Facadier
                 }
                 else
                 {
-                    // The first three characters, such as "2,5", are parsed with the current
-                    // culture, so the comma is read as a decimal separator only where the culture
-                    // uses it.
-                    float largeurMaille = (float)Convert.ToDouble(cb_LargeurMaille.Text.Substring(0, 3));
+                    // The first three characters, such as "2,5", are parsed with the comma read
+                    // as a decimal separator whatever the current culture.
+                    float largeurMaille = (float)Convert.ToDouble(cb_LargeurMaille.Text.Substring(0, 3).Replace(',', '.'), System.Globalization.CultureInfo.InvariantCulture);
                     calcul = new om_CalculFacadierAuto(largeurMaille, (float)num_HauteurGauche.Value, (float)num_HauteurDroite.Value, (float)num_LargeurBase.Value, (float)num_HauteurTotale.Value, (float)num_CoteGauche.Value, configDepart, this.configDepart.isPassagePieton);
                     // definitionParametres must run before creationStructure, which uses the bay
                     // and level counts.
