@@ -65,7 +65,7 @@ namespace Noemi.Presentation.Facadier
             {
                 // The extra bay is sized up to 1.5, 2 or 2.5 from the remainder. Example:
                 // largeurBase 10, largeurMaille 3 gives 4 bays, remainder 1, last bay 1.5. A
-                // remainder above 2.5 still gets 2.5.
+                // remainder above 2.5 gets a full bay.
                 nbMailles = (int)(largeurBase / largeurMaille) + 1;
                 if (largeurBase % largeurMaille <= 1.5)
                 {
@@ -75,9 +75,13 @@ namespace Noemi.Presentation.Facadier
                 {
                     largeurDerniereMaille = 2.0f;
                 }
-                else
+                else if (largeurBase % largeurMaille <= 2.5)
                 {
                     largeurDerniereMaille = 2.5f;
+                }
+                else
+                {
+                    largeurDerniereMaille = largeurMaille;
                 }
             }
             // Each level is taken as 2 units tall, and the first 2 above hauteurPlancher are
