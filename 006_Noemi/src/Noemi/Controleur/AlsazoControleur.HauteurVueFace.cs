@@ -296,7 +296,7 @@ namespace Noemi.Controleur {
                 }
                 // Moves each of the top nivMoveN0 levels up by the height of the level below it,
                 // so the stacking stays continuous.
-                for(int k = maille.niveaux.Count()-nivMoveN0; k < (maille.niveaux.Count()); k++) {
+                for(int k = Math.Max(1, maille.niveaux.Count()-nivMoveN0); k < (maille.niveaux.Count()); k++) {
                     maille.niveaux[k].Z1 = maille.niveaux[k].Z1 + maille.niveaux[k - 1].hauteur;
                 }
                 
@@ -363,8 +363,7 @@ namespace Noemi.Controleur {
                     if(maille.niveaux[2] is NiveauStabilisateurHaut) {
                         maille.niveaux.RemoveAt(1);
                         nivMoveN0 = 1;
-                    }
-                    if((maille.niveaux[2] is NiveauPoutreCrab) || (maille.niveaux[2] is NiveauDegagementMoiseDiagCrab)) {
+                    } else if((maille.niveaux[2] is NiveauPoutreCrab) || (maille.niveaux[2] is NiveauDegagementMoiseDiagCrab)) {
                         maille.niveaux.RemoveAt(1);
                         nivMoveN0 = 1;
                     } else {
@@ -384,6 +383,8 @@ namespace Noemi.Controleur {
                     } else if (maille.niveaux.Count() > 2 && (structureMulti.structure.isPassagePieton == false)) {
                         maille.niveaux.RemoveAt(1);
                         nivMoveN0 = 1;
+                    } else {
+                        nivMoveN0 = maille.niveaux.Count();
                     }
                 }
                 for (int k = nivMoveN0; k < (maille.niveaux.Count()); k++) {
