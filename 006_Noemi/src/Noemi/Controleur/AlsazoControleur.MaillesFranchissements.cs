@@ -20,6 +20,7 @@ namespace Noemi.Controleur
             // Offset of the insertion relative to the column index: 0 inserts before the reference
             // bay, 1 inserts just after it.
             int place = 0;
+            float longueurCopie = targetMaille.longueur;
             //On parcourt la liste des rows
             foreach (Metier.Volume.StructureRow row in targetMaille.myFile.myStructure.rows)
             {
@@ -105,10 +106,14 @@ namespace Noemi.Controleur
                 // Inserted after the row has been shifted, so the loop above never sees the new
                 // bay.
                 mailleToAdd.myFile.mailles.Insert(index + place, copieMaille);
+                if (row == targetMaille.myFile)
+                {
+                    longueurCopie = copieMaille.longueur;
+                }
             }
-            // The right end piece moves by the clicked bay's length, not by the length of the
-            // copy.
-            structureMulti.structure.extremiteDroite.X1 = structureMulti.structure.extremiteDroite.X1 + targetMaille.longueur;
+            // The right end piece moves by the length of the copy inserted in the clicked bay's
+            // row.
+            structureMulti.structure.extremiteDroite.X1 = structureMulti.structure.extremiteDroite.X1 + longueurCopie;
             fenetre.refresh();
         }
         /// <summary>
@@ -205,9 +210,9 @@ namespace Noemi.Controleur
                          }
                     }
                 }
-                // The right end piece moves back by the clicked bay's length only, even when a
-                // paired neighbour was removed too.
-                structureMulti.structure.extremiteDroite.X1 = structureMulti.structure.extremiteDroite.X1 - targetMaille.longueur;
+                // The right end piece moves back by the clicked bay's length, plus that of a
+                // paired neighbour removed with it.
+                structureMulti.structure.extremiteDroite.X1 = structureMulti.structure.extremiteDroite.X1 - targetMaille.longueur - (wipeRight ? mailleD.longueur : (wipeLeft ? mailleG.longueur : 0));
             }
             // Diagonals are recomputed after the change only when automatic diagonals are on.
             if (structureMulti.isDiagoAuto)
@@ -224,6 +229,10 @@ namespace Noemi.Controleur
         {
             Metier.Volume.MailleVolume targetMaille = (Metier.Volume.MailleVolume)(((FrameworkElement)sender).DataContext);
             ComboBox targetGrid = (ComboBox)sender;
+            if (targetGrid.SelectedValue == null)
+            {
+                return;
+            }
             int longm =Int32.Parse( targetGrid.SelectedValue.ToString());
 
             MailleVolume mailleG = targetMaille.myFile.getPrevMaille(targetMaille);
@@ -785,11 +794,11 @@ namespace Noemi.Controleur
                 while (idx < indexLvl)
                 {
                     niv.myMaille.niveaux[idx].isSurbrillance = true;
-                    targetMailleNext.myMaille.niveaux[idx].isSurbrillance = true;
+                    if (targetMailleNext != null) targetMailleNext.myMaille.niveaux[idx].isSurbrillance = true;
                     idx++;
                 }
                 niv.isSurbrillance = true;
-                targetMailleNext.isSurbrillance = true;
+                if (targetMailleNext != null) targetMailleNext.isSurbrillance = true;
                 idx++;
             }
             else if (paramDegagement.action == ParamDegagement.Action.Suppr) {
@@ -841,15 +850,17 @@ namespace Noemi.Controleur
                 while (idx < indexLvl)
                 {
                     niv.myMaille.niveaux[idx].isSurbrillance = false;
-                    targetMailleNext.myMaille.niveaux[idx].isSurbrillance = false;
+                    if (targetMailleNext != null) targetMailleNext.myMaille.niveaux[idx].isSurbrillance = false;
                     idx++;
                 }
                 niv.isSurbrillance = false;
-                targetMailleNext.isSurbrillance = false;
+                if (targetMailleNext != null) targetMailleNext.isSurbrillance = false;
                 idx++;
             }
             else if (paramDegagement.action == ParamDegagement.Action.Suppr)
             {
+                if (niv.myMaille.contientNivVide())
+                {
                 IMultidirectionnel targetMailleNext = (IMultidirectionnel)niv.myMaille.getNextNiveau(niv);
                 IMultidirectionnel targetMailleprev = (IMultidirectionnel)niv.myMaille.getPrevNiveau(niv);
                 for (int idx = 0; idx < niv.myMaille.niveaux.Count-1; idx++)
@@ -866,6 +877,7 @@ namespace Noemi.Controleur
                     {
                         targetMailleprev.myMaille.niveaux[idx].isSurbrillance = false;
                     }
+                }
                 }
             }
             else
