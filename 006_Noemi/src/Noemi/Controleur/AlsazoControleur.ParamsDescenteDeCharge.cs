@@ -321,6 +321,8 @@ namespace Noemi.Controleur
             int i = 1;
             listePoteauxAv.Clear();
             listePoteauxAr.Clear();
+            listePoidsDifferentsPotExt.Clear();
+            listePoidsDifferentsPotInt.Clear();
             int indexNiveauPoteauPlusCharge = structureMulti.findIndexGrandeSurfaceStructure();
             foreach (MailleVolume maille in structureMulti.structure.rows[1].mailles)
             {
@@ -680,7 +682,12 @@ namespace Noemi.Controleur
             {
                 encoder.Save(outputStream);
 
-                System.Drawing.Bitmap bitmap = new Bitmap(outputStream);
+                outputStream.Position = 0;
+                System.Drawing.Bitmap bitmap;
+                using (Bitmap source = new Bitmap(outputStream))
+                {
+                    bitmap = new Bitmap(source);
+                }
                 win.Close();
                 return bitmap;
             }
@@ -728,7 +735,12 @@ namespace Noemi.Controleur
             {
                 encoder.Save(outputStream);
 
-                System.Drawing.Bitmap bitmap = new Bitmap(outputStream);
+                outputStream.Position = 0;
+                System.Drawing.Bitmap bitmap;
+                using (Bitmap source = new Bitmap(outputStream))
+                {
+                    bitmap = new Bitmap(source);
+                }
                 imgParam.bitmap = bitmap;
                 win.Close();
                 return imgParam;

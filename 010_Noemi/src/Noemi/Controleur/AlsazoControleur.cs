@@ -78,7 +78,12 @@ namespace Noemi.Controleur
             using (System.IO.Stream stream = new MemoryStream())
             {
                 bitmapEncoder.Save(stream);
-                Bitmap bitmap = new Bitmap(stream);
+                stream.Position = 0;
+                Bitmap bitmap;
+                using (Bitmap source = new Bitmap(stream))
+                {
+                    bitmap = new Bitmap(source);
+                }
 
                 imgParam.bitmap = bitmap;
                 // The window is closed only after the image has been encoded.
