@@ -268,9 +268,9 @@ namespace Noemi.Controleur
                 // Writes the replacement back into the caller's list, so the list keeps pointing
                 // at the levels now held by the bay and not at the replaced ones.
                 liste[i] = (IMultidirectionnel)adjacente.niveaux[indexNiveauConsole];
-                // Re-reads the level at index j, which after the intermediate loop equals
-                // indexNiveauConsole, so nivh becomes the NiveauStabilisateurHaut just stored.
-                nivh = (NiveauStabilisateurHaut)adjacente.niveaux[j];
+                // Re-reads the level at indexNiveauConsole, so nivh becomes the
+                // NiveauStabilisateurHaut just stored.
+                nivh = (NiveauStabilisateurHaut)adjacente.niveaux[indexNiveauConsole];
                 if (isExtremité)
                 {
                     nivh.addDiagoG(isCoteInt);
