@@ -550,9 +550,9 @@ namespace Noemi.Metier.Calcul
         /// <returns>l'épaisseur du coffrage<para/>Somme de: Epaisseur du CP + Hauteur de la poutrelle secondaire + Hauteur de la poutrelle primaire</returns>
         public double getEpaisseurCoffrage()
         {
-            // Thicknesses in cm are summed and turned into metres; calculerHauteur treats the CP
-            // thickness as mm, so the two methods use different units for it.
-            return (this.cp.Epaisseur + this.typePoutrelleSecondaire.Hauteur + this.typePoutrellePrimaire.Hauteur) / 100.0;
+            // Thicknesses in cm are summed and turned into metres; the CP thickness is in mm, as in
+            // calculerHauteur, so it is first converted to cm.
+            return (this.cp.Epaisseur / 10.0 + this.typePoutrelleSecondaire.Hauteur + this.typePoutrellePrimaire.Hauteur) / 100.0;
         }
 
         public void calculerHauteur()
@@ -597,6 +597,8 @@ namespace Noemi.Metier.Calcul
 
             nouveauCEP.listWidth = this.listWidth.copier();
             nouveauCEP.listHeight = this.listHeight.copier();
+            nouveauCEP.flAdmUser = this.flAdmUser;
+            nouveauCEP.isPlatelage = this.isPlatelage;
             nouveauCEP.width = this.width;
             nouveauCEP.height = this.height;
             nouveauCEP.maxRive = this.maxRive;
