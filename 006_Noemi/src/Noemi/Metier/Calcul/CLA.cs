@@ -250,6 +250,8 @@ namespace Noemi.Metier.Calcul
             cla.hauteurAC = hauteurAC.copier();
             cla.hauteurBD = hauteurBD.copier();
             cla.MasseVolBeton = MasseVolBeton;
+            cla.decalageHaut = decalageHaut;
+            cla.decalageBas = decalageBas;
             cla.poutres = new Poutre[poutres.Length];
             for (int i = 0; i < poutres.Length; i++)
             {
