@@ -65,9 +65,10 @@ namespace Noemi.Metier.Calcul
 
         public Charge copier()
         {
-            // The concrete density is not copied; the copy keeps the default 2500.
+            // The concrete density is copied along with the other values.
             Charge charge = new Charge();
             charge.EpaisseurDalle = this.EpaisseurDalle;
+            charge.MasseVolBeton = this.MasseVolBeton;
             charge.ChargeExecution = this.ChargeExecution;
             return charge;
         }
