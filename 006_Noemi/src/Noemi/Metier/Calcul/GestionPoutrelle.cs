@@ -15,6 +15,8 @@ namespace Noemi.Metier.Calcul
         public BibPoutrelle bibPoutrelleUser { get; private set; }
         public BibPoutrelle bibPoutrelleAll { get; private set; }
 
+        private bool bibPoutrelleUserIllisible;
+
 
         public GestionPoutrelle(string nomBibPoutrelleDef)
         {
@@ -29,15 +31,23 @@ namespace Noemi.Metier.Calcul
                 // The user catalogue is only loaded when the file exists and one of the two domain
                 // checks passes; otherwise it starts empty.
                 if (System.IO.File.Exists(cheminBiblioUser) && (Noemi.Utilitaires.ToolBox.isELMERODomain() || Noemi.Utilitaires.ToolBox.isSOLTADEXDomain()))
-                    this.bibPoutrelleUser = BibPoutrelle.lireBibPoutrelle(cheminBiblioUser);
+                {
+                    XmlSerializer xs = new XmlSerializer(typeof(BibPoutrelle));
+                    using (StreamReader sr = new StreamReader(cheminBiblioUser))
+                    {
+                        this.bibPoutrelleUser = (BibPoutrelle)xs.Deserialize(sr);
+                    }
+                }
                 else
                     this.bibPoutrelleUser = new BibPoutrelle();
             }
             catch
             {
                 // Any failure while loading, including in the domain checks, falls back to an
-                // empty user catalogue so construction still succeeds.
+                // empty user catalogue so construction still succeeds; the existing file is then
+                // not overwritten by ecrireBibPoutrelleUser.
                 this.bibPoutrelleUser = new BibPoutrelle();
+                this.bibPoutrelleUserIllisible = true;
             }
 
             // The merged list holds the same TypePoutrelle references as the two source lists, so
@@ -52,6 +62,8 @@ namespace Noemi.Metier.Calcul
         public void ecrireBibPoutrelleUser()
         {
             // Writes only the user catalogue; standard entries are never saved to this file.
+            if (this.bibPoutrelleUserIllisible)
+                throw new IOException("Le fichier " + BibPoutrelle.nomBibPoutrelleUser + " n'a pas pu être lu ; il n'est pas écrasé.");
             BibPoutrelle.ecrireBibPoutrelle(Constante.noemiAppDataPath + @"\user_BibPoutrelle.xml", bibPoutrelleUser);
         }
 
