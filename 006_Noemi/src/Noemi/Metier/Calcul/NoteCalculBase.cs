@@ -22,26 +22,26 @@ namespace Noemi.Metier.Calcul
         /// <summary>
         /// When the image is taller than it is wide or square, the width is scaled from the height.
         /// For example, 300×600 gives 300 × 4168000 / 600 = 2084000. A height of 0 with a width of
-        /// 0 or less throws DivideByZeroException. The int product can overflow once Width goes
-        /// above about 515.
+        /// 0 or less throws DivideByZeroException. The product is computed as a long so it does not
+        /// overflow.
         /// </summary>
         public int getWidthEchelle()
         {
             if (Width > Height)
                 return widthMax;
             else
-                return Width * heightMax / Height;
+                return (int)((long)Width * heightMax / Height);
         }
         /// <summary>
-        /// This mirrors getWidthEchelle. A square image goes through this else branch and takes the
-        /// full width scale.
+        /// This mirrors getWidthEchelle. A square image takes the full height scale, matching its
+        /// width.
         /// </summary>
         public int getHeightEchelle()
         {
-            if (Height > Width)
+            if (Height >= Width)
                 return heightMax;
             else
-                return Height * widthMax / Width;
+                return (int)((long)Height * widthMax / Width);
         }
     }
     /// <summary>
