@@ -55,7 +55,7 @@ namespace Noemi.Metier.Calcul
 
 			// The user-library notice depends only on beam A's section type; beams B to D are not
 			// checked here.
-			if (gestionPoutrelle.bibPoutrelleUser.listPoutrelle.Contains(cla.listPoutrelle[0].TypePoutrelle))
+			if (cla.listPoutrelle[0] != null && gestionPoutrelle.bibPoutrelleUser.listPoutrelle.Contains(cla.listPoutrelle[0].TypePoutrelle))
 			{
 				ecrire_signet("InfoPoutrelleUtilisateur", fb.GetString("InfoPoutrelleUtilisateur"));
 			}
