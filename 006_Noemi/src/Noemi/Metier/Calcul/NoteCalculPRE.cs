@@ -106,6 +106,11 @@ namespace Noemi.Metier.Calcul
             ecrireSignetVerif("VerifFPP", ppMax.VerifF);
 
             // Image
+            if (fmDessinPoutrelle.IsDisposed)
+            {
+                fmDessinPoutrelle = new FM_DessinPoutrelle(false);
+                dessinPoutrelle = fmDessinPoutrelle.dessinPoutrelle;
+            }
             fmDessinPoutrelle.Show();
             // Cleared on each call so a repeated update does not add the same image twice.
             listeImagePoutrelle.Clear();
