@@ -484,10 +484,10 @@ namespace Noemi.Metier.Calcul
 
             tableCellProperties19.Append(shading17);
 
-            tableCell7.Append(tableCellProperties16);
-            tableCell8.Append(tableCellProperties17);
-            tableCell9.Append(tableCellProperties18);
-            tableCell10.Append(tableCellProperties19);
+            tableCellProperties7.Shading = (Shading)shading14.CloneNode(true);
+            tableCellProperties8.Shading = (Shading)shading15.CloneNode(true);
+            tableCellProperties9.Shading = (Shading)shading16.CloneNode(true);
+            tableCellProperties10.Shading = (Shading)shading17.CloneNode(true);
 
             tableRow3.Append(tableCell7);
             tableRow3.Append(tableCell8);
