@@ -511,6 +511,8 @@ namespace Noemi.Metier.Calcul
 
             pre.maxRive = maxRive;
 
+            pre.flAdmUser = flAdmUser;
+
             pre.ppNbApp = ppNbApp;
 
             return pre;
