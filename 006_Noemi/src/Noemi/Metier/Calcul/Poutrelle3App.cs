@@ -95,7 +95,7 @@ namespace Noemi.Metier.Calcul
                 double x1 = 0.5 * (2 * this.mApp / (_q * l1) + l1);
                 double x2 = 0.5 * (-2 * this.mApp / (_q * l2) + l2);
                 double Mpos1 = 0.5 * _q * x1 * (l1 - x1) + this.mApp * x1 / l1;
-                double Mpos2 = 0.5 * _q * x2 * (l2 - x2) + this.mApp * (1 - x1 / l1);
+                double Mpos2 = 0.5 * _q * x2 * (l2 - x2) + this.mApp * (1 - x2 / l2);
                 this._ValMed = new double[3] { this.mApp, Mpos1, Mpos2 };
                 this._f = this.calculerFleche();
             }
