@@ -85,7 +85,7 @@ namespace Noemi.Metier.Calcul
             double x3 = 0.5 * (2 / _q * (-this.mApp2 / L3) + L3);
 
             double Mpos1 = 0.5 * _q * x1 * (L1 - x1) + this.mApp1 * x1 / L1;
-            double Mpos2 = 0.5 * _q * x2 * (L2 - x2) + this.mApp1 * (1 - x1 / L1) + this.mApp2 * x2 / L2;
+            double Mpos2 = 0.5 * _q * x2 * (L2 - x2) + this.mApp1 * (1 - x2 / L2) + this.mApp2 * x2 / L2;
             double Mpos3 = 0.5 * _q * x3 * (L3 - x3) + this.mApp2 * (1 - x3 / L3);
 
             this._ValMed = new double[5] { this.mApp1, this.mApp2, Mpos1, Mpos2, Mpos3 };
@@ -104,8 +104,8 @@ namespace Noemi.Metier.Calcul
             this._ValMed[0] = 0;
             this._ValMed[1] = -0.5 * _q * ToolBox.Pow(L3, 2);
             this._ValMed[2] = _q * ToolBox.Pow(L1, 2) / 8;
-            this._ValVed = new double[2] { this._ValRed[0], this._ValRed[1] };
-            this._f = ToolBox.Pow(10, 6) * ((_q * L2 * (L1 + L2)) / (24 * typePoutrelle.EI)) * ((3 * ToolBox.Pow(L2, 2)) + (L1 * L2) - (ToolBox.Pow(L1, 2)));
+            this._ValVed = new double[2] { this._ValRed[0], this._ValRed[2] };
+            this._f = ToolBox.Pow(10, 6) * ((_q * L3 * (L1 + L3)) / (24 * typePoutrelle.EI)) * ((3 * ToolBox.Pow(L3, 2)) + (L1 * L3) - (ToolBox.Pow(L1, 2)));
         }
 
         public void cR0etR2(double L1, double L2)
@@ -116,7 +116,7 @@ namespace Noemi.Metier.Calcul
             this._ValMed[0] = 0;
             this._ValMed[1] = -0.5 * _q * ToolBox.Pow(L1, 2);
             this._ValMed[2] = _q * ToolBox.Pow(L2, 2) / 8;
-            this._ValVed = new double[2] { this._ValRed[0], this._ValRed[1] };
+            this._ValVed = new double[2] { this._ValRed[3], this._ValRed[1] };
             this._f = ToolBox.Pow(10, 6) * ((_q * L1 * (L1 + L2)) / (24 * typePoutrelle.EI)) * ((3 * ToolBox.Pow(L1, 2)) + (L1 * L2) - (ToolBox.Pow(L2, 2)));
         }
 
@@ -187,7 +187,7 @@ namespace Noemi.Metier.Calcul
             double x1 = 0.5 * (2 * mApp / (_q * L1) + L1);
             double x2 = 0.5 * (-2 * mApp / (_q * L3) + L3);
             double Mpos1 = 0.5 * _q * x1 * (L1 - x1) + mApp * x1 / L1;
-            double Mpos2 = 0.5 * _q * x2 * (L3 - x2) + mApp * (1 - x1 / L1);
+            double Mpos2 = 0.5 * _q * x2 * (L3 - x2) + mApp * (1 - x2 / L3);
 
             this._ValMed = new double[3];
             this._ValMed[0] = mApp;
@@ -216,7 +216,7 @@ namespace Noemi.Metier.Calcul
             double x1 = 0.5 * (2 * mApp / (_q * L1) + L1);
             double x2 = 0.5 * (-2 * mApp / (_q * L2) + L2);
             double Mpos1 = 0.5 * _q * x1 * (L1 - x1) + mApp * x1 / L1;
-            double Mpos2 = 0.5 * _q * x2 * (L2 - x2) + mApp * (1 - x1 / L1);
+            double Mpos2 = 0.5 * _q * x2 * (L2 - x2) + mApp * (1 - x2 / L2);
 
             this._ValMed = new double[3];
             this._ValMed[0] = mApp;
