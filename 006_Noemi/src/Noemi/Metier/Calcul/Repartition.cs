@@ -468,7 +468,12 @@ namespace Noemi.Metier.Calcul
                 {
                     break;
                 }
-                l.length = this.getNextDimMailleLiais(l.length);
+                double nextDim = this.getNextDimMailleLiais(l.length);
+                if (nextDim - l.length > resteT - this.decBorderMin * 2)
+                {
+                    break;
+                }
+                l.length = nextDim;
             }
         }
         #endregion
