@@ -81,6 +81,7 @@ namespace Noemi.Metier.Calcul
             typePoutCopy.Largeur = this.Largeur;
             typePoutCopy.Poids = this.Poids;
             typePoutCopy.Hauteur = this.Hauteur;
+            typePoutCopy.isPoutrelleDouble = this.isPoutrelleDouble;
             // Dimensions are copied one by one so editing the copy leaves the source list
             // untouched. Dimension must not be null here.
             typePoutCopy.Dimension = new List<DimensionPoutrelle>(this.Dimension.Count);
