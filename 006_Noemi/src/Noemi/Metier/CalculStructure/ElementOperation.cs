@@ -65,6 +65,7 @@ namespace Noemi.Metier.CalculStructure
             return new ElementOperation()
             {
                 structure = this.structure,
+                _idStructure = this._idStructure,
                 operande = this.operande.copier()
             };
         }
