@@ -252,7 +252,7 @@ namespace Noemi.Metier.Facadier
             }
             else
             {
-                point.Y = 0.8f + ((float)tailleConsole / 100f) + 0.056f;
+                point.Y = 0.856f;
             }
             point.X = X + cmLargeurMaille / 100f;
             point.Z = Z + 1f;
