@@ -897,6 +897,8 @@ namespace Noemi.Metier
 
             nouvelObjet.isVueRealiste = this.isVueRealiste;
             nouvelObjet.nbPieds = this.nbPieds;
+            nouvelObjet.isMD = this.isMD;
+            nouvelObjet.isPrixPs = this.isPrixPs;
 
             nouvelObjet.NomMateriel = this.NomMateriel;
 

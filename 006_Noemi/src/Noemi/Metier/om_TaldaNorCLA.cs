@@ -1003,6 +1003,8 @@ namespace Noemi.Metier
             o.indexExtensionHeight = new List<int>(indexExtensionHeight);
             o.isVueRealiste = isVueRealiste;
             o.nbPieds = nbPieds;
+            o.isMD = isMD;
+            o.isPrixPs = isPrixPs;
             o.NomMateriel = NomMateriel;
             o.gPoutrelle = gPoutrelle;
             o.bibTour = bibTour;

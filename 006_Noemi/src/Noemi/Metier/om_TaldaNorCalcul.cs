@@ -1009,6 +1009,8 @@ namespace Noemi.Metier
       t.indexExtensionHeight = new List<int>(this.indexExtensionHeight);
       t.isVueRealiste = this.isVueRealiste;
       t.nbPieds = this.nbPieds;
+      t.isMD = this.isMD;
+      t.isPrixPs = this.isPrixPs;
       t.NomMateriel = this.NomMateriel;
       // The beam and tower libraries stay shared with the original.
       t.bibPoutrelleSecondaire = this.bibPoutrelleSecondaire;
