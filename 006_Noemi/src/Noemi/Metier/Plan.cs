@@ -157,6 +157,8 @@ namespace Noemi.Metier
 
         private void AddEntityDXF(string bloc, PointInsert point, string layerName)
         {
+            bool bImb = ecrireDxf.isBlocImbrique(bloc);
+            ecrireDxf.CopierFichier(bloc, bImb);
             Noemi.DXF.Insert ins = new DXF.Insert(bloc, point.X, point.Y, point.Z, point.mirrorX, point.mirrorY, point.mirrorZ, point.angle);
             ins.AddData(new DXF.Data(8, layerName));
             ecrireDxf.AddEntity(ins);
@@ -348,11 +350,10 @@ namespace Noemi.Metier
                     longueur = bloc.Substring(7, 1) + "," + bloc.Substring(8, 2);
                     largeur = bloc.Substring(4, 1) + "," + bloc.Substring(5, 2);
 
-                    // double.Parse runs before the commas are swapped for dots, so these values
-                    // depend on a culture with a comma decimal separator; under a dot culture
-                    // "2,25" fails or reads as a different number.
-                    double l = double.Parse(longueur);
-                    double L = double.Parse(largeur);
+                    // The values are parsed with a dot decimal separator under the invariant
+                    // culture, so they do not depend on the current culture.
+                    double l = double.Parse(longueur.Replace(',', '.'), System.Globalization.CultureInfo.InvariantCulture);
+                    double L = double.Parse(largeur.Replace(',', '.'), System.Globalization.CultureInfo.InvariantCulture);
 
                     double biais;
 
