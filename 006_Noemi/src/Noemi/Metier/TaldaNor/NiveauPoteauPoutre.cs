@@ -20,6 +20,7 @@ namespace Noemi.Metier.TaldaNor
             // Beam depth is half of (row width minus bay length), plus 30 cm. For example, a 1.5
             // width with a 1.0 length gives 0.25 + 0.3 = 0.55.
             float poutreLarg = this.myMaille.myFile.largeur / 2 - this.myMaille.longueur / 2 + 0.3f;
+            if (poutreLarg <= 0) return;
             float poutreHaut = 0.5f;
             float poutreX = this.myMaille.X1 + 0.15f;
             // p1 starts 15 cm beyond Y2, the far edge of the row.
@@ -33,6 +34,7 @@ namespace Noemi.Metier.TaldaNor
         {
             float poutreLong = this.myMaille.longueur - 0.3f;
             float poutreLarg = this.myMaille.myFile.largeur / 2 - this.myMaille.longueur / 2 + 0.3f;
+            if (poutreLarg <= 0) return;
             float poutreHaut = 0.5f;
             float poutreX = this.myMaille.X1 + 0.15f;
             // p2 ends 15 cm before Y1 + 0.15 - 0.3, because its depth is added to the start point.
