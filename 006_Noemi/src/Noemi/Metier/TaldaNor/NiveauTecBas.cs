@@ -76,7 +76,7 @@ namespace Noemi.Metier.TaldaNor
             myPlan.AddEntity(myMaille.myFile.BlocMoise_Y, myMaille.X1, myMaille.myFile.Y1 + myMaille.decalageY1 / 100f, Z2, 90);
             INiveau niveauADroite = myMaille.GetNiveauDroite(this);
             if (niveauADroite == null || !(niveauADroite as NiveauTecBas != null))
-                myPlan.AddEntity(myMaille.myFile.BlocMoise_Y, myMaille.X2, myMaille.myFile.Y1 - myMaille.decalageY2 / 100f, Z2, 90);
+                myPlan.AddEntity(myMaille.myFile.BlocMoise_Y, myMaille.X2, myMaille.myFile.Y1 + myMaille.decalageY1 / 100f, Z2, 90);
         }
 
         /// <summary>
