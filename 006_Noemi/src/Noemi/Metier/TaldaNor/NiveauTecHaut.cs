@@ -403,8 +403,8 @@ namespace Noemi.Metier.TaldaNor
         {
             PointInsert myPoint = new PointInsert();
             myPoint.X = (float)myMaille.X2;
-            // Note the minus here, where the left-hand guardrail adds decalageY2 to Y2.
-            myPoint.Y = (float)(myMaille.myFile.Y1 - myMaille.decalageY2 / 100f);
+            // Placed on the Y1 side with its own offset, like the fork at X2/Y1.
+            myPoint.Y = (float)(myMaille.myFile.Y1 + myMaille.decalageY1 / 100f);
             myPoint.Z = Z1;
             myPoint.mirror = Mirror.none;
             myPoint.angle = 90;
