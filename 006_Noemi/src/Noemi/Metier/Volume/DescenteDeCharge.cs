@@ -116,10 +116,8 @@ namespace Noemi.Metier.Volume
                     return;
                 }
 
-                // The test is on the value already stored, not the new one; once the stored load
-                // reaches 0.10 later assignments above 0.01 are ignored, and only a value under
-                // 0.01 resets it.
-                if (_chargePoteau < 0.10f)
+                // Any value of 0.01 or more replaces the stored load.
+                if (value > 0)
                 {
                     _chargePoteau = value;
                 }
@@ -142,7 +140,7 @@ namespace Noemi.Metier.Volume
                     return;
                 }
 
-                // Same rule as chargePoteau: a new value is taken only while the stored one is
+                // Same rule as consoleG_D: a new value is taken only while the stored one is
                 // under 0.10.
                 if (_consoleInt_Ext < 0.10f)
                 {
