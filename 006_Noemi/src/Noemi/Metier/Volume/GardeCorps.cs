@@ -166,8 +166,8 @@ namespace Noemi.Metier.Volume
                 }
 
             }
-            // Any height above 1 adds the weight of one ledger.
-            if (this.hauteurGardeCorps > 1.0f)
+            // Each ledger drawn above 1 adds its weight.
+            for (float z = 1.5f; z <= this.hauteurGardeCorps; z = z + 0.5f)
             {
                 om_Piece testpiece = catalogue.TrouverDXF(this.blocMoise);
                 if (testpiece != null)
