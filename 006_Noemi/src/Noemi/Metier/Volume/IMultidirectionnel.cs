@@ -804,7 +804,7 @@ namespace Noemi.Metier.Volume
                     if ((200f - ((Math.Abs(decalageFutur) - (Math.Abs(decalage - 0.25f))) * 100)) == 350f)
                     {
                         addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2);
-                        addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage + 0.5f, myMaille.X2, myMaille.myFile.Y2);
+                        addPoteauListe("25m300", listePetitsPoteauxArriereDroit, Z1 + decalage + 0.5f, myMaille.X2, myMaille.myFile.Y2);
                     }
                     else
                     {
@@ -1298,13 +1298,13 @@ namespace Noemi.Metier.Volume
                 plancher.isAcces = !plancher.isAcces;
             }
             INiveau nivUpper = myMaille.getUpperNiveau(this);
-            if (nivUpper != null && nivUpper.isAcces && !nivUpper.isInverse)
+            if (plancher != null && nivUpper != null && nivUpper.isAcces && !nivUpper.isInverse)
             {
                 plancher.isInverse = true;
             }
 
             INiveau nivLower = myMaille.getLowerNiveau(this);
-            if (nivLower != null && nivLower.isAcces && !nivLower.isInverse)
+            if (plancher != null && nivLower != null && nivLower.isAcces && !nivLower.isInverse)
             {
                 plancher.isInverse = true;
             }
