@@ -1719,8 +1719,6 @@ namespace Noemi.Metier.Volume
                         nextMaille.poteauNonSortie.addPoteau(myPlan, nextMaille.X2, nextMaille.myFile.Y2);
                     }
 
-                    nextMaille.poteauNonSortie.addPoteau(myPlan, nextMaille.X1, nextMaille.myFile.Y2);
-                    nextMaille.poteauNonSortie.addPoteau(myPlan, nextMaille.X2, nextMaille.myFile.Y2);
                 }
                 else
                 {
@@ -1729,7 +1727,7 @@ namespace Noemi.Metier.Volume
 
                     if (plancherAfterNivBeforeCol && plancherAfterNeiv)
                     {
-                        nextMaille.myFile.myStructure.poteauExt.addPoteau(myPlan, nextMaille.X2, nextMaille.myFile.Y1);
+                        nextMaille.myFile.myStructure.poteauInt.addPoteau(myPlan, nextMaille.X2, nextMaille.myFile.Y1);
                     }
                     else
                     {
@@ -1738,7 +1736,7 @@ namespace Noemi.Metier.Volume
 
                     if (plancherAfterNivBeforeCol && plancherBeforeNivCol)
                     {
-                        nextMaille.myFile.myStructure.poteauExt.addPoteau(myPlan, nextMaille.X1, nextMaille.myFile.Y1);
+                        nextMaille.myFile.myStructure.poteauInt.addPoteau(myPlan, nextMaille.X1, nextMaille.myFile.Y1);
                     }
                     else
                     {
