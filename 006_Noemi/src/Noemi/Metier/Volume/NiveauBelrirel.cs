@@ -429,7 +429,7 @@ namespace Noemi.Metier.Volume
                 // Unlike the three sibling methods, this name uses the absolute difference, so a
                 // negative difference still gives a length below 200.
                 string montant = "ap" + (200f - Math.Abs(Math.Abs(decalageFutur) - Math.Abs(decalage)) * 100).ToString();
-                if (200f - (Math.Abs(decalageFutur) - Math.Abs(decalage)) * 100 == 50)
+                if (200f - Math.Abs(Math.Abs(decalageFutur) - Math.Abs(decalage)) * 100 == 50)
                 {
                     montant = "ap050";
                 }
