@@ -393,12 +393,12 @@ namespace Noemi.Metier.Volume
             }
 
             // Post weights must be worked out before chargePoteau is read below.
-            listePetitsPoteauxAvantGauche.AddPoidsPoteaux(dxfList);
-            listePetitsPoteauxArriereGauche.AddPoidsPoteaux(dxfList);
+            listePetitsPoteauxAvantDroit.AddPoidsPoteaux(dxfList);
+            listePetitsPoteauxArriereDroit.AddPoidsPoteaux(dxfList);
             #endregion console
 
-            niv2.listePetitsPoteauxAvantDroit.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxAvantGauche.descenteDeCharge.chargePoteau;
-            niv2.listePetitsPoteauxArriereDroit.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxArriereGauche.descenteDeCharge.chargePoteau;
+            niv2.listePetitsPoteauxAvantDroit.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxAvantDroit.descenteDeCharge.chargePoteau;
+            niv2.listePetitsPoteauxArriereDroit.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxArriereDroit.descenteDeCharge.chargePoteau;
         }
 
         void tracerMoisePlancherY(Plan myPlan)

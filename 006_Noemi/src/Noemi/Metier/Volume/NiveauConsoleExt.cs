@@ -439,7 +439,7 @@ namespace Noemi.Metier.Volume
         /// <summary>
         /// The guardrail and deck weights are summed into one distributed load. AddPoidsRatio1_2
         /// then applies it to each front post of the level before. The posts also receive the
-        /// bracket dimensions, the console piece weight, and the point load from this level's rear
+        /// bracket dimensions, the console piece weight, and the point load from this level's front
         /// uprights.
         /// </summary>
         public override void calculerDescentePoteaux(Plan myPlan)
@@ -496,14 +496,14 @@ namespace Noemi.Metier.Volume
             }
 
             //charges ponctuelles du poteau 
-            listePetitsPoteauxArriereGauche.AddPoidsPoteaux(catalogue);
-            listePetitsPoteauxArriereDroit.AddPoidsPoteaux(catalogue);
+            listePetitsPoteauxAvantGauche.AddPoidsPoteaux(catalogue);
+            listePetitsPoteauxAvantDroit.AddPoidsPoteaux(catalogue);
 
-            // The front posts below take the load of this level's rear upright lists, on the same
+            // The front posts below take the load of this level's front upright lists, on the same
             // side.
-            lowerNiveau.listePetitsPoteauxAvantDroit.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxArriereDroit.descenteDeCharge.chargePoteau;
+            lowerNiveau.listePetitsPoteauxAvantDroit.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxAvantDroit.descenteDeCharge.chargePoteau;
 
-            lowerNiveau.listePetitsPoteauxAvantGauche.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxArriereGauche.descenteDeCharge.chargePoteau;
+            lowerNiveau.listePetitsPoteauxAvantGauche.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxAvantGauche.descenteDeCharge.chargePoteau;
         }
 
         #region dessin

@@ -472,14 +472,14 @@ namespace Noemi.Metier.Volume
             }
 
             //charges ponctuelles du poteau 
-            listePetitsPoteauxAvantGauche.AddPoidsPoteaux(catalogue);
-            listePetitsPoteauxAvantDroit.AddPoidsPoteaux(catalogue);
+            listePetitsPoteauxArriereGauche.AddPoidsPoteaux(catalogue);
+            listePetitsPoteauxArriereDroit.AddPoidsPoteaux(catalogue);
 
-            // The rear posts below take the load of this level's front upright lists, on the same
+            // The rear posts below take the load of this level's rear upright lists, on the same
             // side.
-            lowerNiveau.listePetitsPoteauxArriereDroit.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxAvantDroit.descenteDeCharge.chargePoteau;
+            lowerNiveau.listePetitsPoteauxArriereDroit.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxArriereDroit.descenteDeCharge.chargePoteau;
 
-            lowerNiveau.listePetitsPoteauxArriereGauche.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxAvantGauche.descenteDeCharge.chargePoteau;
+            lowerNiveau.listePetitsPoteauxArriereGauche.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxArriereGauche.descenteDeCharge.chargePoteau;
 
         }
 
