@@ -361,7 +361,7 @@ namespace Noemi.Metier.Volume
         }
         /// <summary>
         /// Adds up the cantilever's guardrail and deck weights and puts them on the short posts of
-        /// the next level; this level's own right-hand lists only report post weights.
+        /// the next level; this level's own left-hand lists only report post weights.
         /// </summary>
         public override void calculerDescentePoteaux(Plan myPlan)
         {
@@ -415,12 +415,12 @@ namespace Noemi.Metier.Volume
 
             // The weights are worked out before chargePoteau is read below, so the order of these
             // calls matters.
-            listePetitsPoteauxAvantDroit.AddPoidsPoteaux(dxfList);
-            listePetitsPoteauxArriereDroit.AddPoidsPoteaux(dxfList);
+            listePetitsPoteauxAvantGauche.AddPoidsPoteaux(dxfList);
+            listePetitsPoteauxArriereGauche.AddPoidsPoteaux(dxfList);
             #endregion console
 
-            niv2.listePetitsPoteauxAvantGauche.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxAvantDroit.descenteDeCharge.chargePoteau;
-            niv2.listePetitsPoteauxArriereGauche.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxArriereDroit.descenteDeCharge.chargePoteau;
+            niv2.listePetitsPoteauxAvantGauche.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxAvantGauche.descenteDeCharge.chargePoteau;
+            niv2.listePetitsPoteauxArriereGauche.descenteDeCharge.chargePoteletConsole = listePetitsPoteauxArriereGauche.descenteDeCharge.chargePoteau;
         }
 
         void tracerMoisePlancherY(Plan myPlan)
