@@ -1698,7 +1698,7 @@ namespace Noemi.Metier.Volume
             {
                 niv2Df.createGardeCorps(gardeCorpsInt.isGCMoise);
             }
-            else if (myMaille.getPrevNiveau(this) is object && myMaille.getPrevNiveau(this) is NiveauConsole)
+            else if (prevNiveau is object && prevNiveau is NiveauConsole)
             {
                 niv2Df.createGardeCorps(true);
             }

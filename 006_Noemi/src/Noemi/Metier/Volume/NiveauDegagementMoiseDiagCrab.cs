@@ -76,7 +76,7 @@ namespace Noemi.Metier.Volume
             {
                 niv2Df.createGardeCorps(gardeCorpsInt.isGCMoise);
             }
-            else if (myMaille.getPrevNiveau(this) != null && myMaille.getPrevNiveau(this) is NiveauConsole)
+            else if (myPrecNiv != null && myPrecNiv is NiveauConsole)
             {
                 niv2Df.createGardeCorps(true);
             }
