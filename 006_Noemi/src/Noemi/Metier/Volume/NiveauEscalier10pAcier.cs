@@ -843,7 +843,7 @@ namespace Noemi.Metier.Volume
             }
             else
             {
-                myPlan.AddEntity(myMaille.BlocMoise_X, myMaille.X1, myMaille.myFile.Y1, this.Z1, 0f);
+                myPlan.AddEntity(isMoiseRenforcee ? myMaille.BlocMoiseR_X : myMaille.BlocMoise_X, myMaille.X1, myMaille.myFile.Y1, this.Z1, 0f);
                 // This reads isRenforcee as it was just set above, so the reinforced block appears
                 // only for a reinforced level spanning X.
                 myPlan.AddEntity(isRenforcee&&isPorteeX ? myMaille.BlocMoiseR_X : myMaille.BlocMoise_X, myMaille.X1, myMaille.myFile.Y2, this.Z1, 0f);

@@ -190,7 +190,7 @@ namespace Noemi.Metier.Volume
 				// getAfterNiveau is called again for every test, and so is getPrevNiveau,
 				// getNextNiveau and getBeforeNiveau in the sibling methods. A non-null check is
 				// done before each member access.
-				if (myMaille.getAfterNiveau(this) != null && !myMaille.getAfterNiveau(this).myMaille.isVide && !myMaille.getAfterNiveau(this).myMaille.isStabilisateur)
+				if (myMaille.getNextNiveau(this) != null && !myMaille.getNextNiveau(this).myMaille.isVide && !myMaille.getNextNiveau(this).myMaille.isStabilisateur)
 				{
 					if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 					{
@@ -206,7 +206,7 @@ namespace Noemi.Metier.Volume
 				else if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
 					addPoteauListe(text, listePetitsPoteauxAvantDroit, Z1 + decalage + 0.5f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
-					addPoteauListe("25m50", listePetitsPoteauxAvantDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
+					addPoteauListe("25m50", listePetitsPoteauxAvantDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 				}
 				else
 				{
@@ -570,7 +570,7 @@ namespace Noemi.Metier.Volume
 		}
 
 		/// <summary>
-		/// Draws three half-width ledgers at heights +0.5, +1 and +2 on the side chosen by
+		/// Draws three half ledgers at heights +0.5, +1 and +2 on the side chosen by
 		/// isSortieAvant. The isPorteeX parameter is not read, and the parameter isSortieAvant
 		/// hides the property of the same name.
 		/// </summary>
@@ -593,15 +593,15 @@ namespace Noemi.Metier.Volume
 			}
 			else if (isSortieAvant)
 			{
-				myPlan.AddEntity(myMaille.myFile.BlocMoiseDemi_Y, myMaille.X1, myMaille.myFile.Y1, Z1 + 0.5f, 0f);
-				myPlan.AddEntity(myMaille.myFile.BlocMoiseDemi_Y, myMaille.X1, myMaille.myFile.Y1, Z1 + 1f, 0f);
-				myPlan.AddEntity(myMaille.myFile.BlocMoiseDemi_Y, myMaille.X2 - myMaille.longueur / 2f, myMaille.myFile.Y1, Z1 + 2f, 0f);
+				myPlan.AddEntity(myMaille.BlocMoiseDemi_X, myMaille.X1, myMaille.myFile.Y1, Z1 + 0.5f, 0f);
+				myPlan.AddEntity(myMaille.BlocMoiseDemi_X, myMaille.X1, myMaille.myFile.Y1, Z1 + 1f, 0f);
+				myPlan.AddEntity(myMaille.BlocMoiseDemi_X, myMaille.X2 - myMaille.longueur / 2f, myMaille.myFile.Y1, Z1 + 2f, 0f);
 			}
 			else
 			{
-				myPlan.AddEntity(myMaille.myFile.BlocMoiseDemi_Y, myMaille.X2 - myMaille.longueur / 2f, myMaille.myFile.Y2, Z1 + 0.5f, 0f);
-				myPlan.AddEntity(myMaille.myFile.BlocMoiseDemi_Y, myMaille.X2 - myMaille.longueur / 2f, myMaille.myFile.Y2, Z1 + 1f, 0f);
-				myPlan.AddEntity(myMaille.myFile.BlocMoiseDemi_Y, myMaille.X1, myMaille.myFile.Y2, Z1 + 2f, 0f);
+				myPlan.AddEntity(myMaille.BlocMoiseDemi_X, myMaille.X2 - myMaille.longueur / 2f, myMaille.myFile.Y2, Z1 + 0.5f, 0f);
+				myPlan.AddEntity(myMaille.BlocMoiseDemi_X, myMaille.X2 - myMaille.longueur / 2f, myMaille.myFile.Y2, Z1 + 1f, 0f);
+				myPlan.AddEntity(myMaille.BlocMoiseDemi_X, myMaille.X1, myMaille.myFile.Y2, Z1 + 2f, 0f);
 			}
 		}
 
@@ -751,7 +751,7 @@ namespace Noemi.Metier.Volume
 			}
 			else
 			{
-				myPlan.AddEntity(myMaille.BlocMoise_X, myMaille.X1, myMaille.myFile.Y1, Z1, 0f);
+				myPlan.AddEntity(flag ? myMaille.BlocMoiseR_X : myMaille.BlocMoise_X, myMaille.X1, myMaille.myFile.Y1, Z1, 0f);
                 // The Y2 side gets the reinforced ledger only when this level is itself reinforced
                 // and spans in X.
                 myPlan.AddEntity(isRenforcee && isPorteeX ? myMaille.BlocMoiseR_X : myMaille.BlocMoise_X, myMaille.X1, myMaille.myFile.Y2, Z1, 0f);
