@@ -900,9 +900,7 @@ namespace Noemi.Metier.Volume
             }
             else //sinon tracer normal
             {
-                // The unsplit Y ledger always uses the normal block, even when estRenforce is
-                // true.
-                myPlan.AddEntity(myMaille.myFile.BlocMoise_Y, myMaille.X1, myMaille.myFile.Y1, Z1, 90f);
+                myPlan.AddEntity(estRenforce ? myMaille.myFile.BlocMoiseR_Y : myMaille.myFile.BlocMoise_Y, myMaille.X1, myMaille.myFile.Y1, Z1, 90f);
             }
 
             nBefore = myMaille.getNextNiveau(this);

@@ -986,7 +986,7 @@ namespace Noemi.Metier.Volume
             }
             else
             {
-                myPlan.AddEntity(myMaille.myFile.BlocMoise_Y, myMaille.X1, myMaille.myFile.Y1, Z1, (float)90.0);
+                myPlan.AddEntity(isRenforce == true ? myMaille.myFile.BlocMoiseR_Y : myMaille.myFile.BlocMoise_Y, myMaille.X1, myMaille.myFile.Y1, Z1, (float)90.0);
             }
             // The right Y ledger is drawn only when the Next side has nothing that would draw it.
             INiveau niveauSans = myMaille.getNextNiveau(this);
