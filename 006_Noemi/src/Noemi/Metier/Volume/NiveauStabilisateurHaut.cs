@@ -555,9 +555,9 @@ namespace Noemi.Metier.Volume
                 }
                 else
                 {
-                    // A corner already covered has its current offset lowered by 0.75, not the
-                    // offset from the level below.
-                    decalageAvG = decalageAvG - 0.75f;
+                    // A corner already covered takes the offset from the level below, lowered
+                    // by 0.75.
+                    decalageAvG = decalage1 - 0.75f;
                 }
                 if ((nMoinsUnApres == null || nMoinsUnApres is NiveauVide || nMoinsUnApres is NiveauStabilisateurHaut)
                     && (nMoinsUnArriere == null || nMoinsUnArriere is NiveauVide || nMoinsUnArriere is NiveauStabilisateurHaut)
@@ -568,7 +568,7 @@ namespace Noemi.Metier.Volume
                 }
                 else
                 {
-                    decalageAvD = decalageAvD - 0.75f;
+                    decalageAvD = decalage2 - 0.75f;
                 }
                 if ((nMoinsUnPrec == null || nMoinsUnPrec is NiveauVide || nMoinsUnPrec is NiveauStabilisateurHaut)
                     && (nMoinsUnAvant == null || nMoinsUnAvant is NiveauVide || nMoinsUnAvant is NiveauStabilisateurHaut)
@@ -579,7 +579,7 @@ namespace Noemi.Metier.Volume
                 }
                 else
                 {
-                    decalageArG = decalageArG - 0.75f;
+                    decalageArG = decalage3 - 0.75f;
                 }
                 if ((nMoinsUnApres == null || nMoinsUnApres is NiveauVide || nMoinsUnApres is NiveauStabilisateurHaut)
                     && (nMoinsUnAvant == null || nMoinsUnAvant is NiveauVide || nMoinsUnAvant is NiveauStabilisateurHaut)
@@ -590,7 +590,7 @@ namespace Noemi.Metier.Volume
                 }
                 else
                 {
-                    decalageArD = decalageArD - 0.75f;
+                    decalageArD = decalage4 - 0.75f;
                 }
             }
         }
@@ -662,7 +662,7 @@ namespace Noemi.Metier.Volume
 
             }
 
-            if (isDiagoInt || isDiagoExt)
+            if (isDiagoG || isDiagoD)
             {
                 niv2Df.createDiag();
             }
