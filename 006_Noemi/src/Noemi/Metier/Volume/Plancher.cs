@@ -81,15 +81,10 @@ namespace Noemi.Metier.Volume
         /// </summary>
         public Plancher copier()
         {
-            return new Plancher()
-            {
-                isAcces = this.isAcces,
-                bloc = this.bloc,
-                point = this.point.copier(),
-                isInverse = this.isInverse,
-                isPorteeX = this.isPorteeX,
-                calculDescenteDeCharge = this.calculDescenteDeCharge.copier()
-            };
+            Plancher copie = (Plancher)this.MemberwiseClone();
+            copie.point = this.point.copier();
+            copie.calculDescenteDeCharge = this.calculDescenteDeCharge.copier();
+            return copie;
         }
     }
 }
