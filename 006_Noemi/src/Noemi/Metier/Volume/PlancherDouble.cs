@@ -10,11 +10,25 @@ namespace Noemi.Metier.Volume
     public class PlancherDouble : Plancher
     {
         /// <summary>
-        /// Private fields are not written by XmlSerializer, so bloc2 and pointY2 are lost on save
-        /// and reload.
+        /// Private fields are not written by XmlSerializer, so bloc2 and pointY2 are exposed through
+        /// the public properties below to be kept on save and reload.
         /// </summary>
         private string bloc2;
         private PointInsert pointY2;
+
+        [XmlElement("bloc2")]
+        public string Bloc2
+        {
+            get { return bloc2; }
+            set { bloc2 = value; }
+        }
+
+        [XmlElement("pointY2")]
+        public PointInsert PointY2
+        {
+            get { return pointY2; }
+            set { pointY2 = value; }
+        }
         
         public PlancherDouble()
         {
