@@ -111,11 +111,13 @@ namespace Noemi.Metier.Volume
         public SortieEscalier() { }
 
         /// <summary>
-        /// Always builds a base SortieEscalier, which draws nothing.
+        /// Builds a copy of the same exit type and settings, with its own copy of the point.
         /// </summary>
         public SortieEscalier copier()
         {
-            return new SortieEscalier(this.PDepart);
+            SortieEscalier copie = (SortieEscalier)this.MemberwiseClone();
+            copie.PDepart = this.PDepart.copier();
+            return copie;
         }
 
         public virtual void tracer(Plan myPlan) { }
