@@ -129,6 +129,14 @@ namespace Noemi.Metier.Volume
                     }
                 }
             }
+            if (extremiteDroite != null)
+            {
+                resetDejaTrace(extremiteDroite);
+            }
+            if (extremiteGauche != null)
+            {
+                resetDejaTrace(extremiteGauche);
+            }
             foreach (StructureRow f in rows)
             {
                 f.tracer(myPlan);
@@ -140,6 +148,29 @@ namespace Noemi.Metier.Volume
             if (extremiteGauche != null)
             {
                 extremiteGauche.tracer(myPlan);
+            }
+        }
+
+        private static void resetDejaTrace(MailleVolume m)
+        {
+            foreach (INiveau n in m.niveaux)
+            {
+                foreach (PetitPoteau pp in n.listePetitsPoteauxArriereDroit)
+                {
+                    pp.dejaTrace = false;
+                }
+                foreach (PetitPoteau pp in n.listePetitsPoteauxArriereGauche)
+                {
+                    pp.dejaTrace = false;
+                }
+                foreach (PetitPoteau pp in n.listePetitsPoteauxAvantDroit)
+                {
+                    pp.dejaTrace = false;
+                }
+                foreach (PetitPoteau pp in n.listePetitsPoteauxAvantGauche)
+                {
+                    pp.dejaTrace = false;
+                }
             }
         }
 
@@ -427,6 +458,7 @@ namespace Noemi.Metier.Volume
             result.isMurBottom = this.isMurBottom;
             result.isMurLeft = this.isMurLeft;
             result.isMurRight = this.isMurRight;
+            result.hauteurCouvreur = this.hauteurCouvreur;
             result.isPassagePieton = this.isPassagePieton;
             result.emplacementPassagePieton = this.emplacementPassagePieton;
             result.emplacementDiagPP = this.emplacementDiagPP;
