@@ -461,10 +461,13 @@ namespace Noemi.Metier.Volume
             }
             r.Y1 = this.Y1;
             r.largeur = this.largeur;
-            // BlocMoiseDemi_Y, BlocMoiseDemiR_Y and BlocConsole_Y are not copied and stay null in
-            // the copy.
+            // BlocMoiseDemi_Y, BlocMoiseDemiR_Y and BlocConsole_Y are copied like the other block
+            // names.
             r.BlocMoise_Y = this.BlocMoise_Y;
             r.BlocMoiseR_Y = this.BlocMoiseR_Y;
+            r.BlocMoiseDemi_Y = this.BlocMoiseDemi_Y;
+            r.BlocMoiseDemiR_Y = this.BlocMoiseDemiR_Y;
+            r.BlocConsole_Y = this.BlocConsole_Y;
             r.BlocDiago_Y = this.BlocDiago_Y;
             r.BlocGardeCorps_Y = this.BlocGardeCorps_Y;
             r.BlocGardeCorpsInt_Y = this.BlocGardeCorpsInt_Y;
