@@ -41,7 +41,7 @@ namespace Noemi.Metier
             if (isDegagement)
             {
                 
-                GCPremierNivo = new float[hauteurDegagement.Length - 1];
+                GCPremierNivo = new float[hauteurDegagement.Length + 2];
                 tabDegagement = new bool[NbNivo, OrdreMailles.Length - 1];
                 // hauteur follows the same top-down level heights as z in the drawing loops,
                 // starting at Z0 and dropping 2 per level.
@@ -146,9 +146,9 @@ namespace Noemi.Metier
                     {
                         mesPlans.AddEntity("25co" + ConsoleG_cm[i].ToString(), 0, 0, z, 180);
                         mesPlans.AddEntity("25co" + ConsoleG_cm[i].ToString(), 0, LargeurStructure, z, 180);
-                        // A 30 cm bracket gets no outer post (potelet) and no spigot with its 1 m
+                        // A 30 or 35 cm bracket gets no outer post (potelet) and no spigot with its 1 m
                         // extension.
-                        if (ConsoleG_cm[i] != 30)
+                        if (decalX != 35)
                         {
                             if (isPotelet)
                             {
@@ -421,10 +421,10 @@ namespace Noemi.Metier
                         {
                             // In a cleared bay, only the boundary is drawn: on the first bay, or
                             // where the previous bay was not cleared.
-                            if (j == 0 || (!(ConsoleI_cm[i] == 0) && tabDegagement[i, j-1] == false))
+                            if (!(ConsoleI_cm[i] == 0) && (j == 0 || tabDegagement[i, j-1] == false))
                             {
                                 mesPlans.AddEntity("25co" + ConsoleI_cm[i].ToString(), indX, LargeurStructure, z, 90);
-                                if (!(ConsoleI_cm[i] == 30))
+                                if (decalX != 35)
                                 {
                                     if (isPotelet)
                                     {                                            
@@ -438,19 +438,19 @@ namespace Noemi.Metier
                                 }
                                 // The rail height falls within 3 cm below this level. In that
                                 // case, rails and plates are drawn along this bay and the next one
-                                // at the face of the structure. The next two bay lengths come from
-                                // OrdreMailles[j + 1] and [j + 2].
+                                // at the face of the structure. The current and next bay lengths come
+                                // from OrdreMailles[j] and [j + 1].
                                 if (GCPremierNivo[j] / 1000 - 0.03 < z && GCPremierNivo[j] / 1000 > z)
                                 {
                                     mesPlans.AddEntity("25m100", indX, LargeurStructure, z + 0.2f, 0);
-                                    mesPlans.AddEntity("25m100", indX + mailleSizes[OrdreMailles[j + 1] - 1], LargeurStructure, z + 0.25f, 0);
-                                    mesPlans.AddEntity("25m100", indX + mailleSizes[OrdreMailles[j + 1] - 1] + mailleSizes[OrdreMailles[j + 2] - 1], LargeurStructure, z + 0.25f, 0);
+                                    mesPlans.AddEntity("25m100", indX + mailleSizes[OrdreMailles[j] - 1], LargeurStructure, z + 0.25f, 0);
+                                    mesPlans.AddEntity("25m100", indX + mailleSizes[OrdreMailles[j] - 1] + mailleSizes[OrdreMailles[j + 1] - 1], LargeurStructure, z + 0.25f, 0);
                                     mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j] - 1] * 100).ToString(), indX, LargeurStructure, z + 0.500f, 0);
                                     mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j] - 1] * 100).ToString(), indX, LargeurStructure, z + 1, 0);
-                                    mesPlans.AddEntity("pl" + (mailleSizes[OrdreMailles[j] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j + 1] - 1], LargeurStructure, z, 180);
-                                    mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j + 1] - 1], LargeurStructure, z + 0.500f, 0);
-                                    mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j + 1] - 1], LargeurStructure, z + 1, 0);
-                                    mesPlans.AddEntity("pl" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j + 1] - 1] + mailleSizes[OrdreMailles[j + 2] - 1], LargeurStructure, z, 180);
+                                    mesPlans.AddEntity("pl" + (mailleSizes[OrdreMailles[j] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j] - 1], LargeurStructure, z, 180);
+                                    mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j] - 1], LargeurStructure, z + 0.500f, 0);
+                                    mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j] - 1], LargeurStructure, z + 1, 0);
+                                    mesPlans.AddEntity("pl" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j] - 1] + mailleSizes[OrdreMailles[j + 1] - 1], LargeurStructure, z, 180);
                                 }
                                 mesPlans.AddEntity(nomBloc, indX, LargeurStructure + (decalX / 100), z + 0.500f, -90);
                                 mesPlans.AddEntity(nomBloc, indX, LargeurStructure + (decalX / 100), z + 1, -90);
@@ -683,7 +683,7 @@ namespace Noemi.Metier
                         {
                             // A cleared bay draws a boundary bracket only when the previous bay
                             // was drawn.
-                            if (!(ConsoleE_cm[i] == 0) && tabDegagement[i, j - 1] == false)
+                            if (!(ConsoleE_cm[i] == 0) && (j == 0 || tabDegagement[i, j - 1] == false))
                             {
                                 mesPlans.AddEntity("25co" + ConsoleE_cm[i].ToString(), indX, 0, z, -90);
                                 if (decalX != 35)
@@ -704,10 +704,10 @@ namespace Noemi.Metier
                                 {
                                     mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j] - 1] * 100).ToString(), indX, 0, z + 0.500f, 0);
                                     mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j] - 1] * 100).ToString(), indX, 0, z + 1, 0);
-                                    mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j + 1] - 1], 0, z + 0.500f, 0);
-                                    mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j + 1] - 1], 0, z + 1, 0);
+                                    mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j] - 1], 0, z + 0.500f, 0);
+                                    mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j] - 1], 0, z + 1, 0);
                                     mesPlans.AddEntity("pl" + (mailleSizes[OrdreMailles[j] - 1] * 100).ToString(), indX, 0, z, 0);
-                                    mesPlans.AddEntity("pl" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j + 1] - 1], 0, z, 0);
+                                    mesPlans.AddEntity("pl" + (mailleSizes[OrdreMailles[j + 1] - 1] * 100).ToString(), indX + mailleSizes[OrdreMailles[j] - 1], 0, z, 0);
                                 }
                                 mesPlans.AddEntity(nomBloc, indX, -(decalX / 100), z + 0.500f, 90);
                                 mesPlans.AddEntity(nomBloc, indX, -(decalX / 100), z + 1, 90);
