@@ -31,9 +31,9 @@ namespace Noemi.Metier
         }
 
         /// <summary>
-        /// Builds a nested block for a top floor with a hatch. Its name adds the current
-        /// milliseconds to reduce name clashes between calls, but two calls in the same millisecond
-        /// with the same length still clash. Alongside the block, it records the parts list for it
+        /// Builds a nested block for a top floor with a hatch. Its name adds the width, direction and
+        /// current milliseconds to reduce name clashes between calls, but two calls in the same
+        /// millisecond with the same length, width and direction still clash. Alongside the block, it records the parts list for it
         /// in blocksImb.
         /// </summary>
         public DXF.Block Creat_BlocImb_pl_ht(float longueur, float largeur, string direction)
@@ -42,7 +42,7 @@ namespace Noemi.Metier
 
             try
             {
-                retour = new DXF.Block("SC_BlocPlancherHaut " + longueur.ToString() + " " + System.DateTime.Now.Millisecond.ToString());
+                retour = new DXF.Block("SC_BlocPlancherHaut " + longueur.ToString() + " " + largeur.ToString() + " " + direction + " " + System.DateTime.Now.Millisecond.ToString());
                 string plan;
                 float t = 0;
                 int rot = 90;
