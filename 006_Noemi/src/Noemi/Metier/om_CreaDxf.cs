@@ -675,8 +675,8 @@ namespace Noemi.Metier
                 block.SetName(ligne1);
                 block.setCodesFinaux(ligne1);
                 // num counts every block, while pieceSimple below counts only blocks that have
-                // entities. Row 2 and rows 0 and 1 are indexed by these two counters.
-                stemp.SetValue(ligne1, 2, num);
+                // entities. All three rows are indexed by pieceSimple.
+                stemp.SetValue(ligne1, 2, pieceSimple);
                 num++;
 
                 // On lit jusqu'au prochain bloc, enfin, on s'arrête à la première entité du bloc 
@@ -812,15 +812,15 @@ namespace Noemi.Metier
                             {
                                 structure.addPieceDXFCompteurs(ligne1, nom,0,0);
                             }
-                            // A block referenced by an attribute tag but not yet loaded is read
-                            // from its own library file. Its layers go into a throwaway table, so
-                            // they are not added to the drawing.
+                            // The block being built, when not yet loaded, is read again from its
+                            // library file as a plain block: CreaBlock registers its code and adds
+                            // its name, once. Its layers go into a throwaway table, so they are not
+                            // added to the drawing.
                             if (!documentDxf.blocks.NomBlocs.Contains(nom.ToUpper()))
                             {
                                 StreamReader srDxf = new StreamReader(Constante.CheminBase + "\\bibli_dxf\\" + nom + ".dxf");
                                 ChargerCalqueFromBlock(new Table(" "), srDxf);
                                 ChargerBlocks(srDxf, nom);
-                                documentDxf.blocks.NomBlocs.Add(nom.ToUpper());
                             }
                         }
                         block.Entitees += ligne1 + "\n" + ligne2 + "\n";
