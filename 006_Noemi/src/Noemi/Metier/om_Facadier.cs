@@ -486,7 +486,7 @@ namespace Noemi.Metier
             //Longueur maille plus haute
             for (int i = 0; i < maxMaille; i++)
             {
-                lonFacade += structure.mailles[i].cmLongeurMaille;
+                lonFacade += structure.mailles[i].cmLongeurMaille / 100f;
             }
 
             float dec_Marge_MR = centerX - lonFacade - 0.1f; // le décalage de la marge pour la vue en coupe élévation (MR).
@@ -839,7 +839,6 @@ namespace Noemi.Metier
                         AjouterBlockCotationGauche(ecrireDxf.documentDxf, "*DF" + cptBloc, hauteurNiveauM, X1, Y2, X2, Y1);
                     }
                 }
-                AjouterBlockCotationGauche(ecrireDxf.documentDxf, "*DF" + cptBloc, hauteurNiveauM, X1, Y2, X2, Y1);
 
                 cptBloc++;
 
@@ -1334,9 +1333,8 @@ namespace Noemi.Metier
             unAutre.pasMonteeEnsemble = this.pasMonteeEnsemble;
             unAutre.typePlancher = this.typePlancher;
             unAutre.typeGC = this.typeGC;
-            // The anchor object is shared with the source, while the other part objects are
-            // copied.
-            unAutre.amarrage = this.amarrage;
+            // The copy gets its own anchor object with the source's anchor settings.
+            unAutre.amarrage = this.amarrage.copier();
             unAutre.jonctionMontant = this.jonctionMontant.copier();
             unAutre.typeRaccord = this.typeRaccord.copier();
             unAutre.departConfigFacadier = this.departConfigFacadier.copier();
