@@ -726,6 +726,9 @@ namespace Noemi.Metier
             // The height is copied, so CreerDocumentDxf on the copy picks the same band as long as
             // the type fields match.
             copie.hauteur            = hauteur;
+            copie.typePylone            = typePylone;
+            copie.configuration         = configuration;
+            copie.configurationComplete = configurationComplete;
 
             // The counters are new objects owned by the copy, so editing counts on one structure
             // leaves the other unchanged. The piece object itself is still shared.
