@@ -409,8 +409,7 @@ namespace Noemi.Metier
             }
         }
         /// <summary>
-        /// The auto count is raised to at least valAuto, but a larger valManu is added to the user
-        /// count rather than replacing it.
+        /// The auto count is raised to at least valAuto, and the user count to at least valManu.
         /// </summary>
         public void maxPieceCompteurs(om_Piece maPiece, int valAuto, int valManu)
         {
@@ -423,7 +422,7 @@ namespace Noemi.Metier
             }
             if (leCompteur.nombreUser < valManu)
             {
-                leCompteur.nombreUser = leCompteur.nombreUser + valManu;
+                leCompteur.nombreUser = valManu;
             }
         }
         
@@ -685,7 +684,7 @@ namespace Noemi.Metier
             {
                 CompteurPiece compteurTmp = new CompteurPiece(lStruct, cp.piece);
                 compteurTmp.nombreAuto = 0;
-                compteurTmp.nombreUser = cp.nombreAuto;
+                compteurTmp.nombreUser = cp.nombreAuto + cp.nombreUser;
                 lStruct.mesCompteursPiece.Add(compteurTmp);
             }
             return lStruct;
