@@ -250,6 +250,7 @@ namespace Noemi.Metier
 				foreach (var maille in row.mailles)
 				{
 					initBlocsMaille(maille);
+					maille.niveaux.Clear();
 					if (!maille.isVide && !maille.isMur && !maille.isPoutre)
 						surface += maille.longueur * maille.myFile.largeur;
 
