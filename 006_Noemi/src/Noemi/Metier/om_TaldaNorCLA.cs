@@ -673,7 +673,7 @@ namespace Noemi.Metier
                     DessinerPoutrelle(SPoutreACSecondaire, "YPoutrelles", "Primaire", x0Supp, y0Inf, cla.hauteurAC.HauteurFF, -angle);
 
                     if (SPoutreACSecondaire.TypePoutrelle.isPoutrelleDouble)
-                        DessinerPoutrelle(SPoutreACSecondaire, "YPoutrelles", "Primaire", x0Supp, y0Inf, cla.hauteurAC.HauteurFF, angle);
+                        DessinerPoutrelle(SPoutreACSecondaire, "YPoutrelles", "Primaire", x0Supp, y0Inf, cla.hauteurAC.HauteurFF, -angle);
                 }
             }
             Poutrelle SPoutreBDPrincipal=cla.listPoutrelle[1];
