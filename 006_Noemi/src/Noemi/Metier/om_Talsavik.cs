@@ -141,8 +141,8 @@ namespace Noemi.Metier
 
         protected virtual void ajouterPieceAmarrage()
         {
-            // No tie parts at all when no collar type is chosen; nbAmarrage then keeps its
-            // previous value.
+            // No tie parts at all when no collar type is chosen; nbAmarrage is then zero.
+            nbAmarrage = 0;
             if (idTypeCollier > (int)typeCollierEnum.NONE)
             {
                 int nbAm = 0;
