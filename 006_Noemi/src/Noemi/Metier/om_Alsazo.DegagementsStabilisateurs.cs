@@ -737,7 +737,7 @@ namespace Noemi.Metier
                         mesPlans.AddEntity("d" + lgStab[stabInterieur.indexLargeur].ToString() + "200EE", X, Y, this.ZMD, -90 + angle, true, false, false);
 
                     if (degagement == false && i != -1)
-                        mesPlans.AddEntity("lc" + (mailleSizes[TypeMaille] * 100.0f).ToString(), X, Y, ZMD, 0);
+                        mesPlans.AddEntity("lc" + (mailleSizes[OrdreMailles[i] - 1] * 100.0f).ToString(), X, Y, ZMD, 0);
                     this.ZMD -= 2;
                 }
             }
