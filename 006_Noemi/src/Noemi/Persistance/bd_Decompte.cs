@@ -40,15 +40,15 @@ namespace Noemi.Persistance
         public string type { get; set; }
 
         /// <summary>
-        /// '.' becomes ',' before the parse under the current culture, so "2.5" is read as "2,5"
-        /// where the comma is the decimal separator. The cast truncates, so 2.5 gives 2. A null or
+        /// ',' becomes '.' before the parse under the invariant culture, so "2,5" is read as "2.5"
+        /// where the dot is the decimal separator. The cast truncates, so 2.5 gives 2. A null or
         /// unparsable value gives 0.
         /// </summary>
         public int getQuantite()
         {
             try
             {
-                return (int)System.Convert.ToDecimal(quantite.Replace('.', ','));                
+                return (int)System.Convert.ToDecimal(quantite.Replace(',', '.'), System.Globalization.CultureInfo.InvariantCulture);
             }
             catch
             {
@@ -63,7 +63,7 @@ namespace Noemi.Persistance
         {
             try
             {                
-                return System.Convert.ToDecimal(poids.Replace('.', ','));
+                return System.Convert.ToDecimal(poids.Replace(',', '.'), System.Globalization.CultureInfo.InvariantCulture);
             }
             catch
             {
