@@ -1499,7 +1499,7 @@ namespace Noemi.Presentation.Calcul
                 // A single beam longer than the three heights together is drawn centred on the
                 // slab and in red.
                 bool isDerogation = false;
-                if ((listePP.Count == 1) && (listPPHeight.Count == 3) && (listePP[0].DPoutrelle.Dimension >
+                if ((listePP.Count == 1) && (listPPHeight.Count == 3) && (listePP[0].DPoutrelle != null) && (listePP[0].DPoutrelle.Dimension >
                     listPPHeight[0].Dim  +  listPPHeight[1].Dim + listPPHeight[2].Dim))
                 {
                     isDerogation = true;
@@ -2549,7 +2549,7 @@ namespace Noemi.Presentation.Calcul
 
                     int indexMax = 0;
                     double widthMax = 0;
-                    for (int i = 0; i < pre.listWidth.Count; i++)
+                    for (int i = 1; i < pre.listWidth.Count - 1; i++)
                     {
                         if (pre.listWidth[i].Dim > widthMax)
                         {
@@ -2559,8 +2559,8 @@ namespace Noemi.Presentation.Calcul
                     }
 
                     // The widest column and its wider neighbour give the joist length and spacing.
-                    // The widest column must not be the first or last, or the neighbour index goes
-                    // out of range.
+                    // The edge strips are left out of the search above, so both neighbours of the
+                    // widest column exist.
                     if (pre.listWidth[indexMax].IsStruct)
                     {
                         solivesLgr = widthMax;
@@ -3268,7 +3268,8 @@ namespace Noemi.Presentation.Calcul
                 riveAuto();
                 // A negative edge means the inner rangées exceed the slab. The calculation is
                 // skipped and validation is disabled.
-                if ((widthRangeeList[0].cmDimension >= 0) && (widthRangeeList[widthRangeeList.Count - 1].cmDimension >= 0))
+                if ((widthRangeeList[0].cmDimension >= 0) && (widthRangeeList[widthRangeeList.Count - 1].cmDimension >= 0) &&
+                    (heightRangeeList[0].cmDimension >= 0) && (heightRangeeList[heightRangeeList.Count - 1].cmDimension >= 0))
                 {
                     majCEPListAuto();
                     pre.calculer();
@@ -3276,7 +3277,8 @@ namespace Noemi.Presentation.Calcul
             }
 
             uC_PRE_Param1.majChargeAuto();
-            if ((widthRangeeList[0].cmDimension < 0) || (widthRangeeList[widthRangeeList.Count - 1].cmDimension < 0))
+            if ((widthRangeeList[0].cmDimension < 0) || (widthRangeeList[widthRangeeList.Count - 1].cmDimension < 0) ||
+                (heightRangeeList[0].cmDimension < 0) || (heightRangeeList[heightRangeeList.Count - 1].cmDimension < 0))
             {
                 uC_VerifGlobal1.errVerifGlobal();
                 uC_VerifPoutrellesPrimaires.initPoutrelle(null);

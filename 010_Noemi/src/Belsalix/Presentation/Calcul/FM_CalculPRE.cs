@@ -1643,7 +1643,7 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
             bool isRectangle = false;
             // A single beam over a 3-row plan that is longer than the whole plan is drawn centred
             // vertically and in red.
-            if (pre.listPP.Count == 1 && pre.listHeight.Count == 3)
+            if (pre.listPP.Count == 1 && pre.listHeight.Count == 3 && pre.listPP[0].DPoutrelle != null)
             {
                 if (pre.listPP[0].DPoutrelle.Dimension > pre.listHeight[0].Dim + pre.listHeight[1].Dim + pre.listHeight[2].Dim)
                     isRectangle = true;
@@ -2830,7 +2830,7 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
                 int indexMax = 0;
                 double Max = 0;
 
-                for (int num = 0; num < pre.listWidth.Count; num++)
+                for (int num = 1; num < pre.listWidth.Count - 1; num++)
                 {
                     if (pre.listWidth[num].Dim > Max)
                     {
@@ -2842,8 +2842,8 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
                 if (this.pre.listWidth[indexMax].IsStruct)
                 {
                     Ls = Max;
-                    // Reads both neighbours of the widest span, so that span must not be the first
-                    // or last entry.
+                    // The edge strips are left out of the search above, so both neighbours of the
+                    // widest span exist.
                     es = Math.Max(this.pre.listWidth[indexMax - 1].Dim, this.pre.listWidth[indexMax + 1].Dim);
                 }
                 else
@@ -3613,7 +3613,8 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
             riveAuto();
             // A negative edge bay means the inner bays are wider than the formwork. The beams are
             // then not recomputed, and the checks below show an error.
-            if (widthRangeeList[0].cmDimension >= 0 && widthRangeeList[widthRangeeList.Count - 1].cmDimension >= 0)
+            if (widthRangeeList[0].cmDimension >= 0 && widthRangeeList[widthRangeeList.Count - 1].cmDimension >= 0
+                && heightRangeeList[0].cmDimension >= 0 && heightRangeeList[heightRangeeList.Count - 1].cmDimension >= 0)
             {
                 majCEPListAuto();
                 pre.calculer();
@@ -3622,7 +3623,8 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
 
         uC_PRE_Param1.majChargeAuto();
 
-        if (widthRangeeList[0].cmDimension < 0 || widthRangeeList[widthRangeeList.Count - 1].cmDimension < 0)
+        if (widthRangeeList[0].cmDimension < 0 || widthRangeeList[widthRangeeList.Count - 1].cmDimension < 0
+            || heightRangeeList[0].cmDimension < 0 || heightRangeeList[heightRangeeList.Count - 1].cmDimension < 0)
         {
             uC_VerifGlobal1.errVerifGlobal();
             uC_VerifPoutrellesPrimaires.initPoutrelle(null);
