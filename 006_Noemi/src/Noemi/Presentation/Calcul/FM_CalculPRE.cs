@@ -2281,9 +2281,8 @@ namespace Noemi.Presentation.Calcul
                 }
                 currentRangee.cmDimension = intDim;
 
-                // updatePanel is called instead of afficherPRE, so neither the structure nor the
-                // quantities are recomputed for a typed size.
-                updatePanel(false);
+                // The size is applied through afficherPRE, like the sizes picked from the menu.
+                afficherPRE(true);
             }
         }
 

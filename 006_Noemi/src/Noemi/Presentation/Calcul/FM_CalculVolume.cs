@@ -1711,9 +1711,8 @@ namespace Noemi.Presentation.Calcul
                     return;
                 }
                 currentRangee.cmDimension = value;
-                // The value goes straight to the drawing without afficherCEP, so the beam
-                // calculation runs again on the next parameter change.
-                updatePanel(false);
+                // The value is applied through afficherCEP, like the sizes picked from the menu.
+                this.afficherCEP(true);
             }
         }
 

@@ -2534,8 +2534,8 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
             else
             {
                 currentRangee.cmDimension = cm;
-                // Only redraws, without re-optimising orientation or recomputing the beams.
-                updatePanel(false);
+                // Applied through afficherPRE, like the sizes picked from the menu.
+                afficherPRE(true);
             }
         }
     }

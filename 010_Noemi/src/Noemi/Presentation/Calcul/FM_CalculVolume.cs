@@ -1805,8 +1805,8 @@ namespace Noemi.Presentation.Calcul
                 else
                 {
                     currentRangee.cmDimension = val;
-                    // Only redraws. cep is not recalculated until the next afficherCEP.
-                    updatePanel(false);
+                    // Applied through afficherCEP, like the sizes picked from the menu.
+                    afficherCEP(true);
                 }
             }
         }
