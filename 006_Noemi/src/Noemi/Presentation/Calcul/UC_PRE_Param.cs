@@ -625,6 +625,8 @@ namespace Noemi.Presentation.Calcul
 
 		private void setMiniTour()
 		{
+			if (!isNumeric())
+				return;
 			// Mini-tower jack choice: if slab height minus the primary beam height (cm turned to m
 			// by /100) is at most 0.695 m, half-levels are dropped and the foot and fork jacks are
 			// forced. Example: height 1.0 m with a 20 cm beam gives 0.8 m, so the else branch

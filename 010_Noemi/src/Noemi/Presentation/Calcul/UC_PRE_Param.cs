@@ -558,6 +558,8 @@ namespace Noemi.Presentation.Calcul
 
         private void setMiniTour()
         {
+            if (!isNumeric())
+                return;
             // Picks the jacks from the clearance left above the primary beam. Example: height 1.00
             // m with a 20 cm beam gives 1.00 − 0.20 = 0.80 > 0.695, so the half-level branch runs;
             // at 0.85 m the difference is 0.65 and isNiv50 is cleared.
