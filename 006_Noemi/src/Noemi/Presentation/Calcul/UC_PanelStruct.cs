@@ -367,6 +367,7 @@ namespace Noemi.Presentation.Calcul
             foreach (TextBox tb in ltb)
             {
                 panelStruct.Controls.Remove(tb);
+                tb.Dispose();
             }
             ltb.Clear();
         }

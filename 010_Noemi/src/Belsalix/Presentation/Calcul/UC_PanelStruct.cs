@@ -366,6 +366,7 @@ namespace Belsalix.Presentation.Calcul
             foreach (TextBox tb in this.ltb)
             {
                 this.panelStruct.Controls.Remove(tb);
+                tb.Dispose();
             }
             this.ltb.Clear();
         }
