@@ -93,9 +93,9 @@ namespace Noemi.Presentation.Calcul
 
         private double parseText(String text)
         {
-            // '.' becomes ',' so either key works where comma is the decimal separator. For
-            // example, "2.5" reads as 2,5.
-            return Double.Parse(text.Replace('.', ','));
+            // '.' becomes the current culture's decimal separator, so either key works where comma
+            // is the decimal separator. For example, "2.5" reads as 2,5.
+            return Double.Parse(text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator));
         }
     }
 }

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
+using System.Globalization;
 using System.Windows.Forms;
 using Noemi.Metier;
 using Noemi.Metier.Calcul;
@@ -160,7 +161,7 @@ namespace Noemi.Presentation.Calcul
         private double parseText(string text)
         {
             // Throws on empty or invalid text, and savePoutrelle catches it.
-            return Double.Parse(text.Replace('.', ','));
+            return Double.Parse(text.Replace(".", CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator));
         }
         
         /// <summary>

@@ -95,7 +95,7 @@ namespace Noemi.Presentation.Calcul
 
         private double parseText(String text)
         {
-            return Double.Parse(text.Replace('.', ','));
+            return Double.Parse(text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator));
         }
     }
 }

@@ -237,9 +237,9 @@ namespace Noemi.Presentation.Calcul
             textBoxLongueur.TextChanged += textBoxLongueur_TextChanged;
 
 			// Unlike the other fields, this parse is not range-checked and does not touch
-			// notValidcontrol, so a swapped value is only coloured. It replaces '.' with ',',
-			// which matches a comma-decimal culture only.
-			if (Double.TryParse(textBoxLongueur.Text.Replace('.', ','), out _pre.width))
+			// notValidcontrol, so a swapped value is only coloured. It replaces '.' with the
+			// current culture's decimal separator.
+			if (Double.TryParse(textBoxLongueur.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator), out _pre.width))
 			{
 				textBoxLongueur.ForeColor = System.Drawing.SystemColors.WindowText;
 			}

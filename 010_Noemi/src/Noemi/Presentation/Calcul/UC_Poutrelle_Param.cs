@@ -229,9 +229,9 @@ namespace Noemi.Presentation.Calcul
         /// <param name="tb"></param>
         private void parseTextBox(System.Windows.Forms.TextBox tb)
         {
-            // Uses the same dot-to-comma rule as parseText, so a box coloured normally here parses
+            // Uses the same dot rule as parseText, so a box coloured normally here parses
             // the same way on save. Empty text fails the parse and is shown in red.
-            if (double.TryParse(tb.Text.Replace('.', ','), out _))
+            if (double.TryParse(tb.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator), out _))
             {
                 tb.ForeColor = System.Drawing.SystemColors.WindowText;
             }
@@ -250,10 +250,10 @@ namespace Noemi.Presentation.Calcul
         /// <returns></returns>
         private double parseText(string text)
         {
-            // Dots become commas so that both separators typed by the user go to the same parse.
-            // The result depends on the current culture, with no format provider given. Empty or
-            // non-numeric text throws here; savePoutrelle catches it.
-            string newText = text.Replace('.', ',');
+            // Dots become the current culture's decimal separator so that both separators typed by
+            // the user go to the same parse. Empty or non-numeric text throws here; savePoutrelle
+            // catches it.
+            string newText = text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator);
             return double.Parse(newText);
         }
 
