@@ -202,13 +202,13 @@ namespace Noemi.Presentation.Calcul
 		}
 
 		/// <summary>
-		/// Turns a dot into a comma so either separator parses under a culture that uses the comma
-		/// as decimal separator. On failure TryParse writes 0 to the field and the box turns red,
+		/// Turns a dot into the current culture's decimal separator so either separator parses under
+		/// a culture that uses the comma as decimal separator. On failure TryParse writes 0 to the field and the box turns red,
 		/// so bad input is costed as zero.
 		/// </summary>
 		private void parseTextBox(TextBox tb, out double value)
 		{
-			if (double.TryParse(tb.Text.Replace('.', ','), out value))
+			if (double.TryParse(tb.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator), out value))
 			{
 				tb.ForeColor = SystemColors.WindowText;
 				return;
@@ -222,7 +222,7 @@ namespace Noemi.Presentation.Calcul
 		/// </summary>
 		private void parseTextBoxPrc(TextBox tb, out double value)
 		{
-			string s = tb.Text.Replace('.', ',');
+			string s = tb.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator);
 			double num = 0.0;
 			if (double.TryParse(s, out num))
 			{

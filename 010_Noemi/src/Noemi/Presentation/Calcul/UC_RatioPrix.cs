@@ -141,11 +141,10 @@ namespace Noemi.Presentation.Calcul
         /// </summary>
         private void parseTextBox(TextBox tb, out double value)
         {
-            // Dots become commas so either separator parses under a culture with a comma decimal;
-            // under a culture with a dot decimal the text no longer parses as written. On failure
-            // TryParse writes 0 into the model field, so an invalid entry is stored as zero while
-            // shown in red.
-            if (double.TryParse(tb.Text.Replace('.', ','), out value))
+            // Dots become the current culture's decimal separator so either separator parses under a
+            // culture with a comma decimal. On failure TryParse writes 0 into the model field, so an
+            // invalid entry is stored as zero while shown in red.
+            if (double.TryParse(tb.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator), out value))
             {
                 tb.ForeColor = SystemColors.WindowText;
             }
@@ -157,7 +156,7 @@ namespace Noemi.Presentation.Calcul
 
         private void parseTextBoxPrc(TextBox tb, out double value)
         {
-            string text = tb.Text.Replace('.', ',');
+            string text = tb.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator);
 
             double d = 0.0;
             if (double.TryParse(text, out d))
