@@ -105,8 +105,9 @@ namespace Noemi.Presentation.Circulaire
             // The jack and shim are selected by idp, matching the ValueMember set above. The
             // uprights are selected by object, so they must be the same instances as the list
             // items.
+            var verinIdp = structure.configPoteau.Verin.idp;
             cbbCale.SelectedValue = structure.configPoteau.Cale.idp;
-            cbbVerin.SelectedValue = structure.configPoteau.Verin.idp;
+            cbbVerin.SelectedValue = verinIdp;
             cbb_DepartExt.SelectedItem = structure.configPoteau.departMontantExt;
             cbb_DepartInt.SelectedItem = structure.configPoteau.departMontantInt;
             cbb_FinitionExt.SelectedItem = structure.configPoteau.finitionMontantExt;
@@ -376,7 +377,7 @@ namespace Noemi.Presentation.Circulaire
             // Reads back the "<value> cm" text written by Maj_labelsSortieSR, so
             // setAffichageCalage must have run first. The first token must parse as a number.
             string[] sortieSR = lb_AffichSortieSR.Text.Split(' ');
-            float result = float.Parse(sortieSR.First(), CultureInfo.InvariantCulture);
+            float result = float.Parse(sortieSR.First(), CultureInfo.CurrentCulture);
 
             float test = (float)Math.Round((myHauteur - (result / 100)), 2);
             // Le départ doit se jouer à un quart près (0.25)

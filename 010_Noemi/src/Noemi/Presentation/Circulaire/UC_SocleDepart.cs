@@ -142,8 +142,9 @@ namespace Noemi.Presentation.Circulaire
             cbb_ChoixDepFacade.DisplayMember = "Key";
             cbb_ChoixDepFacade.ValueMember = "Value";
             cbb_ChoixDepFacade.SelectedIndexChanged += onCbbTypeDepartChanged;
+            var verinIdp = structure.configPoteau.Verin.idp;
             cbbCale.SelectedValue = structure.configPoteau.Cale.idp;
-            cbbVerin.SelectedValue = structure.configPoteau.Verin.idp;
+            cbbVerin.SelectedValue = verinIdp;
             cbb_DepartExt.SelectedItem = structure.configPoteau.departMontantExt;
             cbb_DepartInt.SelectedItem = structure.configPoteau.departMontantInt;
             cbb_FinitionExt.SelectedItem = structure.configPoteau.finitionMontantExt;
@@ -352,9 +353,9 @@ namespace Noemi.Presentation.Circulaire
             string text = lb_AffichSortieSR.Text;
             char separator = ' ';
             // Reads back the extension text written as "<number> cm", so this depends on that
-            // format and on Maj_labelsSortieSR having run first. A decimal comma in the text would
-            // fail to parse with the invariant culture.
-            float sortieActuelle = float.Parse(text.Split(separator).First(), CultureInfo.InvariantCulture);
+            // format and on Maj_labelsSortieSR having run first. The text is written in the current
+            // culture, so it is read back in it.
+            float sortieActuelle = float.Parse(text.Split(separator).First(), CultureInfo.CurrentCulture);
             float reste = (float)Math.Round(myHauteur - sortieActuelle / 100f, 2);
             if (cbb_ChoixDepFacade.SelectedIndex == 2)
             {
