@@ -85,12 +85,15 @@ namespace Noemi.Presentation
 
             System.Windows.Media.Imaging.BitmapEncoder encoder = new System.Windows.Media.Imaging.PngBitmapEncoder();
             encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(cb));
-            // The stream is disposed when the method returns, while a GDI+ Bitmap built from a
-            // stream expects that stream to stay open for the bitmap's lifetime.
+            // A GDI+ Bitmap built from a stream needs that stream for its lifetime, so the bitmap
+            // read from it is copied before the stream is disposed.
             using (System.IO.Stream stream = new System.IO.MemoryStream())
             {
                 encoder.Save(stream);
-                return new System.Drawing.Bitmap(stream);
+                using (System.Drawing.Bitmap bitmapFlux = new System.Drawing.Bitmap(stream))
+                {
+                    return new System.Drawing.Bitmap(bitmapFlux);
+                }
             }
         }
 

@@ -186,9 +186,12 @@ namespace Noemi.Presentation
             {
                 pngEncoder.Save(stream);
                 // The PNG is copied into a memory stream and then decoded by System.Drawing. The
-                // stream is disposed when the using block ends, while the Bitmap is still being
-                // returned.
-                return new System.Drawing.Bitmap(stream);
+                // stream is disposed when the using block ends, so the Bitmap read from it is
+                // copied first.
+                using (System.Drawing.Bitmap bitmapFlux = new System.Drawing.Bitmap(stream))
+                {
+                    return new System.Drawing.Bitmap(bitmapFlux);
+                }
             }
         }
 
