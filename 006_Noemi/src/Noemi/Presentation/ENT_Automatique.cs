@@ -522,11 +522,11 @@ namespace Noemi.Presentation
                 }
 
                 // Once every shown clearance has been counted, the first ordinary slot whose bay
-                // number minus one equals index is chosen. The slot after it is the one removed.
+                // number minus one equals index is chosen. That slot is the one removed.
                 // If no slot matches, indexAUtilise stays 0 and slot 0 is removed.
                 if (cpt == nbDegagementMax && uneStructure.OrdreMailles[i] - 1 == index && !uneStructure.degagementMaille[i])
                 {
-                    indexAUtilise = i + 1;
+                    indexAUtilise = i;
                     break;
                 }
             }
@@ -619,7 +619,7 @@ namespace Noemi.Presentation
         {
             try
             {
-                if (tb_Hauteur.Text != "")
+                if (tb_Hauteur.Text != "" && !uneStructure.isDegagement)
                 {
                     // An entry that starts with a separator gets a leading 0, and the caret is
                     // moved to the end. Writing Text runs this handler again with the corrected
