@@ -581,10 +581,10 @@ namespace Noemi.Presentation
 
                     if (cbb_ChoixSR.SelectedIndex < 5)
                     {
-                        // When the remainder is above 25 cm, the reachable range is moved up by
+                        // When the remainder is above the base's limit, the reachable range is moved up by
                         // half a step instead of down. For example, with hauteur 4.00, calcul 26
                         // and remainder 30 cm, inf is 3.96 and sup is 4.24.
-                        if (dc > 25M)
+                        if (DemiCoteA > calcul)
                         {
                             hauteurInf = decimal.Round(hauteurTemp + Convert.ToDecimal(calcul - DemiCoteA) / 100M, 3);
                             hauteurSup = decimal.Round(hauteurTemp - (Convert.ToDecimal(calcul / 100F)) + Convert.ToDecimal(0.5), 3);
