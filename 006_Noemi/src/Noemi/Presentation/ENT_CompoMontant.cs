@@ -358,8 +358,8 @@ namespace Noemi.Presentation
         {
             // Height left for standards after the base, start piece and top; for the inner column,
             // a further 1 is taken off below when there is no inner guardrail.
-            hautPotExt = hauteur - hautBase - hautDepExt - hautFinExt;
-            hautPotInt = hauteur - hautBase - hautDepInt - hautFinInt;
+            hautPotExt = (float)Math.Round(hauteur - hautBase - hautDepExt - hautFinExt, 2);
+            hautPotInt = (float)Math.Round(hauteur - hautBase - hautDepInt - hautFinInt, 2);
 
             if (!isGardeCorpsInt)
             {

@@ -465,8 +465,8 @@ namespace Noemi.Presentation
         {
             // Heights are in metres. Usable post height is the total minus the base, starting and
             // finishing heights. Without an inner guardrail, the inner side loses another 1 m.
-            hautPotExt = hauteur - hautBase - hautDepExt - hautFinExt;
-            hautPotInt = hauteur - hautBase - hautDepInt - hautFinInt;
+            hautPotExt = (float)Math.Round(hauteur - hautBase - hautDepExt - hautFinExt, 2);
+            hautPotInt = (float)Math.Round(hauteur - hautBase - hautDepInt - hautFinInt, 2);
 
             if (isGardeCorpsInt == false)
             { // Le garde-corps n'est pas posé.
