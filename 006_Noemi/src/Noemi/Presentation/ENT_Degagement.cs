@@ -251,12 +251,12 @@ namespace Noemi.Presentation
                 }
             }
 
-            // Same resize and copy rule as degagementMaille.
+            // Same resize as degagementMaille; the copy stops at the shorter of the two arrays.
             Ent_Auto.uneStructure.hauteurDegagement = new float[int.Parse(this.tempCpt.ToString()) + 1];
 
             if (tempHauteur != null)
             {
-                for (int i = 0; i < tempHauteur.Length; i++)
+                for (int i = 0; i < tempHauteur.Length && i < Ent_Auto.uneStructure.hauteurDegagement.Length; i++)
                 {
                     Ent_Auto.uneStructure.hauteurDegagement[i] = tempHauteur[i];
                 }
@@ -325,6 +325,9 @@ namespace Noemi.Presentation
                 // On vérifie si les mailles sont disponibles pour chaque CombBox
                 string tempMaille1 = Convert.ToString(cbb_Maille1.SelectedValue.ToString());
                 string tempMaille2 = Convert.ToString(cbb_Maille2.SelectedValue.ToString());
+
+                // Hauteur lue avant toute modification de la structure
+                float _hauteurChoisie = float.Parse(cbb_Hauteur.SelectedValue.ToString());
 
                 // On défini degagement a true
                 Ent_Auto.uneStructure.isDegagement = true;
@@ -514,7 +517,7 @@ namespace Noemi.Presentation
                 // Height is stored in millimetres in the slot before the opening's first bay
                 // (debut - 2), so it does not overwrite the two type codes. Example: a chosen 2.5
                 // with a beam alone gives (2.5 + 0.5) * 1000 = 3000.
-                Ent_Auto.uneStructure.hauteurDegagement[debutMailleSelectionne - 2] = ((float.Parse(cbb_Hauteur.SelectedValue.ToString()) + _degHauteurEmp) * 1000);
+                Ent_Auto.uneStructure.hauteurDegagement[debutMailleSelectionne - 2] = ((_hauteurChoisie + _degHauteurEmp) * 1000);
 
                 // On bloque les possibilités afin de ne plus pouvoir modifier les UpDwonButton
                 Ent_Auto.BloquerNUP();
