@@ -389,14 +389,15 @@ namespace Noemi.Presentation{
 
 					// The value stored at i encodes the clearance type: 0 for the moise/diagonal
 					// type, 2..4 for the beam type, 20..40 for both. The height itself sits at i -
-					// 1 in thousandths and is matched back to an index in the matching list.
+					// 1 in thousandths and is matched back to an index in the matching list; the beam
+					// type's is stored 0.5 above the chosen one, as ENT_Degagement stores it.
 					if(Ent_Auto.uneStructure.hauteurDegagement[i] == 0){
 						decalageHauteurDegagement = 100;
 						index = HauteurMoiseDiago.IndexOf(float.Parse(Math.Round(Ent_Auto.uneStructure.hauteurDegagement[i - 1] / 1000, 1).ToString()));
 					}
 					else if(Ent_Auto.uneStructure.hauteurDegagement[i] > 0 && Ent_Auto.uneStructure.hauteurDegagement[i] < 10){
 						decalageHauteurDegagement = 10;
-						index = HauteurPoutre.IndexOf(float.Parse(Math.Round(Ent_Auto.uneStructure.hauteurDegagement[i - 1] / 1000, 1).ToString()) - 0.5f);
+						index = HauteurPoutre.IndexOf(float.Parse(Math.Round(Ent_Auto.uneStructure.hauteurDegagement[i - 1] / 1000 - 0.5, 1).ToString()));
 					}
 					else{
 						decalageHauteurDegagement = 1000;
@@ -1885,10 +1886,11 @@ namespace Noemi.Presentation{
 							//Partie algorithme -> Hauteur sur degagement
 							if(Ent_Auto.uneStructure.OrdreMaille[i].typeDegagement == 10){
 								// A left half writes the chosen height, in thousandths, into the
-								// previous slot. Index i is always at least 1 here because bay 0
+								// previous slot (0.5 above the chosen one for a beam alone, as
+								// ENT_Degagement stores it). Index i is always at least 1 here because bay 0
 								// cannot start a clearance. Its own slot gets the type code that
 								// ChargerOrdreMailleDegagement reads back.
-								Ent_Auto.uneStructure.hauteurDegagement[i-1] = HauteurPoutre[Ent_Auto.uneStructure.OrdreMaille[i].indexHauteurDegagement] * 1000;
+								Ent_Auto.uneStructure.hauteurDegagement[i-1] = (HauteurPoutre[Ent_Auto.uneStructure.OrdreMaille[i].indexHauteurDegagement] + 0.5f) * 1000;
 							}
 							else if(Ent_Auto.uneStructure.OrdreMaille[i].typeDegagement == 1000){
 								Ent_Auto.uneStructure.hauteurDegagement[i-1] = HauteurMoiseDiagoPoutre[Ent_Auto.uneStructure.OrdreMaille[i].indexHauteurDegagement] * 1000;
@@ -2013,6 +2015,8 @@ namespace Noemi.Presentation{
 				ChargerStructureInitialeDefaut();
 				SetRealMaximumNUDAccesDiagoValue();
 				EnableNUDEntAuto();
+				EnableNUDAccEntAuto();
+				EnableNUDDiaEntAuto();
 			}
 		}
 		#endregion
