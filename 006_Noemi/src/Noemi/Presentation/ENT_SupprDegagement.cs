@@ -47,7 +47,7 @@ namespace Noemi.Presentation
             {
                  maRM.GetString("MoiseDiago"),
                  "Poutrelle 540 GALVA",
-                 maRM.GetString("Poutre")+" 4, 00M",
+                 maRM.GetString("Poutre")+" 4,00M",
                  maRM.GetString("Poutre")+" 5,00M",
                  maRM.GetString("Poutre")+" 6,00M"
             };
@@ -119,9 +119,9 @@ namespace Noemi.Presentation
         {
             int end = maRM.GetString("Mailles").Length;
             // The selected text is the "Mailles" resource string, a space, then the bay number, so
-            // the two characters after the prefix hold the space and a single digit; a two-digit
-            // first bay number would be cut to its first digit. The result is a zero-based index.
-            int debut = int.Parse(this.cbb_Mailles.SelectedValue.ToString().Substring(end, 2)) - 1;
+            // the text after the prefix, up to the dash, holds the first bay number, whatever its
+            // number of digits. The result is a zero-based index.
+            int debut = int.Parse(this.cbb_Mailles.SelectedValue.ToString().Substring(end).Split('-')[0]) - 1;
             int nbCheckDegag = 0;
             int cpt = 0;
 
