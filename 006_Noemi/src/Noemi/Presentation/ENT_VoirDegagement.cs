@@ -95,9 +95,9 @@ namespace Noemi.Presentation
             ArrayList ordreMaille = new System.Collections.ArrayList();
             List<float> hauteursDegagementLocal = new List<float>();
 
-            // The last entry of degagementMaille is never examined, so the final mesh cannot be
+            // Every entry of degagementMaille is examined, so the final mesh can also be
             // flagged.
-            for (int i = 0; i < Ent_Auto.uneStructure.degagementMaille.Length - 1; i++)
+            for (int i = 0; i < Ent_Auto.uneStructure.degagementMaille.Length; i++)
             {
                 if (Ent_Auto.uneStructure.degagementMaille[i])
                 {
