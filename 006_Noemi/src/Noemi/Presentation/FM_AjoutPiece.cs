@@ -67,7 +67,7 @@ namespace Noemi.Presentation
         public decimal Poids
         {
             get { return getPoids(); }
-            // Written with the current culture; getPoids reads it back after turning '.' into ','.
+            // Written with the current culture; getPoids reads it back after turning '.' and ',' into the culture's decimal separator.
             set { textBoxPoids.Text = value.ToString(); }
         }
 
@@ -103,8 +103,9 @@ namespace Noemi.Presentation
             {
                 if (string.IsNullOrEmpty(textBoxPoids.Text))
                     return 0m;
-                // "12.5" becomes "12,5" and is parsed with the current culture.
-                return Convert.ToDecimal(textBoxPoids.Text.Replace('.', ','));
+                // '.' and ',' become the current culture's decimal separator, then the text is parsed with that culture.
+                string sep = System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator;
+                return Convert.ToDecimal(textBoxPoids.Text.Replace(".", sep).Replace(",", sep));
             }
             catch (Exception ex)
             {
