@@ -102,7 +102,7 @@ namespace Noemi.Presentation
                                 File.Delete(Constante.noemiAppDataPath + "\\" + o.Name);
                                 o.ExtractToFile(Constante.noemiAppDataPath + "\\" + o.Name);
                             }
-                            else if(!File.Exists(Constante.noemiAppDataPath + "\\" + o.Name))
+                            else if(o.Name != "" && !File.Exists(Constante.noemiAppDataPath + "\\" + o.Name))
                             {
                                 o.ExtractToFile(Constante.noemiAppDataPath + "\\" + o.Name);
                             }
