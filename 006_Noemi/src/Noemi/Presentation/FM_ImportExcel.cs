@@ -14,6 +14,10 @@ namespace Noemi.Presentation
         /// every part imported while the dialog was open, one entry per distinct reference.
         /// </summary>
         private List<PieceStock> listPieces = new List<PieceStock>();
+        // Worksheet column number of each header read by loadColumnInCB, in picker order, and
+        // the row those headers were read from.
+        private List<int> headerColumnNumbers = new List<int>();
+        private int headerRowNumber;
         public FM_ImportExcel()
         {
             InitializeComponent();
@@ -57,7 +61,14 @@ namespace Noemi.Presentation
             {
                 string filePath = openFileDialog.FileName;
                 filePathTextBox.Text = filePath;
-                LoadSheetNames(filePath);
+                try
+                {
+                    LoadSheetNames(filePath);
+                }
+                catch (Exception ex)
+                {
+                    MessageBox.Show("Impossible d'ouvrir le fichier : " + ex.Message, "Erreur", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                }
             }
         }
 
@@ -183,6 +194,8 @@ namespace Noemi.Presentation
             cb_selection_column_ref.Items.Clear();
             cb_select_column_designation.Items.Clear();
             cb_select_column_quantite.Items.Clear();
+            headerColumnNumbers.Clear();
+            headerRowNumber = numeroLigne;
 
             using (var workbook = new XLWorkbook(filePath))
             {
@@ -196,8 +209,8 @@ namespace Noemi.Presentation
                 }
 
                 // In this mode only the quantity picker gets the "Pas de colonne" entry at index
-                // 0. The quantity header at picker index k therefore sits at worksheet column k,
-                // while reference and designation use index + 1.
+                // 0. The quantity header at picker index k therefore is header k - 1, while
+                // reference and designation use the index itself.
                 cb_select_column_quantite.Items.Add("Pas de colonne");
 
                 foreach (var cell in headerRow.CellsUsed())
@@ -208,6 +221,7 @@ namespace Noemi.Presentation
                         cb_selection_column_ref.Items.Add(cellValue);
                         cb_select_column_designation.Items.Add(cellValue);
                         cb_select_column_quantite.Items.Add(cellValue);
+                        headerColumnNumbers.Add(cell.Address.ColumnNumber);
                     }
                 }
             }
@@ -259,8 +273,8 @@ namespace Noemi.Presentation
                     return;
                 }
 
-                // Header-name mode. Picker indexes are turned into 1-based worksheet columns,
-                // which assumes the header cells run contiguously from column A.
+                // Header-name mode. Picker indexes are turned into worksheet columns through
+                // the header cells read by loadColumnInCB.
                 if (radioButtonOui.Checked)
                 {
                     int refColumnIndex = cb_selection_column_ref.SelectedIndex;
@@ -285,16 +299,14 @@ namespace Noemi.Presentation
                             return;
                         }
 
-                        // Skip(1) drops the first used row of the sheet, not the row number typed
-                        // in the header box. Rows above the typed header are not skipped.
-                        var rows = workbook.Worksheet(selectedSheetName).RowsUsed().Skip(1);
+                        // Only rows below the header row the pickers were read from are read.
+                        var rows = workbook.Worksheet(selectedSheetName).RowsUsed().Where(r => r.RowNumber() > headerRowNumber);
                         foreach (var row in rows)
                         {
                             string libelle = "";
                             int stock = 1;
-                            // Picker index 0 maps to column 1 (A), so the first header gives
-                            // column A.
-                            string cellValue = row.Cell(refColumnIndex + 1).GetValue<string>().Trim();
+                            // Picker index 0 maps to the column of the first header.
+                            string cellValue = row.Cell(headerColumnNumbers[refColumnIndex]).GetValue<string>().Trim();
                             if (!string.IsNullOrEmpty(cellValue))
                             {
                                 // An empty reference cell keeps the previous row's reference, so
@@ -307,14 +319,14 @@ namespace Noemi.Presentation
                             {
                                 if (designationColumnIndex != -1)
                                 {
-                                    libelle = row.Cell(designationColumnIndex + 1).GetValue<string>().Trim();
+                                    libelle = row.Cell(headerColumnNumbers[designationColumnIndex]).GetValue<string>().Trim();
                                 }
                                 // Index 0 is "Pas de colonne", so each row then counts as 1. The
-                                // column number is the index itself because of that placeholder
-                                // entry.
+                                // header position is the index minus one because of that
+                                // placeholder entry.
                                 if (quantityColumnIndex > 0)
                                 {
-                                    cellValue = row.Cell(quantityColumnIndex).GetValue<string>().Trim();
+                                    cellValue = row.Cell(headerColumnNumbers[quantityColumnIndex - 1]).GetValue<string>().Trim();
                                     if (!string.IsNullOrEmpty(cellValue) && int.TryParse(cellValue, out int parsedStock))
                                     {
                                         stock = parsedStock;
@@ -348,7 +360,7 @@ namespace Noemi.Presentation
                                     }
                                     else
                                     {
-                                        listPieces.Add(new PieceStock(reference, stock, 0, 0));
+                                        listPieces.Add(new PieceStock(reference, stock, 0, 0) { pieceLibelle = libelle });
                                     }
                                 }
                             }
@@ -420,7 +432,7 @@ namespace Noemi.Presentation
                                     }
                                     else
                                     {
-                                        listPieces.Add(new PieceStock(reference, stock, 0, 0));
+                                        listPieces.Add(new PieceStock(reference, stock, 0, 0) { pieceLibelle = libelle });
                                     }
 
 
