@@ -62,6 +62,7 @@ namespace Noemi.Presentation
             checkBoxTarifVente.Checked = PrintParameters.isTarifVente;
             checkBoxTarifLoc.Checked = PrintParameters.isTarifLoc;
             checkBoxTarifTonne.Checked = PrintParameters.isTarifTonne;
+            checkBoxTarifRemise.Checked = PrintParameters.isTarifRemise;
             // The list must be bound before the selection is set, otherwise the saved format has
             // nothing to match.
             comboBox1.DataSource = PrintParameters.formats;
