@@ -69,7 +69,14 @@ namespace Noemi.Presentation
             catch (Exception info)
             {
                 MessageBox.Show(info.Message);
-                this.Close();
+                if (this.IsHandleCreated)
+                {
+                    this.Close();
+                }
+                else
+                {
+                    this.Load += delegate { this.Close(); };
+                }
             }
         }
 
@@ -170,7 +177,7 @@ namespace Noemi.Presentation
                     tarifsGAE.RatioTarifVente = 1;
                 }
             }
-            else
+            else if (this.comboBoxSociete.Text.Length != 0)
             {
                 // The second argument is true only when the company folder holds no Tarif.xml, as
                 // with the refresh button, which always passes true.
