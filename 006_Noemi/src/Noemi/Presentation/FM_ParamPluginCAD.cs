@@ -313,7 +313,7 @@ namespace Noemi.Presentation
                             // the same file name.
                             file.CopyTo(pluginDestPath + "\\" + skpLoaderFileName, true);
                         }
-                        update.creerListeTargets(install_acad: false, update_acad: true, install_rvt: false, install_skp: false, install_nav: false);
+                        update.creerListeTargets(install_acad: false, update_acad: false, install_rvt: false, install_skp: true, install_nav: false);
                         update.lancerMaj();
                         MessageBox.Show("Installation terminée, veuillez redémarrer Sketchup.", maRM.GetString("Info"));
                     }
