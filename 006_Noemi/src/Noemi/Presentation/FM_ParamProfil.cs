@@ -286,6 +286,21 @@ namespace Noemi.Presentation
             triTable();
         }
 
+        private static string echapperLike(string texte)
+        {
+            System.Text.StringBuilder sb = new System.Text.StringBuilder();
+            foreach (char c in texte)
+            {
+                if (c == '[' || c == ']' || c == '*' || c == '%')
+                    sb.Append('[').Append(c).Append(']');
+                else if (c == '\'')
+                    sb.Append("''");
+                else
+                    sb.Append(c);
+            }
+            return sb.ToString();
+        }
+
         private void triTable()
         {
             if (textBoxRecherche.Text != "")
@@ -293,8 +308,8 @@ namespace Noemi.Presentation
                 DataRow[] foundRows;
                 // Designation matches anywhere in the text, while Reference matches only as a
                 // prefix.
-                string filter = "Designation LIKE '%" + textBoxRecherche.Text.Replace("'", "''") + "%' OR Reference LIKE '" +
-                    textBoxRecherche.Text.Replace("'", "''") + "%'";
+                string filter = "Designation LIKE '%" + echapperLike(textBoxRecherche.Text) + "%' OR Reference LIKE '" +
+                    echapperLike(textBoxRecherche.Text) + "%'";
                 foundRows = dataSetPieceNoemi.Tables["piecesNOEMI"].Select(filter);
                 // The search grid is bound to a separate copy that is rebuilt on every keystroke.
                 // Rows changed in the catalogue table only show up after triTable runs again.
