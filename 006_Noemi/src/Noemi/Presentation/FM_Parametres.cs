@@ -218,6 +218,10 @@ namespace Noemi.Presentation
 							// are always extracted.
 							foreach (ZipArchiveEntry entry in archive.Entries)
 							{
+								if (String.IsNullOrEmpty(entry.Name))
+								{
+									continue;
+								}
 								if(File.Exists(Constante.noemiAppDataPath+"\\" + entry.Name) & ecraser)
 								{
 									File.Delete(Constante.noemiAppDataPath+"\\" + entry.Name);
