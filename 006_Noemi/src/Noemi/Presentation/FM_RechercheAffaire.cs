@@ -158,8 +158,8 @@ namespace Noemi.Presentation
                     string utilisateur = ToolBox.getUserName();
                     // Only the first character of the company entry and the first three of the
                     // branch entry are sent as codes, so the entries must start with codes of
-                    // exactly those lengths; a shorter entry throws and the search silently shows
-                    // nothing.
+                    // exactly those lengths; a shorter entry throws and the error message is
+                    // shown.
                     string soc = cbSociete.Text.Substring(0, 1);
                     string ag = cbAgence.Text.Substring(0, 3);
                     string caffaire = tbNumeroAffaire.Text;
@@ -182,8 +182,9 @@ namespace Noemi.Presentation
                 }
                 ajouterCouleursLignes();
             }
-            catch
+            catch (Exception ex)
             {
+                MessageBox.Show(ex.Message);
             }
             if (boutonGrise())
             {
