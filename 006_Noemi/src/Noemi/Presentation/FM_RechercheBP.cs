@@ -22,6 +22,7 @@ namespace Noemi.Presentation
         private List<InfoMagasin> listeMagasinsSelectionnes = new List<InfoMagasin>();
         public List<PieceStock> PiecesBP { get; private set; } = new List<PieceStock>();
         private string bpNum = "";
+        private bool executionReussie = true;
         /// <summary>
         /// Constructeur de la classe FM_RechercheBP
         /// </summary>
@@ -229,7 +230,7 @@ namespace Noemi.Presentation
                 executePSU_BP_Unitaire(bpNum);
 
                 // Fermer le formulaire en indiquant "OK"
-                this.DialogResult = DialogResult.OK;
+                if (executionReussie) this.DialogResult = DialogResult.OK;
             }
         }
         private void dataGridViewResultats_Click(object sender, EventArgs e)
@@ -270,7 +271,7 @@ namespace Noemi.Presentation
                 executePSU_BP_Unitaire(bpNum);
 
                 // Fermer le formulaire en indiquant "OK"
-                this.DialogResult = DialogResult.OK;
+                if (executionReussie) this.DialogResult = DialogResult.OK;
             }
         }
         /// <summary>
@@ -316,6 +317,7 @@ namespace Noemi.Presentation
         }
         private void executePSU_BP_Unitaire(string bpNum)
         {
+            executionReussie = true;
             try
             {
                 using (SqlManagerGAE2 sql = new SqlManagerGAE2())
@@ -352,8 +354,7 @@ namespace Noemi.Presentation
                                 string quantite = reader["BP_Qte"].ToString().Substring(0, reader["BP_Qte"].ToString().Length - 3); // Supprimer les 3 derniers caractères (000 par défaut dans la requête de la méthode)
                                 if (quantite == "" || quantite == "0") { quantite = "0"; } // si la quantité est sous la forme de "000" ou "0" -> on ajoute "0"
                                 // int.Parse and float.Parse use the current culture. A failure on
-                                // any row stops the loop, and the rows already added remain in the
-                                // list.
+                                // any row stops the loop, and the catch below empties the list.
                                 PiecesBP.Add(new PieceStock(combinedArtCod, artLib, int.Parse(quantite), float.Parse(reader["Art_Poids"].ToString())));
                             }
                         }
@@ -366,6 +367,8 @@ namespace Noemi.Presentation
             }
             catch (Exception ex)
             {
+                executionReussie = false;
+                PiecesBP.Clear();
                 MessageBox.Show($"Erreur lors de l'exécution de la requête PSU_BP_Unitaire: {ex.Message}");
             }
         }
