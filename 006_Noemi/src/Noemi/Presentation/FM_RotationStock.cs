@@ -774,6 +774,7 @@ namespace Noemi.Presentation
                         //On affiche pour chacun des magasins, sa colonne de stock puis celle de son stock Chantier, le faire pour chaque magasin de chaque agence et ça contient "HS" ou "REPA" ou aucun des deux
                         if ((inclureHs && magasin.nomMagasin.Contains("HS")) || (inclureRepa && magasin.nomMagasin.Contains("REPA")) || (!magasin.nomMagasin.Contains("HS") && !magasin.nomMagasin.Contains("REPA")))
                         {
+                            if (indexPremCol + 4 >= dgvRotation.ColumnCount) return;
                             Rectangle r1;
                             int width;
 
@@ -826,6 +827,7 @@ namespace Noemi.Presentation
                 foreach (Noemi.Utilitaires.InfoAgence agence in listeAgencesSelectionnees)
                 {
                     //On affiche pour chacun des magasins, sa colonne de stock puis celle de son stock Chantier uniquement pour les magasins principales de chaque agence
+                    if (indexPremCol + 4 >= dgvRotation.ColumnCount) return;
                      Rectangle r1;
                     int width;
 
@@ -987,8 +989,12 @@ namespace Noemi.Presentation
             if (anterior_date != null)
             {
                 // The date is sent to the procedure as "dd/MM/yyyy". When no date is passed, the
-                // last date used is kept, and at start-up that is today.
+                // date shown in the picker is used.
                 date_Stock = anterior_date.Value.ToString("dd/MM/yyyy");
+            }
+            else
+            {
+                date_Stock = dtp_DateStock.Value.ToString("dd/MM/yyyy");
             }
 
             string uti;
@@ -1466,6 +1472,7 @@ namespace Noemi.Presentation
                 // entry.
                 if (!agencesDejaSelectionnees(info))
                 {
+                    listeAgencesModifiee = true;
                     listeAgencesSelectionnees.Add(info);
                     //Dans le dgv des agences sélectionnées, on va rajouter une seule ligne à chaque fois en fonction du libelle des agences sélectionnées
                     DataGridViewRow newDataRow = new DataGridViewRow();
@@ -1578,9 +1585,9 @@ namespace Noemi.Presentation
         //Méthode permettant d'ajouter les magasins de type "r" (repa)
         private void checkBoxRepa_CheckedChanged(object sender, EventArgs e)
         {
+            inclureRepa = checkBoxRepa.Checked;
             if (rechercheEffectuee && listeAgencesSelectionnees.Count > 0)
             {
-                inclureRepa = checkBoxRepa.Checked;
                 remplirDgv();
                 // When agencies have changed, rechercheStock clears and refills the rows. The rows
                 // are then cleared again and rebuilt from the new shop lists.
@@ -1655,9 +1662,9 @@ namespace Noemi.Presentation
         //Méthode permettant d'ajouter les magasins de type "hs"
         private void checkBoxHs_CheckedChanged(object sender, EventArgs e)
         {
+            inclureHs = checkBoxHs.Checked;
             if (rechercheEffectuee && listeAgencesSelectionnees.Count > 0)
             {
-                inclureHs = checkBoxHs.Checked;
                 remplirDgv();
                 if (listeAgencesModifiee) //Si on a modifier les agences en rajoutant ou luevant il faut rechercher de nouveau le stock pour réajouter les informations de stock pour une nouvelle colonne et calculer les taux et manque de nouveau
                 {
@@ -1688,7 +1695,7 @@ namespace Noemi.Presentation
         private void rbStock_CheckedChanged(object sender, EventArgs e)
         {
             // With no agency change the visible columns and colours are simply reapplied.
-            // Otherwise the grid is rebuilt from stock that has already been fetched.
+            // Otherwise stock is searched again and the grid is rebuilt.
             if (!listeAgencesModifiee)
             {
                 if (rbStock.Checked)
@@ -1700,6 +1707,7 @@ namespace Noemi.Presentation
             else if (rechercheEffectuee && listeAgencesSelectionnees.Count > 0)
             {
                 remplirDgv();
+                rechercheStock();
                 dgvRotation.Rows.Clear();
 
                 ajouterInfosPieces();
@@ -1728,6 +1736,7 @@ namespace Noemi.Presentation
             else if (rechercheEffectuee && listeAgencesSelectionnees.Count > 0)
             {
                 remplirDgv();
+                rechercheStock();
                 dgvRotation.Rows.Clear();
 
                 ajouterInfosPieces();
@@ -1773,6 +1782,10 @@ namespace Noemi.Presentation
             if (dgvRotation.Columns["totalLocVente"] != null)
             {
                 remplirDgv();
+                if (listeAgencesModifiee && listeAgencesSelectionnees.Count > 0)
+                {
+                    rechercheStock();
+                }
                 dgvRotation.Rows.Clear();
 
                 ajouterInfosPieces();
@@ -1791,6 +1804,7 @@ namespace Noemi.Presentation
             // Only a past date starts a new search. The picker cannot go beyond today.
             if (dtp_DateStock.Value < System.DateTime.Today) 
             {
+                remplirDgv();
                 rechercheStock(dtp_DateStock.Value);
             }
         }
