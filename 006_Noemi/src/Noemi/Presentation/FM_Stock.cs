@@ -964,13 +964,13 @@ namespace Noemi.Presentation
         {
             foreach (InfoAgence infoAg in socActuelle.listeAg())
             {
-                // For agency MMC, three named stores are added without a duplicate check. For
-                // every other agency, only its main store is added, and only if it is not already
-                // selected.
+                // For agency MMC, three named stores are added, each only if it is not already
+                // selected. For every other agency, only its main store is added, and only if it
+                // is not already selected.
                 if (infoAg.codeAgence == "MMC")
                 {
                     foreach (InfoMagasin infoMag in infoAg.listeMag())
-                        if (infoMag.codeMagasin == "MMG" || infoMag.codeMagasin == "MGP" || infoMag.codeMagasin == "MVI")
+                        if ((infoMag.codeMagasin == "MMG" || infoMag.codeMagasin == "MGP" || infoMag.codeMagasin == "MVI") && !magasinDejaSelectionne(infoMag.codeMagasin))
                             ajouterMagasin(infoMag);
                 }
                 else
