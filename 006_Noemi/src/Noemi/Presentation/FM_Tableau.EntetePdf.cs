@@ -144,10 +144,10 @@ namespace Noemi.Presentation
             if (printParameters.isTarifVente)
             {
                 string remVenteStr = "";
-                // float.Parse uses the current culture and throws on text that is not a number, so
-                // the discount box must hold a valid value whenever the sale tariff is printed.
+                // float.TryParse uses the current culture; text that is not a number is treated as
+                // no discount, so no discount line is printed.
                 if (tb_RemiseVente.Text != ""
-                    && float.Parse(tb_RemiseVente.Text) > 0
+                    && float.TryParse(tb_RemiseVente.Text, out float remiseSaisieVente) && remiseSaisieVente > 0
                     && printParameters.isTarifRemise)
                 {
                     float remiseVl = float.Parse(tb_RemiseVente.Text);
@@ -193,7 +193,7 @@ namespace Noemi.Presentation
             {
                 string remLocStr = "";
                 if (tb_RemiseLoc.Text != ""
-                    && float.Parse(tb_RemiseLoc.Text) > 0
+                    && float.TryParse(tb_RemiseLoc.Text, out float remiseSaisieLoc) && remiseSaisieLoc > 0
                     && printParameters.isTarifRemise)
                 {
                     float remiseLoc = float.Parse(tb_RemiseLoc.Text);
