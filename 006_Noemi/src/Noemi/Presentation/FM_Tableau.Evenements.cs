@@ -381,7 +381,7 @@ namespace Noemi.Presentation
                 {
                     dgv_Pieces.CurrentCell = dgv_Pieces.Rows[currentRowIndex].Cells[currentColumnIndex];
                 }
-                if (dgv_Pieces.Rows[firstDisplayedRow].Visible)
+                if (firstDisplayedRow >= 0 && firstDisplayedRow < dgv_Pieces.Rows.Count && dgv_Pieces.Rows[firstDisplayedRow].Visible)
                 {
                     dgv_Pieces.FirstDisplayedScrollingRowIndex = firstDisplayedRow;
                 }
