@@ -368,9 +368,9 @@ namespace Noemi.Presentation
                         MaListe.MesStructures[k].NomStructure = MaListe.MesStructures[k - 1].NomStructure;
                         MaListe.MesStructures[k].indexStruct = MaListe.MesStructures[k - 1].indexStruct;
                     }
-                    // The plans grid has one leading column before the structure columns, so
-                    // structure index maps to grid column index + 1.
-                    dgv_Plans.Columns.RemoveAt(index + 1);
+                    // Structure index maps directly to the plans grid column index, as the
+                    // cell reads above assume.
+                    dgv_Plans.Columns.RemoveAt(index);
                     // Each structure owns two adjacent columns in the parts grid, starting just
                     // after "Total". Removing at the same position twice drops both, because the
                     // second column slides into place after the first is removed.
