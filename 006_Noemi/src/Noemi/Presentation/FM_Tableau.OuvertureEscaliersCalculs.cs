@@ -416,12 +416,16 @@ namespace Noemi.Presentation
                 }
                 else
                 {
-                    // On cancel an existing structure is recalculated from its own state, while
-                    // its counters are still removed; the copy in OldStructure is never put back
-                    // here, unlike the other editors.
+                    // On cancel an existing structure gets its copy in OldStructure back, on its
+                    // column (indexStruct, which copier does not carry), with its counters put
+                    // back on the pieces and recalculated, while the edited instance's counters
+                    // are removed, as in the other editors.
                     if (myStructure.loaded)
                     {
-                        myStructure.calculerOperation();
+                        OldStructure.indexStruct = idStructure;
+                        OldStructure.majCompteur();
+                        MaListe.MesStructures[idStructure] = OldStructure;
+                        OldStructure.calculerOperation();
                     }
                     myStructure.suppCompteur();
                     MaListe.cleanCompteur();
