@@ -35,10 +35,10 @@ namespace Noemi.Presentation.Facadier
 		public InfoNiveauProfil iNiveauProfil;
 
 		/// <summary>
-		/// Static, so it is shared by every open instance, and each constructor adds one more Tick
-		/// handler to it.
+		/// One per form, so a closed form is neither kept alive by it nor reacts to another form's
+		/// ticks.
 		/// </summary>
-		private readonly static Timer doubleClickTimer = new Timer();
+		private readonly Timer doubleClickTimer = new Timer();
 
 
 		List<IGraphControl> lGraphControl = new List<IGraphControl>();
@@ -821,6 +821,8 @@ namespace Noemi.Presentation.Facadier
 
 		private void rmWidthControls(int index)
 		{
+			if (listeInfoMaille.Count <= 1)
+				return;
 			InfoMaille tempoInfoMaille = listeInfoMaille[index];
 
 			// Removing by index while counting up skips every other item, so some levels can
@@ -1886,10 +1888,10 @@ namespace Noemi.Presentation.Facadier
 
 			if (textBoxLargeurReg.Text != "")
 			{
-				float lRegRealise = (float)Convert.ToDecimal(textBoxLargeurReg.Text.Replace(".", Separateur).Replace(",", Separateur));
-				if (lRegRealise >= 1.5)
+				decimal lRegDecimal;
+				if (decimal.TryParse(textBoxLargeurReg.Text.Replace(".", Separateur).Replace(",", Separateur), out lRegDecimal) && (float)lRegDecimal >= 1.5)
 				{
-					largeurRegVide = lRegRealise;
+					largeurRegVide = (float)lRegDecimal;
 				}
 			}
 
