@@ -255,6 +255,7 @@ namespace Noemi.Presentation.Facadier.Graph
 		public Acces(float x1, float y1, float x2, float y2, Pen pen)
 		{
 			this._pen = pen;
+			_penMoise = PENS.pMaille;
 			initPoints(x1, y1, x2, y2);
 		}
 
