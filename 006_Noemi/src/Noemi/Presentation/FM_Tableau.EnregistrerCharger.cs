@@ -12,6 +12,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Drawing;
+using System.Globalization;
 using System.IO;
 using System.IO.Compression;
 using System.Linq;
@@ -44,17 +45,18 @@ namespace Noemi.Presentation
                     // character, leaving the mesh size as text.
                     str = str.Substring(test, str.Length - (test + 1)); // enlever les parentheses
 
-                    if (!str.Contains(","))
+                    if (!str.Contains(",") && !str.Contains("."))
                     {
-                        // float.Parse below uses the current culture, so a whole size gets a comma
-                        // decimal part, e.g. "2" becomes "2,0".
+                        // float.Parse below reads the comma as the decimal separator, so a whole size
+                        // gets a comma decimal part, e.g. "2" becomes "2,0"; a size written with a dot
+                        // (dot-decimal culture) is left as it is.
                         str += ",0"; // ex: (2) -> (2,0)
                     }
 
                     //Recherche de l'indice dans mailleSizes
                     foreach (float maille in mailleSizes)
                     {
-                        if ((str != null) && (float.Parse(str) == maille))
+                        if ((str != null) && (float.Parse(str.Replace(',', '.'), CultureInfo.InvariantCulture) == maille))
                         {
                             // If no entry of mailleSizes matches, indice stays 0 and the first
                             // mesh size is the one tested.
@@ -365,7 +367,8 @@ namespace Noemi.Presentation
                         // Without a list name, a default file name is used in the temp folder.
                         String cheminFichierNoemi = Constante.tempPath + "\\" + (String.IsNullOrWhiteSpace(nomFichier) ? "FichierNoemi" : nomFichier) + Constante.societe_extension;
                         sauve(cheminFichierNoemi);
-                        fichiers.Add(cheminFichierNoemi);
+                        if (!sauveEchec)
+                            fichiers.Add(cheminFichierNoemi);
                     }
 
                     if (frmMail.isPlan)
@@ -460,8 +463,8 @@ namespace Noemi.Presentation
 
                     sauve(cheminFichier);
 
-                    isSave = true;
-                    res = true;
+                    isSave = !sauveEchec;
+                    res = !sauveEchec;
                 }
                 else
                 {
@@ -479,8 +482,10 @@ namespace Noemi.Presentation
             }
             return res;
         }
+        private bool sauveEchec = false;
         public void sauve(String fileName)
         {
+            sauveEchec = false;
             try
             {
                 //on enregistre les informations du dgv
@@ -525,6 +530,7 @@ namespace Noemi.Presentation
             catch (Exception e)
             {
                 // un problème.
+                sauveEchec = true;
                 NoemiError monErreur = new NoemiError(maRM.GetString("Erreur3"),
                    "\nNoemi.FM_Tableau.sauve()", e.Message + e.InnerException + e.StackTrace);
                 monErreur.ShowError();
