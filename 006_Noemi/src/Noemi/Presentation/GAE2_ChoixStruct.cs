@@ -340,6 +340,8 @@ namespace Noemi.Presentation
             string mySoc = cbSociete.Text;
             string myAgence = cbAgence.Text;
             List<string[]> listeAffaire = new List<string[]>();
+            if (cbSociete.SelectedItem == null || cbAgence.SelectedItem == null)
+                return;
             // verification affaire deja existante
             if (!isPrepa || affaireExistante(ref listeAffaire, mySoc.Substring(0, 1), myAgence.Substring(0, 3)))
             {
