@@ -366,8 +366,10 @@ namespace Noemi.Presentation.Helicrab
         }
         private void textBoxHauteur_TextChanged(object sender, EventArgs e)
         {
-            // Empty text is skipped because Convert.ToDecimal throws on it.
-            if (!string.IsNullOrEmpty(textBoxHauteur.Text))
+            // Text that does not parse, such as empty text or a lone separator, is skipped
+            // because Convert.ToDecimal throws on it.
+            decimal hauteurSaisie;
+            if (decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out hauteurSaisie))
                 setAffichageAvertissement();
         }
     }

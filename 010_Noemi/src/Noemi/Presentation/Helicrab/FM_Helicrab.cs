@@ -490,9 +490,10 @@ namespace Noemi.Presentation.Helicrab
 
         private void textBoxHauteur_TextChanged(object sender, EventArgs e)
         {
-            // An empty field is skipped because parsing it would fail; bt_Ok_Click turns empty
-            // into "0", which then fails the 3 m minimum.
-            if (!string.IsNullOrEmpty(textBoxHauteur.Text))
+            // A field that does not parse, such as an empty one or a lone separator, is skipped;
+            // bt_Ok_Click turns empty into "0", which then fails the 3 m minimum.
+            decimal hauteurSaisie;
+            if (decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out hauteurSaisie))
             {
                 setAffichageAvertissement();
             }
