@@ -53,8 +53,8 @@ namespace Noemi.Presentation
 
         public void saveWin(Form fm)
         {
-            this.state = fm.WindowState;
-            this.size = fm.Size;
+            this.state = fm.WindowState == FormWindowState.Minimized ? FormWindowState.Normal : fm.WindowState;
+            this.size = fm.WindowState == FormWindowState.Minimized ? fm.RestoreBounds.Size : fm.Size;
         }
 
         /// <summary>
