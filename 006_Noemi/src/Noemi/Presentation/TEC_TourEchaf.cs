@@ -324,7 +324,7 @@ namespace Noemi.Presentation
                 {
                     cbb_NbrPied.Enabled = true;
                     this.cbb_NbrPied.SelectedIndex = 1;
-                    cbb_LongueurCadre.DataSource = new string[] { "1m50", "1m00" };
+                    cbb_LongueurCadre.DataSource = new string[] { "1m50-1m50", "1m50-1m00", "1m00-1m00" };
                     cbb_LargeurCadre.DataSource = new string[] { "1m50", "1m00" };
                 }
                 //aucun clavetage -> 4 pieds
@@ -652,6 +652,8 @@ namespace Noemi.Presentation
                         Constante.message_plancher_montage = "Prévoir 4 planchers à trappes";
                     }
                 }
+                else
+                    Constante.message_plancher_montage = " ";
             }
             else
                 Constante.message_plancher_montage = " ";
