@@ -510,8 +510,8 @@ namespace Noemi.Presentation.TaldaNor
 		}
 
 		/// <summary>
-		/// Tries to set non-rotated panels on linking cells. A wide rotated cell, or a tall
-		/// non-rotated one, is changed to non-rotated only when the reinforced-beam count does not
+		/// Tries to change the panel direction of linking cells. A wide rotated cell is changed to
+		/// non-rotated, or a tall non-rotated one to rotated, only when the reinforced-beam count does not
 		/// grow and no loaded edge shared with a linking neighbour would go over its limit.
 		/// </summary>
 		public void optimisationPlancherLiaison()
@@ -563,7 +563,7 @@ namespace Noemi.Presentation.TaldaNor
 							}
 							if (flag && num <= 0)
 							{
-								// In both branches the result is always non-rotated.
+								// In this branch the result is always non-rotated.
 								infoMaille.isRotationPlancher = false;
 								infoMaille.majGraphPlancher();
 							}
@@ -599,7 +599,7 @@ namespace Noemi.Presentation.TaldaNor
 						}
 						if (flag2 && num2 <= 0)
 						{
-							infoMaille.isRotationPlancher = false;
+							infoMaille.isRotationPlancher = true;
 							infoMaille.majGraphPlancher();
 						}
 					}
