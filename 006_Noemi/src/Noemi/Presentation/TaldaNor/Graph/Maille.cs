@@ -68,6 +68,7 @@ namespace Noemi.Presentation.TaldaNor.Graph
       // The shared pen is referenced, not copied, so changes to PENS.pMaille affect every cell.
       _pen = PENS.pMaille;
       _rectangle = rect;
+      ratio = 1m;
     }
     /// <summary>
     /// Constructeur de base.
