@@ -64,7 +64,7 @@ namespace Noemi.Presentation.TaldaNor
         public int getLiaisonMax(float heightTec, float widthTec)
         {           
             float sh = Math.Min(heightTec, widthTec);
-            return (int)Math.Truncate((double)(3.5f * sh));            
+            return (int)Math.Ceiling((double)(3.5f * sh)) - 1;            
         }
     }
 }
