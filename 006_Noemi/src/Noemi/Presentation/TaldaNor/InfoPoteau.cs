@@ -83,12 +83,14 @@ namespace Noemi.Presentation.TaldaNor
             }
         }
         /// <summary>
-        /// Hit test uses the uncentred rectangle, so it is offset by half a size from the drawn
+        /// Hit test uses the rectangle centred on its corner, matching the drawn
         /// post.
         /// </summary>
         public bool isClick(int x, int y)
         {
-            return _Rectangle.Contains(x, y);
+            return new Rectangle(
+              _Rectangle.X - _Rectangle.Width / 2, _Rectangle.Y - _Rectangle.Height / 2,
+              _Rectangle.Width, _Rectangle.Height).Contains(x, y);
         }
         #endregion
     }
