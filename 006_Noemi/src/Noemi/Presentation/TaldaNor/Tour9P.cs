@@ -310,9 +310,9 @@ namespace Noemi.Presentation.TaldaNor
             // These three cells are children 3, 4 and 5 of the first face and are used under the
             // names they have here.
             InfoMaille imG = listIMaille[0];
-            InfoMaille imBC = imG.tMaille[3];
-            InfoMaille imBD = imG.tMaille[4];
-            InfoMaille imD = imG.tMaille[5];
+            InfoMaille imBC = imG.tMaille != null ? imG.tMaille[3] : null;
+            InfoMaille imBD = imG.tMaille != null ? imG.tMaille[4] : null;
+            InfoMaille imD = imG.tMaille != null ? imG.tMaille[5] : null;
 
             // This counts only internal high entrances, which are capped at two. External
             // entrances on console cells are never counted.

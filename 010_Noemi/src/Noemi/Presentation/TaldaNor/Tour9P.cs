@@ -218,9 +218,9 @@ namespace Noemi.Presentation.TaldaNor
             InfoMaille infoMaille_0 = listIMaille[0]; //Le premier quadrant de la Tour
             // Cells 1 to 3 are taken from the neighbours of cell 0 at indexes 3, 4 and 5, not from
             // listIMaille. This method therefore depends on how cell 0 is linked to the others.
-            InfoMaille infoMaille_1 = infoMaille_0.tMaille[3];
-            InfoMaille infoMaille_2 = infoMaille_0.tMaille[4];
-            InfoMaille infoMaille_3 = infoMaille_0.tMaille[5];
+            InfoMaille infoMaille_1 = infoMaille_0.tMaille != null ? infoMaille_0.tMaille[3] : null;
+            InfoMaille infoMaille_2 = infoMaille_0.tMaille != null ? infoMaille_0.tMaille[4] : null;
+            InfoMaille infoMaille_3 = infoMaille_0.tMaille != null ? infoMaille_0.tMaille[5] : null;
             // Counts the top entries added through link bays by LOI1 and LOI2. Console bays set
             // below do not increase it.
             int etage = 0;
