@@ -29,7 +29,7 @@ namespace Noemi.Presentation.Volume
         }
 
         /// <summary>
-        /// Rebuilds the whole plan from myStructure, which must be set before this runs. The
+        /// Rebuilds the whole plan from myStructure. Nothing is drawn while it is unset. The
         /// drawing is scaled against a reference view of 600 by 450, then rescaled to the control's
         /// actual size.
         /// </summary>
@@ -37,6 +37,10 @@ namespace Noemi.Presentation.Volume
         {
             /// effacer tout les elements
             this.plan.Children.Clear();
+            if (this.myStructure == null)
+            {
+                return;
+            }
             
             // création du décalage en longueur de l'entièreté du dessin
             float empatementConsole = 0;
