@@ -97,8 +97,11 @@ namespace Noemi.Presentation.Volume
         public void setDataDescenteDeCharge(object sender, EventArgs e)
         {
             // Keeps a copy of the structure before it is recomputed. This uses fenetre, which only
-            // the two-argument constructor sets, so the handler needs that constructor.
-            this.fenetre.saveAvantDescenteDeCharge(myStructure);
+            // the two-argument constructor sets, so the copy is skipped when fenetre is null.
+            if (this.fenetre != null)
+            {
+                this.fenetre.saveAvantDescenteDeCharge(myStructure);
+            }
             myStructure.CreerDocumentDxf();
             // The combo box holds KeyValuePair<int, string> items. Key is the load in daN/m2 that
             // goes into the calculation, and Value is the text shown.

@@ -172,9 +172,12 @@ namespace Belsalix.Presentation.Volume
         }
         public void setDataDescenteDeCharge(object sender, EventArgs e)
         {
-            // Only the two-argument constructor sets fenetre, so only that form can handle a load
-            // change. The state is saved before the structure is reset and recomputed.
-            fenetre.saveAvantDescenteDeCharge(myStructure);
+            // The state is saved before the structure is reset and recomputed. Only the
+            // two-argument constructor sets fenetre, so the save is skipped when it is null.
+            if (fenetre != null)
+            {
+                fenetre.saveAvantDescenteDeCharge(myStructure);
+            }
             // The DXF document is rebuilt before the new calculation, just as in the constructors.
             this.myStructure.CreerDocumentDxf();
             // This cast holds only while every combo item is a KeyValuePair<int, string>, as added
