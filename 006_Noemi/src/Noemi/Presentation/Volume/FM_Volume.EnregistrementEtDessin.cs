@@ -582,6 +582,7 @@ namespace Noemi.Presentation.Volume
                     {
                         fractionnaire2 = fractionnaire2 - 2;
                     }
+                    fractionnaire2 = (float)Math.Round(fractionnaire2, 5);
 
                     // fractionnaire1 is the same position moved by one metre, with 1.5 turned to
                     // 0.5. Example: 1.5 gives 0.5, so start index 0; 0.5 gives 1.5, so index 1.

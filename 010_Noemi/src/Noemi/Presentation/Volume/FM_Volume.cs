@@ -566,6 +566,7 @@ namespace Noemi.Presentation.Volume
 					{
 						myHauteur3 -= 2;
 					}
+					myHauteur3 = (float)System.Math.Round(myHauteur3, 5);
 					// compléter pour obtenir ectef
 					float myHauteurCalcule = myHauteur3 + 1;
 					// cas spécifique : hauteur plancher Base = 1.5
