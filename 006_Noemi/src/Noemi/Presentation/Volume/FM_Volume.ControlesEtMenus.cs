@@ -118,7 +118,7 @@ namespace Noemi.Presentation.Volume
                     {
                         rightMaille = listInfoMaille[i][pos + 1];
                     }
-                    else if (ajoutUser)
+                    else if (ajoutUser && pos > 0)
                     {
                         if (listInfoMaille[i][pos - 1].height.rangeeStab) //rangee stab
                         {
@@ -138,7 +138,7 @@ namespace Noemi.Presentation.Volume
                     {
                         leftMaille = listInfoMaille[i][pos - 1];
                     }
-                    else if (ajoutUser)
+                    else if (ajoutUser && pos + 1 < widthRangeeList.Count)
                     {
                         if (listInfoMaille[i][pos + 1].height.rangeeStab) //rangee stab
                         {

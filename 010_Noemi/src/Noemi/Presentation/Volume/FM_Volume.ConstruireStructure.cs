@@ -295,7 +295,7 @@ namespace Noemi.Presentation.Volume
                     {
                         iMailleNext = this.listInfoMaille[i][pos + 1];
                     }
-                    else if (ajoutUser)
+                    else if (ajoutUser && pos > 0)
                     {
                         // This is the column version of the row rule, with the axes swapped.
                         // Appending after the last column: a stabiliser row gives a stabiliser, a
@@ -319,7 +319,7 @@ namespace Noemi.Presentation.Volume
                     {
                         iMailleBack = this.listInfoMaille[i][pos - 1];
                     }
-                    else if (ajoutUser)
+                    else if (ajoutUser && pos + 1 < this.widthRangeeList.Count)
                     {
                         if (this.listInfoMaille[i][pos + 1].height.rangeeStab)
                         {
