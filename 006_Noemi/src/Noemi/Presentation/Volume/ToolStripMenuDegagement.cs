@@ -132,8 +132,10 @@ namespace Noemi.Presentation.Volume {
                     && iRangee.idDimension == 8) {
                 list.Add(degMDToolStripMenuItem);
                 list.Add(degPoutreToolStripMenuItem);
-            } else
+            } else {
+                idTypeDeg = 0;
                 return getHauteurDeg();
+            }
 
             return list.ToArray();
         }

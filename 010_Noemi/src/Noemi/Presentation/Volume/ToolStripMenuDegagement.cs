@@ -159,8 +159,7 @@ namespace Noemi.Presentation.Volume
             List<ToolStripMenuItem> listToolItem = new List<ToolStripMenuItem>();            
           
             // Brace or beam is offered only when the neighbour and the current bay share an
-            // idDimension of 6, 7 or 8. Otherwise the height list is shown directly with the type
-            // last hovered.
+            // idDimension of 6, 7 or 8. Otherwise the height list is shown directly for a brace.
             if ((idDimensionExt == 6 && iRangee.idDimension == 6)
                 || (idDimensionExt == 7 && iRangee.idDimension == 7)
                 || (idDimensionExt == 8 && iRangee.idDimension == 8))
@@ -170,6 +169,7 @@ namespace Noemi.Presentation.Volume
             }
             else
             {        
+                this.idTypeDeg = 0;
                 return getHauteurDeg();
             }
          
