@@ -46,11 +46,15 @@ namespace Noemi {
                 // Another copy counts only when it runs from the same executable file, so copies
                 // installed in other folders do not block each other.
                 foreach (Process process in Process.GetProcessesByName(current.ProcessName)) {
-                    if (process.Id != current.Id && process.MainModule.FileName == current.MainModule.FileName) {
-                        // A copy with no main window yet gives IntPtr.Zero, so this one goes on to
-                        // start as well.
-                        otherInstance = process.MainWindowHandle;
-                        break;
+                    try {
+                        if (process.Id != current.Id && process.MainModule.FileName == current.MainModule.FileName) {
+                            // A copy with no main window yet gives IntPtr.Zero, so this one goes on to
+                            // start as well.
+                            otherInstance = process.MainWindowHandle;
+                            break;
+                        }
+                    } catch (System.ComponentModel.Win32Exception) {
+                        // A process whose module cannot be read belongs to another user; it is skipped.
                     }
                 }
                 // Mono has neither the window handles of other processes nor user32: there the first
