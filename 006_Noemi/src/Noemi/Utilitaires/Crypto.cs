@@ -192,7 +192,10 @@ namespace Noemi.Utilitaires
                 using (CryptoStream stream = new CryptoStream(msDecrypt, decryptor, CryptoStreamMode.Read))
                 {
                     byte[] buffer = new byte[cipherData.Length];
-                    int decryptedByteCount = stream.Read(buffer, 0, buffer.Length);
+                    int decryptedByteCount = 0;
+                    int lu;
+                    while ((lu = stream.Read(buffer, decryptedByteCount, buffer.Length - decryptedByteCount)) > 0)
+                        decryptedByteCount += lu;
                     
                     byte[] retour = new byte[decryptedByteCount];
                     
