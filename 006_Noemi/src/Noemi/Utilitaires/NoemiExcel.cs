@@ -145,7 +145,7 @@ namespace Noemi.Utilitaires
             // On remplit les tableaux destinés à Excel
             CollectionPiece myPiece = maListe.MonDecompte;
             // The Récup_ACAD macro takes a fixed shape: 17 tables × 601 rows × 5 columns; only
-            // table 1, columns 1 to 4 are filled. More than 599 parts overflow and throw.
+            // table 1, columns 1 to 4 are filled. More than 599 parts are refused.
             string[, ,] stab = new string[17, 601, 5];
             int[] BasLigne = new int[17];
             int[] HautLigne = new int[17];
@@ -155,6 +155,11 @@ namespace Noemi.Utilitaires
 
             foreach (om_Piece Item in myPiece)
             {
+                if (Ligne >= stab.GetLength(1))
+                {
+                    MessageBox.Show("Le décompte dépasse le nombre de lignes transmissibles à Excel.", maRM.GetString("Erreur"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    return false;
+                }
                 // Parts with a zero total leave an empty row but still take a row number, so rows
                 // follow the part order.
                 if (Item.total != 0)
