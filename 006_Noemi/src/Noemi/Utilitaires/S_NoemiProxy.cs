@@ -135,6 +135,7 @@ namespace Noemi.Utilitaires
 
             // true sets bypass on local addresses.
             WebRequest.DefaultWebProxy = new WebProxy(strProxy, true);
+            initCredentials();
 
             // On stocke
             winReg.setNoemiReg(RegKeyProxyAddress, strProxy);
