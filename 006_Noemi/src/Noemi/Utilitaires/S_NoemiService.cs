@@ -72,7 +72,18 @@ namespace Noemi.Utilitaires
         {
             if (srv != null)
             {
-                srv.Close();
+                try
+                {
+                    srv.Close();
+                }
+                catch (CommunicationException)
+                {
+                    srv.Abort();
+                }
+                catch (TimeoutException)
+                {
+                    srv.Abort();
+                }
                 srv = null;
             }
 
