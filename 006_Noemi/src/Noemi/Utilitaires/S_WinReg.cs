@@ -135,7 +135,7 @@ namespace Noemi.Utilitaires
         {
             RegistryKey key = CurrentUserKey.OpenSubKey(path, true);
             if (key == null) { return; }
-            key.DeleteValue(name);
+            key.DeleteValue(name, false);
         }
 
         public string getNoemiReg(string nom)

@@ -209,8 +209,8 @@ namespace Noemi.Utilitaires
                 return;
             }
 
-            // DeleteValue throws when the value does not exist.
-            r.DeleteValue(name);
+            // A value that does not exist is left as it is.
+            r.DeleteValue(name, false);
         }
 
         //Noemi
