@@ -70,13 +70,17 @@ namespace Noemi.Views.Alsazo
         }
 
         /// <summary>
-        /// Replaces the controller and main window but not the page already shown, which keeps the
-        /// controller it was built with.
+        /// Replaces the controller and main window; a maille page already shown is rebuilt with
+        /// the new controller.
         /// </summary>
         internal void setControleur(AlsazoControleur cMulti, FM_Alsazo MainFenetre)
         {
             controleurAlsazo = cMulti;
             this.MainFenetre = MainFenetre;
+            if (pageOutil.Content is PageMaille)
+            {
+                pageOutil.Content = new Noemi.Views.Alsazo.Pages_Outils.PageMaille(controleurAlsazo);
+            }
         }
 
         public void refresh()

@@ -86,6 +86,10 @@ namespace Noemi.Views.Alsazo
         {
             this.controleurAlsazo = cMulti;
             this.MainFenetre = MainFenetre;
+            if (pageOutil.Content is PageMaille)
+            {
+                pageOutil.Content = new PageMaille(controleurAlsazo);
+            }
         }
         /**
         * met à jour l'affichage du module sans changer de page d'outils
