@@ -40,8 +40,8 @@ namespace Noemi.Views.Alsazo {
             this.nbEtoile = nbEtoile;
             this.nivArrierePlan = new List<Shape>();
 
-            // Hit area goes upward from Yinit (Y minus largeur), while the deck goes downward, so
-            // the two cover opposite sides of Yinit.
+            // Hit area goes downward from Yinit (Y plus largeur), like the deck, so
+            // the two cover the same side of Yinit.
             remplirFaceCache(Xinit, Yinit, longueur, largeur);
             this.niveau3D = niveau3D;
             this.controleur = controleur;
@@ -57,8 +57,8 @@ namespace Noemi.Views.Alsazo {
             rect.Stroke = Brushes.Transparent;
             Point p1 = new Point(Xinit, Yinit);
             Point p2 = new Point(Xinit + longueur, Yinit);
-            Point p3 = new Point(Xinit + longueur, Yinit - hauteur);
-            Point p4 = new Point(Xinit, Yinit - hauteur);
+            Point p3 = new Point(Xinit + longueur, Yinit + hauteur);
+            Point p4 = new Point(Xinit, Yinit + hauteur);
             rect.Points.Add(p1);
             rect.Points.Add(p2);
             rect.Points.Add(p3);
