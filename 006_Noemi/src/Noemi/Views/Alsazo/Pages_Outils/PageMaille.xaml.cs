@@ -1,6 +1,7 @@
 using Noemi.Controleur;
 using Noemi.Metier;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Resources;
 using System.Text.RegularExpressions;
@@ -144,10 +145,14 @@ namespace Noemi.Views.Alsazo.Pages_Outils
         {
             if (tb_HauteurPlancher.Text != "")
             {
-                // '.' is replaced by ',' before float.Parse, so parsing assumes a culture whose
-                // decimal separator is ','.
-                tb_HauteurPlancher.Text = tb_HauteurPlancher.Text.Replace(".", ",");
-                float taille = float.Parse(tb_HauteurPlancher.Text);
+                // ',' is replaced by '.' and the value is parsed with the invariant culture, so
+                // either separator is read as the decimal separator.
+                tb_HauteurPlancher.Text = tb_HauteurPlancher.Text.Replace(",", ".");
+                float taille;
+                if (!float.TryParse(tb_HauteurPlancher.Text, NumberStyles.Float, CultureInfo.InvariantCulture, out taille))
+                {
+                    return;
+                }
                 
                 //partie waning
                 if (taille >= 24f)
@@ -229,8 +234,12 @@ namespace Noemi.Views.Alsazo.Pages_Outils
                 KeyValuePair<int, string> items = (KeyValuePair<int, string>)cb_longueurMaille.SelectedItem;
                 int longueur = items.Key;
                 
-                tb_longueurStructure.Text = tb_longueurStructure.Text.Replace(".", ",");
-                float poutreLong = float.Parse(tb_longueurStructure.Text);
+                tb_longueurStructure.Text = tb_longueurStructure.Text.Replace(",", ".");
+                float poutreLong;
+                if (!float.TryParse(tb_longueurStructure.Text, NumberStyles.Float, CultureInfo.InvariantCulture, out poutreLong))
+                {
+                    return;
+                }
                 controleurAlsazo.refaireStructure(longueur, poutreLong);
                 controleurAlsazo.refreshCanva();
             }

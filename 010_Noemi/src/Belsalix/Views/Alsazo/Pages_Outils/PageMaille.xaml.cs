@@ -6,6 +6,7 @@ using Belsalix.Metier.IO;
 using Belsalix.Outils;
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Text;
 using System.Windows;
@@ -143,10 +144,14 @@ namespace Belsalix.Views.Alsazo.Pages_Outils
         {
             if (tb_HauteurPlancher.Text != "")
             {
-                // The dot is replaced with a comma before Single.Parse, which uses the current
-                // culture, so parsing depends on a comma-decimal culture.
-                tb_HauteurPlancher.Text = tb_HauteurPlancher.Text.Replace(".", ",");
-                float newHauteur = Single.Parse(tb_HauteurPlancher.Text);
+                // ',' is replaced by '.' and the value is parsed with the invariant culture, so
+                // either separator is read as the decimal separator.
+                tb_HauteurPlancher.Text = tb_HauteurPlancher.Text.Replace(",", ".");
+                float newHauteur;
+                if (!Single.TryParse(tb_HauteurPlancher.Text, NumberStyles.Float, CultureInfo.InvariantCulture, out newHauteur))
+                {
+                    return;
+                }
 
                 // Any height of 24 m or more raises the standard-limit warning, even when the
                 // value is otherwise accepted below.
@@ -232,11 +237,13 @@ namespace Belsalix.Views.Alsazo.Pages_Outils
             {
                 KeyValuePair<int, string> dictMaille = (KeyValuePair<int, string>)cb_longueurMaille.SelectedItem;
                 int maille = dictMaille.Key;
-                tb_longueurStructure.Text = tb_longueurStructure.Text.Replace(".", ",");
+                tb_longueurStructure.Text = tb_longueurStructure.Text.Replace(",", ".");
 
-                // Single.Parse throws on an empty or malformed length, and nothing guards against
-                // it here.
-                float longeur = Single.Parse(tb_longueurStructure.Text);
+                float longeur;
+                if (!Single.TryParse(tb_longueurStructure.Text, NumberStyles.Float, CultureInfo.InvariantCulture, out longeur))
+                {
+                    return;
+                }
                 controleurAlsazo.refaireStructure(maille, longeur);
                 controleurAlsazo.refreshCanva();
             }
