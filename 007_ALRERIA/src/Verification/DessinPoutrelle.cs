@@ -86,9 +86,13 @@ namespace ALRERIA.Verification
             using (Stream stream = new MemoryStream())
             {
                 encoder.Save(stream);
+                stream.Position = 0;
                 // The PNG round trip through a stream turns the WPF bitmap into a
                 // System.Drawing.Bitmap.
-                return new System.Drawing.Bitmap(stream);
+                using (System.Drawing.Bitmap source = new System.Drawing.Bitmap(stream))
+                {
+                    return new System.Drawing.Bitmap(source);
+                }
             }
         }
 
