@@ -546,9 +546,9 @@ namespace ALRERIA.ViewModels.TourechafIsolee
                 uc_ReglageVerin9PViewModelPied.ReglageVerinsMilieuGaucheViewModel.AltitudePied = tourechaf9P.ReglageVerinsMilieuGauche.AltitudePied;
                 uc_ReglageVerin9PViewModelPied.ReglageVerinsMilieuMilieuViewModel.AltitudePied = tourechaf9P.ReglageVerinsMilieuMilieu.AltitudePied;
                 uc_ReglageVerin9PViewModelPied.ReglageVerinsMilieuDroiteViewModel.AltitudePied = tourechaf9P.ReglageVerinsMilieuDroite.AltitudePied;
-                uc_ReglageVerin9PViewModelPied.ReglageVerinsHautGaucheViewModel.AltitudePied = tourechaf9P.ReglageVerinsBasGauche.AltitudePied;
-                uc_ReglageVerin9PViewModelPied.ReglageVerinsHautMilieuViewModel.AltitudePied = tourechaf9P.ReglageVerinsBasMilieu.AltitudePied;
-                uc_ReglageVerin9PViewModelPied.ReglageVerinsHautDroiteViewModel.AltitudePied = tourechaf9P.ReglageVerinsBasDroite.AltitudePied;
+                uc_ReglageVerin9PViewModelPied.ReglageVerinsHautGaucheViewModel.AltitudePied = tourechaf9P.ReglageVerinsHautGauche.AltitudePied;
+                uc_ReglageVerin9PViewModelPied.ReglageVerinsHautMilieuViewModel.AltitudePied = tourechaf9P.ReglageVerinsHautMilieu.AltitudePied;
+                uc_ReglageVerin9PViewModelPied.ReglageVerinsHautDroiteViewModel.AltitudePied = tourechaf9P.ReglageVerinsHautDroite.AltitudePied;
                 
 
 
@@ -567,9 +567,9 @@ namespace ALRERIA.ViewModels.TourechafIsolee
                 uc_ReglageVerin9PViewModelTete.ReglageVerinsMilieuGaucheViewModel.AltitudePied = tourechaf9P.ReglageVerinsMilieuGauche.AltitudePied;
                 uc_ReglageVerin9PViewModelTete.ReglageVerinsMilieuMilieuViewModel.AltitudePied = tourechaf9P.ReglageVerinsMilieuMilieu.AltitudePied;
                 uc_ReglageVerin9PViewModelTete.ReglageVerinsMilieuDroiteViewModel.AltitudePied = tourechaf9P.ReglageVerinsMilieuDroite.AltitudePied;
-                uc_ReglageVerin9PViewModelTete.ReglageVerinsHautGaucheViewModel.AltitudePied = tourechaf9P.ReglageVerinsBasGauche.AltitudePied;
-                uc_ReglageVerin9PViewModelTete.ReglageVerinsHautMilieuViewModel.AltitudePied = tourechaf9P.ReglageVerinsBasMilieu.AltitudePied;
-                uc_ReglageVerin9PViewModelTete.ReglageVerinsHautDroiteViewModel.AltitudePied = tourechaf9P.ReglageVerinsBasDroite.AltitudePied;
+                uc_ReglageVerin9PViewModelTete.ReglageVerinsHautGaucheViewModel.AltitudePied = tourechaf9P.ReglageVerinsHautGauche.AltitudePied;
+                uc_ReglageVerin9PViewModelTete.ReglageVerinsHautMilieuViewModel.AltitudePied = tourechaf9P.ReglageVerinsHautMilieu.AltitudePied;
+                uc_ReglageVerin9PViewModelTete.ReglageVerinsHautDroiteViewModel.AltitudePied = tourechaf9P.ReglageVerinsHautDroite.AltitudePied;
             }
         }
 
@@ -720,8 +720,8 @@ namespace ALRERIA.ViewModels.TourechafIsolee
 
             if (model.Tourechaf is ITourechaf4P)
             {
-                CurrentPageToecTete = new UC_ReglageVerin4PPied(uc_ReglageVerin4PViewModelTete);
-                CurrentPageToecPied = new UC_ReglageVerin4PTete(uc_ReglageVerin4PViewModelPied);
+                CurrentPageToecTete = new UC_ReglageVerin4PTete(uc_ReglageVerin4PViewModelTete);
+                CurrentPageToecPied = new UC_ReglageVerin4PPied(uc_ReglageVerin4PViewModelPied);
             }
             else if (model.Tourechaf is ITourechaf6P)
             {
