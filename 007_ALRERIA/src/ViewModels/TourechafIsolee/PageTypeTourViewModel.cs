@@ -91,6 +91,8 @@ namespace ALRERIA.ViewModels.TourechafIsolee
 
                 OnPropertyChanged(nameof(AltitudeFondDeFourche));
                 model.majHauteur(true);
+                OnPropertyChanged(nameof(DernierPlancher));
+                ValidateProperty(DernierPlancher, nameof(DernierPlancher));
             }
         }
         /// <summary>
