@@ -34,6 +34,7 @@ namespace ALRERIA.Views.TourechafIsolee
             typeof(double),
             typeof(UC_ReglageVerinAltimetrie)
         );
+        public static readonly DependencyProperty AltimetrieProperty = AltitudeProperty;
 
         public double Altimetrie
         {
@@ -49,6 +50,7 @@ namespace ALRERIA.Views.TourechafIsolee
         typeof(double),
         typeof(UC_ReglageVerinAltimetrie)
         );
+        public static readonly DependencyProperty DecalageProperty = ReglageProperty;
 
         public double Decalage
         {
