@@ -73,9 +73,8 @@ namespace ALRERIA.Views.TourechafIsolee
 
         private void annuler_Click(object sender, RoutedEventArgs e)
         {
-            // This always removes the first entry, and it throws ArgumentOutOfRangeException once
-            // the list is empty.
-            parametreList.RemoveAt(0);
+            // Cancelling closes the window without touching the list.
+            this.Close();
         }
 
         /// <summary>
