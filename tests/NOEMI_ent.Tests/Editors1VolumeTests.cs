@@ -88,6 +88,27 @@ namespace NOEMI_ent.Tests
             }
         }
 
+        [Fact]
+        public void ajouter_une_colonne_apres_les_avoir_toutes_retirees()
+        {
+            using (var e = new Editeurs1())
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
+                e.Quand<FM_Volume>(f =>
+                {
+                    Clic(f, "bt_start_Click");
+                    var colonnes = Champ<System.Collections.Generic.List<InfoRangee>>(f, "widthRangeeList");
+                    foreach (InfoRangee r in colonnes.ToList())
+                        Appel(f, "bt_lessPanelWidth_Click", new PictureBox { Tag = r }, EventArgs.Empty);
+                    Appel(f, "bt_morePanelWidth_Click", Champ<System.Collections.Generic.List<PictureBox>>(f, "widthPbMore")[0], EventArgs.Empty);
+                    Assert.Single(colonnes);
+                    Assert.All(Champ<System.Collections.Generic.List<System.Collections.Generic.List<InfoMaille>>>(f, "listInfoMaille"), l => Assert.Single(l));
+                    f.DialogResult = DialogResult.Cancel;
+                });
+                e.Colonne(0);
+            }
+        }
+
         /// <summary>
         /// The load calculation button (FM_Volume.buttonDescenteDeCharge_Click) saves a copy and opens
         /// ENT_DescenteVolume on it, whose type holds the WPF host (not loadable here): its

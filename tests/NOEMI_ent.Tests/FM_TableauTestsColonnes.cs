@@ -127,6 +127,20 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
+        public void CollerLaListeDesPiecesGardeLesQuantitesSaisies()
+        {
+            using (var j = new TableauJeu())
+            {
+                j.DeuxColonnes();
+                j.Colonne(0, "copierContextToolStripMenuItem_Click_1");
+                j.Puis(Boite(DialogResult.Yes)).Colonne(1, "collerListeDesPiècesToolStripMenuItem_Click");
+                var s = j.F.MaListe.MesStructures[1];
+                Assert.Equal(12, Nb(s, "023641-4"));
+                Assert.Equal(4, Nb(s, "023699-2"));
+            }
+        }
+
+        [Fact]
         public void InsererLeDecompteDUnAutreProjet()
         {
             string chemin = Path.Combine(Dir("decompte-autre-projet"), "autre.ent");
