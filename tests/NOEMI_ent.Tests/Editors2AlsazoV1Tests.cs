@@ -168,5 +168,35 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(10, Inserts(PlanDxf(t, s))["SC_Embase"]);
             }
         }
+
+        [Fact]
+        public void Alsazo_v1_stabilisateur_interieur_lisse_chaque_maille_a_sa_longueur()
+        {
+            using (FM_Tableau t = Tableau())
+            {
+                var s0 = new om_Alsazo(1, Catalogue(t), t.MaListe.MonDecompte);
+                Modales m = null;
+                using (m = new Modales(f =>
+                {
+                    Champ<TextBox>(f, "tb_Hauteur").Text = "5,9";
+                    Champ<NumericUpDown>(f, "num_M250").Value = 3;
+                    Champ<NumericUpDown>(f, "num_M200").Value = 2;
+                    Champ<CheckBox>(f, "cb_StabInt").Checked = true;
+                    Champ<ComboBox>(f, "cbb_LargeurStabInterieur").SelectedIndex = 3;
+                    Clic(f, "bt_Valider_Click");
+                }) { Reponse = DialogResult.Yes })
+                {
+                    Ouvrir(t, "openCrab", s0);
+                    m.Verifier();
+                }
+                var s = Assert.IsType<om_Alsazo>(t.MaListe.MesStructures[1]);
+                Assert.True(s.stabInterieur.active);
+                // Bays 2.00, 2.00, 2.50, 2.50, 2.50: beside the 12 ledgers of 2.00 m and 18 of
+                // 2.50 m of the structure, each stabiliser adds one ledger of its own bay's length.
+                var plan = Inserts(PlanDxf(t, s));
+                Assert.Equal(14, plan["lc200"]);
+                Assert.Equal(21, plan["lc250"]);
+            }
+        }
     }
 }
