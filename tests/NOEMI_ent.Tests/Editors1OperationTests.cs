@@ -67,5 +67,31 @@ namespace NOEMI_ent.Tests
                 Assert.Equal("Max(A,B)", c.Commentaire);
             }
         }
+
+        [Fact]
+        public void Operation_rouverte_puis_annulee_garde_ses_quantites_dans_sa_colonne()
+        {
+            using (var e = new Editeurs1())
+            {
+                e.Volume(0, 7.5m, 5m);
+                e.Volume(1, 2.5m, 2.5m);
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "OPERATION"));
+                e.Quand<FM_CalculStructure>(f =>
+                {
+                    Champ<TextBox>(f, "tb_Operation").Text = "A-B";
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.Colonne(2);
+
+                // Reopened, then cancelled: the column keeps A-B, on the parts as the grid reads them.
+                e.Quand<FM_CalculStructure>(f => Clic(f, "bt_Annuler_Click"));
+                e.Colonne(2);
+                var c = e.Tableau.MaListe.MesStructures[2];
+                Assert.Equal("A-B", c.Commentaire);
+                Assert.Equal(new[] { "023699-2=8", "023705-7=-1" }, e.Tableau.MaListe.MonDecompte
+                    .SelectMany(p => p.mesCompteurs).Where(k => k.structure.indexStruct == 2 && k.nombre != 0)
+                    .Select(k => k.piece.Reference + "=" + k.nombre).OrderBy(x => x));
+            }
+        }
     }
 }

@@ -198,5 +198,67 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(21, plan["lc250"]);
             }
         }
+
+        [Fact]
+        public void Alsazo_v1_degagement_puis_une_maille_de_moins_retire_cette_maille_de_l_ordre()
+        {
+            using (FM_Tableau t = Tableau())
+            {
+                var s0 = new om_Alsazo(1, Catalogue(t), t.MaListe.MonDecompte);
+                Modales m = null;
+                using (m = new Modales(f =>
+                {
+                    Champ<TextBox>(f, "tb_Hauteur").Text = "5,9";
+                    Champ<NumericUpDown>(f, "num_M250").Value = 3;
+                    Champ<NumericUpDown>(f, "num_M200").Value = 2;
+                    Champ<NumericUpDown>(f, "num_M300").Value = 1;
+                    Clic(f, "bt_AjoutDegagem_Click");
+                    // The 3.00 m bay, last in the order, taken off again.
+                    var m300 = Champ<NumericUpDown>(f, "num_M300");
+                    Appel(f, "numFocusChanged_Enter", m300, System.EventArgs.Empty);
+                    m300.Value = 0;
+                    Clic(f, "bt_Valider_Click");
+                }, d => Clic(d, "BT_ValiderD_Click")))
+                {
+                    Ouvrir(t, "openCrab", s0);
+                    m.Verifier();
+                }
+                var s = Assert.IsType<om_Alsazo>(t.MaListe.MesStructures[1]);
+                Assert.Equal(new[] { 8, 7, 7, 8, 8, -1 }, s.OrdreMailles);
+            }
+        }
+
+        [Fact]
+        public void Alsazo_v1_degagement_poutre_garde_sa_hauteur_apres_l_ordre_des_mailles()
+        {
+            using (FM_Tableau t = Tableau())
+            {
+                var s0 = new om_Alsazo(1, Catalogue(t), t.MaListe.MonDecompte);
+                Modales m = null;
+                using (m = new Modales(f =>
+                {
+                    Champ<TextBox>(f, "tb_Hauteur").Text = "5,9";
+                    Champ<NumericUpDown>(f, "num_M250").Value = 3;
+                    Champ<NumericUpDown>(f, "num_M200").Value = 2;
+                    Clic(f, "bt_AjoutDegagem_Click");
+                    Clic(f, "bt_Definir_Click");
+                    Clic(f, "bt_Valider_Click");
+                }, d =>
+                {
+                    // A 5.00 m beam over two 2.50 m bays, passage at the highest offered, 5.40 m.
+                    Champ<CheckBox>(d, "cb_Poutre500").Checked = true;
+                    Champ<ComboBox>(d, "cbb_Hauteur").SelectedIndex = Champ<ComboBox>(d, "cbb_Hauteur").FindStringExact("5,4");
+                    Clic(d, "BT_ValiderD_Click");
+                }, mm => Clic(mm, "BT_valider_Click")))
+                {
+                    Ouvrir(t, "openCrab", s0);
+                    m.Verifier();
+                }
+                var s = Assert.IsType<om_Alsazo>(t.MaListe.MesStructures[1]);
+                Assert.True(s.isDegagement);
+                // Stored as the clearance dialog stores it: the beam 0.5 m above the passage.
+                Assert.Equal(5900f, s.hauteurDegagement[0], 1);
+            }
+        }
     }
 }
