@@ -56,5 +56,31 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(blocs.Count(b => b == "TOEC-C150"), revit.Count(b => b == "TOEC-C150"));
             }
         }
+
+        [Fact]
+        public void TaldaNor_plan_refait_ne_double_pas_les_niveaux()
+        {
+            using (var e = new Editeurs1())
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "TOURECHAF"));
+                e.Quand<FM_TaldaNor>(f =>
+                {
+                    Clic(f, "panelImgAuto4p_Click");
+                    Champ<TextBox>(Champ<UC_Hauteur>(f, "uC_HauteurFF"), "tb_HauteurFF").Text = "5";
+                    Clic(f, "timerHauteur_Tick");
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.SansColisage();
+                e.Colonne(0);
+
+                var s = Assert.IsType<om_TaldaNor>(e.Tableau.MaListe.MesStructures[0]);
+                // The plan is made again on the same tower, as the list does for a loaded structure.
+                s.CreerDocumentDxf();
+                var blocs = Inserts(e.Dxf(s));
+                Assert.Empty(e.Exceptions);
+                Assert.Equal(4, blocs.Count(b => b.StartsWith("TOEC_Embase")));
+                Assert.Equal(4, blocs.Count(b => b.StartsWith("TOEC_Fourche")));
+            }
+        }
     }
 }

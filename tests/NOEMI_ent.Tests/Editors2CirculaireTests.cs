@@ -41,10 +41,11 @@ namespace NOEMI_ent.Tests
                 string dxf = PlanDxf(t, s);
                 var plan = Inserts(dxf);
                 Assert.Empty(MainProgramDataTests.BlocsNonDefinis(dxf));
-                // Posts of 6 m made of 3.00, 2.00, 1.00 and 0.50 m uprights.
-                Assert.Equal(24, plan["25m300"]);
-                Assert.Equal(72, plan["25m200"]);
-                Assert.Equal(48, plan["25m100"]);
+                // Posts of 6 m made of 2.00, 1.00 and 0.50 m uprights: the jack extension shown as
+                // "35,78 cm" is read back as 35.78 cm, so the outer posts start on a 0.50 m upright.
+                Assert.False(plan.ContainsKey("25m300"));
+                Assert.Equal(120, plan["25m200"]);
+                Assert.Equal(24, plan["25m100"]);
                 Assert.Equal(48, plan.First(p => p.Key.StartsWith("SC_Embase_")).Value);
                 Assert.Equal(56, plan["TORT4049"]);
                 Assert.Equal(69, plan["pl150"]);

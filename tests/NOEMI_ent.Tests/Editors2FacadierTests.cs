@@ -92,5 +92,25 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(13, plan["45CC80"]);
             }
         }
+
+        [Fact]
+        public void Facadier_auto_simple_couvre_le_mur_quand_il_reste_plus_de_2m50()
+        {
+            using (FM_Tableau t = Tableau())
+            {
+                var s = Generer(t, "gen_facadier_auto_simple_Click", a =>
+                {
+                    Champ<NumericUpDown>(a, "num_HauteurBase").Value = 4;
+                    Champ<NumericUpDown>(a, "num_HauteurTotale").Value = 6.2m;
+                    Champ<NumericUpDown>(a, "num_LargeurMur").Value = 11.8m;
+                    Champ<ComboBox>(a, "cb_LargeurMaille").Text = "3,0m";
+                    Clic(a, "bt_GenererFacadier_Click");
+                }, out Modales m);
+                // 11.80 m with 3 m bays leaves 2.80 m: the fourth bay is a full one, so the four
+                // bays (12 m) cover the wall with 0.10 m to spare on each side.
+                Assert.Equal(new[] { 300, 300, 300, 300 }, s.structure.mailles.Select(x => x.cmLongeurMaille).ToArray());
+                Assert.Equal(0.1f, s.ecartMurFacadier, 3);
+            }
+        }
     }
 }
