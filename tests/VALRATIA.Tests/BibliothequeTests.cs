@@ -1,4 +1,5 @@
 using System.Linq;
+using System.Reflection;
 using VALRATIA.Bibliotheque;
 using Xunit;
 
@@ -29,6 +30,17 @@ namespace VALRATIA.Tests
             Assert.Equal(new[] { "25m100sn" }, filtered.ListeFamille.Single().Items.Select(t => t.Name).ToArray());
             filtered = bib.ExploreDirectory(montants.PathFile, null, "M2");
             Assert.Equal(new[] { "25m200" }, filtered.ListeFamille.Single().Items.Select(t => t.Name).ToArray());
+        }
+
+        [Fact]
+        public void AnLcrPartGivesTheReplacementItsLengthFromItsName()
+        {
+            // What the replacement of parts by length (DeleteAndInsertPartsExternalEvent) measures its
+            // first selected part by, before it shifts the neighbours.
+            var replace = new DeleteAndInsertPartsExternalEvent();
+            MethodInfo length = typeof(DeleteAndInsertPartsExternalEvent).GetMethod("ExtractLengthFromTypeName", BindingFlags.Instance | BindingFlags.NonPublic);
+
+            Assert.Equal(150.0, (double)length.Invoke(replace, new object[] { "lcr150" }));
         }
     }
 }

@@ -157,5 +157,24 @@ namespace VALRATIA.Tests
             elib.HauteurSortie = 7.5;
             Assert.Equal("A", elib.FaceSortie);
         }
+
+        [Fact]
+        public void CopyingFromAPartWithoutSettingsCopiesNothing()
+        {
+            Bench bench = Bench.Instance;
+            bench.Open("family Montants/Montant.rfa", "instance Montant 25m200 0 0 0");
+            var config = new ConfigurationTourechafIsolee(bench.Host.UIApplication);
+            Niveaux(config, 0, 8.0, 0.4);
+            Appliquer(config);
+            bench.Host.UseInput(new StringReader("10 20 0"));
+            ExternalEvent.RunPending(bench.Host.UIApplication);
+
+            // The placed tower's settings are stored; the upright's family holds none.
+            bench.Host.UIApplication.ActiveUIDocument.Selection.SetElementIds(new[] { bench.Part("25m200").Id });
+            config.CopierPropriete();
+            config.IdlingEvents();
+
+            Assert.Null(config.FamilleCopiee);
+        }
     }
 }

@@ -76,5 +76,21 @@ namespace VALRATIA.Tests
             Assert.Equal(0, box.Min.X, 3);
             Assert.Equal(1.5 / 0.3048, box.Max.X, 3);
         }
+
+        [Fact]
+        public void SymetrieAcrossALineAlongYPutsTheFrameCopyAtItsMirrorImage()
+        {
+            Bench bench = Bench.Instance;
+            bench.Open("family Cadres/TOEC.rfa", "instance TOEC TOEC-C100 0 0 0");
+            bench.Host.UIApplication.ActiveUIDocument.Selection.SetElementIds(bench.All<FamilyInstance>().Select(i => i.Id).ToList());
+
+            // The mirror line is x = 5: both points have the same X.
+            bench.Run("SymetrieCommand", out Result result, "5 0 0", "5 10 0");
+
+            Assert.Equal(Result.Succeeded, result);
+            FamilyInstance frame = bench.All<FamilyInstance>().Single(f => ((LocationPoint)f.Location).Point.X > 1);
+            Assert.True(((LocationPoint)frame.Location).Point.IsAlmostEqualTo(new XYZ(10 - 1 / 0.3048, 0, 0), 1e-6));
+            Assert.True(frame.HandOrientation.IsAlmostEqualTo(new XYZ(1, 0, 0), 1e-6));
+        }
     }
 }
