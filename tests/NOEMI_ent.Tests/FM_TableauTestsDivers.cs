@@ -192,6 +192,38 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
+        public void ImporterDepuisExcelAvecTitreEtEnTeteEnLigne3DepuisLaColonneB()
+        {
+            string xlsx = Path.Combine(Dir("import-excel-titre"), "pieces.xlsx");
+            using (var wb = new ClosedXML.Excel.XLWorkbook())
+            {
+                var ws = wb.AddWorksheet("Commande");
+                ws.Cell(1, 1).Value = "Commande chantier";
+                ws.Cell(3, 2).Value = "Référence"; ws.Cell(3, 3).Value = "Désignation"; ws.Cell(3, 4).Value = "Quantité";
+                ws.Cell(4, 2).Value = "023641-4"; ws.Cell(4, 3).Value = "Anneau"; ws.Cell(4, 4).Value = 5;
+                ws.Cell(5, 2).Value = "NC-EXCEL-1"; ws.Cell(5, 3).Value = "Pièce spéciale"; ws.Cell(5, 4).Value = 2;
+                wb.SaveAs(xlsx);
+            }
+            using (var j = new TableauJeu())
+            {
+                j.Puis(j.Apres<FM_ImportExcel>(f => Appel(f, "buttonImportDeExcel_Click", null, EventArgs.Empty)))
+                 .Puis(Fichier(xlsx))
+                 .Puis(j.Apres<FM_ImportExcel>(f =>
+                 {
+                     Champ<TextBox>(f, "tb_numligneheader").Text = "3";
+                     Champ<ComboBox>(f, "cb_selection_column_ref").SelectedItem = "Référence";
+                     Champ<ComboBox>(f, "cb_select_column_designation").SelectedItem = "Désignation";
+                     Champ<ComboBox>(f, "cb_select_column_quantite").SelectedItem = "Quantité";
+                     Appel(f, "button_insert_line_Click", null, EventArgs.Empty);
+                 }));
+                j.Colonne(0, "buttonImportExcel_Click");
+                var s = j.F.MaListe.MesStructures.First(x => x.NomMateriel == "IMPORT EXCEL");
+                Assert.Equal(new[] { "023641-4=5", "NC-EXCEL-1=2" }, s.mesCompteursPiece.Select(c => c.piece.Reference + "=" + (c.nombreAuto + c.nombreUser)).OrderBy(x => x));
+                Assert.Equal("Pièce spéciale", s.mesCompteursPiece.Single(c => c.piece.Reference == "NC-EXCEL-1").piece.Designation);
+            }
+        }
+
+        [Fact]
         public void ParametrerLeProxy()
         {
             var listener = new TcpListener(IPAddress.Loopback, 0);

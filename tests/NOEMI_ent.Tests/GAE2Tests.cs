@@ -384,6 +384,29 @@ namespace NOEMI_ent.Tests
             }
         }
 
+        [Fact]
+        public void RotationStock_toutes_les_agences_ajoutees_apres_une_recherche_sont_recherchees_au_changement_de_vue()
+        {
+            var liste = Liste("240101");
+            using (var boites = new Boites())
+            using (var f = new FM_RotationStock(liste.MonDecompte, () => liste))
+            {
+                var cbAgence = Champ<ComboBox>(f, "cbAgence");
+                cbAgence.SelectedIndex = cbAgence.FindStringExact("E70 - BORDEAUX");
+                Clic(f, "buttonAjoutAgence_Click");
+                Clic(f, "buttonRecherche_Click");
+                var g = Champ<DataGridView>(f, "dgvRotation");
+                string stockTube() => Convert.ToString(g.Rows.Cast<DataGridViewRow>().Single(r => (string)r.Cells["artCode"].Value == "000040-6").Cells["stockLoc"].Value);
+                Assert.NotEqual("230", stockTube());
+
+                cbAgence.SelectedIndex = cbAgence.FindStringExact("* Toutes les agences");
+                Clic(f, "buttonAjoutAgence_Click");
+                Champ<RadioButton>(f, "rbTaux").Checked = true;
+                Assert.Equal("230", stockTube());
+                Assert.Empty(boites.Textes);
+            }
+        }
+
         // ---------- site balance ----------
 
         [Fact]
@@ -488,6 +511,23 @@ namespace NOEMI_ent.Tests
                 p => (string)p.Attribute("Reference"),
                 p => decimal.Parse((string)p.Attribute("PrixVenteHT")).ToString(System.Globalization.CultureInfo.InvariantCulture) + "/" +
                      decimal.Parse((string)p.Attribute("PrixLocHT")).ToString(System.Globalization.CultureInfo.InvariantCulture));
+        }
+
+        [Fact]
+        public void MajTarif_se_ferme_sans_changer_un_tarif_que_la_liste_des_societes_ne_contient_pas()
+        {
+            var tarifs = new TarifsGAE2();
+            tarifs.init();
+            tarifs.codeSocieteTarif = "I";
+            tarifs.majInfosSociete();
+            using (var boites = new Boites())
+            using (var f = new FM_MajTarif("01/2026", tarifs))
+            {
+                Assert.Equal(-1, Champ<ComboBox>(f, "comboBoxSociete").SelectedIndex);
+                Clic(f, "buttonQuitter_Click");
+                Assert.Equal(DialogResult.OK, f.DialogResult);
+                Assert.Equal("I - EGI", tarifs.nomSocieteTarif);
+            }
         }
 
         [Fact]
