@@ -107,6 +107,27 @@ namespace NOEMI_ent.Tests
             Assert.Empty(boites);
         }
 
+        /// <summary>
+        /// A nested library block (ti100, whose main block carries its part's code) loaded as the
+        /// program loads it: one block record in the plan, and its part registered in the structure.
+        /// </summary>
+        [Fact]
+        public void LePlanDxf_BlocImbriqueAUnSeulEnregistrementEtSaPieceEstComptee()
+        {
+            var s = new om_Structure(0, bd_Pieces.ChargerPiecePiece(Constante.CheminBase + "\\base_piece.xml"), new CollectionPiece());
+            s.CreerDocumentDxf();
+            Assert.True(s.ecrireDxf.CopierFichier("ti100"));
+            s.ecrireDxf.AddEntity(new Insert("ti100", 0f, 0f, 0f));
+            s.InitCartouche("P1", "01/02/2026", "Client", "Chantier");
+            string fichier = Path.Combine(Constante.tempPath, "gaps-plan-imbrique.dxf");
+            s.EcrireFichierDxf(fichier);
+
+            string[] l = File.ReadAllText(fichier).Replace("\r", "").Split('\n');
+            Assert.Equal(1, Enumerable.Range(0, l.Length - 2).Count(i => l[i] == "AcDbBlockTableRecord" && l[i + 1] == "2" && l[i + 2].ToUpper() == "TI100"));
+            Assert.Contains(s.mesCompteursPiece, c => c.piece.Reference == "381311-0");
+            Assert.Empty(boites);
+        }
+
         [Fact]
         public void LaBaseDesPieces_LuParLeChargeurDuProgramme_DonneLaPieceQueCompteLeVolume()
         {

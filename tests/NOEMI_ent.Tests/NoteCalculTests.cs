@@ -170,6 +170,27 @@ namespace NOEMI_ent.Tests
             }
         }
 
+        /// <summary>
+        /// A picture taller than wide (the top view of the Alsazo note, 600 x 800 px) is drawn
+        /// at the note's full height, its width in proportion: 3 126 000 x 4 168 000 EMU.
+        /// </summary>
+        [Fact]
+        public void note_image_plus_haute_que_large_garde_ses_proportions()
+        {
+            string fichier = Path.Combine(Path.GetTempPath(), "NC-image-" + Guid.NewGuid().ToString("N") + ".docx");
+            Constante.initConstante(AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\'), "EE");
+            var g = new GNoteCalculDocx();
+            g.AddSignetBitmap("VueDuDessus", new ImageParam { Name = "VueDuDessus", bitmap = new System.Drawing.Bitmap(600, 800), Width = 600, Height = 800 });
+            using (new Modales())
+                g.creationNoteCalcul(Constante.CheminBase + Textes.GetString("PATH_NdC_Alsazo"), fichier);
+            using (var doc = WordprocessingDocument.Open(fichier, false))
+            {
+                var taille = doc.MainDocumentPart.Document.Descendants<DocumentFormat.OpenXml.Drawing.Wordprocessing.Extent>().Single();
+                Assert.Equal(new long[] { 3126000, 4168000 }, new[] { taille.Cx.Value, taille.Cy.Value });
+            }
+            File.Delete(fichier);
+        }
+
         [Fact]
         public void note_Alsazo_porte_le_vent_et_les_elements_specifiques()
         {
