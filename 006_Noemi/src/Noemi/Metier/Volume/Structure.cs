@@ -108,25 +108,7 @@ namespace Noemi.Metier.Volume
             {
                 foreach (MailleVolume m in f.mailles)
                 {
-                    foreach (INiveau n in m.niveaux)
-                    {
-                        foreach (PetitPoteau pp in n.listePetitsPoteauxArriereDroit)
-                        {
-                            pp.dejaTrace = false;
-                        }
-                        foreach (PetitPoteau pp in n.listePetitsPoteauxArriereGauche)
-                        {
-                            pp.dejaTrace = false;
-                        }
-                        foreach (PetitPoteau pp in n.listePetitsPoteauxAvantDroit)
-                        {
-                            pp.dejaTrace = false;
-                        }
-                        foreach (PetitPoteau pp in n.listePetitsPoteauxAvantGauche)
-                        {
-                            pp.dejaTrace = false;
-                        }
-                    }
+                    resetDejaTrace(m);
                 }
             }
             if (extremiteDroite != null)
