@@ -170,40 +170,16 @@ namespace NOEMI_ent.Tests
                 pre.calculer();
                 Assert.False(pre.PP_Max.Verif);
                 Assert.False(pre.GlobalVerif);
-            }
-        }
 
-        /// <summary>
-        /// The copy that the list makes (copy and paste, or the one put back when an edit is
-        /// cancelled) is checked as its source is: with its admissible deflection (L/500 here) and
-        /// its concrete density (2000 kg/m3), not the defaults L/300 and 2500.
-        /// </summary>
-        [Fact]
-        public void PRE_copie_garde_sa_fleche_admissible_et_sa_masse_volumique()
-        {
-            using (var e = new Editeurs1("MILLS", "CALCUL"))
-            {
-                Bibliotheques();
-                e.Quand<FM_ChoixMateriel>(f => Choisir(f, om_Structure.typeStructure.volumeTecPRE));
-                e.Quand<FM_CalculPRE>(f =>
-                {
-                    var p = Champ<object>(f, "uC_PRE_Param1");
-                    Saisir(p, "textBoxLongueur", "timerLongueur_Tick", "6");
-                    Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "4,5");
-                    Saisir(p, "textBoxHauteurDalle", "timerHauteur_Tick", "3");
-                    Saisir(p, "textEpDalle", "timerEpDalle_Tick", "20");
-                    Clic(f, "bt_Valider_Click");
-                });
-                e.SansColisage();
-                e.Colonne(0);
-
-                var s = Assert.IsType<om_TaldaNorPRE>(e.Tableau.MaListe.MesStructures[0]);
-                s.pre.flAdmUser = 500;
-                s.pre.charge.MasseVolBeton = 2000;
-                s.pre.calculer();
+                // The copy that the list makes (copy and paste, or the one put back when an edit is
+                // cancelled) is checked as its source is: with its admissible deflection (L/500 here)
+                // and its concrete density (2000 kg/m3), not the defaults L/300 and 2500.
+                pre.flAdmUser = 500;
+                pre.charge.MasseVolBeton = 2000;
+                pre.calculer();
                 PRE copie = Assert.IsType<om_TaldaNorPRE>(s.copier()).pre;
                 copie.calculer();
-                Assert.Equal(new[] { s.pre.PP_Max.FLA, s.pre.charge.q, s.pre.PP_Max.PrcMax }, new[] { copie.PP_Max.FLA, copie.charge.q, copie.PP_Max.PrcMax });
+                Assert.Equal(new[] { pre.PP_Max.FLA, pre.charge.q, pre.PP_Max.PrcMax }, new[] { copie.PP_Max.FLA, copie.charge.q, copie.PP_Max.PrcMax });
             }
         }
 
