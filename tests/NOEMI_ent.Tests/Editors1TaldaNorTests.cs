@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using Noemi.Metier;
@@ -54,6 +55,40 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(4, revit.Count(b => b == "TOEC-VT2E"));
                 Assert.True(blocs.Count(b => b == "TOEC-C150") > 0);
                 Assert.Equal(blocs.Count(b => b == "TOEC-C150"), revit.Count(b => b == "TOEC-C150"));
+            }
+        }
+
+        [Fact]
+        public void TaldaNor_platelage_ne_double_ni_ne_perd_les_hauteurs_decoffrees()
+        {
+            using (var e = new Editeurs1())
+            {
+                int[] apresDouble = null, apresPerte = null;
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "TOURECHAF"));
+                e.Quand<FM_TaldaNor>(f =>
+                {
+                    var platelage = Champ<CheckBox>(f, "cb_Platelage");
+                    var decHaut = Champ<ComboBox>(f, "cbb_DecHautLiaison");
+                    var bs = Champ<BindingSource>(f, "bsDecHaut");
+                    Func<int[]> valeurs = () => bs.Cast<KeyValuePair<string, int>>().Select(p => p.Value).ToArray();
+                    // Decking checked at 3 m, then unchecked at 2 m.
+                    platelage.Checked = false;
+                    decHaut.SelectedValue = 3;
+                    platelage.Checked = true;
+                    decHaut.SelectedValue = 2;
+                    platelage.Checked = false;
+                    apresDouble = valeurs();
+                    // Decking checked at 0 m, then unchecked at 5 m.
+                    platelage.Checked = true;
+                    decHaut.SelectedValue = 5;
+                    platelage.Checked = false;
+                    apresPerte = valeurs();
+                    f.DialogResult = DialogResult.Cancel;
+                });
+                e.Colonne(0);
+                Assert.Empty(e.Exceptions);
+                Assert.Equal(new[] { 0, 1, 2, 3, 4, 5, 6 }, apresDouble);
+                Assert.Equal(new[] { 0, 1, 2, 3, 4, 5, 6 }, apresPerte);
             }
         }
 

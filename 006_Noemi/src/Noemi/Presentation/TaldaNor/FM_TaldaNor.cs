@@ -2518,17 +2518,22 @@ namespace Noemi.Presentation.TaldaNor
         private void cb_platelage_CheckedChanged(object sender, EventArgs e)
         {
             cbb_TypeGC.Enabled = cb_Platelage.Checked;
-            if (cb_Platelage.Checked && (int)cbb_DecHautLiaison.SelectedValue < 2)
+            bool zeroPresent = ((KeyValuePair<string, int>)bsDecHaut[0]).Value == 0;
+            if (cb_Platelage.Checked && zeroPresent)
             {
-                cbb_DecHautLiaison.SelectedValue = 2;
+                if ((int)cbb_DecHautLiaison.SelectedValue < 2)
+                {
+                    cbb_DecHautLiaison.SelectedValue = 2;
+                }
                 bsDecHaut.RemoveAt(0);
                 bsDecHaut.RemoveAt(0);
             }
-            else if (!cb_Platelage.Checked && (int)cbb_DecHautLiaison.SelectedValue == 2)
+            else if (!cb_Platelage.Checked && !zeroPresent)
             {
+                int ancienneValeur = (int)cbb_DecHautLiaison.SelectedValue;
                 bsDecHaut.Insert(0, new KeyValuePair<string, int>("1 m", 1));
                 bsDecHaut.Insert(0, new KeyValuePair<string, int>("0 m", 0));
-                cbb_DecHautLiaison.SelectedValue = 0;
+                cbb_DecHautLiaison.SelectedValue = ancienneValeur == 2 ? 0 : ancienneValeur;
             }
             majPlancherLiaison();
             updatePanel(true);

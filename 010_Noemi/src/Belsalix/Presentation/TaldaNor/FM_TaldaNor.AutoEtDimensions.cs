@@ -73,16 +73,20 @@ public partial class FM_TaldaNor : Form {
             cbb_TypeGC.Enabled = cb_Platelage.Checked;
             // Decking needs a stripped height of at least 2. The first two entries (0 m and 1 m)
             // are removed from the source, which assumes they sit at its start. Unchecking puts
-            // them back at the front, but only if the current value is 2.
-            if (cb_Platelage.Checked && (int)cbb_DecHautLiaison.SelectedValue < 2) {
-                cbb_DecHautLiaison.SelectedValue = 2;
+            // them back at the front, and the value goes back to 0 if it was 2.
+            bool zeroPresent = ((KeyValuePair<string, int>)bsDecHaut[0]).Value == 0;
+            if (cb_Platelage.Checked && zeroPresent) {
+                if ((int)cbb_DecHautLiaison.SelectedValue < 2) {
+                    cbb_DecHautLiaison.SelectedValue = 2;
+                }
                 bsDecHaut.RemoveAt(0);
                 bsDecHaut.RemoveAt(0);
             }
-            else if (!cb_Platelage.Checked && (int)cbb_DecHautLiaison.SelectedValue == 2) {
+            else if (!cb_Platelage.Checked && !zeroPresent) {
+                int ancienneValeur = (int)cbb_DecHautLiaison.SelectedValue;
                 bsDecHaut.Insert(0, new KeyValuePair<string, int>((1).ToString() + " m", 1));
                 bsDecHaut.Insert(0, new KeyValuePair<string, int>((0).ToString() + " m", 0));
-                cbb_DecHautLiaison.SelectedValue = 0;
+                cbb_DecHautLiaison.SelectedValue = ancienneValeur == 2 ? 0 : ancienneValeur;
             }
             majPlancherLiaison();
             updatePanel(true);
