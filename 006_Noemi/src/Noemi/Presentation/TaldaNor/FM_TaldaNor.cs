@@ -1654,6 +1654,10 @@ namespace Noemi.Presentation.TaldaNor
                 listInfoMaille[i].RemoveAt(index);
                 listInfoPoteau[i].RemoveAt(index);
             }
+            if (heightRangeeList.Count > 0)
+            {
+                listInfoPoteau[heightRangeeList.Count].RemoveAt(index);
+            }
             updatePanel(true);
         }
 

@@ -248,12 +248,16 @@ public partial class FM_TaldaNor : Form
 		((Control)panelStruct).Controls.Remove(item);
 		widthPbMore.Remove(item);
 		((Component)(object)item).Dispose();
-		// Only heightRangeeList.Count post rows are trimmed here, while insertWidthControlPoteau
-		// fills one more post row than that.
+		// Every post row is trimmed, including the extra post row that insertWidthControlPoteau
+		// fills beyond heightRangeeList.Count.
 		for (int i = 0; i < heightRangeeList.Count; i++)
 		{
 			listInfoMaille[i].RemoveAt(index);
 			listInfoPoteau[i].RemoveAt(index);
+		}
+		if (heightRangeeList.Count > 0)
+		{
+			listInfoPoteau[heightRangeeList.Count].RemoveAt(index);
 		}
 		updatePanel();
 	}
@@ -308,11 +312,11 @@ public partial class FM_TaldaNor : Form
 			InfoMaille infoMaille = listInfoMaille[i][index];
 			if (infoMaille.isTec || infoMaille.isExtension)
 			{
-				// Unlike isAttLiaisonWidth, both sides must match at once: a bracket on one side
-				// and a non-tower cell on the other, in either order.
+				// As in isAttLiaisonWidth, either order matches: a bracket on one side and a
+				// non-tower cell on the other.
 				bool flag = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[3]) && InfoMaille.MailleIsConsole(infoMaille.tMaille[7]);
 				bool flag2 = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[7]) && InfoMaille.MailleIsConsole(infoMaille.tMaille[3]);
-				if (flag && flag2)
+				if (flag || flag2)
 				{
 					result = true;
 					break;
