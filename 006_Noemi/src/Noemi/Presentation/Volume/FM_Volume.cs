@@ -255,10 +255,8 @@ namespace Noemi.Presentation.Volume
             // The stair type is checked before the structure is loaded into the controls.
             checkTypeEscalier(MaStructure);
 
-            // This loads the structure before the NbEchaf maximum below is raised.
-            // num_NbEchaf.Value is set inside it, so the stored count must fit within the designer
-            // maximum at that point. NumericUpDown throws ArgumentOutOfRangeException for a value
-            // outside Minimum..Maximum.
+            // This loads the structure before the NbEchaf maximum below is set; it raises the
+            // maximum itself when the stored count is above it.
             ChargementStructure();
 
             // The reset buttons are shown only when diagonals or planchers were edited by hand
@@ -345,6 +343,8 @@ namespace Noemi.Presentation.Volume
 
         protected void ChargementStructure()
         {
+            if (uneStructure.NbStructures > num_NbEchaf.Maximum)
+                num_NbEchaf.Maximum = uneStructure.NbStructures;
             num_NbEchaf.Value = uneStructure.NbStructures;
             hauteur = Convert.ToDecimal(uneStructure.HauteurPlancher);
             // Index 0 means plancher on every level and index 1 means the other level option,

@@ -389,6 +389,8 @@ namespace Noemi.Presentation.Volume
 
 		protected void ChargementStructure()
 		{
+			if (uneStructure.NbStructures > this.num_NbEchaf.Maximum)
+				this.num_NbEchaf.Maximum = uneStructure.NbStructures;
 			this.num_NbEchaf.Value = uneStructure.NbStructures;
 			this.hauteur = Convert.ToDecimal(uneStructure.HauteurPlancher);
 			this.cbb_NiveauPlancher.SelectedIndex = uneStructure.isPlancherTousNiv ? 0 : 1;
