@@ -915,7 +915,7 @@ namespace Noemi.Presentation.Calcul
                 bool isUnPP = false;
                 // Set when a single primary beam is longer than the three height entries combined.
                 // It is then drawn red and centred past the slab.
-                if (cep.listPP.Count == 1 && cep.listHeight.Count == 3 && (cep.listPP[0].DPoutrelle.Dimension > (cep.listHeight[0].Dim + cep.listHeight[1].Dim + cep.listHeight[2].Dim)))
+                if (cep.listPP.Count == 1 && cep.listHeight.Count == 3 && cep.listPP[0].DPoutrelle is not null && (cep.listPP[0].DPoutrelle.Dimension > (cep.listHeight[0].Dim + cep.listHeight[1].Dim + cep.listHeight[2].Dim)))
                     isUnPP = true;
 
                 // This loop runs only for j = 1, so one beam line is drawn per primary beam.
