@@ -66,6 +66,14 @@ namespace NOEMI_ent.Tests
                     Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "4,5");
                     Saisir(p, "textBoxHauteurDalle", "timerHauteur_Tick", "3");
                     Saisir(p, "textEpDalle", "timerEpDalle_Tick", "20");
+                    // The swap button reads the new length with its range: a width of 0 swapped
+                    // into it keeps the form refused.
+                    Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "0");
+                    Clic(p, "buttonReverseDim_Click");
+                    Clic(p, "timerLargeur_Tick");
+                    Assert.False(Champ<bool>(p, "isValid"));
+                    Saisir(p, "textBoxLongueur", "timerLongueur_Tick", "6");
+                    Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "4,5");
                     Clic(p, "pb_infoBeton_Click");
                     f.uC_Prix_Param1.showFMPrix();
                     Clic(Champ<object>(f, "uC_Prix1"), "buttonExport_Click");

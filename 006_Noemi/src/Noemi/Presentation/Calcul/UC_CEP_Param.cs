@@ -370,21 +370,13 @@ namespace Noemi.Presentation.Calcul
             // Length is saved before it is overwritten so it can be moved into the width box.
             string oldValue = textBoxLongueur.Text;
 
-            // Length is parsed here, immediately, with no range check or notValidcontrol update;
-            // only the width assignment below goes through its debounce timer.
+            // Length is parsed here, immediately, with the same range and notValidcontrol update as
+            // its timer; only the width assignment below goes through its debounce timer.
             textBoxLongueur.TextChanged -= textBoxLongueur_TextChanged;
             textBoxLongueur.Text = textBoxLargeur.Text;
             textBoxLongueur.TextChanged += textBoxLongueur_TextChanged;
 
-            string ourSeparator = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator;
-            if (double.TryParse(textBoxLongueur.Text.Replace(".", ourSeparator).Replace(",", ourSeparator), out _cep.width))
-            {
-                textBoxLongueur.ForeColor = System.Drawing.SystemColors.WindowText;
-            }
-            else
-            {
-                textBoxLongueur.ForeColor = System.Drawing.Color.IndianRed;
-            }
+            parseTextBox(textBoxLongueur, out _cep.width, 1, 90, true);
             textBoxLargeur.Text = oldValue;
         }
       

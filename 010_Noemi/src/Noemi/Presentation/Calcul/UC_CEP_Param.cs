@@ -338,15 +338,7 @@ namespace Noemi.Presentation.Calcul
             textBoxLongueur.TextChanged -= textBoxLongueur_TextChanged;
             textBoxLongueur.Text = textBoxLargeur.Text;
             textBoxLongueur.TextChanged += textBoxLongueur_TextChanged;
-            var ns = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator;
-            if (double.TryParse(textBoxLongueur.Text.Replace(".", ns).Replace(",", ns), out _cep.width))
-            {
-                textBoxLongueur.ForeColor = System.Drawing.SystemColors.WindowText;
-            }
-            else
-            {
-                textBoxLongueur.ForeColor = System.Drawing.Color.IndianRed;
-            }
+            parseTextBox((TextBoxNum)textBoxLongueur, out _cep.width, 1, 90, true);
 
             textBoxLargeur.Text = tampon;
         }
