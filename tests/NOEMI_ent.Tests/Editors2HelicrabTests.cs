@@ -47,5 +47,27 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(4, plan["TORT4049"]);
             }
         }
+
+        [Fact]
+        public void Helicrab_hauteur_sans_chiffre_donne_le_message_de_plage_sans_planter()
+        {
+            using (FM_Tableau t = Tableau())
+            {
+                Modales m = null;
+                using (m = new Modales(Modales.Choix(om_Structure.typeStructure.helicrab), f =>
+                {
+                    // "5," with the 5 deleted: the warning and OK must not fail on the lone comma.
+                    Champ<TextBox>(f, "textBoxHauteur").Text = ",";
+                    Champ<CheckBox>(f, "checkBoxDepartFacade").Checked ^= true;
+                    Clic(f, "bt_Ok_Click");
+                    Assert.Contains(m.Textes, x => x.Contains("3 m et 24 m"));
+                    Clic(f, "bt_Annule_Click");
+                }))
+                {
+                    Bouton(t, 1).PerformClick();
+                    m.Verifier();
+                }
+            }
+        }
     }
 }

@@ -97,9 +97,10 @@ namespace Noemi.Presentation.Helicrab
 
         private void bt_Ok_Click(object sender, EventArgs e)
         {
-            // Empty text becomes "0", which parses and falls below HMIN, so the user gets the
-            // range message instead of a parse exception.
-            if (string.IsNullOrEmpty(textBoxHauteur.Text))
+            // Empty or unreadable text becomes "0", which parses and falls below HMIN, so the user
+            // gets the range message instead of a parse exception.
+            decimal hauteurLue;
+            if (!decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out hauteurLue))
                 textBoxHauteur.Text = "0";
 
             // Both '.' and ',' are turned into the current culture's decimal separator so either
@@ -337,7 +338,12 @@ namespace Noemi.Presentation.Helicrab
 
             // This parses the same way as bt_Ok_Click and writes the height to the model live, so
             // the jack adjustment below uses the typed value.
-            float plancher = (float)Convert.ToDecimal(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur));
+            decimal valeurSaisie;
+            if (!decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out valeurSaisie))
+            {
+                return;
+            }
+            float plancher = (float)valeurSaisie;
             omHelicrabe.HauteurPlancher = (float)Convert.ToDecimal(plancher);
 
             omHelicrabe.depart.calculHauteurReglageVerin(omHelicrabe.HauteurPlancher);

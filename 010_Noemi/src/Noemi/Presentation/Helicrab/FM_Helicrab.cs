@@ -149,8 +149,9 @@ namespace Noemi.Presentation.Helicrab
 
         private void bt_Ok_Click(object sender, System.EventArgs e)
         {
-            // gestion du TextBox vide
-            if (string.IsNullOrEmpty(textBoxHauteur.Text))
+            // gestion du TextBox vide ou illisible
+            decimal hauteurLue;
+            if (!decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out hauteurLue))
             {
                 // affecter la valeur 0 dans le TextBox
                 textBoxHauteur.Text = "0";
@@ -458,7 +459,12 @@ namespace Noemi.Presentation.Helicrab
             }
             // Runs on every text change, so the model height and the jack setting follow each
             // keystroke even before OK; Cancel does not undo these writes to the model.
-            float HauteurPlancher = (float)Convert.ToDecimal(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur));
+            decimal valeurSaisie;
+            if (!decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out valeurSaisie))
+            {
+                return;
+            }
+            float HauteurPlancher = (float)valeurSaisie;
 
             // The model is updated before calculHauteurReglageVerin so hauteurPlancherBas, read
             // just below, reflects the typed height.
