@@ -301,6 +301,7 @@ namespace Noemi.Presentation.TaldaNor
                 this.rb_ModeVolume.CheckedChanged += this.rb_ModeVolume_CheckedChanged;
                 colorMode(rb_ModeVolume);
             }
+            num_NbEchaf.Maximum = Math.Max(num_NbEchaf.Maximum, uneStructure.NbStructures);
             num_NbEchaf.Value = uneStructure.NbStructures;
             if (uneStructure.tecType == TecType.roulant)
             {

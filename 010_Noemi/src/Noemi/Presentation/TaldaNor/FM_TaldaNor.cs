@@ -370,6 +370,7 @@ namespace Noemi.Presentation.TaldaNor;
                 colorMode(rb_ModeVolume);
             }
 
+            num_NbEchaf.Maximum = Math.Max(num_NbEchaf.Maximum, uneStructure.NbStructures);
             num_NbEchaf.Value = uneStructure.NbStructures;
 
             if (uneStructure.tecType == TecType.roulant)
