@@ -134,7 +134,7 @@ namespace Noemi.Presentation.Tec
                 new Rectangle(rSupport.X + rSupport.Width - xOffsetInner - w, rSupport.Y + rSupport.Height - yOffsetInner - h, w, h)
             };
 
-            Graphics g = panelFourche.CreateGraphics();
+            Graphics g = e.Graphics;
             g.FillRectangle(Brushes.Gray, rSupport);
             foreach (Rectangle rCorner in lCorner)
             {

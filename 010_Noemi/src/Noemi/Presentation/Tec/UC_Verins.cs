@@ -174,8 +174,8 @@ namespace Noemi.Presentation.Tec
                               tailleFourcheLargeur,
                               tailleFourcheLongueur)
             };
-            // Drawing goes through a new Graphics from CreateGraphics instead of e.Graphics.
-            Graphics g = panelFourche.CreateGraphics();
+            // Drawing goes through the Graphics supplied by the paint event.
+            Graphics g = e.Graphics;
             g.FillRectangle(Brushes.Gray, rectFourche);
             foreach (Rectangle r in rects)
             {
