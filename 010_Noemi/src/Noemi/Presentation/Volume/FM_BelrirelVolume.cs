@@ -318,6 +318,7 @@ namespace Noemi.Presentation.Volume
         protected void ChargementStructure()
         {
 
+            this.num_NbEchaf.Maximum = Math.Max(this.num_NbEchaf.Maximum, this.uneStructure.NbStructures);
             this.num_NbEchaf.Value = this.uneStructure.NbStructures;
 
             // The height is set before the bays are loaded and set again afterwards.
@@ -334,7 +335,7 @@ namespace Noemi.Presentation.Volume
             this.cbb_ChoixDepFacade.SelectedIndex = uneStructure.idTypeDepart;
             this.cbb_ChoixSR.SelectedIndexChanged -= cbb_Calage_SelectedIndexChanged;
             this.cbb_ChoixSR.SelectedIndex = uneStructure.idTypeBase;
-            this.cbb_ChoixSR.SelectedIndexChanged -= cbb_Calage_SelectedIndexChanged;
+            this.cbb_ChoixSR.SelectedIndexChanged += cbb_Calage_SelectedIndexChanged;
             this.cbb_Calage.SelectedIndex = uneStructure.typeCalage;
             this.cbb_Plancher_Bas_Partout.Checked = uneStructure.isPlancherBasPartout;
             this.cbb_AmarrageBache.SelectedIndex = uneStructure.idTypeAmarrage;
