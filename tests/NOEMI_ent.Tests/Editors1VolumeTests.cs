@@ -109,6 +109,28 @@ namespace NOEMI_ent.Tests
             }
         }
 
+        [Fact]
+        public void ajouter_une_rangee_apres_les_avoir_toutes_retirees()
+        {
+            using (var e = new Editeurs1())
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
+                e.Quand<FM_Volume>(f =>
+                {
+                    Clic(f, "bt_start_Click");
+                    var rangees = Champ<System.Collections.Generic.List<InfoRangee>>(f, "heightRangeeList");
+                    foreach (InfoRangee r in rangees.ToList())
+                        Appel(f, "bt_lessPanelHeight_Click", new PictureBox { Tag = r }, EventArgs.Empty);
+                    Appel(f, "bt_morePanelHeight_Click", Champ<System.Collections.Generic.List<PictureBox>>(f, "heightPbMore")[0], EventArgs.Empty);
+                    Assert.Single(rangees);
+                    Assert.Equal(Champ<System.Collections.Generic.List<InfoRangee>>(f, "widthRangeeList").Count,
+                        Assert.Single(Champ<System.Collections.Generic.List<System.Collections.Generic.List<InfoMaille>>>(f, "listInfoMaille")).Count);
+                    f.DialogResult = DialogResult.Cancel;
+                });
+                e.Colonne(0);
+            }
+        }
+
         /// <summary>
         /// The load calculation button (FM_Volume.buttonDescenteDeCharge_Click) saves a copy and opens
         /// ENT_DescenteVolume on it, whose type holds the WPF host (not loadable here): its

@@ -977,10 +977,8 @@ namespace Noemi.Presentation.Volume
                     // and anything else becomes a plank.
                     if (pos < heightRangeeList.Count - 1)
                         mailleTop = listInfoMaille[pos + 1][j];
-                    else if (ajoutUser)
+                    else if (ajoutUser && pos > 0)
                     {
-                        // Reading pos - 1 needs at least one existing row. The same holds for pos
-                        // + 1 at line 925.
                         if (listInfoMaille[pos - 1][j].width.rangeeStab)
                         {
                             infoMaille.isStabilisateur = true;
@@ -998,11 +996,11 @@ namespace Noemi.Presentation.Volume
                     InfoMaille mailleBottom = null;
                     if (pos > 0)
                         mailleBottom = listInfoMaille[pos - 1][j];
-                    else if (ajoutUser)
+                    else if (ajoutUser && pos + 1 < listInfoMaille.Count)
                     {
                         if (listInfoMaille[pos + 1][j].width.rangeeStab)
                             infoMaille.isStabilisateur = true;
-                        if (listInfoMaille[pos + 1][j].height.rangeeStab)
+                        else if (listInfoMaille[pos + 1][j].height.rangeeStab)
                             infoMaille.isVide = true;
                         else
                             infoMaille.isPlancher = true;                   

@@ -39,7 +39,7 @@ namespace Noemi.Presentation.Volume
                     {
                         iMailleNext = this.listInfoMaille[pos + 1][i];
                     }
-                    else if (ajoutUser)
+                    else if (ajoutUser && pos > 0)
                     {
                         // Appending after the last row: the new bay copies the role of the bay
                         // above it in the same column. A stabiliser column gives a stabiliser, a
@@ -64,17 +64,16 @@ namespace Noemi.Presentation.Volume
                     {
                         iMailleBack = this.listInfoMaille[pos - 1][i];
                     }
-                    else if (ajoutUser)
+                    else if (ajoutUser && pos + 1 < this.listInfoMaille.Count)
                     {
                         // Inserting at row 0 with a user add: the role comes from the bay now at
-                        // row 1. Unlike the append case, the two checks are not exclusive, so a
-                        // bay can get both the stabiliser flag and the empty or floor flag.
+                        // row 1. As in the append case, the checks are exclusive, so a bay gets
+                        // only one of the stabiliser, empty or floor flags.
                         if (this.listInfoMaille[pos + 1][i].width.rangeeStab)
                         {
                             iMaille.isStabilisateur = true;
                         }
-
-                        if (this.listInfoMaille[pos + 1][i].height.rangeeStab)
+                        else if (this.listInfoMaille[pos + 1][i].height.rangeeStab)
                         {
                             iMaille.isVide = true;
                         }
