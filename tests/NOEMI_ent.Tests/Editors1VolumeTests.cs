@@ -132,6 +132,36 @@ namespace NOEMI_ent.Tests
         }
 
         /// <summary>
+        /// A line of stabilisers off a floor steps down one level per bay, whatever the order the
+        /// bays are read in; with no stabiliser beside a floor, the count still ends.
+        /// </summary>
+        [Fact]
+        public void stabilisateurs_en_ligne()
+        {
+            using (var e = new Editeurs1())
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
+                e.Quand<FM_Volume>(f =>
+                {
+                    Champ<NumericUpDown>(f, "numericWidth").Value = 2.5m;
+                    Champ<NumericUpDown>(f, "numericHeight").Value = 10;
+                    Clic(f, "bt_start_Click");
+                    // One column of four bays: three stabilisers above the floor of the last one.
+                    var mailles = Champ<System.Collections.Generic.List<System.Collections.Generic.List<InfoMaille>>>(f, "listInfoMaille").Select(l => Assert.Single(l)).ToList();
+                    Assert.True(mailles[3].isPlancher);
+                    for (int i = 0; i < 3; i++) mailles[i].isStabilisateur = true;
+                    f.nombreNiveaux = 5;
+                    f.setHauteurMaillesStab(3);
+                    Assert.Equal(new[] { 2, 3, 4 }, mailles.Take(3).Select(m => m.nbNiveaux));
+                    mailles[3].isStabilisateur = true;
+                    Assert.True(System.Threading.Tasks.Task.Run(() => f.setHauteurMaillesStab(4)).Wait(10000));
+                    f.DialogResult = DialogResult.Cancel;
+                });
+                e.Colonne(0);
+            }
+        }
+
+        /// <summary>
         /// The load calculation button (FM_Volume.buttonDescenteDeCharge_Click) saves a copy and opens
         /// ENT_DescenteVolume on it, whose type holds the WPF host (not loadable here): its
         /// calculDescenteDeChargeVolume is followed step by step on the copy.

@@ -312,12 +312,13 @@ namespace Noemi.Presentation.Volume
 
         public void setHauteurMaillesStab(int nbStab)
         {
-            // The loop only stops once nbStab stabilisers have been given a level count. If a pass
-            // finds no stabiliser it can settle, nbStab never reaches zero and the loop never
-            // ends.
+            // The loop stops once nbStab stabilisers have been given a level count, or once a pass
+            // changes nothing.
+            List<InfoMaille> comptees = new List<InfoMaille>();
             while (nbStab > 0)
             {
                 bool isMaille;
+                bool isPasse = false;
                 for (int iLigne = 0; iLigne < this.listInfoMaille.Count; iLigne++)
                 {
                     for (int iColonne = 0; iColonne < this.listInfoMaille[iLigne].Count; iColonne++)
@@ -332,11 +333,14 @@ namespace Noemi.Presentation.Volume
                                 || (this.listInfoMaille[iLigne][iColonne].tMaille[5] != null && this.listInfoMaille[iLigne][iColonne].tMaille[5].isPlancher)
                                 || (this.listInfoMaille[iLigne][iColonne].tMaille[7] != null && this.listInfoMaille[iLigne][iColonne].tMaille[7].isPlancher))
                             {
-                                // On every later pass this branch matches the same bay again and
-                                // counts it again, so nbStab can drop faster than the number of
-                                // bays settled.
+                                // On every later pass this branch matches the same bay again, but
+                                // the bay is counted only once.
                                 this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.nombreNiveaux - 1;
-                                nbStab--;
+                                if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
+                                {
+                                    nbStab--;
+                                    isPasse = true;
+                                }
                                 isMaille = true;
                             }
                             else if ((this.listInfoMaille[iLigne][iColonne].tMaille[1] != null && this.listInfoMaille[iLigne][iColonne].tMaille[1].isEscalier)
@@ -345,7 +349,11 @@ namespace Noemi.Presentation.Volume
                                 || (this.listInfoMaille[iLigne][iColonne].tMaille[7] != null && this.listInfoMaille[iLigne][iColonne].tMaille[7].isEscalier))
                             {
                                 this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.nombreNiveaux - 1;
-                                nbStab--;
+                                if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
+                                {
+                                    nbStab--;
+                                    isPasse = true;
+                                }
                                 isMaille = true;
                             }
                             else
@@ -358,41 +366,51 @@ namespace Noemi.Presentation.Volume
                                     && this.listInfoMaille[iLigne][iColonne].tMaille[1].nbNiveaux > this.listInfoMaille[iLigne][iColonne].nbNiveaux + 1)
                                 {
                                     this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.listInfoMaille[iLigne][iColonne].tMaille[1].nbNiveaux - 1;
-                                    // isMaille stops one bay from being counted more than once
-                                    // when several neighbours raise it in the same pass.
-                                    if (!isMaille)
+                                    // compterMaille stops one bay from being counted more than once
+                                    // when several neighbours or passes raise it.
+                                    if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
-                                    isMaille = true;
+                                    isMaille = isPasse = true;
                                 }
                                 if (this.listInfoMaille[iLigne][iColonne].tMaille[3] != null && this.listInfoMaille[iLigne][iColonne].tMaille[3].isStabilisateur
                                     && this.listInfoMaille[iLigne][iColonne].tMaille[3].nbNiveaux > this.listInfoMaille[iLigne][iColonne].nbNiveaux + 1)
                                 {
                                     this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.listInfoMaille[iLigne][iColonne].tMaille[3].nbNiveaux - 1;
-                                    if (!isMaille)
+                                    if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
-                                    isMaille = true;
+                                    isMaille = isPasse = true;
                                 }
                                 if (this.listInfoMaille[iLigne][iColonne].tMaille[5] != null && this.listInfoMaille[iLigne][iColonne].tMaille[5].isStabilisateur
                                     && this.listInfoMaille[iLigne][iColonne].tMaille[5].nbNiveaux > this.listInfoMaille[iLigne][iColonne].nbNiveaux + 1)
                                 {
                                     this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.listInfoMaille[iLigne][iColonne].tMaille[5].nbNiveaux - 1;
-                                    if (!isMaille)
+                                    if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
-                                    isMaille = true;
+                                    isMaille = isPasse = true;
                                 }
                                 if (this.listInfoMaille[iLigne][iColonne].tMaille[7] != null && this.listInfoMaille[iLigne][iColonne].tMaille[7].isStabilisateur
                                     && this.listInfoMaille[iLigne][iColonne].tMaille[7].nbNiveaux > this.listInfoMaille[iLigne][iColonne].nbNiveaux + 1)
                                 {
                                     this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.listInfoMaille[iLigne][iColonne].tMaille[7].nbNiveaux - 1;
-                                    if (!isMaille)
+                                    if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
-                                    isMaille = true;
+                                    isMaille = isPasse = true;
                                 }
                             }
                         }
                     }
                 }
+                if (!isPasse)
+                    break;
             }
+        }
+
+        private bool compterMaille(List<InfoMaille> comptees, InfoMaille maille)
+        {
+            if (comptees.Contains(maille))
+                return false;
+            comptees.Add(maille);
+            return true;
         }
 
         private void setDiagStab()
