@@ -95,10 +95,10 @@ Public Class Commun
 
         If test_SCAFF() Then
 
+            Dim swr As System.IO.StreamWriter = Nothing
             Try      'on enregistre le rapport d'erreur dans le répertoire suivi de l'atelier des scaffs
 
                 Dim fichier As String = Dir_Suivi & System.Environment.UserName.ToString & " - Erreur.txt"
-                Dim swr As System.IO.StreamWriter
 
                 'si le fichier de rapport n'existe pas encore ... 
                 If System.IO.File.Exists(fichier) = False _
@@ -119,6 +119,8 @@ Public Class Commun
 
             Catch
 
+            Finally
+                If swr IsNot Nothing Then swr.Close()
             End Try
 
         End If
@@ -214,7 +216,12 @@ Public Class Connection_base_donnee
     End Sub
 
     Public Function GetDGLike(ByVal iChamp As String, ByVal iValeur As String, Optional ByVal nom_base As String = "temp") As System.Data.DataTable
-        data_set = GetRequete("SELECT * FROM NOEMI_ADMIN." & table & " WHERE " & iChamp & " LIKE '%" & Replace(iValeur, "'", "''") & "%'", nom_base)
+        Dim tmp As System.Data.DataSet = GetRequete("SELECT * FROM NOEMI_ADMIN." & table & " WHERE " & iChamp & " LIKE '%" & Replace(iValeur, "'", "''") & "%'", nom_base)
+        If tmp Is Nothing Then
+            nb_ligne = 0
+            Return Nothing
+        End If
+        data_set = tmp
         nb_ligne = data_set.Tables(nom_base).Rows.Count
         Return data_set.Tables(nom_base)
     End Function
@@ -248,7 +255,7 @@ Public Class Connection_base_donnee
 
     Public Function GetFree_ID(ByVal iChamp As String, Optional ByVal nom_base As String = "temp")
         If id_free = 0 Then
-            data_set_id_free = GetRequete("SELECT MAX(" & iChamp & ")AS Expr1 FROM NOEMI_ADMIN." & table)
+            data_set_id_free = GetRequete("SELECT MAX(" & iChamp & ")AS Expr1 FROM NOEMI_ADMIN." & table, nom_base)
             If data_set_id_free.Tables(nom_base).Rows(0).Item("Expr1").ToString = "" Then
                 id_free = 1
             Else
