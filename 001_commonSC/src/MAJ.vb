@@ -63,8 +63,8 @@ Public Class MAJ
 
     Public Shared Function read_version(ByVal iChemin As String) As String
         Dim result As String = ""
-        Dim sr As StreamReader
-        Dim wc As System.Net.WebClient
+        Dim sr As StreamReader = Nothing
+        Dim wc As System.Net.WebClient = Nothing
 
         If NoConnection Then 'Après un echec de connection on arrete d'essayer de se connecter
             Return result
@@ -93,6 +93,9 @@ Public Class MAJ
             End If
         Catch ex As Exception
             NoConnection = True
+        Finally
+            If sr IsNot Nothing Then sr.Close()
+            If wc IsNot Nothing Then wc.Dispose()
         End Try
 
         Return result
@@ -115,11 +118,12 @@ Public Class MAJ
 
     Public Shared Sub decompresserFichierZIP(ByVal iFichierSource As String, ByVal iLastModified As Date)
         'Decompression du fichier contenu dans le chemin connu et destiné au repertoire indiqué.
+        Dim s As ZipInputStream = Nothing
+        Dim streamWriter As FileStream = Nothing
         Try
-            Dim s As New ZipInputStream(System.IO.File.OpenRead(iFichierSource))
+            s = New ZipInputStream(System.IO.File.OpenRead(iFichierSource))
             Dim entry As ZipEntry
             Dim newFile As String
-            Dim streamWriter As FileStream
             Dim repertoireCible As String = Path.GetFullPath(IO.Path.GetDirectoryName(iFichierSource) & "\")
 
             entry = s.GetNextEntry()
@@ -132,6 +136,12 @@ Public Class MAJ
                     entry = s.GetNextEntry()
                     Continue Do
                 End If
+                If entry.IsDirectory Then
+                    Directory.CreateDirectory(newFile)
+                    entry = s.GetNextEntry()
+                    Continue Do
+                End If
+                Directory.CreateDirectory(Path.GetDirectoryName(newFile))
 
                 size = s.Read(data, 0, size) 'On relit dans le fichier ZIP la première entité
 
@@ -150,15 +160,19 @@ Public Class MAJ
 
             System.IO.File.Delete(iFichierSource) 'Suppression du fichier ZIP
         Catch ex As Exception
+            Throw
+        Finally
+            If streamWriter IsNot Nothing Then streamWriter.Close()
+            If s IsNot Nothing Then s.Close()
         End Try
     End Sub
 
     Public Shared Sub decompresserFichierMSI(ByVal iFichierSource As String, ByVal iLastModified As Date)
         Dim i As Integer
         Dim decompressedBytes As Byte()
-        Dim decompression As FileStream
-        Dim stream As FileStream
-        Dim gZip As GZipStream
+        Dim decompression As FileStream = Nothing
+        Dim stream As FileStream = Nothing
+        Dim gZip As GZipStream = Nothing
 
         Dim nomFichier As String
         Dim lostCharNumberArray As Byte()
@@ -192,7 +206,7 @@ Public Class MAJ
             sourceWithoutMSI = iFichierSource.Replace(".msi", "")
 
             stream = New FileStream(sourceWithoutMSI, FileMode.Create)
-            stream.Write(decompressedBytes, 0, length - 1)
+            stream.Write(decompressedBytes, 0, length)
             stream.Flush()
             stream.Close()
 
@@ -201,6 +215,11 @@ Public Class MAJ
 
             System.IO.File.Delete(iFichierSource) 'Suppression du fichier GZ
         Catch ex As Exception
+            Throw
+        Finally
+            If stream IsNot Nothing Then stream.Close()
+            If gZip IsNot Nothing Then gZip.Close()
+            If decompression IsNot Nothing Then decompression.Close()
         End Try
 
     End Sub

@@ -54,6 +54,20 @@ Public Class MajTests
     End Sub
 
     <Fact>
+    Public Sub UnzipTheUpdateWithASubfolder()
+        TestEnv.NewInstall()
+        Dim local As String = Registre.GetKeyValueSC("Path") & Commun.CheminMAJ & Commun.NomFichierMAJZIP
+        Directory.CreateDirectory(Path.GetDirectoryName(local))
+        Using z As New ZipOutputStream(File.Create(local))
+            z.PutNextEntry(New ZipEntry("Documents/"))
+            z.PutNextEntry(New ZipEntry("Documents/aide.txt"))
+            z.Write(Text.Encoding.UTF8.GetBytes("aide"), 0, 4)
+        End Using
+        MAJ.decompresserFichierZIP(local, New Date(2020, 5, 4, 3, 2, 1, DateTimeKind.Utc))
+        Assert.Equal("aide", File.ReadAllText(Path.GetDirectoryName(local) & "\Documents\aide.txt"))
+    End Sub
+
+    <Fact>
     Public Sub ShortcutIsWrittenInItsNewFolder()
         TestEnv.NewInstall()
         Dim lien As String = TestEnv.Install & "Menu\Activation de votre licence.lnk"
