@@ -240,7 +240,7 @@ Public Class ACR_OrdreM
                 ficPict = Registre.GetKeyValueSC("Path") & "Ico\MAAAD.bmp"
             Case 211, 221 ' poutre sans accès ni d'diago
                 ' The beam picture depends on whether the previous bay's stored value is above 6.
-                If Recup_val(Colonne_NOEMI, "OM" & (M_Sel - 1)) > 6 Then
+                If Recup_val(Colonne_NOEMI, "OM" & (NbM.Text - 1)) > 6 Then
                     ficPict = Registre.GetKeyValueSC("Path") & "Ico\FRAN2.bmp"
                 Else
                     ficPict = Registre.GetKeyValueSC("Path") & "Ico\FRAN1.bmp"
@@ -384,7 +384,7 @@ Public Class ACR_OrdreM
         ' --------------------------------
         F_Select = Long_Sel
         ' The bay being left is saved before its counts are removed and NbM is decremented.
-        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, F_Select)
+        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(F_Select))
 
         If AvAc.Checked = True Then
             Aff_key(Colonne_NOEMI, "OA" & NbM.Text, Long_Sel)
@@ -440,6 +440,8 @@ Public Class ACR_OrdreM
             ' widths are added to see whether the whole strip would fit again.
             For Delta_Deg = i To Me.Controls("LB" & i).Text - 1
                 F_Select = Recup_val(Colonne_NOEMI, "OM" & Delta_Deg)
+                If F_Select > 6 Then F_Select = F_Select / 10
+                If F_Select > 6 Then F_Select = Int(F_Select / 10)
                 NewOri += Choose(F_Select, 16, 16, 20, 27, 34, 40)
             Next Delta_Deg
             ' Cas où on reste en vue de ces mailles
@@ -543,12 +545,12 @@ Public Class ACR_OrdreM
                     If Recup_str(Colonne_NOEMI, "OD" & Long2) = "" Then F_Select = F_Select + 10 Else F_Select = F_Select + 20
 
                     ' Hundreds are 1 for a stored value below 7, and 2 for a beam. They become 3
-                    ' when the previous bay's diagonal value is above 6.
+                    ' when the previous bay's stored value is above 6.
                     If Recup_str(Colonne_NOEMI, "OM" & Long2) < 7 Then  ' Test poutre
                         F_Select = F_Select + 100  ' toujours définit selon la 
                     Else
                         F_Select = F_Select + 200
-                        If Recup_str(Colonne_NOEMI, "OD" & Long2 - 1) > 6 Then F_Select = F_Select + 100
+                        If Recup_val(Colonne_NOEMI, "OM" & Long2 - 1) > 6 Then F_Select = F_Select + 100
                     End If
 
                     Dim CheminImage As String
@@ -592,6 +594,7 @@ Public Class ACR_OrdreM
         ' Longueur_Change then redraws the bay.
         Change_disabled = True
         PAuc.Checked = True
+        If F_Select > 6 Then F_Select = F_Select / 10
         If F_Select > 6 Then F_Select = Int(F_Select / 10)
         MyLM.Item(F_Select).Enabled = True
         MyLM.Item(F_Select).checked = True
@@ -737,7 +740,7 @@ Public Class ACR_OrdreM
     ''' off. Readers only test for empty.
     ''' </summary>
     Private Sub affecter_ordre_maille(ByVal iMailleN As Integer)
-        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, iMailleN)
+        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(iMailleN))
         If AvAc.Checked = True Then
             Aff_key(Colonne_NOEMI, "OA" & NbM.Text, Long_Sel)
         Else
@@ -751,6 +754,18 @@ Public Class ACR_OrdreM
         Aff_key(Colonne_NOEMI, "Ordre", "Oui")
 
     End Sub
+    ''' <summary>
+    ''' The value stored for the current bay: its stored beam code (501, 502, 30, 40, 50) while it
+    ''' keeps that length, since the beam options cannot be changed here; else the length index.
+    ''' </summary>
+    Private Function code_maille(ByVal iMailleN As Integer) As Integer
+        Dim Code As Integer = Recup_val(Colonne_NOEMI, "OM" & NbM.Text)
+        Dim LgCode As Integer = Code
+        If LgCode > 6 Then LgCode = LgCode / 10
+        If LgCode > 6 Then LgCode = Int(LgCode / 10)
+        If Code > 6 And LgCode = iMailleN Then Return Code
+        Return iMailleN
+    End Function
     Private Sub Longueur_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _
             L1.CheckedChanged, L2.CheckedChanged, L3.CheckedChanged, L4.CheckedChanged, L5.CheckedChanged, L6.CheckedChanged
         ' The length index comes from the button name, so "L5" gives 5.

@@ -37,6 +37,20 @@ Public Class Regles
         Assert.Equal("(setq valA (list  (cons 'OrdreA (list nil nil))))", envoye(1))
     End Sub
 
+    <Theory>
+    <InlineData("ACR")>
+    <InlineData("ENT")>
+    Public Sub Ordre_maille_par_maille_garde_la_poutre_en_reculant(typ As String)
+        Nouvelle_structure(typ)
+        ' Bay 2 of 3 is stored with the aluminium beam code 501: stepping back onto it and on again keeps it.
+        For Each c In {"M5=3", "Ordre=Oui", "OM1=5", "OM2=501", "OM3=5"}
+            Ecrire("1" & c.Split("="c)(0), c.Split("="c)(1), "\NOEMI_" & typ)
+        Next
+        Lancer("Lancer_Structure_" & typ, "click DMM", "click MPrec", "click MSuiv")
+        Assert.DoesNotContain("[runner] click", Journal_hote)
+        Assert.Equal("501", Valeur("1OM2", "\NOEMI_" & typ))
+    End Sub
+
     <Fact>
     Public Sub Sortie_du_verin_et_hauteurs_atteignables()
         Nouvelle_structure("ACR")
