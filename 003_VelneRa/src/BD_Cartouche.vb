@@ -155,6 +155,7 @@ Public Class BD_Cartouche
                 End If
             Next index
             iCollection.Add((iCB.Text))
+            My.Settings.Save()
         End If
     End Sub
     Private Sub BD_Cartouche_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -195,7 +196,7 @@ Public Class BD_Cartouche
                 ' error is swallowed and the form still opens.
                 If TB_Adresse.Text = "" Or TB_TelephoneFax.Text = "" Or TB_DessinePar.Text = "" Then
                     '*** Reconnaissance ActiveDirectory
-                    Dim domainEntry As New DirectorySearcher("")
+                    Using domainEntry As New DirectorySearcher("")
                     Dim myAdresse As String = ""
                     Dim myCodePostal As String = ""
                     Dim myVille As String = ""
@@ -204,7 +205,8 @@ Public Class BD_Cartouche
 
                     '*** Recherche de l'adresse
                     domainEntry.Filter = "(&(!(userAccountControl:1.2.840.113556.1.4.803:=2))(objectCategory=user)(cn=" & EchapperFiltreLdap(Environment.UserName.ToString()) & "))"
-                    For Each oResult As SearchResult In domainEntry.FindAll
+                    Using oResults As SearchResultCollection = domainEntry.FindAll
+                    For Each oResult As SearchResult In oResults
                         If Not IsNothing(oResult) Then
                             Dim properties As ResultPropertyCollection = oResult.Properties
                             For Each myKey As String In properties.PropertyNames
@@ -235,6 +237,8 @@ Public Class BD_Cartouche
                             Exit For
                         End If
                     Next
+                    End Using
+                    End Using
                 End If
             Catch ex As System.Exception
             End Try
