@@ -42,7 +42,7 @@ Public Class BD_Usine_Bois
                 Dim Ratio As Integer   'Echelle du cadre de visualisation pour une section max de 1m20
                 ' Ratio is an Integer, so the scale is rounded. Example: height 0.3 gives 100 /
                 ' 0.3 = 333.33, stored as 333.
-                If TBLargeur.Text > TBHauteur.Text Then Ratio = 100.0 / TBLargeur.Text _
+                If CDbl(TBLargeur.Text) > CDbl(TBHauteur.Text) Then Ratio = 100.0 / TBLargeur.Text _
                             Else Ratio = 100.0 / TBHauteur.Text 'C'est la pratique du ZOOM ajusté...
                 PBVisu_Section.Size = New Size(TBLargeur.Text * Ratio, TBHauteur.Text * Ratio)
                 ' This centres the preview in a 100-pixel square. Example: 0.1 x 0.2 gives a ratio
@@ -148,7 +148,9 @@ Public Class BD_Usine_Bois
 
     Private Sub BTSection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTSection.Click
         'commandes won't work if the dialog is topmost and focused
-        Application.ShowModalDialog(New BD_Sections_Bois)
+        Using dlgSections As New BD_Sections_Bois
+            Application.ShowModalDialog(dlgSections)
+        End Using
     End Sub
 
     Private Sub CHAttributs_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CHAttributs.CheckedChanged
