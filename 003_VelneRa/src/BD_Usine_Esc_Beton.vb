@@ -90,14 +90,14 @@ Public Class BD_Usine_Esc_Beton
     PPO.Message = vbLf & "1er Point :"
     PPR = doc.Editor.GetPoint(PPO)
     Pt1 = PPR.Value
-    If PPR.Status = PromptStatus.Cancel Then Exit Sub
+    If PPR.Status = PromptStatus.Cancel Then Pt2 = Pt1 : Exit Sub
     '2ème Point
     PPO.Message = vbLf & "2nd point :"
     PPO.UseBasePoint = True
     PPO.BasePoint = Pt1
     PPR = doc.Editor.GetPoint(PPO)
     Pt2 = PPR.Value
-    If PPR.Status = PromptStatus.Cancel Then Exit Sub
+    If PPR.Status = PromptStatus.Cancel Then Pt2 = Pt1 : Exit Sub
   End Sub
   ''' <summary>
   ''' An empty entry becomes "0". Commas become dots. Non-numeric text reverts to the saved value,
@@ -173,12 +173,12 @@ Public Class BD_Usine_Esc_Beton
         TBCalqAUTRE.Text = PER.ObjectId.GetObject(OpenMode.ForRead).layer
         tr.Dispose()
       Case PromptStatus.Cancel
-        Exit Sub
+        Exit Select
       Case PromptStatus.Error
         MsgBox("Sélection non valide.", MsgBoxStyle.Information, "Information sélection.")
-        Exit Sub
+        Exit Select
       Case Else
-        Exit Sub
+        Exit Select
     End Select
     Me.Show()
   End Sub

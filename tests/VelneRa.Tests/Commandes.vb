@@ -190,6 +190,13 @@ Public Class Commandes
     End Sub
 
     <Fact>
+    Public Sub ESC3D_selection_annulee_garde_les_appuis()
+        ' Escape at the second point of a new pick: the supports picked before are kept.
+        Dim envoye = Lancer("-ESC3D", "click BTSelec_pts", "0,0,0", "1.5,0,1.2", "click BTSelec_pts", "4,4,4", "", "answer OK", "click OK_Button")
+        Assert.StartsWith("(Prog_esc3d 0 0 0 1.5 0 1.2 ", envoye.Single())
+    End Sub
+
+    <Fact>
     Public Sub cartouche_enregistre_et_met_a_jour()
         Dim envoye = Lancer("-cartouche", "set TB_Client Client A", "set TB_Chantier Chantier B", "click MAJ_Attribut")
         Assert.Equal({"(maj_CSC)"}, envoye)
