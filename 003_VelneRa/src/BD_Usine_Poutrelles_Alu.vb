@@ -7,6 +7,7 @@ Public Class BD_Usine_Poutrelles_Alu
 
     'test des box
     Dim save_text As String
+    Dim save_text_lg As String
 
     'declare a new CultureInfo, using the same culture
     Public maCI As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture, _
@@ -237,7 +238,7 @@ Public Class BD_Usine_Poutrelles_Alu
     End Sub
 
     Private Sub Box_lg_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Box_lg.TextChanged
-        test_textbox(sender, save_text)
+        test_textbox(sender, save_text_lg)
 
     End Sub
 
