@@ -11,6 +11,7 @@ Imports commonSC
 Public Class BD_Usine_Poutrelles_Bois
 
    Dim save_text As String
+   Dim save_text_recouvrement As String
    Dim Pt1, Pt2 As Point3d
    Dim lg As Double
 
@@ -199,7 +200,7 @@ Public Class BD_Usine_Poutrelles_Bois
    End Sub
 
    Private Sub TBLg_recouvrement_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TBLg_recouvrement.TextChanged
-      test_textbox(TBLg_recouvrement, save_text)
+      test_textbox(TBLg_recouvrement, save_text_recouvrement)
    End Sub
 
    Private Sub BTAnnuler_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTAnnuler.Click

@@ -175,6 +175,14 @@ Public Class Commandes
     End Sub
 
     <Fact>
+    Public Sub PM20_recouvrement_garde_sa_valeur()
+        ' A letter in the overlap box brings back the overlap, not the base length typed last.
+        Dim envoye = Lancer("-PM20", "click BTSelec_pts", "1,1,0", "1,4.9,0", "check Check_lg on", "check CHRecouvrement on",
+                            "set TBLg_recouvrement 0.3", "set Box_lg 4", "set TBLg_recouvrement x", "click BTCreer")
+        Assert.Contains(" ""R"" 4 0.3 ", envoye.Single())
+    End Sub
+
+    <Fact>
     Public Sub PROF3D_profil_HEA()
         Dim envoye = Lancer("-PROF3D", "check OP_HEA on", "pick CB_SectionProf 0", "show CB_SectionProf", "click BTSelec_pts", "0,0,0", "6,0,0", "click BTCreer")
         Assert.Single(envoye)
