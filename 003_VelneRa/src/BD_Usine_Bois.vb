@@ -135,7 +135,7 @@ Public Class BD_Usine_Bois
         Else
             Dim Position As Integer = ICB.SelectionStart - 1
             ICB.Text = save_text
-            ICB.SelectionStart = Position
+            If Position >= 0 Then ICB.SelectionStart = Position
         End If
     End Sub
 
@@ -169,7 +169,7 @@ Public Class BD_Usine_Bois
     End Function
 
     Private Sub BTCreer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTCreer.Click
-        If test_point(LLongFinale, Pt1, Pt2, True, CHAttributs, TBCode) Then
+        If test_point(LLongFinale, Pt1, Pt2, True, CHAttributs, TBCode) AndAlso IsNumeric(CBLong.Text) Then
             Dim STR5 As String             'Reco
             If CHRecouvrement.Checked = True Then STR5 = Chr(34) & "R" & Chr(34) Else STR5 = Chr(34) & "L" & Chr(34)
             Dim STR1 As String             'Attributs

@@ -118,7 +118,7 @@ Public Class BD_Usine_Profil_metal
             Dim iPos As Integer
             iPos = iCB.SelectionStart - 1
             iCB.Text = save_text
-            iCB.SelectionStart = iPos
+            If iPos >= 0 Then iCB.SelectionStart = iPos
         End If
     End Sub
 
@@ -141,6 +141,7 @@ Public Class BD_Usine_Profil_metal
 
         ' Stops here unless test_point accepts the selected points; nothing is sent otherwise.
         If test_point(LLongFinale, Pt1, Pt2, False, CHAttributs, Nothing) = False Then Exit Sub
+        If IsNumeric(Me.CBlong.Text) = False Then Exit Sub
         ' "L" or "R" tells the command whether the overlap applies. The overlap text is sent in
         ' both cases.
         i_recouv = """L"""
@@ -175,7 +176,7 @@ Public Class BD_Usine_Profil_metal
         Me.Hide()
     End Sub
 
-    Private Sub Box_Long__Enter(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Box_Long__Enter(ByVal sender As Object, ByVal e As EventArgs) Handles CBlong.Enter
         save_text = Me.CBlong.Text
     End Sub
 

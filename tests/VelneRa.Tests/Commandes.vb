@@ -191,6 +191,13 @@ Public Class Commandes
     End Sub
 
     <Fact>
+    Public Sub PROF3D_longueur_vide_rien_envoye()
+        ' Sent empty, the base length would leave the command one argument short.
+        Dim envoye = Lancer("-PROF3D", "click BTSelec_pts", "0,0,0", "6,0,0", "set CBlong", "click BTCreer", "close")
+        Assert.Empty(envoye)
+    End Sub
+
+    <Fact>
     Public Sub ESC3D_escalier_entre_deux_appuis()
         ' Six steps chosen: the dialog stays open in the AutoCAD session, with the step count another test left.
         Dim envoye = Lancer("-ESC3D", "click BTSelec_pts", "0,0,0", "1.5,0,1.2", "pick CBnbhtMarche 4", "check ChGCG on", "click OK_Button")
