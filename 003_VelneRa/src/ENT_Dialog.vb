@@ -180,6 +180,7 @@ Public Class ENT_Dialog
         Val1 = add_Val_acad(Val1, "M4", M4.Value)
         Val1 = add_Val_acad(Val1, "M5", M5.Value)
         Val1 = add_Val_acad(Val1, "M6", M6.Value)
+        Val1 = add_Val_acad(Val1, "A3", A3.Value)
         Val1 = add_Val_acad(Val1, "A4", A4.Value)
         Val1 = add_Val_acad(Val1, "A5", A5.Value)
         Val1 = add_Val_acad(Val1, "A6", A6.Value)

@@ -25,6 +25,7 @@ Public Class Regles
         Assert.Equal("(setq valM (list  (cons 'OrdreM (list 3 3 6))))", envoye(0))
         Assert.Equal("(setq valA (list  (cons 'OrdreA (list 3 nil nil))))", envoye(1))
         Assert.Equal("(setq valD (list  (cons 'OrdreD (list 3 nil 6))))", envoye(2))
+        Assert.Contains("(cons 'A3 1)", envoye(3))
     End Sub
 
     <Fact>
