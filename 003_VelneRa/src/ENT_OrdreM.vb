@@ -214,9 +214,9 @@ Public Class ENT_OrdreM
             Case 122
                 NOn_P = Registre.GetKeyValueSC("Path") & "Ico\MAAAD.bmp"
             Case 211, 221        ' Maille est porteuse
-                ' A crossing bay uses FRAN2 when the previous slot's bay has a stored code above
-                ' 6, and FRAN1 otherwise.
-                If Recup_val(Colonne_NOEMI, "OM" & M_Sel - 1) > 6 Then NOn_P = Registre.GetKeyValueSC("Path") & "Ico\FRAN2.bmp" Else NOn_P = Registre.GetKeyValueSC("Path") & "Ico\FRAN1.bmp"
+                ' A crossing bay uses FRAN2 when the previous bay has a stored code above 6, and
+                ' FRAN1 otherwise.
+                If Recup_val(Colonne_NOEMI, "OM" & (NbM.Text - 1)) > 6 Then NOn_P = Registre.GetKeyValueSC("Path") & "Ico\FRAN2.bmp" Else NOn_P = Registre.GetKeyValueSC("Path") & "Ico\FRAN1.bmp"
             Case Else
                 NOn_P = Registre.GetKeyValueSC("Path") & "Ico\MSASD.bmp"
         End Select
@@ -348,7 +348,7 @@ Public Class ENT_OrdreM
         Dim mLong, i, T As Integer
         mLong = Long_Sel
 
-        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, mLong)
+        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(mLong))
         If AvAc.Checked Then
             Aff_key(Colonne_NOEMI, "OA" & NbM.Text, Long_Sel)
         Else
@@ -394,6 +394,8 @@ Public Class ENT_OrdreM
             ' right limit, the cut is removed.
             For i = SCou To Controls("LB" & SCou).Text - 1
                 mLong = Recup_val(Colonne_NOEMI, "OM" & i)   ' on recupere la longueur de la maille
+                If mLong > 6 Then mLong = mLong / 10
+                If mLong > 6 Then mLong = Int(mLong / 10)
                 OriXD = OriXD + Choose(mLong, 16, 16, 20, 27, 34, 40)
             Next
             If OriXD <= Long_Max_Img Then
@@ -491,14 +493,14 @@ Public Class ENT_OrdreM
                     End If
 
                     ' Codes below 7 are plain bays. For a crossing bay, another 100 is added when
-                    ' the previous bay's OD value is above 6, which selects FRAN2. For example, a
-                    ' crossing bay without access or diagonal whose previous OD is above 6 gives
+                    ' the previous bay's OM code is above 6, which selects FRAN2. For example, a
+                    ' crossing bay without access or diagonal whose previous OM is above 6 gives
                     ' 311.
                     If Recup_str(Colonne_NOEMI, "OM" & i4) < 7 Then ' la maille n'est pas une porteuse
                         i1 = i1 + 100
                     Else     ' Maille est porteuse
                         i1 = i1 + 200
-                        If Recup_str(Colonne_NOEMI, "OD" & (i4 - 1)) > 6 Then i1 = i1 + 100
+                        If Recup_val(Colonne_NOEMI, "OM" & (i4 - 1)) > 6 Then i1 = i1 + 100
                     End If
 
                     Select Case i1
@@ -537,6 +539,7 @@ Public Class ENT_OrdreM
         Change_disabled = True
         PAuc.Checked = True
 
+        If mLong > 6 Then mLong = mLong / 10
         If mLong > 6 Then mLong = Int(mLong / 10)
         MyLM.Item(mLong).Enabled = True
         MyLM.Item(mLong).checked = True
@@ -659,7 +662,7 @@ Public Class ENT_OrdreM
     Private Sub affecter_ordre_maille(ByVal iMailleN As Integer)
         ' OM, OA and OD are written for the bay numbered NbM.Text. OA and OD hold the length index
         ' when set and "" otherwise, and readers only test for "".
-        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, iMailleN)
+        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(iMailleN))
         If AvAc.Checked Then
             Aff_key(Colonne_NOEMI, "OA" & NbM.Text, Long_Sel)
         Else
@@ -673,6 +676,18 @@ Public Class ENT_OrdreM
         ' This marks the column's order as defined, so Load skips Calcul_MR on the next opening.
         Aff_key(Colonne_NOEMI, "Ordre", "Oui")
     End Sub
+    ''' <summary>
+    ''' The value stored for the current bay: its stored crossing code (501, 502, 30, 40, 50) while
+    ''' it keeps that length, since the crossing options cannot be changed here; else the length index.
+    ''' </summary>
+    Private Function code_maille(ByVal iMailleN As Integer) As Integer
+        Dim Code As Integer = Recup_val(Colonne_NOEMI, "OM" & NbM.Text)
+        Dim LgCode As Integer = Code
+        If LgCode > 6 Then LgCode = LgCode / 10
+        If LgCode > 6 Then LgCode = Int(LgCode / 10)
+        If Code > 6 And LgCode = iMailleN Then Return Code
+        Return iMailleN
+    End Function
 
     Private Sub Longueur_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles L1.CheckedChanged, L2.CheckedChanged, _
         L3.CheckedChanged, L4.CheckedChanged, L5.CheckedChanged, L6.CheckedChanged
