@@ -105,7 +105,7 @@ Module Commun
         If val_s = "" Then
             Recup_val = Recup_val_defaut(iKey)
         Else
-            If val_s = "nil" Then val_s = ""
+            If val_s = "nil" Then val_s = "0"
             Recup_val = CInt(val_s)
         End If
     End Function
