@@ -16,9 +16,11 @@ Public Module Module_Synchro
 
     Private monThread As Thread = Nothing
     Private monThreadSynchro As Thread = Nothing
+    Private contexteUI As SynchronizationContext = Nothing
 
     <CommandMethod("test_synchro")> _
     Public Sub main_synchro()
+        contexteUI = SynchronizationContext.Current
         monThreadSynchro = New Thread(AddressOf thread_main_synchro)
         monThreadSynchro.Start()
     End Sub
@@ -67,6 +69,7 @@ Public Module Module_Synchro
 
     Public Sub lancer_MAJSC()
         If MsgBox("Une nouvelle mise à jour de Elmero'CAD est disponible !!!" & vbCrLf & "Fermez AutoCAD pour pouvoir effectuer la mise à jour." & vbCrLf & vbCrLf & "Voulez-vous lancer la mise à jour maintenant ?", vbQuestion + vbYesNo, "Mise à jour de Elmero'CAD") = vbYes Then
+            Dim majOK As Boolean = False
             Try
                 Dim wbC As New Net.WebClient()
                 Dim cheminZIPDist As String = MAJ.GetCheminOutilsServeur() & CheminMAJ & NomFichierMAJZIP
@@ -89,16 +92,30 @@ Public Module Module_Synchro
                 MAJ.decompresserFichierZIP(cheminZIPLocal, IO.File.GetLastWriteTimeUtc(cheminZIPLocal))
 
                 Shell(Registre.GetKeyValueSC("Path") & CheminMAJ & NomFichierMAJ, vbNormalNoFocus)
+                majOK = True
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 affiche_msg_error(ex)
+            Catch ex As System.Exception
+                ecrire_rapport_erreur("ERREUR : " & ex.Message, "Erreur dans le module 'lancer_MAJSC'")
             End Try
 
-            Try
-                Application.DocumentManager.MdiActiveDocument.SendStringToExecute("_quit" & vbCr, False, False, False)
-            Catch
-            End Try
+            If majOK Then
+                If contexteUI IsNot Nothing Then
+                    contexteUI.Post(AddressOf quitter_AutoCAD, Nothing)
+                Else
+                    quitter_AutoCAD(Nothing)
+                End If
+            End If
         End If
+    End Sub
+
+    Private Sub quitter_AutoCAD(ByVal etat As Object)
+        Try
+            Application.DocumentManager.MdiActiveDocument.SendStringToExecute("_quit" & vbCr, False, False, False)
+        Catch ex As System.Exception
+            ecrire_rapport_erreur("ERREUR : " & ex.Message, "Erreur dans le module 'quitter_AutoCAD'")
+        End Try
     End Sub
 
     Public Sub thread_suivi_plan()
@@ -111,11 +128,17 @@ Public Module Module_Synchro
                         Dim objFSO
                         objFSO = CreateObject("Scripting.FileSystemObject")
                         Dim objRemoteTextFile = objFSO.OpenTextFile(ficPlanLocal, 1, -2)
-                        Dim objStream = objFSO.OpenTextFile(ficPlanDist, 8, 0)
-                        Dim temp As String = objRemoteTextFile.ReadAll
-                        objStream.Write(temp)
-                        objRemoteTextFile.Close
-                        objStream.Close
+                        Try
+                            Dim objStream = objFSO.OpenTextFile(ficPlanDist, 8, 0)
+                            Try
+                                Dim temp As String = objRemoteTextFile.ReadAll
+                                objStream.Write(temp)
+                            Finally
+                                objStream.Close
+                            End Try
+                        Finally
+                            objRemoteTextFile.Close
+                        End Try
                     Else
                         IO.File.Copy(ficPlanLocal, ficPlanDist)
                     End If
