@@ -193,7 +193,11 @@ Public Module Module_Usine_Commun
 
     Public Sub Image_poutrelle(ByVal iChem_imag_pout As String)
         With BD_info
-            .BackgroundImage = Image.FromFile(Registre.GetKeyValueSC("Path") & iChem_imag_pout)
+            Dim ancienneImage As Image = .BackgroundImage
+            Using imgFichier As Image = Image.FromFile(Registre.GetKeyValueSC("Path") & iChem_imag_pout)
+                .BackgroundImage = New Bitmap(imgFichier)
+            End Using
+            If ancienneImage IsNot Nothing Then ancienneImage.Dispose()
             .Height = .BackgroundImage.Height
             .Width = .BackgroundImage.Width
             .Show()
