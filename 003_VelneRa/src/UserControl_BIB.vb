@@ -381,7 +381,9 @@ Public Class UserControl_BIB
     End Function
 
     Private Sub TV_DoubleClick(sender As Object, e As EventArgs) Handles TV.DoubleClick
-        insert_bloc()
+        If TV.SelectedNode IsNot Nothing AndAlso TV.SelectedNode.Name <> "" Then
+            insert_bloc()
+        End If
     End Sub
 
     Private Sub TV_MouseDown(sender As Object, e As MouseEventArgs) Handles TV.MouseDown
@@ -395,7 +397,9 @@ Public Class UserControl_BIB
     End Sub
 
     Private Sub CMS_BIB_inserer_Click(sender As Object, e As EventArgs) Handles CMS_BIB_inserer.Click
-        insert_bloc()
+        If TV.SelectedNode IsNot Nothing AndAlso TV.SelectedNode.Name <> "" Then
+            insert_bloc()
+        End If
     End Sub
 
     Private Sub CMS_BIB_MAJ_Click(sender As Object, e As EventArgs) Handles CMS_BIB_MAJ.Click
@@ -482,15 +486,20 @@ Public Class UserControl_BIB
     Private Sub TV_VisibleChanged(sender As Object, e As EventArgs) Handles TV.VisibleChanged
         TLP_recherche.Visible = Not TV.Visible
         L_nb_ligne.Visible = TLP_recherche.Visible
+        Dim _ancienne As Drawing.Image = PB_recherche.BackgroundImage
         If TV.Visible Then
             PB_recherche.BackgroundImage = Drawing.Image.FromFile(install_path + "BIB\recherche.png")
         Else
             PB_recherche.BackgroundImage = Drawing.Image.FromFile(install_path + "BIB\dossier.png")
         End If
+        If _ancienne IsNot Nothing AndAlso _ancienne IsNot CMS_BIB_recherche.Image Then
+            _ancienne.Dispose()
+        End If
     End Sub
 
     ' Recharge la liste des blocs en cas de changements
     Public Sub recharger_XML(Optional ByVal iMsg As Boolean = False)
+        Dim _ok As Boolean = True
         Try
             Dim _chemin1 As String = dir_bib + "\Biblio\" + file_bib
             Dim _chemin2 As String = dir_bib + "\Biblio\" + file_bib_perso
@@ -500,34 +509,35 @@ Public Class UserControl_BIB
                 If IO.File.Exists(_chemin1) Then
                     With My.Computer.FileSystem
                         If .GetFileInfo(_chemin1).LastWriteTime > .GetFileInfo(_chemin2).LastWriteTime Then
-                            charger_xml(_chemin1)
+                            _ok = charger_xml(_chemin1)
                             Dim _msgr As MsgBoxResult = MsgBox("La liste des blocs a été modifiée, voulez-vous la mettre à jour ?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, nom_bib)
                             If _msgr = MsgBoxResult.Yes Then
                                 IO.File.Copy(_chemin1, _chemin2, True)
                                 MAJ_liste(False)
                             End If
                         Else
-                            charger_xml(_chemin2)
+                            _ok = charger_xml(_chemin2)
                         End If
                     End With
                 Else
-                    charger_xml(_chemin2)
+                    _ok = charger_xml(_chemin2)
                 End If
             Else
-                charger_xml(_chemin1)
+                _ok = charger_xml(_chemin1)
             End If
 
         Catch ex As System.Exception
+            _ok = False
             MsgBox("Error in recharger_XML: " & ex.Message)
         End Try
         ' The cursor is reset even when loading failed.
         Cursor = Cursors.Default
-        If iMsg Then
+        If iMsg AndAlso _ok Then
             MsgBox("Mise à jour des blocs terminée avec succès.", vbInformation, nom_bib)
         End If
     End Sub
 
-    Private Sub charger_xml(iFichier As String)
+    Private Function charger_xml(iFichier As String) As Boolean
         Try
             If IO.File.Exists(iFichier) Then
                 Cursor = Cursors.WaitCursor
@@ -569,9 +579,10 @@ Public Class UserControl_BIB
             End If
         Catch ex As System.Exception
             MsgBox("Error in charger_xml: " & ex.Message)
+            Return False
         End Try
-
-    End Sub
+        Return True
+    End Function
 
     Private Sub DGV_ColumnWidthChanged(sender As Object, e As DataGridViewColumnEventArgs) Handles DGV.ColumnWidthChanged
         ' The width is stored as a DWord under one key per column name, and read back in
@@ -611,19 +622,27 @@ parcours:
         ' complete update, then one relative path and one block name per new block.
         Dim _sw As New IO.StreamWriter(_filepath, False, System.Text.Encoding.Default)
 
-        ' Envoi du chemin du répertoire biblio et du nom de la commande recharger XML
-        _sw.WriteLine(dir_bib + "\Biblio")
-        _sw.WriteLine(nom_cmd_recharger_XML)
-        ' Envoi le type de recherche (MAJ complete ou rapide)
-        _sw.WriteLine(iMAJ_complete)
+        Try
+            ' Envoi du chemin du répertoire biblio et du nom de la commande recharger XML
+            _sw.WriteLine(dir_bib + "\Biblio")
+            _sw.WriteLine(nom_cmd_recharger_XML)
+            ' Envoi le type de recherche (MAJ complete ou rapide)
+            _sw.WriteLine(iMAJ_complete)
 
-        ' Parcours de l'arboressence à la recherche des blocs
-        Dim reps As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetDirectories(dir_bib + "\Biblio")
-        If reps.Count > 0 Then
-            For x As Short = 0 To reps.Count - 1
-                list_repertoire_recherche(reps.Item(x), Replace(reps.Item(x), dir_bib + "\Biblio\", ""), iMAJ_complete, _sw, _nv_bloc)
-            Next
-        End If
+            ' Parcours de l'arboressence à la recherche des blocs
+            Dim reps As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetDirectories(dir_bib + "\Biblio")
+            If reps.Count > 0 Then
+                For x As Short = 0 To reps.Count - 1
+                    list_repertoire_recherche(reps.Item(x), Replace(reps.Item(x), dir_bib + "\Biblio\", ""), iMAJ_complete, _sw, _nv_bloc)
+                Next
+            End If
+        Catch ex As System.Exception
+            _sw.Close()
+            IO.File.Delete(_filepath)
+            Cursor = Cursors.Default
+            MsgBox("Error in MAJ_liste: " & ex.Message)
+            Exit Sub
+        End Try
         _sw.Close()
 
         ' The temp file is kept only when at least one block was written; otherwise it is deleted.
