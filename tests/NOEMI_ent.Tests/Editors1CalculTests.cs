@@ -154,6 +154,13 @@ namespace NOEMI_ent.Tests
                     Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "4,5");
                     Saisir(p, "textBoxHauteurDalle", "timerHauteur_Tick", "3");
                     Saisir(p, "textEpDalle", "timerEpDalle_Tick", "20");
+                    // As for CEP, a width of 0 swapped into the length keeps the form refused.
+                    Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "0");
+                    Clic(p, "buttonReverseDim_Click");
+                    Clic(p, "timerLargeur_Tick");
+                    Assert.False(Champ<bool>(p, "isValid"));
+                    Saisir(p, "textBoxLongueur", "timerLongueur_Tick", "6");
+                    Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "4,5");
                     Clic(f, "bt_Valider_Click");
                 });
                 e.SansColisage();

@@ -306,22 +306,14 @@ namespace Noemi.Presentation.Calcul
         {
             string tempL = textBoxLongueur.Text;
 
-            // Width is set with its handler detached and parsed right away with no bounds check;
-            // only the colour shows failure. Setting the length box afterwards goes through the
-            // normal debounced parse.
+            // Width is set with its handler detached and parsed right away, with the same range
+            // and notValidcontrol update as its timer. Setting the length box afterwards goes
+            // through the normal debounced parse.
             textBoxLongueur.TextChanged -= textBoxLongueur_TextChanged;
             textBoxLongueur.Text = textBoxLargeur.Text;
             textBoxLongueur.TextChanged += textBoxLongueur_TextChanged;
 
-            string dec = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator;
-            if (double.TryParse(textBoxLongueur.Text.Replace(".", dec).Replace(",", dec), out _pre.width))
-            {
-                textBoxLongueur.ForeColor = SystemColors.WindowText;
-            }
-            else
-            {
-                textBoxLongueur.ForeColor = Color.IndianRed;
-            }
+            parseTextBox(textBoxLongueur, out _pre.width, 1, 90, true);
             textBoxLargeur.Text = tempL;
         }
 

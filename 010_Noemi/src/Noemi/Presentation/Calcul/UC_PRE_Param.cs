@@ -236,17 +236,9 @@ namespace Noemi.Presentation.Calcul
             textBoxLongueur.Text = textBoxLargeur.Text;
             textBoxLongueur.TextChanged += textBoxLongueur_TextChanged;
 
-			// Unlike the other fields, this parse is not range-checked and does not touch
-			// notValidcontrol, so a swapped value is only coloured. It replaces '.' with the
-			// current culture's decimal separator.
-			if (Double.TryParse(textBoxLongueur.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator), out _pre.width))
-			{
-				textBoxLongueur.ForeColor = System.Drawing.SystemColors.WindowText;
-			}
-			else
-			{
-				textBoxLongueur.ForeColor = System.Drawing.Color.IndianRed;
-			}
+            // The swapped length is parsed at once, with the same range and notValidcontrol
+            // update as its timer.
+            parseTextBox(textBoxLongueur, out _pre.width, 1, 90, true);
 
             // This write keeps its handler attached, so the width goes through the normal
             // debounced, range-checked parse.
