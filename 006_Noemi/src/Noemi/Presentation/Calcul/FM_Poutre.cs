@@ -85,7 +85,7 @@ namespace Noemi.Presentation.Calcul
             double val;
             // Red marks text Double.TryParse cannot read in the current culture. The beam is not
             // touched here.
-            if (Double.TryParse(tb.Text.Replace('.', ','), out val))
+            if (Double.TryParse(tb.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator), out val))
                 tb.ForeColor = SystemColors.WindowText;
             else
                 tb.ForeColor = Color.IndianRed;

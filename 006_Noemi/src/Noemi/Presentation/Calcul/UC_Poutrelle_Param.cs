@@ -145,9 +145,9 @@ namespace Noemi.Presentation.Calcul
         private void parseTextBox(TextBox tb)
         {
             double result;
-            // The dot is turned into a comma so both separators parse under a culture that uses a
-            // comma; under a dot culture the comma may be read as a group separator instead.
-            if (Double.TryParse(tb.Text.Replace('.', ','), out result))
+            // The dot becomes the current culture's decimal separator, the same rule as parseText,
+            // so a box coloured normally here parses the same way on save.
+            if (Double.TryParse(tb.Text.Replace(".", CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator), out result))
             {
                 tb.ForeColor = SystemColors.WindowText;
             }

@@ -81,9 +81,9 @@ namespace Noemi.Presentation.Calcul
         private void parseTextBox(System.Windows.Forms.TextBox tb)
         {
             double resultat;
-            // Dots become commas before parsing with the current culture, so "2.5" and "2,5" are
-            // read alike where the comma is the decimal separator.
-            if (Double.TryParse(tb.Text.Replace('.', ','), out resultat))
+            // Dots become the current culture's decimal separator, as in parseText, so "2.5" and
+            // "2,5" are read alike where the comma is the decimal separator.
+            if (Double.TryParse(tb.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator), out resultat))
             {
                 tb.ForeColor = System.Drawing.SystemColors.WindowText;
             }
