@@ -574,7 +574,7 @@ namespace Belsalix.Presentation.Volume
             // label2
             // 
             label2.AutoSize = true;
-            label2.Location = new System.Drawing.Point(69, 176);
+            label2.Location = new System.Drawing.Point(69, 200);
             label2.Name = "label2";
             label2.Size = new System.Drawing.Size(86, 13);
             label2.TabIndex = 24;
@@ -583,7 +583,7 @@ namespace Belsalix.Presentation.Volume
             // label3
             // 
             label3.AutoSize = true;
-            label3.Location = new System.Drawing.Point(69, 200);
+            label3.Location = new System.Drawing.Point(69, 176);
             label3.Name = "label3";
             label3.Size = new System.Drawing.Size(82, 13);
             label3.TabIndex = 25;
