@@ -51,5 +51,36 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(69, plan["pl150"]);
             }
         }
+
+        [Fact]
+        public void Circulaire_ne_garde_pas_un_diametre_trop_petit_et_lit_facade_et_angle_aux_deux_separateurs()
+        {
+            using (FM_Tableau t = Tableau())
+            {
+                Modales m = null;
+                using (m = new Modales(Modales.Choix(om_Structure.typeStructure.circulaire), f =>
+                {
+                    Champ<TextBox>(f, "textBoxHauteur").Text = "6";
+                    Champ<TextBox>(f, "textBoxDiametre").Text = "10";
+                    Champ<TextBox>(f, "textBoxDistancePlancherFacade").Text = "40";
+                    Champ<TextBox>(f, "textBoxDiametre").Text = "5";
+                    Clic(f, "bt_Ok_Click");
+                    // The facade prompt must not save a 5 m diameter.
+                    Assert.Equal(new[] { "Erreur diametre: Diametre supérieur" }, m.Textes.ToArray());
+                    Champ<TextBox>(f, "textBoxDiametre").Text = "10";
+                    Champ<TextBox>(f, "textBoxDistancePlancherFacade").Text = "5.5";
+                    Champ<TextBox>(f, "textBoxAngleRotation").Text = "90,5";
+                    Clic(f, "bt_Ok_Click");
+                }))
+                {
+                    Bouton(t, 1).PerformClick();
+                    m.Verifier();
+                }
+                var s = Assert.IsType<om_Circulaire>(t.MaListe.MesStructures[1]);
+                Assert.Equal(10.0, s.diametreImplentation);
+                Assert.Equal(90.5, s.angleRotation);
+                Assert.Equal(0.07915f, s.distancePlancherFacade, 5);
+            }
+        }
     }
 }

@@ -242,7 +242,8 @@ namespace Noemi.Presentation.Circulaire
 			}
 			double HautDecimal = (double)Convert.ToDecimal(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur));
 			double diametreChoisie = double.Parse(textBoxDiametre.Text.Replace(".", Separateur).Replace(",", Separateur));
-			if (!uC_TableauConfigCirculaire1.isFM_ok() && double.Parse(textBoxAngleRotation.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) == 360.0)
+			bool structureValide = diam && distance && hauteur && HautDecimal >= 1.5 && HautDecimal <= 50.0;
+			if (structureValide && !uC_TableauConfigCirculaire1.isFM_ok() && double.Parse(textBoxAngleRotation.Text.Replace(".", Separateur).Replace(",", Separateur)) == 360.0)
 			{
 				if (MessageBox.Show(maRM.GetString("longueurFM_incorrect"), maRM.GetString("erreur_longueurFM"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) == DialogResult.Yes)
 				{
@@ -250,11 +251,11 @@ namespace Noemi.Presentation.Circulaire
 					valider_structure(diametreChoisie);
 				}
 			}
-			else if (!uC_TableauConfigCirculaire1.isFM_int_ok() && double.Parse(textBoxAngleRotation.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) == 360.0)
+			else if (!uC_TableauConfigCirculaire1.isFM_int_ok() && double.Parse(textBoxAngleRotation.Text.Replace(".", Separateur).Replace(",", Separateur)) == 360.0)
 			{
 				MessageBox.Show(maRM.GetString("msg_longueurFM_incorrecte"), maRM.GetString("erreur_longueurFM"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 			}
-			else if (!uC_TableauConfigCirculaire1.isDistanceFacade_ok() && comboBoxTypeGC.SelectedValue != "GC Ext./Int.")
+			else if (structureValide && !uC_TableauConfigCirculaire1.isDistanceFacade_ok() && comboBoxTypeGC.SelectedValue != "GC Ext./Int.")
 			{
 				if (MessageBox.Show(maRM.GetString("distance_plancher_facade_trop_grande"), maRM.GetString("info_distance_plancher_facade"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) == DialogResult.Yes)
 				{
@@ -267,7 +268,7 @@ namespace Noemi.Presentation.Circulaire
 					valider_structure(diametreChoisie);
 				}
 			}
-			else if (diam && distance && hauteur && HautDecimal >= 1.5 && HautDecimal <= 50.0)
+			else if (structureValide)
 			{
 				valider_structure(diametreChoisie);
 			}
@@ -284,7 +285,7 @@ namespace Noemi.Presentation.Circulaire
 		public void valider_structure(double diametreChoisie)
 		{
 			omCirculaire.diametreImplentation = diametreChoisie;
-			DistancePlancherFacade = Convert.ToSingle(textBoxDistancePlancherFacade.Text);
+			DistancePlancherFacade = Convert.ToSingle(textBoxDistancePlancherFacade.Text.Replace(".", Separateur).Replace(",", Separateur));
 			omCirculaire.mailleChoisie = uC_TableauConfigCirculaire1.dataInfoConfigSelect();
 			omCirculaire.longueurMaille = (double)Convert.ToDecimal(omCirculaire.mailleChoisie.nomMaille.Replace(".", Separateur).Replace(",", Separateur));
 			omCirculaire.choixGC = comboBoxChoixGC.SelectedValue.ToString();
@@ -309,8 +310,8 @@ namespace Noemi.Presentation.Circulaire
 				double getDiametreChoisie = (double)Convert.ToDecimal(textBoxDiametre.Text.Replace(".", Separateur).Replace(",", Separateur));
 				if (getDiametreChoisie >= DMIN && !string.IsNullOrEmpty(textBoxDistancePlancherFacade.Text) && !string.IsNullOrEmpty(textBoxAngleRotation.Text))
 				{
-					DistancePlancherFacade = Convert.ToSingle(textBoxDistancePlancherFacade.Text);
-					List<InfoConfigMaille> dataConfigRefresh = omCirculaire.createListeInfoConfig(getDiametreChoisie, omCirculaire.distancePlancherFacade, double.Parse(textBoxAngleRotation.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat));
+					DistancePlancherFacade = Convert.ToSingle(textBoxDistancePlancherFacade.Text.Replace(".", Separateur).Replace(",", Separateur));
+					List<InfoConfigMaille> dataConfigRefresh = omCirculaire.createListeInfoConfig(getDiametreChoisie, omCirculaire.distancePlancherFacade, double.Parse(textBoxAngleRotation.Text.Replace(".", Separateur).Replace(",", Separateur)));
 					omCirculaire.longueurMaille = uC_TableauConfigCirculaire1.getLongueurMaille();
 					uC_TableauConfigCirculaire1.refresh_table(dataConfigRefresh);
 					uC_TableauConfigCirculaire1.selectDataValue(omCirculaire.longueurMaille.ToString());
@@ -325,11 +326,11 @@ namespace Noemi.Presentation.Circulaire
 			{
 				textBoxAngleRotation.Text = "90";
 			}
-			if (double.Parse(textBoxAngleRotation.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) > 360.0)
+			if (double.Parse(textBoxAngleRotation.Text.Replace(".", Separateur).Replace(",", Separateur)) > 360.0)
 			{
 				textBoxAngleRotation.Text = "360";
 			}
-			omCirculaire.angleRotation = double.Parse(textBoxAngleRotation.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat);
+			omCirculaire.angleRotation = double.Parse(textBoxAngleRotation.Text.Replace(".", Separateur).Replace(",", Separateur));
 			onChange_refresh_table(sender, e);
 			TypeAmarrage type = (TypeAmarrage)cbb_Amarage_Type.SelectedItem;
 			if ((type.idp == "buteEmbase" || type.idp == "buteCale") && omCirculaire.angleRotation != 360.0 && !changeAngleRotationOnce)
@@ -476,12 +477,12 @@ namespace Noemi.Presentation.Circulaire
 		{
 			if (comboBoxTypeGC.SelectedValue.ToString() == "GC Ext./Int.")
 			{
-				if (string.IsNullOrEmpty(textBoxDistancePlancherFacade.Text) || Convert.ToSingle(textBoxDistancePlancherFacade.Text) < 8f)
+				if (string.IsNullOrEmpty(textBoxDistancePlancherFacade.Text) || Convert.ToSingle(textBoxDistancePlancherFacade.Text.Replace(".", Separateur).Replace(",", Separateur)) < 8f)
 				{
 					textBoxDistancePlancherFacade.Text = "8";
 				}
 			}
-			else if (string.IsNullOrEmpty(textBoxDistancePlancherFacade.Text) || Convert.ToSingle(textBoxDistancePlancherFacade.Text) < 2f)
+			else if (string.IsNullOrEmpty(textBoxDistancePlancherFacade.Text) || Convert.ToSingle(textBoxDistancePlancherFacade.Text.Replace(".", Separateur).Replace(",", Separateur)) < 2f)
 			{
 				textBoxDistancePlancherFacade.Text = "3";
 			}

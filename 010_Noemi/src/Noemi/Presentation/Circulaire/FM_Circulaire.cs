@@ -220,7 +220,8 @@ namespace Noemi.Presentation.Circulaire
         private void bt_Ok_Click(object sender, EventArgs e)
         {
             // Checks run in this order. The full-circle bay length checks come first, then the
-            // facade distance, then diameter and height.
+            // facade distance, then diameter and height. The two prompts that can save are only
+            // offered once diameter and height are valid.
             bool lgDiametre = !string.IsNullOrEmpty(textBoxDiametre.Text);
             bool lgFacade = !string.IsNullOrEmpty(textBoxDistancePlancherFacade.Text);
             bool lgAngle = !string.IsNullOrEmpty(textBoxAngleRotation.Text);
@@ -238,11 +239,11 @@ namespace Noemi.Presentation.Circulaire
 
             double longueurFm = Convert.ToDouble((Convert.ToDecimal(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur))));
             double diametreChoisie = double.Parse(textBoxDiametre.Text.Replace(".", Separateur).Replace(",", Separateur));
-
+            bool structureValide = lgDiametre & lgFacade & lgHauteur && (longueurFm >= 1.5) && (longueurFm <= 50);
 
             // The bay length checks only apply to a full 360° ring. On Yes the structure is saved
             // but marked as not valid.
-            if (!uC_TableauConfigCirculaire1.isFM_ok() && (double.Parse(textBoxAngleRotation.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) == 360))
+            if (structureValide && !uC_TableauConfigCirculaire1.isFM_ok() && (double.Parse(textBoxAngleRotation.Text.Replace(".", Separateur).Replace(",", Separateur)) == 360))
             {
                 // on a un problème avec la Longueur FM -> warning demandant si on continue
                 DialogResult Result = MessageBox.Show(maRM.GetString("longueurFM_incorrect"), maRM.GetString("erreur_longueurFM"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning);
@@ -252,11 +253,11 @@ namespace Noemi.Presentation.Circulaire
                     valider_structure(diametreChoisie);
                 }
             }
-            else if (!uC_TableauConfigCirculaire1.isFM_int_ok() && (double.Parse(textBoxAngleRotation.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) == 360))
+            else if (!uC_TableauConfigCirculaire1.isFM_int_ok() && (double.Parse(textBoxAngleRotation.Text.Replace(".", Separateur).Replace(",", Separateur)) == 360))
             {
                 MessageBox.Show(maRM.GetString("msg_longueurFM_incorrecte"), maRM.GetString("erreur_longueurFM"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
-            else if (!uC_TableauConfigCirculaire1.isDistanceFacade_ok() && (string)comboBoxTypeGC.SelectedValue != "GC Ext./Int.")
+            else if (structureValide && !uC_TableauConfigCirculaire1.isDistanceFacade_ok() && (string)comboBoxTypeGC.SelectedValue != "GC Ext./Int.")
             {
                 // on a un problème avec la distance plancher facade supposé trop grande -> warning demandant si on choisi GC Ext INt
                 DialogResult Result = MessageBox.Show(maRM.GetString("distance_plancher_facade_trop_grande"), maRM.GetString("info_distance_plancher_facade"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning);
@@ -271,7 +272,7 @@ namespace Noemi.Presentation.Circulaire
                 }
                 valider_structure(diametreChoisie);
             }
-            else if (lgDiametre & lgFacade & lgHauteur && (longueurFm >= 1.5) && (longueurFm <= 50))
+            else if (structureValide)
             {
                 valider_structure(diametreChoisie);
             }
@@ -299,7 +300,7 @@ namespace Noemi.Presentation.Circulaire
             omCirculaire.diametreImplentation = diametreChoisie;
 
             // distance plancher facade
-            DistancePlancherFacade = Convert.ToSingle(textBoxDistancePlancherFacade.Text);
+            DistancePlancherFacade = Convert.ToSingle(textBoxDistancePlancherFacade.Text.Replace(".", Separateur).Replace(",", Separateur));
 
             // choix maillage
             omCirculaire.mailleChoisie = uC_TableauConfigCirculaire1.dataInfoConfigSelect();
@@ -357,8 +358,8 @@ namespace Noemi.Presentation.Circulaire
                 if ((lgDiametre >= DMIN) && !string.IsNullOrEmpty(textBoxDistancePlancherFacade.Text) && !string.IsNullOrEmpty(textBoxAngleRotation.Text))
                 {
                     // Stored first because the grid is built from the stored metre value.
-                    DistancePlancherFacade = Convert.ToSingle(textBoxDistancePlancherFacade.Text);
-                    List<InfoConfigMaille> list = omCirculaire.createListeInfoConfig(lgDiametre, omCirculaire.distancePlancherFacade,double.Parse(textBoxAngleRotation.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat));
+                    DistancePlancherFacade = Convert.ToSingle(textBoxDistancePlancherFacade.Text.Replace(".", Separateur).Replace(",", Separateur));
+                    List<InfoConfigMaille> list = omCirculaire.createListeInfoConfig(lgDiametre, omCirculaire.distancePlancherFacade,double.Parse(textBoxAngleRotation.Text.Replace(".", Separateur).Replace(",", Separateur)));
                     // Read before refresh_table replaces the rows, so the same length can be
                     // selected again afterwards.
                     omCirculaire.longueurMaille = uC_TableauConfigCirculaire1.getLongueurMaille();
@@ -381,8 +382,8 @@ namespace Noemi.Presentation.Circulaire
         private void onChangeAngleRotation_refresh_table(object sender, EventArgs e)
         {
             if (string.IsNullOrEmpty(textBoxAngleRotation.Text)) textBoxAngleRotation.Text = "90";
-            if (double.Parse(textBoxAngleRotation.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) > 360) textBoxAngleRotation.Text = "360";
-            omCirculaire.angleRotation = double.Parse(textBoxAngleRotation.Text, System.Globalization.CultureInfo.InvariantCulture.NumberFormat);
+            if (double.Parse(textBoxAngleRotation.Text.Replace(".", Separateur).Replace(",", Separateur)) > 360) textBoxAngleRotation.Text = "360";
+            omCirculaire.angleRotation = double.Parse(textBoxAngleRotation.Text.Replace(".", Separateur).Replace(",", Separateur));
             // On continue les treat
             onChange_refresh_table(sender, e);
 
@@ -582,12 +583,12 @@ namespace Noemi.Presentation.Circulaire
             // becomes 8. Otherwise anything empty or below 2 becomes 3.
             if (comboBoxTypeGC.SelectedValue.ToString() == "GC Ext./Int.")
             {
-                if (string.IsNullOrEmpty(textBoxDistancePlancherFacade.Text) || Convert.ToSingle(textBoxDistancePlancherFacade.Text) < 8)
+                if (string.IsNullOrEmpty(textBoxDistancePlancherFacade.Text) || Convert.ToSingle(textBoxDistancePlancherFacade.Text.Replace(".", Separateur).Replace(",", Separateur)) < 8)
                 {
                     textBoxDistancePlancherFacade.Text = "8";
                 }
             }
-            else if (string.IsNullOrEmpty(textBoxDistancePlancherFacade.Text) || Convert.ToSingle(textBoxDistancePlancherFacade.Text) < 2)
+            else if (string.IsNullOrEmpty(textBoxDistancePlancherFacade.Text) || Convert.ToSingle(textBoxDistancePlancherFacade.Text.Replace(".", Separateur).Replace(",", Separateur)) < 2)
             {
                 textBoxDistancePlancherFacade.Text = "3";
             }
