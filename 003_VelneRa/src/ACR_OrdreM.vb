@@ -384,7 +384,7 @@ Public Class ACR_OrdreM
         ' --------------------------------
         F_Select = Long_Sel
         ' The bay being left is saved before its counts are removed and NbM is decremented.
-        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(F_Select))
+        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(NbM.Text, F_Select))
 
         If AvAc.Checked = True Then
             Aff_key(Colonne_NOEMI, "OA" & NbM.Text, Long_Sel)
@@ -740,7 +740,7 @@ Public Class ACR_OrdreM
     ''' off. Readers only test for empty.
     ''' </summary>
     Private Sub affecter_ordre_maille(ByVal iMailleN As Integer)
-        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(iMailleN))
+        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(NbM.Text, iMailleN))
         If AvAc.Checked = True Then
             Aff_key(Colonne_NOEMI, "OA" & NbM.Text, Long_Sel)
         Else
@@ -754,18 +754,6 @@ Public Class ACR_OrdreM
         Aff_key(Colonne_NOEMI, "Ordre", "Oui")
 
     End Sub
-    ''' <summary>
-    ''' The value stored for the current bay: its stored beam code (501, 502, 30, 40, 50) while it
-    ''' keeps that length, since the beam options cannot be changed here; else the length index.
-    ''' </summary>
-    Private Function code_maille(ByVal iMailleN As Integer) As Integer
-        Dim Code As Integer = Recup_val(Colonne_NOEMI, "OM" & NbM.Text)
-        Dim LgCode As Integer = Code
-        If LgCode > 6 Then LgCode = LgCode / 10
-        If LgCode > 6 Then LgCode = Int(LgCode / 10)
-        If Code > 6 And LgCode = iMailleN Then Return Code
-        Return iMailleN
-    End Function
     Private Sub Longueur_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _
             L1.CheckedChanged, L2.CheckedChanged, L3.CheckedChanged, L4.CheckedChanged, L5.CheckedChanged, L6.CheckedChanged
         ' The length index comes from the button name, so "L5" gives 5.

@@ -110,6 +110,20 @@ Module Commun
         End If
     End Function
 
+    ''' <summary>
+    ''' The value stored for bay iMaille by the bay-order editors: its stored beam or crossing code
+    ''' (501, 502, 30, 40, 50) while it keeps that length, since those options cannot be changed there;
+    ''' else the length index.
+    ''' </summary>
+    Public Function code_maille(iMaille As String, iMailleN As Integer) As Integer
+        Dim Code As Integer = Recup_val(Colonne_NOEMI, "OM" & iMaille)
+        Dim LgCode As Integer = Code
+        If LgCode > 6 Then LgCode = LgCode / 10
+        If LgCode > 6 Then LgCode = Int(LgCode / 10)
+        If Code > 6 And LgCode = iMailleN Then Return Code
+        Return iMailleN
+    End Function
+
     Public Function Recup_bool(iCol As String, iKey As String) As Boolean
         Dim val_s As String
         val_s = Recup_str(iCol, iKey)

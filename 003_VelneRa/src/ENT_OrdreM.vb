@@ -348,7 +348,7 @@ Public Class ENT_OrdreM
         Dim mLong, i, T As Integer
         mLong = Long_Sel
 
-        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(mLong))
+        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(NbM.Text, mLong))
         If AvAc.Checked Then
             Aff_key(Colonne_NOEMI, "OA" & NbM.Text, Long_Sel)
         Else
@@ -662,7 +662,7 @@ Public Class ENT_OrdreM
     Private Sub affecter_ordre_maille(ByVal iMailleN As Integer)
         ' OM, OA and OD are written for the bay numbered NbM.Text. OA and OD hold the length index
         ' when set and "" otherwise, and readers only test for "".
-        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(iMailleN))
+        Aff_key(Colonne_NOEMI, "OM" & NbM.Text, code_maille(NbM.Text, iMailleN))
         If AvAc.Checked Then
             Aff_key(Colonne_NOEMI, "OA" & NbM.Text, Long_Sel)
         Else
@@ -676,18 +676,6 @@ Public Class ENT_OrdreM
         ' This marks the column's order as defined, so Load skips Calcul_MR on the next opening.
         Aff_key(Colonne_NOEMI, "Ordre", "Oui")
     End Sub
-    ''' <summary>
-    ''' The value stored for the current bay: its stored crossing code (501, 502, 30, 40, 50) while
-    ''' it keeps that length, since the crossing options cannot be changed here; else the length index.
-    ''' </summary>
-    Private Function code_maille(ByVal iMailleN As Integer) As Integer
-        Dim Code As Integer = Recup_val(Colonne_NOEMI, "OM" & NbM.Text)
-        Dim LgCode As Integer = Code
-        If LgCode > 6 Then LgCode = LgCode / 10
-        If LgCode > 6 Then LgCode = Int(LgCode / 10)
-        If Code > 6 And LgCode = iMailleN Then Return Code
-        Return iMailleN
-    End Function
 
     Private Sub Longueur_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles L1.CheckedChanged, L2.CheckedChanged, _
         L3.CheckedChanged, L4.CheckedChanged, L5.CheckedChanged, L6.CheckedChanged
