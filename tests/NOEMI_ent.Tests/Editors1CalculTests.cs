@@ -22,6 +22,20 @@ namespace NOEMI_ent.Tests
         }
 
         /// <summary>
+        /// The swap button reads the new length with its range: a width of 0 swapped into it keeps the
+        /// form refused. The 6 x 4,50 m slab is typed back afterwards.
+        /// </summary>
+        private static void LargeurNulleInverseeRefusee(object p)
+        {
+            Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "0");
+            Clic(p, "buttonReverseDim_Click");
+            Clic(p, "timerLargeur_Tick");
+            Assert.False(Champ<bool>(p, "isValid"));
+            Saisir(p, "textBoxLongueur", "timerLongueur_Tick", "6");
+            Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "4,5");
+        }
+
+        /// <summary>
         /// The calculation libraries of the program folder (the repository's hold placeholder strengths);
         /// the calculations pick the second beam of the primary library, the first of the secondary
         /// one. The test gives its own, so that its verdicts rest on known figures: a
@@ -66,14 +80,7 @@ namespace NOEMI_ent.Tests
                     Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "4,5");
                     Saisir(p, "textBoxHauteurDalle", "timerHauteur_Tick", "3");
                     Saisir(p, "textEpDalle", "timerEpDalle_Tick", "20");
-                    // The swap button reads the new length with its range: a width of 0 swapped
-                    // into it keeps the form refused.
-                    Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "0");
-                    Clic(p, "buttonReverseDim_Click");
-                    Clic(p, "timerLargeur_Tick");
-                    Assert.False(Champ<bool>(p, "isValid"));
-                    Saisir(p, "textBoxLongueur", "timerLongueur_Tick", "6");
-                    Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "4,5");
+                    LargeurNulleInverseeRefusee(p);
                     Clic(p, "pb_infoBeton_Click");
                     f.uC_Prix_Param1.showFMPrix();
                     Clic(Champ<object>(f, "uC_Prix1"), "buttonExport_Click");
@@ -154,13 +161,7 @@ namespace NOEMI_ent.Tests
                     Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "4,5");
                     Saisir(p, "textBoxHauteurDalle", "timerHauteur_Tick", "3");
                     Saisir(p, "textEpDalle", "timerEpDalle_Tick", "20");
-                    // As for CEP, a width of 0 swapped into the length keeps the form refused.
-                    Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "0");
-                    Clic(p, "buttonReverseDim_Click");
-                    Clic(p, "timerLargeur_Tick");
-                    Assert.False(Champ<bool>(p, "isValid"));
-                    Saisir(p, "textBoxLongueur", "timerLongueur_Tick", "6");
-                    Saisir(p, "textBoxLargeur", "timerLargeur_Tick", "4,5");
+                    LargeurNulleInverseeRefusee(p);
                     Clic(f, "bt_Valider_Click");
                 });
                 e.SansColisage();

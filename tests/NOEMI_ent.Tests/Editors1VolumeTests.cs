@@ -89,7 +89,7 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
-        public void ajouter_une_colonne_apres_les_avoir_toutes_retirees()
+        public void ajouter_une_colonne_puis_une_rangee_apres_les_avoir_toutes_retirees()
         {
             using (var e = new Editeurs1())
             {
@@ -103,27 +103,12 @@ namespace NOEMI_ent.Tests
                     Appel(f, "bt_morePanelWidth_Click", Champ<System.Collections.Generic.List<PictureBox>>(f, "widthPbMore")[0], EventArgs.Empty);
                     Assert.Single(colonnes);
                     Assert.All(Champ<System.Collections.Generic.List<System.Collections.Generic.List<InfoMaille>>>(f, "listInfoMaille"), l => Assert.Single(l));
-                    f.DialogResult = DialogResult.Cancel;
-                });
-                e.Colonne(0);
-            }
-        }
-
-        [Fact]
-        public void ajouter_une_rangee_apres_les_avoir_toutes_retirees()
-        {
-            using (var e = new Editeurs1())
-            {
-                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
-                e.Quand<FM_Volume>(f =>
-                {
-                    Clic(f, "bt_start_Click");
                     var rangees = Champ<System.Collections.Generic.List<InfoRangee>>(f, "heightRangeeList");
                     foreach (InfoRangee r in rangees.ToList())
                         Appel(f, "bt_lessPanelHeight_Click", new PictureBox { Tag = r }, EventArgs.Empty);
                     Appel(f, "bt_morePanelHeight_Click", Champ<System.Collections.Generic.List<PictureBox>>(f, "heightPbMore")[0], EventArgs.Empty);
                     Assert.Single(rangees);
-                    Assert.Equal(Champ<System.Collections.Generic.List<InfoRangee>>(f, "widthRangeeList").Count,
+                    Assert.Equal(colonnes.Count,
                         Assert.Single(Champ<System.Collections.Generic.List<System.Collections.Generic.List<InfoMaille>>>(f, "listInfoMaille")).Count);
                     f.DialogResult = DialogResult.Cancel;
                 });
