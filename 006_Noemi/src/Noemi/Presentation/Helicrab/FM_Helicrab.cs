@@ -99,8 +99,7 @@ namespace Noemi.Presentation.Helicrab
         {
             // Empty or unreadable text becomes "0", which parses and falls below HMIN, so the user
             // gets the range message instead of a parse exception.
-            decimal hauteurLue;
-            if (!decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out hauteurLue))
+            if (!decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out _))
                 textBoxHauteur.Text = "0";
 
             // Both '.' and ',' are turned into the current culture's decimal separator so either

@@ -150,8 +150,7 @@ namespace Noemi.Presentation.Helicrab
         private void bt_Ok_Click(object sender, System.EventArgs e)
         {
             // gestion du TextBox vide ou illisible
-            decimal hauteurLue;
-            if (!decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out hauteurLue))
+            if (!decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out _))
             {
                 // affecter la valeur 0 dans le TextBox
                 textBoxHauteur.Text = "0";

@@ -314,7 +314,7 @@ namespace Noemi.Presentation.Volume
         {
             // The loop stops once nbStab stabilisers have been given a level count, or once a pass
             // changes nothing.
-            List<InfoMaille> comptees = new List<InfoMaille>();
+            HashSet<InfoMaille> comptees = new HashSet<InfoMaille>();
             while (nbStab > 0)
             {
                 bool isMaille;
@@ -336,7 +336,7 @@ namespace Noemi.Presentation.Volume
                                 // On every later pass this branch matches the same bay again, but
                                 // the bay is counted only once.
                                 this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.nombreNiveaux - 1;
-                                if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
+                                if (comptees.Add(this.listInfoMaille[iLigne][iColonne]))
                                 {
                                     nbStab--;
                                     isPasse = true;
@@ -349,7 +349,7 @@ namespace Noemi.Presentation.Volume
                                 || (this.listInfoMaille[iLigne][iColonne].tMaille[7] != null && this.listInfoMaille[iLigne][iColonne].tMaille[7].isEscalier))
                             {
                                 this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.nombreNiveaux - 1;
-                                if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
+                                if (comptees.Add(this.listInfoMaille[iLigne][iColonne]))
                                 {
                                     nbStab--;
                                     isPasse = true;
@@ -366,9 +366,9 @@ namespace Noemi.Presentation.Volume
                                     && this.listInfoMaille[iLigne][iColonne].tMaille[1].nbNiveaux > this.listInfoMaille[iLigne][iColonne].nbNiveaux + 1)
                                 {
                                     this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.listInfoMaille[iLigne][iColonne].tMaille[1].nbNiveaux - 1;
-                                    // compterMaille stops one bay from being counted more than once
+                                    // The set stops one bay from being counted more than once
                                     // when several neighbours or passes raise it.
-                                    if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
+                                    if (comptees.Add(this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
                                     isMaille = isPasse = true;
                                 }
@@ -376,7 +376,7 @@ namespace Noemi.Presentation.Volume
                                     && this.listInfoMaille[iLigne][iColonne].tMaille[3].nbNiveaux > this.listInfoMaille[iLigne][iColonne].nbNiveaux + 1)
                                 {
                                     this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.listInfoMaille[iLigne][iColonne].tMaille[3].nbNiveaux - 1;
-                                    if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
+                                    if (comptees.Add(this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
                                     isMaille = isPasse = true;
                                 }
@@ -384,7 +384,7 @@ namespace Noemi.Presentation.Volume
                                     && this.listInfoMaille[iLigne][iColonne].tMaille[5].nbNiveaux > this.listInfoMaille[iLigne][iColonne].nbNiveaux + 1)
                                 {
                                     this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.listInfoMaille[iLigne][iColonne].tMaille[5].nbNiveaux - 1;
-                                    if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
+                                    if (comptees.Add(this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
                                     isMaille = isPasse = true;
                                 }
@@ -392,7 +392,7 @@ namespace Noemi.Presentation.Volume
                                     && this.listInfoMaille[iLigne][iColonne].tMaille[7].nbNiveaux > this.listInfoMaille[iLigne][iColonne].nbNiveaux + 1)
                                 {
                                     this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.listInfoMaille[iLigne][iColonne].tMaille[7].nbNiveaux - 1;
-                                    if (compterMaille(comptees, this.listInfoMaille[iLigne][iColonne]))
+                                    if (comptees.Add(this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
                                     isMaille = isPasse = true;
                                 }
@@ -403,14 +403,6 @@ namespace Noemi.Presentation.Volume
                 if (!isPasse)
                     break;
             }
-        }
-
-        private bool compterMaille(List<InfoMaille> comptees, InfoMaille maille)
-        {
-            if (comptees.Contains(maille))
-                return false;
-            comptees.Add(maille);
-            return true;
         }
 
         private void setDiagStab()
