@@ -127,7 +127,7 @@ namespace ALRERIA.Verification
             // A zero in Reparties[0, 0] selects point loads. Otherwise the first row of Reparties
             // is drawn as one spread load from position [0, 1] to [0, 2], and no point loads are
             // drawn.
-            if (((IDessinPoutrelle)Poutrelle).Reparties[0, 0] == 0)
+            if (Poutrelle.Reparties[0, 0] == 0)
             {
                 initListeCharges(Poutrelle);
                 foreach (ChargeDessin charge in listeCharge)
@@ -142,9 +142,9 @@ namespace ALRERIA.Verification
                 // units at 50 px per unit is 165 px, which gives 9 arrows. The leftover 165 % 20 =
                 // 5 px is shared across the 8 gaps, so the last arrow lands on the end of the
                 // load.
-                int nbChargesReparties = calculerNombreChargesReparties(((IDessinPoutrelle)Poutrelle).Reparties[0, 1], ((IDessinPoutrelle)Poutrelle).Reparties[0, 2], ratio);
-                double ecart = calculerEcartChargesReparties(((IDessinPoutrelle)Poutrelle).Reparties[0, 1], ((IDessinPoutrelle)Poutrelle).Reparties[0, 2], ratio);
-                initListeChargesReparties(nbChargesReparties, ((IDessinPoutrelle)Poutrelle).Reparties[0, 1], ratio, ecart / (nbChargesReparties - 1));
+                int nbChargesReparties = calculerNombreChargesReparties(Poutrelle.Reparties[0, 1], Poutrelle.Reparties[0, 2], ratio);
+                double ecart = calculerEcartChargesReparties(Poutrelle.Reparties[0, 1], Poutrelle.Reparties[0, 2], ratio);
+                initListeChargesReparties(nbChargesReparties, Poutrelle.Reparties[0, 1], ratio, ecart / (nbChargesReparties - 1));
                 foreach (ChargeRepartieDessin chargeRepartie in listeChargeRepartie)
                 {
                     calculerPointsChargeRepartie(chargeRepartie);
@@ -178,13 +178,13 @@ namespace ALRERIA.Verification
             listeAppui.Clear();
 
             // Both the kept supports and the removed ones go into one list.
-            for (int i = 0; i < ((IDessinPoutrelle)poutrelleMat).Coordonnees.Count(); i++)
+            for (int i = 0; i < poutrelleMat.Coordonnees.Count(); i++)
             {
                 // Positions are rounded to 2 decimals, matching the N2 labels.
-                float coord = (float)Math.Round(((IDessinPoutrelle)poutrelleMat).Coordonnees[i], 2);
+                float coord = (float)Math.Round(poutrelleMat.Coordonnees[i], 2);
                 listeAppui.Add(new AppuiDessin(coord));
             }
-            double[] _listeAppuisSupprimes = ((IDessinPoutrelle)poutrelleMat).getListeAppuisSupprimes();
+            double[] _listeAppuisSupprimes = poutrelleMat.getListeAppuisSupprimes();
             for (int i = 0; i < _listeAppuisSupprimes.Count(); i++)
             {
                 float coord = (float)Math.Round(_listeAppuisSupprimes[i], 2);
@@ -205,12 +205,12 @@ namespace ALRERIA.Verification
         {
             listeCharge.Clear();
 
-            for (int i = 0; i < ((IDessinPoutrelle)poutrelleMat).Ponctuelles.GetLength(0); i++)
+            for (int i = 0; i < poutrelleMat.Ponctuelles.GetLength(0); i++)
             {
                 int j = i + 1;
                 // Column 1 of Ponctuelles holds the position. F numbering follows row order, not
                 // position.
-                float coord = (float)Math.Round(((IDessinPoutrelle)poutrelleMat).Ponctuelles[i, 1], 2);
+                float coord = (float)Math.Round(poutrelleMat.Ponctuelles[i, 1], 2);
 
                 listeCharge.Add(new ChargeDessin(coord, "F" + j.ToString()));
             }
