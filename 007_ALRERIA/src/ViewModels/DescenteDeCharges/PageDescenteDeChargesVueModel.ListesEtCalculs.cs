@@ -408,8 +408,8 @@ namespace ALRERIA.ViewModels.DescenteDeCharges
         {
             // Opens a non-modal window that shares this context, so its list reflects the current
             // selections when it is read.
-            var fenek = new FenetreListRatio(new PageFenetreListRatioVueModel(context));
-            fenek.Show();
+            var fenetre = new FenetreListRatio(new PageFenetreListRatioVueModel(context));
+            fenetre.Show();
         }
 
         /// <summary>
