@@ -217,15 +217,15 @@ namespace ALRERIA.ViewModels.TourechafIsolee
         {
             if (model.Tourechaf.VerinTeteSelectionne != null)
             {
-                var altMini 
+                var minDecalage 
                     = Math.Round((model.Tourechaf.VerinTeteSelectionne.longueur 
                                   - model.Tourechaf.VerinTeteSelectionne.min) * -1f, 3);
-                var altMaxi
+                var maxDecalage
                     = Math.Round(model.Tourechaf.VerinTeteSelectionne.max 
                                  - model.Tourechaf.VerinTeteSelectionne.longueur, 3);
                 FourchetteDecalageFondDeFourche 
-                    = "Le décalage de fond de fourche doit être compris entre " + Math.Round(altMini, 3) + " m" 
-                    + " et " + Math.Round(altMaxi, 3) + " m" ;
+                    = "Le décalage de fond de fourche doit être compris entre " + Math.Round(minDecalage, 3) + " m" 
+                    + " et " + Math.Round(maxDecalage, 3) + " m" ;
             }
             else
             {
