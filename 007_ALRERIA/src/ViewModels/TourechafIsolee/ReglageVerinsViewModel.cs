@@ -382,10 +382,9 @@ namespace ALRERIA.ViewModels.TourechafIsolee
         }
 
         /// <summary>
-        /// The parameter is named decalageFourche, but this checks the base offset against the base
-        /// jack: from -(max - longueur) to (longueur - min).
+        /// Checks the base offset against the base jack: from -(max - longueur) to (longueur - min).
         /// </summary>
-        public static ValidationResult ValidateDecalagePied(double decalageFourche, ValidationContext context)
+        public static ValidationResult ValidateDecalagePied(double decalagePied, ValidationContext context)
         {
             var model = (ReglageVerinsViewModel)context.ObjectInstance;
             if (model.isAltimetrie)
@@ -400,13 +399,13 @@ namespace ALRERIA.ViewModels.TourechafIsolee
                 double decalageMin = Math.Round(-(model.verinPied.max - model.verinPied.longueur), 3);
                 double decalageMax = Math.Round(model.verinPied.longueur - model.verinPied.min, 3);
 
-                if (decalageFourche == 0)
+                if (decalagePied == 0)
                 {
                     aAfficher = true;
                 }
-                else if (decalageFourche > 0)
+                else if (decalagePied > 0)
                 {
-                    if (decalageFourche > decalageMax)
+                    if (decalagePied > decalageMax)
                     {
                         aAfficher = false;
                     }
@@ -417,9 +416,9 @@ namespace ALRERIA.ViewModels.TourechafIsolee
 
 
                 }
-                else if (decalageFourche < 0)
+                else if (decalagePied < 0)
                 {
-                    if (decalageFourche < decalageMin)
+                    if (decalagePied < decalageMin)
                     {
                         aAfficher = false;
                     }
