@@ -100,7 +100,7 @@ namespace ALRERIA.ViewModels.TourechafIsolee
             if (model.isAltimetrie)
             {
 
-                bool aAfficher = false;
+                bool estValide = false;
 
                 // Rounded to 3 decimals so that the comparisons and the message use millimetre
                 // values.
@@ -112,32 +112,32 @@ namespace ALRERIA.ViewModels.TourechafIsolee
                 // if min, longueur and max would exclude it.
                 if (altFourche == model.AltitudeFondDeFourcheGeneral)
                 {
-                    aAfficher = true;
+                    estValide = true;
                 }
                 else if (altFourche < model.AltitudeFondDeFourcheGeneral)
                 {
                     if (altFourche < altMin)
                     {
-                        aAfficher = false;
+                        estValide = false;
                     }
                     else
                     {
-                        aAfficher = true;
+                        estValide = true;
                     }
                 }
                 else if (altFourche > model.AltitudeFondDeFourcheGeneral)
                 {
                     if (altFourche > altMax)
                     {
-                        aAfficher = false;
+                        estValide = false;
                     }
                     else
                     {
-                        aAfficher = true;
+                        estValide = true;
                     }
                 }
 
-                if (aAfficher)
+                if (estValide)
                 {
                     return ValidationResult.Success;
                 }
@@ -187,7 +187,7 @@ namespace ALRERIA.ViewModels.TourechafIsolee
             if (model.isAltimetrie)
             {
 
-                bool aAfficher = false;
+                bool estValide = false;
 
                 // Example: general altitude 5.000, base jack longueur 0.2, min 0.05, max 0.5 gives
                 // a range from 4.700 to 5.150 m.
@@ -196,31 +196,31 @@ namespace ALRERIA.ViewModels.TourechafIsolee
 
                 if (altPied == model.AltitudePiedGeneral)
                 {
-                    aAfficher = true;
+                    estValide = true;
                 }
                 else if (altPied < model.AltitudePiedGeneral)
                 {
                     if (altPied < altMin)
                     {
-                        aAfficher = false;
+                        estValide = false;
                     }
                     else
                     {
-                        aAfficher = true;
+                        estValide = true;
                     }
                 }
                 else if (altPied > model.AltitudePiedGeneral)
                 {
                     if (altPied > altMax)
                     {
-                        aAfficher = false;
+                        estValide = false;
                     }
                     else
                     {
-                        aAfficher = true;
+                        estValide = true;
                     }
                 }
-                if (aAfficher)
+                if (estValide)
                 {
                     return ValidationResult.Success;
                 }
@@ -307,7 +307,7 @@ namespace ALRERIA.ViewModels.TourechafIsolee
             }
             else
             {
-                bool aAfficher = false;
+                bool estValide = false;
 
                 // The range runs from -(longueur - min) to (max - longueur). Example: longueur
                 // 0.3, min 0.1, max 0.6 gives -0.2 to 0.3 m.
@@ -317,17 +317,17 @@ namespace ALRERIA.ViewModels.TourechafIsolee
 
                 if (decalageFourche == 0)
                 {
-                    aAfficher = true;
+                    estValide = true;
                 }
                 else if (decalageFourche > 0 )
                 {
                     if (decalageFourche > decalageMax )
                     {
-                        aAfficher = false;
+                        estValide = false;
                     }
                     else
                     {
-                        aAfficher = true;
+                        estValide = true;
                     }
 
 
@@ -336,18 +336,18 @@ namespace ALRERIA.ViewModels.TourechafIsolee
                 {
                     if (decalageFourche < decalageMin )
                     {
-                        aAfficher = false;
+                        estValide = false;
                     }
                     else
                     {
-                        aAfficher = true;
+                        estValide = true;
                     }
 
 
 
                 }
 
-                if (aAfficher)
+                if (estValide)
                 {
                     return ValidationResult.Success;
                 }
@@ -393,7 +393,7 @@ namespace ALRERIA.ViewModels.TourechafIsolee
             }
             else
             {
-                bool aAfficher = false;
+                bool estValide = false;
 
 
                 double decalageMin = Math.Round(-(model.verinPied.max - model.verinPied.longueur), 3);
@@ -401,17 +401,17 @@ namespace ALRERIA.ViewModels.TourechafIsolee
 
                 if (decalagePied == 0)
                 {
-                    aAfficher = true;
+                    estValide = true;
                 }
                 else if (decalagePied > 0)
                 {
                     if (decalagePied > decalageMax)
                     {
-                        aAfficher = false;
+                        estValide = false;
                     }
                     else
                     {
-                        aAfficher = true;
+                        estValide = true;
                     }
 
 
@@ -420,16 +420,16 @@ namespace ALRERIA.ViewModels.TourechafIsolee
                 {
                     if (decalagePied < decalageMin)
                     {
-                        aAfficher = false;
+                        estValide = false;
                     }
                     else
                     {
-                        aAfficher = true;
+                        estValide = true;
                     }
 
                 }
 
-                if (aAfficher)
+                if (estValide)
                 {
                     return ValidationResult.Success;
                 }
