@@ -515,7 +515,7 @@ namespace ALRERIA.ViewModels.TourechafIsolee
             // The handler name is spelled differently from the command name. Rename both together
             // if either one changes.
             ClickNiveauAvantDroiteCadreAvantPiedCommand =
-                new RelayCommand(ClickNiveauAvanatDroiteCadreAvantPied);
+                new RelayCommand(ClickNiveauAvantDroiteCadreAvantPied);
 
             ClickNiveauArriereGaucheCadreArriereTeteCommand =
                 new RelayCommand(ClickNiveauArriereGaucheCadreArriereTete);
@@ -578,7 +578,7 @@ namespace ALRERIA.ViewModels.TourechafIsolee
             this.NiveauAvantGaucheCadreEntreeAvantEnPied = !this.NiveauAvantGaucheCadreEntreeAvantEnPied;
         }
         public ICommand ClickNiveauAvantDroiteCadreAvantPiedCommand { get; set; }
-        void ClickNiveauAvanatDroiteCadreAvantPied()
+        void ClickNiveauAvantDroiteCadreAvantPied()
         {
             this.NiveauAvantDroiteCadreEntreeAvantEnPied = !this.NiveauAvantDroiteCadreEntreeAvantEnPied;
         }
