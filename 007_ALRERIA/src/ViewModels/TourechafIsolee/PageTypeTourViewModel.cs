@@ -102,14 +102,14 @@ namespace ALRERIA.ViewModels.TourechafIsolee
         public static ValidationResult ValidateFondDeFourche(double hauteurFondDeFourche, ValidationContext context)
         {
 
-            var note = (PageTypeTourViewModel)context.ObjectInstance;
+            var viewModel = (PageTypeTourViewModel)context.ObjectInstance;
             // With no foot or head jack chosen there is no range to check, so any value passes.
-            if (note.model.Tourechaf.VerinPiedSelectionne == null || note.model.Tourechaf.VerinTeteSelectionne == null)
+            if (viewModel.model.Tourechaf.VerinPiedSelectionne == null || viewModel.model.Tourechaf.VerinTeteSelectionne == null)
             {
                 return ValidationResult.Success;
             }
-            Noemi.Metier.Interfaces.TourechafIsolee.IVerin pied = note.model.Tourechaf.VerinPiedSelectionne;
-            Noemi.Metier.Interfaces.TourechafIsolee.IVerin tete = note.model.Tourechaf.VerinTeteSelectionne;
+            Noemi.Metier.Interfaces.TourechafIsolee.IVerin pied = viewModel.model.Tourechaf.VerinPiedSelectionne;
+            Noemi.Metier.Interfaces.TourechafIsolee.IVerin tete = viewModel.model.Tourechaf.VerinTeteSelectionne;
             float min1 = pied.min;
             float max1 = pied.max;
             float min2 = tete.min;
@@ -203,7 +203,7 @@ namespace ALRERIA.ViewModels.TourechafIsolee
         public static ValidationResult ValidateCoffrage(double hauteurCoffrage, ValidationContext context)
         {
 
-            var note = (PageTypeTourViewModel)context.ObjectInstance;
+            var viewModel = (PageTypeTourViewModel)context.ObjectInstance;
             if (hauteurCoffrage >= 0 && hauteurCoffrage <= 1)
             {
                 return ValidationResult.Success;
@@ -247,16 +247,16 @@ namespace ALRERIA.ViewModels.TourechafIsolee
         public static ValidationResult ValidatePlancher(double dernierPlancher, ValidationContext context)
         {
 
-            var note = (PageTypeTourViewModel)context.ObjectInstance;
+            var viewModel = (PageTypeTourViewModel)context.ObjectInstance;
             // Both the value and the bounds are rounded to three decimals so float noise at a
             // bound does not reject a value equal to it.
-            if (Math.Round(dernierPlancher, 3) >= Math.Round(note.model.Tourechaf.DernierPlancherMin, 3) && Math.Round(dernierPlancher, 3) <= Math.Round(note.model.Tourechaf.DernierPlancherMax, 3))
+            if (Math.Round(dernierPlancher, 3) >= Math.Round(viewModel.model.Tourechaf.DernierPlancherMin, 3) && Math.Round(dernierPlancher, 3) <= Math.Round(viewModel.model.Tourechaf.DernierPlancherMax, 3))
             {
                 return ValidationResult.Success;
             }
             return new ValidationResult("La hauteur du plancher doit être comprise entre "
-                + Math.Round(note.model.Tourechaf.DernierPlancherMin, 3).ToString() + " m et "
-                + Math.Round(note.model.Tourechaf.DernierPlancherMax, 3).ToString() + " m");
+                + Math.Round(viewModel.model.Tourechaf.DernierPlancherMin, 3).ToString() + " m et "
+                + Math.Round(viewModel.model.Tourechaf.DernierPlancherMax, 3).ToString() + " m");
         }
 
         public void validerProprietes()
