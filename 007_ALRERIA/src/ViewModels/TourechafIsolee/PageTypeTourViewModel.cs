@@ -110,13 +110,13 @@ namespace ALRERIA.ViewModels.TourechafIsolee
             }
             Noemi.Metier.Interfaces.TourechafIsolee.IVerin pied = viewModel.model.Tourechaf.VerinPiedSelectionne;
             Noemi.Metier.Interfaces.TourechafIsolee.IVerin tete = viewModel.model.Tourechaf.VerinTeteSelectionne;
-            float min1 = pied.min;
-            float max1 = pied.max;
-            float min2 = tete.min;
-            float max2 = tete.max;
+            float minPied = pied.min;
+            float maxPied = pied.max;
+            float minTete = tete.min;
+            float maxTete = tete.max;
             // Whole metre step added to both bounds; the cast truncates toward zero. For example
-            // max1 0.6, max2 0.6 and height 2.0 give 0.8, which truncates to 0, so arrondi is 1.
-            int arrondi = (int)(hauteurFondDeFourche - (max1 + max2)) + 1;
+            // maxPied 0.6, maxTete 0.6 and height 2.0 give 0.8, which truncates to 0, so arrondi is 1.
+            int arrondi = (int)(hauteurFondDeFourche - (maxPied + maxTete)) + 1;
             float hauteurFondFourcheMin;
             float hauteurFondFourcheMax;
             // When arrondi is 1 and neither jack has one of these codes, a fixed range of 1.82 to
@@ -130,8 +130,8 @@ namespace ALRERIA.ViewModels.TourechafIsolee
             {
                 // For example min 0.2 and max 0.6 for each jack with arrondi 2 give a range of 2.4
                 // to 3.2 m.
-                hauteurFondFourcheMin = min1 + min2 + arrondi;
-                hauteurFondFourcheMax = max1 + max2 + arrondi;
+                hauteurFondFourcheMin = minPied + minTete + arrondi;
+                hauteurFondFourcheMax = maxPied + maxTete + arrondi;
             }
             if (hauteurFondDeFourche >= hauteurFondFourcheMin && hauteurFondDeFourche <= hauteurFondFourcheMax)
             {
