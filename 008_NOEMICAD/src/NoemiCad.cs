@@ -508,7 +508,6 @@ namespace NOEMI_CAD
             // The copy is taken before the dialog can change the structure.
             om_Structure mySave = myStructure.copier();
 
-            DialogResult dlgRes = DialogResult.Cancel;
             DialogResult fmRes = DialogResult.Cancel;
 
             // When the structure is not loaded, the dialog's parameters are cleared before it is
