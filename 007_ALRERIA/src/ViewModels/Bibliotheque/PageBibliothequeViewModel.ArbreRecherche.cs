@@ -290,15 +290,15 @@ namespace ALRERIA.ViewModels.Bibliotheque
             }
         }
 
-        private void SelectFirstItemRec(ITreeItemViewModel recursiv)
+        private void SelectFirstItemRec(ITreeItemViewModel noeud)
         {
             // Only type leaves can be auto-selected; family and folder nodes are just walked
             // through.
-            if (recursiv is TypeItemVueModel)
+            if (noeud is TypeItemVueModel)
             {
-                if (recursiv.IsVisible == true && _selectedItem == null)
+                if (noeud.IsVisible == true && _selectedItem == null)
                 {
-                    _selectedItem = recursiv;
+                    _selectedItem = noeud;
                     // Setting IsSelected also pushes the node into the shared selection and the
                     // page selection through TypeItemVueModel.IsSelected.
                     _selectedItem.IsSelected = true;
@@ -309,7 +309,7 @@ namespace ALRERIA.ViewModels.Bibliotheque
             {
                 if(_selectedItem == null)
                 {
-                    foreach (var treeItem in recursiv.Children)
+                    foreach (var treeItem in noeud.Children)
                     {
                         if(_selectedItem == null)
                         {
@@ -321,36 +321,36 @@ namespace ALRERIA.ViewModels.Bibliotheque
             }
         }
         #region Code Pour la recherche
-        private void createDicVisibleRec(ITreeItemViewModel recursiv)
+        private void createDicVisibleRec(ITreeItemViewModel noeud)
         {
-            dicVisible[recursiv.Name] = recursiv.IsVisible;
+            dicVisible[noeud.Name] = noeud.IsVisible;
 
-            foreach (var child in recursiv.Children)
+            foreach (var child in noeud.Children)
             {
                 createDicVisibleRec(child);
             }
         }
 
-        public void filtreParcourRec(ITreeItemViewModel recursiv)
+        public void filtreParcourRec(ITreeItemViewModel noeud)
         {
 
-            if (recursiv is TypeItemVueModel)
+            if (noeud is TypeItemVueModel)
             {
                 //filtre par nom
-                if (recursiv.Name.ToUpper().Contains(SearchText.ToUpper()) ||  recursiv.CodeArt.ToUpper().StartsWith(SearchText.ToUpper()))
+                if (noeud.Name.ToUpper().Contains(SearchText.ToUpper()) ||  noeud.CodeArt.ToUpper().StartsWith(SearchText.ToUpper()))
                 {
-                    recursiv.IsVisible = true;
-                    recursiv.IsFiltre = true;
-                    recursiv.IsExpanded = true;
+                    noeud.IsVisible = true;
+                    noeud.IsFiltre = true;
+                    noeud.IsExpanded = true;
                 }
                 else
                 {
-                    recursiv.IsVisible = false;
-                    recursiv.IsExpanded = false;
-                    recursiv.IsFiltre = false;
+                    noeud.IsVisible = false;
+                    noeud.IsExpanded = false;
+                    noeud.IsFiltre = false;
                 }
             }
-            foreach (var item in recursiv.Children)
+            foreach (var item in noeud.Children)
             {
                 filtreParcourRec(item);
             }
@@ -358,52 +358,52 @@ namespace ALRERIA.ViewModels.Bibliotheque
 
             // Children are filtered first, so a container's visibility follows the final state of
             // its children.
-            if (recursiv is FamilleItemViewModel || recursiv is DossierItemViewModel)
+            if (noeud is FamilleItemViewModel || noeud is DossierItemViewModel)
             {
                 bool visible = false;
                 // Vérifier si l'un des enfants est visible
-                foreach (var child in recursiv.Children)
+                foreach (var child in noeud.Children)
                 {
                     visible |= child.IsVisible;
                 }
 
                 // Mettre à jour la visibilité de l'élément actuel
-                recursiv.IsVisible = visible;
-                recursiv.IsFiltre = visible;
-                recursiv.IsExpanded = visible;
+                noeud.IsVisible = visible;
+                noeud.IsFiltre = visible;
+                noeud.IsExpanded = visible;
             }
         }
 
-        public bool ReinitTreeRec(ITreeItemViewModel recursiv)
+        public bool ReinitTreeRec(ITreeItemViewModel noeud)
         {
             bool visible = false;
             if (SearchText == null || SearchText == "")
             {
                 // Assumes dicVisible is not null; this throws once FilterItems has cleared it.
-                if (dicVisible.ContainsKey(recursiv.Name))
+                if (dicVisible.ContainsKey(noeud.Name))
                 {
-                    recursiv.IsVisible = dicVisible[recursiv.Name];
+                    noeud.IsVisible = dicVisible[noeud.Name];
                 }
                 else
                 {
-                    recursiv.IsVisible = true;
+                    noeud.IsVisible = true;
                     // Nodes missing from the snapshot count as visible and keep their parent
                     // expanded.
                     visible = true;
                 }
-                recursiv.IsFiltre = true;
+                noeud.IsFiltre = true;
 
-                foreach (var child in recursiv.Children)
+                foreach (var child in noeud.Children)
                 {
 
                     visible |= ReinitTreeRec(child);
 
                 }
 
-                recursiv.IsExpanded = visible;
+                noeud.IsExpanded = visible;
             }
 
-            return recursiv.IsVisible;
+            return noeud.IsVisible;
         }
 
 
