@@ -9,19 +9,19 @@ namespace ALRERIA.Views.TourechafIsolee
     /// </summary>
     public partial class PageReglageFourche : Page
     {
-        PageReglageFourcheViewModel tourechaf;
+        PageReglageFourcheViewModel vueModele;
         public PageReglageFourche(PageReglageFourcheViewModel viewModel)
         {
             InitializeComponent();
-            tourechaf = viewModel;
+            vueModele = viewModel;
             DataContext = viewModel;
             // The drawing is initialised before the margin checks below, which read
             // TypeSelectionnee and the current foot page.
-            tourechaf.initDessin();
+            vueModele.initDessin();
 
             // SIMPLE_LONGXLAT towers shift both jack panels up by 18 so the drawing lines up with
             // this layout.
-            if(tourechaf.TypeSelectionnee == Noemi.Metier.Interfaces.TourechafIsolee.TypeStructure.SIMPLE_LONGXLAT)
+            if(vueModele.TypeSelectionnee == Noemi.Metier.Interfaces.TourechafIsolee.TypeStructure.SIMPLE_LONGXLAT)
             {
                 pageToecPied.Margin = new Thickness(-20, -18.0, 0, 0);
                 pageToecTete.Margin = new Thickness(-20, -18.0, 0, 0);
@@ -33,7 +33,7 @@ namespace ALRERIA.Views.TourechafIsolee
         {
             // This runs after the constructor, so for the 9-foot jack page it overrides any margin
             // set there.
-            if (tourechaf.CurrentPageToecPied is UC_ReglageVerin9PPied) 
+            if (vueModele.CurrentPageToecPied is UC_ReglageVerin9PPied) 
             {
                 pageToecPied.Margin = new Thickness(-20, -10, 0, 10);
                 pageToecTete.Margin = new Thickness(-20, -10, 0, 10);

@@ -15,12 +15,12 @@ namespace ALRERIA.Views.TourechafIsolee
         /// This public reference gives outside code direct access to the view model behind the
         /// page.
         /// </summary>
-        public PageTypeTourViewModel tourechaf;
+        public PageTypeTourViewModel vueModele;
         public PageTypeTour(PageTypeTourViewModel viewModel)
         {
             InitializeComponent();
             DataContext = viewModel;
-            tourechaf = viewModel;
+            vueModele = viewModel;
           
         }
 
