@@ -96,25 +96,25 @@ namespace ALRERIA.ViewModels.TourechafIsolee
         public static ValidationResult ValidateAltitudeFondDeFourche(double altFourche, ValidationContext context)
         {
 
-            var model = (ReglageVerinsViewModel)context.ObjectInstance;
-            if (model.isAltimetrie)
+            var viewModel = (ReglageVerinsViewModel)context.ObjectInstance;
+            if (viewModel.isAltimetrie)
             {
 
                 bool estValide = false;
 
                 // Rounded to 3 decimals so that the comparisons and the message use millimetre
                 // values.
-                double altMin = Math.Round((model.AltitudeFondDeFourcheGeneral - (model.verinTete.longueur - model.verinTete.min)), 3);
-                double altMax = Math.Round((model.AltitudeFondDeFourcheGeneral + (model.verinTete.max - model.verinTete.longueur)), 3);
+                double altMin = Math.Round((viewModel.AltitudeFondDeFourcheGeneral - (viewModel.verinTete.longueur - viewModel.verinTete.min)), 3);
+                double altMax = Math.Round((viewModel.AltitudeFondDeFourcheGeneral + (viewModel.verinTete.max - viewModel.verinTete.longueur)), 3);
 
 
                 // Equal to the general altitude means zero travel, which is always accepted even
                 // if min, longueur and max would exclude it.
-                if (altFourche == model.AltitudeFondDeFourcheGeneral)
+                if (altFourche == viewModel.AltitudeFondDeFourcheGeneral)
                 {
                     estValide = true;
                 }
-                else if (altFourche < model.AltitudeFondDeFourcheGeneral)
+                else if (altFourche < viewModel.AltitudeFondDeFourcheGeneral)
                 {
                     if (altFourche < altMin)
                     {
@@ -125,7 +125,7 @@ namespace ALRERIA.ViewModels.TourechafIsolee
                         estValide = true;
                     }
                 }
-                else if (altFourche > model.AltitudeFondDeFourcheGeneral)
+                else if (altFourche > viewModel.AltitudeFondDeFourcheGeneral)
                 {
                     if (altFourche > altMax)
                     {
@@ -183,22 +183,22 @@ namespace ALRERIA.ViewModels.TourechafIsolee
         /// </summary>
         public static ValidationResult ValidateAltitudePied(double altPied, ValidationContext context)
         {
-            var model = (ReglageVerinsViewModel)context.ObjectInstance;
-            if (model.isAltimetrie)
+            var viewModel = (ReglageVerinsViewModel)context.ObjectInstance;
+            if (viewModel.isAltimetrie)
             {
 
                 bool estValide = false;
 
                 // Example: general altitude 5.000, base jack longueur 0.2, min 0.05, max 0.5 gives
                 // a range from 4.700 to 5.150 m.
-                double altMin = Math.Round((model.AltitudePiedGeneral - (model.verinPied.max - model.verinPied.longueur)), 3);
-                double altMax = Math.Round((model.AltitudePiedGeneral + (model.verinPied.longueur - model.verinPied.min)), 3);
+                double altMin = Math.Round((viewModel.AltitudePiedGeneral - (viewModel.verinPied.max - viewModel.verinPied.longueur)), 3);
+                double altMax = Math.Round((viewModel.AltitudePiedGeneral + (viewModel.verinPied.longueur - viewModel.verinPied.min)), 3);
 
-                if (altPied == model.AltitudePiedGeneral)
+                if (altPied == viewModel.AltitudePiedGeneral)
                 {
                     estValide = true;
                 }
-                else if (altPied < model.AltitudePiedGeneral)
+                else if (altPied < viewModel.AltitudePiedGeneral)
                 {
                     if (altPied < altMin)
                     {
@@ -209,7 +209,7 @@ namespace ALRERIA.ViewModels.TourechafIsolee
                         estValide = true;
                     }
                 }
-                else if (altPied > model.AltitudePiedGeneral)
+                else if (altPied > viewModel.AltitudePiedGeneral)
                 {
                     if (altPied > altMax)
                     {
@@ -299,9 +299,9 @@ namespace ALRERIA.ViewModels.TourechafIsolee
         /// </summary>
         public static ValidationResult ValidateDecalageFondDeFourche(double decalageFourche, ValidationContext context)
         {
-            var model = (ReglageVerinsViewModel)context.ObjectInstance;
+            var viewModel = (ReglageVerinsViewModel)context.ObjectInstance;
 
-            if (model.isAltimetrie)
+            if (viewModel.isAltimetrie)
             {
                 return ValidationResult.Success;
             }
@@ -311,8 +311,8 @@ namespace ALRERIA.ViewModels.TourechafIsolee
 
                 // The range runs from -(longueur - min) to (max - longueur). Example: longueur
                 // 0.3, min 0.1, max 0.6 gives -0.2 to 0.3 m.
-                double decalageMin = Math.Round(-(model.verinTete.longueur - model.verinTete.min), 3);
-                double decalageMax = Math.Round(model.verinTete.max - model.verinTete.longueur, 3);
+                double decalageMin = Math.Round(-(viewModel.verinTete.longueur - viewModel.verinTete.min), 3);
+                double decalageMax = Math.Round(viewModel.verinTete.max - viewModel.verinTete.longueur, 3);
 
 
                 if (decalageFourche == 0)
@@ -386,8 +386,8 @@ namespace ALRERIA.ViewModels.TourechafIsolee
         /// </summary>
         public static ValidationResult ValidateDecalagePied(double decalagePied, ValidationContext context)
         {
-            var model = (ReglageVerinsViewModel)context.ObjectInstance;
-            if (model.isAltimetrie)
+            var viewModel = (ReglageVerinsViewModel)context.ObjectInstance;
+            if (viewModel.isAltimetrie)
             {
                 return ValidationResult.Success;
             }
@@ -396,8 +396,8 @@ namespace ALRERIA.ViewModels.TourechafIsolee
                 bool estValide = false;
 
 
-                double decalageMin = Math.Round(-(model.verinPied.max - model.verinPied.longueur), 3);
-                double decalageMax = Math.Round(model.verinPied.longueur - model.verinPied.min, 3);
+                double decalageMin = Math.Round(-(viewModel.verinPied.max - viewModel.verinPied.longueur), 3);
+                double decalageMax = Math.Round(viewModel.verinPied.longueur - viewModel.verinPied.min, 3);
 
                 if (decalagePied == 0)
                 {
