@@ -480,7 +480,7 @@ Public Class ACR_Dialog
     End Sub
     Private Sub Calcul_SortieSR()
         Dim emb_height As Single
-        Dim Couv_height As Single
+        Dim Cal_height As Single
         Dim height As Single
         Dim x As Integer
 
@@ -490,14 +490,14 @@ Public Class ACR_Dialog
         ' Choose is 1-based. The embase adds 0.085 m and the post adds 0.415 m. Wedge thicknesses
         ' are 0, 0.018, 0.07 and 0.14 m, in Cal order.
         emb_height = Choose(MontEmb.SelectedIndex + 1, 0.085, 0.415)
-        Couv_height = Choose(Cal.SelectedIndex + 1, 0, 0.018, 0.07, 0.14)
+        Cal_height = Choose(Cal.SelectedIndex + 1, 0, 0.018, 0.07, 0.14)
         height = CType(Haut.Text, Single)
 
         ' Codes 0–3 mean embase plus Cal, and 10–13 mean post plus Cal. MAJ_SortieSR compares them
         ' with iTest to find the active combination.
         If MontEmb.SelectedIndex = 0 Then x = 0 Else x = 10
 
-        MAJ_SortieSR(x + Cal.SelectedIndex, SortieSR, height - emb_height - Couv_height)
+        MAJ_SortieSR(x + Cal.SelectedIndex, SortieSR, height - emb_height - Cal_height)
         MAJ_SortieSR(0, DPAuc, height - 0.085)
         MAJ_SortieSR(1, DPCP, height - 0.085 - 0.018)
         MAJ_SortieSR(2, DPMad, height - 0.085 - 0.07)
@@ -547,21 +547,21 @@ Public Class ACR_Dialog
         ' Only the label of the active combination updates the heights, enables the simulation
         ' frame and turns red into the dark red that Valid_trac tests.
         If iTest = test + Cal.SelectedIndex Then
-            Dim temps As String
-            temps = Haut.Text
+            Dim texteHaut As String
+            texteHaut = Haut.Text
             ' This uses Haut, not the reduced height. With Haut 3.80 and 30 cm of extension, the
             ' lower height is 3.50 and the upper is 3.86 (36 − 30 cm). Because 30 is over 25, they
             ' become 3.86 and 4.00.
-            Ht_Inf.Text = Math.Round(CType(temps, Double) - affichage / 100, 3)
+            Ht_Inf.Text = Math.Round(CType(texteHaut, Double) - affichage / 100, 3)
             If Emb.SelectedIndex = 0 Then
-                Ht_Sup.Text = Math.Round(CType(temps, Double) + ((height_lisse_sol - affichage) / 100), 3)
+                Ht_Sup.Text = Math.Round(CType(texteHaut, Double) + ((height_lisse_sol - affichage) / 100), 3)
                 If affichage > 25 Then
                     Ht_Inf.Text = Ht_Sup.Text
-                    Ht_Sup.Text = Math.Round(CType(temps, Double) - affichage / 100 + 0.5, 3)
+                    Ht_Sup.Text = Math.Round(CType(texteHaut, Double) - affichage / 100 + 0.5, 3)
                 End If
                 go = True
             Else
-                Ht_Sup.Text = Math.Round(CType(temps, Double) - affichage / 100 + 0.5, 3)
+                Ht_Sup.Text = Math.Round(CType(texteHaut, Double) - affichage / 100 + 0.5, 3)
                 go = False
             End If
             ' The simulation frame is usable only with the base jack.
