@@ -585,12 +585,12 @@ Public Class ENT_Dialog
         If Haut.Text = "" Then Exit Sub
         If Microsoft.VisualBasic.Right(Haut.Text, 1) = "." Then Exit Sub
 
-        Dim Val1 As Single, Val2 As Single, hauteur As Single, i As Integer
+        Dim emb_height As Single, Cal_height As Single, hauteur As Single, i As Integer
 
-        ' Choose is 1-based. Val1 is 0.085 m for a façade start and 0.25 m for a base or upright
-        ' start; Val2 is the shim thickness.
-        Val1 = Choose(MontEmb.SelectedIndex + 1, 0.085, 0.25, 0.25)
-        Val2 = Choose(Cal.SelectedIndex + 1, 0, 0.018, 0.07, 0.14)
+        ' Choose is 1-based. emb_height is 0.085 m for a façade start and 0.25 m for a base or upright
+        ' start; Cal_height is the shim thickness.
+        emb_height = Choose(MontEmb.SelectedIndex + 1, 0.085, 0.25, 0.25)
+        Cal_height = Choose(Cal.SelectedIndex + 1, 0, 0.018, 0.07, 0.14)
         hauteur = Haut.Text
 
         ' Heights measured to the top of the deck lose a fixed 0.01915 m. Axis heights are used as
@@ -605,7 +605,7 @@ Public Class ENT_Dialog
             i = 10
         End If
 
-        MAJ_SortieSR(i + Cal.SelectedIndex, SortieSR, hauteur - Val1 - Val2)
+        MAJ_SortieSR(i + Cal.SelectedIndex, SortieSR, hauteur - emb_height - Cal_height)
         ' Les valeurs commentées sont affectées à iTest lors de la simulation lorsque l'utilisateur clique sur un label de la liste
         MAJ_SortieSR(0, DPAuc, hauteur - 0.085)
         MAJ_SortieSR(1, DPCP, hauteur - 0.085 - 0.018)
@@ -717,21 +717,21 @@ Public Class ENT_Dialog
                 iLabel.ForeColor = Color.Black
             End If
             If iLabel.Name = "SortieSR" Then ' Pour attribuer la bonne valeur de départ au socle réglable inclinable
-                Dim test2 As Single, test3 As Single
-                test2 = iHauteur - Hmax / 100
+                Dim valeur As Single, fraction As Single
+                valeur = iHauteur - Hmax / 100
                 If MontEmb.SelectedIndex = 2 Then ' On a utilisé la hauteur corresp. à la base pr le mont à 50
-                    test2 = test2 + 0.5
+                    valeur = valeur + 0.5
                 End If
-                ' test3 is test2 modulo 2 m, and its band picks the exterior and interior start
+                ' fraction is valeur modulo 2 m, and its band picks the exterior and interior start
                 ' uprights. Values below 0.26, above 1.75 or between bands take the last branch.
-                test3 = test2 - 2 * Int(test2 / 2)
-                If test3 >= 0.26F And test3 <= 0.75F Then
+                fraction = valeur - 2 * Int(valeur / 2)
+                If fraction >= 0.26F And fraction <= 0.75F Then
                     DepartExt.SelectedIndex = 2
                     DepartInt.SelectedIndex = 0
-                ElseIf test3 >= 0.76F And test3 <= 1.25F Then
+                ElseIf fraction >= 0.76F And fraction <= 1.25F Then
                     DepartExt.SelectedIndex = 2
                     DepartInt.SelectedIndex = 1
-                ElseIf test3 >= 1.26F And test3 <= 1.75F Then
+                ElseIf fraction >= 1.26F And fraction <= 1.75F Then
                     DepartExt.SelectedIndex = 0
                     DepartInt.SelectedIndex = 2
                 Else
