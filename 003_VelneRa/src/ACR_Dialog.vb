@@ -490,7 +490,7 @@ Public Class ACR_Dialog
         ' Choose is 1-based. The embase adds 0.085 m and the post adds 0.415 m. Wedge thicknesses
         ' are 0, 0.018, 0.07 and 0.14 m, in Cal order.
         emb_height = Choose(MontEmb.SelectedIndex + 1, 0.085, 0.415)
-        Cal_height = Choose(Cal.SelectedIndex + 1, 0, 0.018, 0.07, 0.14)
+        Cal_height = Choose(Cal.SelectedIndex + 1, 0, ep_CP, ep_Madrier, ep_Camarteau)
         height = CType(Haut.Text, Single)
 
         ' Codes 0–3 mean embase plus Cal, and 10–13 mean post plus Cal. MAJ_SortieSR compares them
@@ -499,14 +499,14 @@ Public Class ACR_Dialog
 
         MAJ_SortieSR(x + Cal.SelectedIndex, SortieSR, height - emb_height - Cal_height)
         MAJ_SortieSR(0, DPAuc, height - 0.085)
-        MAJ_SortieSR(1, DPCP, height - 0.085 - 0.018)
-        MAJ_SortieSR(2, DPMad, height - 0.085 - 0.07)
-        MAJ_SortieSR(3, DPCam, height - 0.085 - 0.14)
+        MAJ_SortieSR(1, DPCP, height - 0.085 - ep_CP)
+        MAJ_SortieSR(2, DPMad, height - 0.085 - ep_Madrier)
+        MAJ_SortieSR(3, DPCam, height - 0.085 - ep_Camarteau)
 
         MAJ_SortieSR(10, BaseAuc, height - 0.415)
-        MAJ_SortieSR(11, BaseCP, height - 0.415 - 0.018)
-        MAJ_SortieSR(12, BaseMad, height - 0.415 - 0.07)
-        MAJ_SortieSR(13, BaseCam, height - 0.415 - 0.14)
+        MAJ_SortieSR(11, BaseCP, height - 0.415 - ep_CP)
+        MAJ_SortieSR(12, BaseMad, height - 0.415 - ep_Madrier)
+        MAJ_SortieSR(13, BaseCam, height - 0.415 - ep_Camarteau)
 
     End Sub
     Private Sub MAJ_SortieSR(ByVal iTest As Integer, ByVal iLabel As Label, ByVal iHauteur As Single)

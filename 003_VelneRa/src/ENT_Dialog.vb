@@ -590,7 +590,7 @@ Public Class ENT_Dialog
         ' Choose is 1-based. emb_height is 0.085 m for a façade start and 0.25 m for a base or upright
         ' start; Cal_height is the shim thickness.
         emb_height = Choose(MontEmb.SelectedIndex + 1, 0.085, 0.25, 0.25)
-        Cal_height = Choose(Cal.SelectedIndex + 1, 0, 0.018, 0.07, 0.14)
+        Cal_height = Choose(Cal.SelectedIndex + 1, 0, ep_CP, ep_Madrier, ep_Camarteau)
         hauteur = Haut.Text
 
         ' Heights measured to the top of the deck lose a fixed 0.01915 m. Axis heights are used as
@@ -608,13 +608,13 @@ Public Class ENT_Dialog
         MAJ_SortieSR(i + Cal.SelectedIndex, SortieSR, hauteur - emb_height - Cal_height)
         ' Les valeurs commentées sont affectées à iTest lors de la simulation lorsque l'utilisateur clique sur un label de la liste
         MAJ_SortieSR(0, DPAuc, hauteur - 0.085)
-        MAJ_SortieSR(1, DPCP, hauteur - 0.085 - 0.018)
-        MAJ_SortieSR(2, DPMad, hauteur - 0.085 - 0.07)
-        MAJ_SortieSR(3, DPCam, hauteur - 0.085 - 0.14)
+        MAJ_SortieSR(1, DPCP, hauteur - 0.085 - ep_CP)
+        MAJ_SortieSR(2, DPMad, hauteur - 0.085 - ep_Madrier)
+        MAJ_SortieSR(3, DPCam, hauteur - 0.085 - ep_Camarteau)
         MAJ_SortieSR(10, BaseAuc, hauteur - 0.25)
-        MAJ_SortieSR(11, BaseCP, hauteur - 0.25 - 0.018)
-        MAJ_SortieSR(12, BaseMad, hauteur - 0.25 - 0.07)
-        MAJ_SortieSR(13, BaseCam, hauteur - 0.25 - 0.14)
+        MAJ_SortieSR(11, BaseCP, hauteur - 0.25 - ep_CP)
+        MAJ_SortieSR(12, BaseMad, hauteur - 0.25 - ep_Madrier)
+        MAJ_SortieSR(13, BaseCam, hauteur - 0.25 - ep_Camarteau)
 
     End Sub
 
