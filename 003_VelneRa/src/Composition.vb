@@ -360,9 +360,9 @@ Public Class Composition
         '2_X_Dec: Variable Public, sert a décaler la position image-texte d'un clique a l'autre
         '         Ne doit surtout pas être remise à zéro (0) à chaque entrée dans la fonction
 
-        Dim Top_Text As Single
+        Dim Y_Suivant As Single
         Dim TextDec As Single
-        Dim Hauteur_Pic As Integer
+        Dim Bas_Pic As Integer
 
         Select Case Typ_NOEMI
 
@@ -414,10 +414,10 @@ Public Class Composition
 
         ' Example for ENT I200: TextDec is 96, so a downward piece at 100 returns CInt(190.75) =
         ' 191. CInt rounds halves to even.
-        Top_Text = CSng(iY + (iSens * (TextDec - 5.25)))
+        Y_Suivant = CSng(iY + (iSens * (TextDec - 5.25)))
 
         'Lorsque iSens < 0 --> image montée vers le haut
-        If iSens < 0 Then iY = CInt(Top_Text)
+        If iSens < 0 Then iY = CInt(Y_Suivant)
 
         'Création de A_PictureBox
         Dim Newpicture As New System.Windows.Forms.PictureBox
@@ -433,26 +433,26 @@ Public Class Composition
         If iSens = -1 Then Newpicture.BringToFront()
         ' This is the last pixel row of the picture. The separator is drawn there, centred on the
         ' template's width.
-        Hauteur_Pic = Newpicture.Top + Newpicture.Height - 1        'Hauteur de la pictureBox
+        Bas_Pic = Newpicture.Top + Newpicture.Height - 1        'Bas de la pictureBox
 
         ' Rails (Il100) get no separator.
         If ibloc.Name <> "Il100" Then
             'Ajout de A_picturebox
-            Dim New_Point As New System.Windows.Forms.PictureBox
-            New_Point.Image = Iseparateur.Image
-            New_Point.BackColor = Color.Transparent
-            New_Point.BorderStyle = BorderStyle.None
-            New_Point.SizeMode = PictureBoxSizeMode.AutoSize
-            New_Point.Top = Hauteur_Pic
-            New_Point.Left = iX + X_dec + (((ibloc.Width - New_Point.Width) / 2))
-            Controls.Add(New_Point)
-            New_Point.BringToFront()
+            Dim New_Separateur As New System.Windows.Forms.PictureBox
+            New_Separateur.Image = Iseparateur.Image
+            New_Separateur.BackColor = Color.Transparent
+            New_Separateur.BorderStyle = BorderStyle.None
+            New_Separateur.SizeMode = PictureBoxSizeMode.AutoSize
+            New_Separateur.Top = Bas_Pic
+            New_Separateur.Left = iX + X_dec + (((ibloc.Width - New_Separateur.Width) / 2))
+            Controls.Add(New_Separateur)
+            New_Separateur.BringToFront()
         End If
 
         'Décalage des bloc texte-image
         X_dec = -1 * X_dec
 
-        Return CInt(Top_Text)
+        Return CInt(Y_Suivant)
 
     End Function
 
