@@ -127,17 +127,17 @@ Public Module Module_Synchro
                     If IO.File.Exists(ficPlanDist) Then
                         Dim objFSO
                         objFSO = CreateObject("Scripting.FileSystemObject")
-                        Dim objRemoteTextFile = objFSO.OpenTextFile(ficPlanLocal, 1, -2)
+                        Dim objLocalTextFile = objFSO.OpenTextFile(ficPlanLocal, 1, -2)
                         Try
                             Dim objStream = objFSO.OpenTextFile(ficPlanDist, 8, 0)
                             Try
-                                Dim temp As String = objRemoteTextFile.ReadAll
-                                objStream.Write(temp)
+                                Dim contenu As String = objLocalTextFile.ReadAll
+                                objStream.Write(contenu)
                             Finally
                                 objStream.Close
                             End Try
                         Finally
-                            objRemoteTextFile.Close
+                            objLocalTextFile.Close
                         End Try
                     Else
                         IO.File.Copy(ficPlanLocal, ficPlanDist)
