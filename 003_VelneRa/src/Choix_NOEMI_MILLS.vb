@@ -42,18 +42,18 @@ Public Class Choix_NOEMI_MILLS
         'Enregistre les réglages.
         Registre.SetKeyValueSC("DEC_Stockage", CStr(CHStockage.Checked), Microsoft.Win32.RegistryValueKind.String)
         Registre.SetKeyValueSC("DEC_Clou", CStr(CBClous.Checked), Microsoft.Win32.RegistryValueKind.String)
-        Dim zoz As Integer
+        Dim VARCheville As Integer
         If OBCh.Checked = True Then
-            zoz = 1
+            VARCheville = 1
         ElseIf OBBl.Checked = True Then
-            zoz = 2
+            VARCheville = 2
         ElseIf OBVEF.Checked = True Then
-            zoz = 3
+            VARCheville = 3
         Else
-            zoz = 0
+            VARCheville = 0
         End If
         ' Stored as "0" to "3", in the same order that the load step reads it back.
-        Registre.SetKeyValueSC("DEC_ChevilleMI", CStr(zoz), Microsoft.Win32.RegistryValueKind.String)
+        Registre.SetKeyValueSC("DEC_ChevilleMI", CStr(VARCheville), Microsoft.Win32.RegistryValueKind.String)
     End Sub
 
 
@@ -61,13 +61,13 @@ Public Class Choix_NOEMI_MILLS
         ' Reads back the "True"/"False" strings written by CStr on deactivation.
         CHStockage.Checked = CBool(Registre.GetKeyValueSC("DEC_Stockage"))
         CBClous.Checked = CBool(Registre.GetKeyValueSC("DEC_Clou"))
-        Dim zoz As Object = Registre.GetKeyValueSC("DEC_ChevilleMI")
+        Dim VARCheville As Object = Registre.GetKeyValueSC("DEC_ChevilleMI")
         ' Any value other than 1, 2 or 3 selects OBAuc.
-        If zoz = 1 Then
+        If VARCheville = 1 Then
             OBCh.Checked = True
-        ElseIf zoz = 2 Then
+        ElseIf VARCheville = 2 Then
             OBBl.Checked = True
-        ElseIf zoz = 3 Then
+        ElseIf VARCheville = 3 Then
             OBVEF.Checked = True
         Else
             OBAuc.Checked = True
