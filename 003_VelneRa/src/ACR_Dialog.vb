@@ -489,7 +489,7 @@ Public Class ACR_Dialog
         If Microsoft.VisualBasic.Right(Haut.Text, 1) = "." Then Exit Sub
         ' Choose is 1-based. The embase adds 0.085 m and the post adds 0.415 m. Wedge thicknesses
         ' are 0, 0.018, 0.07 and 0.14 m, in Cal order.
-        emb_height = Choose(MontEmb.SelectedIndex + 1, 0.085, 0.415)
+        emb_height = Choose(MontEmb.SelectedIndex + 1, val_emb, val_pot)
         Cal_height = Choose(Cal.SelectedIndex + 1, 0, ep_CP, ep_Madrier, ep_Camarteau)
         height = CType(Haut.Text, Single)
 
@@ -498,15 +498,15 @@ Public Class ACR_Dialog
         If MontEmb.SelectedIndex = 0 Then x = 0 Else x = 10
 
         MAJ_SortieSR(x + Cal.SelectedIndex, SortieSR, height - emb_height - Cal_height)
-        MAJ_SortieSR(0, DPAuc, height - 0.085)
-        MAJ_SortieSR(1, DPCP, height - 0.085 - ep_CP)
-        MAJ_SortieSR(2, DPMad, height - 0.085 - ep_Madrier)
-        MAJ_SortieSR(3, DPCam, height - 0.085 - ep_Camarteau)
+        MAJ_SortieSR(0, DPAuc, height - val_emb)
+        MAJ_SortieSR(1, DPCP, height - val_emb - ep_CP)
+        MAJ_SortieSR(2, DPMad, height - val_emb - ep_Madrier)
+        MAJ_SortieSR(3, DPCam, height - val_emb - ep_Camarteau)
 
-        MAJ_SortieSR(10, BaseAuc, height - 0.415)
-        MAJ_SortieSR(11, BaseCP, height - 0.415 - ep_CP)
-        MAJ_SortieSR(12, BaseMad, height - 0.415 - ep_Madrier)
-        MAJ_SortieSR(13, BaseCam, height - 0.415 - ep_Camarteau)
+        MAJ_SortieSR(10, BaseAuc, height - val_pot)
+        MAJ_SortieSR(11, BaseCP, height - val_pot - ep_CP)
+        MAJ_SortieSR(12, BaseMad, height - val_pot - ep_Madrier)
+        MAJ_SortieSR(13, BaseCam, height - val_pot - ep_Camarteau)
 
     End Sub
     Private Sub MAJ_SortieSR(ByVal iTest As Integer, ByVal iLabel As Label, ByVal iHauteur As Single)

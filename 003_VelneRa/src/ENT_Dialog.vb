@@ -589,7 +589,7 @@ Public Class ENT_Dialog
 
         ' Choose is 1-based. emb_height is 0.085 m for a façade start and 0.25 m for a base or upright
         ' start; Cal_height is the shim thickness.
-        emb_height = Choose(MontEmb.SelectedIndex + 1, 0.085, 0.25, 0.25)
+        emb_height = Choose(MontEmb.SelectedIndex + 1, val_DP, val_base, val_base)
         Cal_height = Choose(Cal.SelectedIndex + 1, 0, ep_CP, ep_Madrier, ep_Camarteau)
         hauteur = Haut.Text
 
@@ -607,14 +607,14 @@ Public Class ENT_Dialog
 
         MAJ_SortieSR(i + Cal.SelectedIndex, SortieSR, hauteur - emb_height - Cal_height)
         ' Les valeurs commentées sont affectées à iTest lors de la simulation lorsque l'utilisateur clique sur un label de la liste
-        MAJ_SortieSR(0, DPAuc, hauteur - 0.085)
-        MAJ_SortieSR(1, DPCP, hauteur - 0.085 - ep_CP)
-        MAJ_SortieSR(2, DPMad, hauteur - 0.085 - ep_Madrier)
-        MAJ_SortieSR(3, DPCam, hauteur - 0.085 - ep_Camarteau)
-        MAJ_SortieSR(10, BaseAuc, hauteur - 0.25)
-        MAJ_SortieSR(11, BaseCP, hauteur - 0.25 - ep_CP)
-        MAJ_SortieSR(12, BaseMad, hauteur - 0.25 - ep_Madrier)
-        MAJ_SortieSR(13, BaseCam, hauteur - 0.25 - ep_Camarteau)
+        MAJ_SortieSR(0, DPAuc, hauteur - val_DP)
+        MAJ_SortieSR(1, DPCP, hauteur - val_DP - ep_CP)
+        MAJ_SortieSR(2, DPMad, hauteur - val_DP - ep_Madrier)
+        MAJ_SortieSR(3, DPCam, hauteur - val_DP - ep_Camarteau)
+        MAJ_SortieSR(10, BaseAuc, hauteur - val_base)
+        MAJ_SortieSR(11, BaseCP, hauteur - val_base - ep_CP)
+        MAJ_SortieSR(12, BaseMad, hauteur - val_base - ep_Madrier)
+        MAJ_SortieSR(13, BaseCam, hauteur - val_base - ep_Camarteau)
 
     End Sub
 
