@@ -900,10 +900,10 @@ _next:
 
     Private Sub DGV_SelectionChanged(sender As Object, e As EventArgs) Handles DGV.SelectionChanged
         Try
-            Dim i As String
-            i = DGV_chemin_bloc()
-            afficher_thumbnail(i)
-            SetKeyValueSC("CheminBloc", i, Microsoft.Win32.RegistryValueKind.String)
+            Dim chemin_bloc As String
+            chemin_bloc = DGV_chemin_bloc()
+            afficher_thumbnail(chemin_bloc)
+            SetKeyValueSC("CheminBloc", chemin_bloc, Microsoft.Win32.RegistryValueKind.String)
         Catch
         End Try
     End Sub
