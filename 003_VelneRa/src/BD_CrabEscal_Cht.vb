@@ -57,17 +57,17 @@ Public Class BD_CrabEscal_Cht
   End Sub
 
   Private Sub Pic_Esc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Pic_Esc.Click
-    Dim z As Object = PtI_1.Location
+    Dim pos_PtI_1 As Object = PtI_1.Location
     If PtI_1.Location.X = 20 Then
       PtI_1.Location = PtI_2.Location
       PtI_2.Location = PtI_3.Location
       PtI_3.Location = PtI_4.Location
-      PtI_4.Location = z
+      PtI_4.Location = pos_PtI_1
     Else
       PtI_1.Location = PtI_4.Location
       PtI_4.Location = PtI_3.Location
       PtI_3.Location = PtI_2.Location
-      PtI_2.Location = z
+      PtI_2.Location = pos_PtI_1
     End If
     Pic_Esc.Image.RotateFlip(System.Drawing.RotateFlipType.Rotate90FlipNone)
     Pic_Esc.Refresh()
