@@ -66,15 +66,15 @@ Public Class BD_CrabEscal_Alu
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK_Button.Click
 
         'Controle Hauteur multiple de 2
-        Dim Hauteur, HauteurF As Double
+        Dim DemiHauteur, DemiHauteurArrondie As Double
         Dim txt As String
 
-        Hauteur = CDbl(CB_Hauteur.Text) / 2
+        DemiHauteur = CDbl(CB_Hauteur.Text) / 2
         ' Rounds half the height to an integer. For example, 5 gives 2.5, which differs from its
         ' rounded value, so it is rejected.
-        HauteurF = CDbl(Format(Hauteur, 0))
+        DemiHauteurArrondie = CDbl(Format(DemiHauteur, 0))
 
-        If Hauteur <> HauteurF Then
+        If DemiHauteur <> DemiHauteurArrondie Then
             txt = MsgBox("Impossible : La hauteur doit être un entier paire ! ")
             CB_Hauteur.Text = 2
             Exit Sub
