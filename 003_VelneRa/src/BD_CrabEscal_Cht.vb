@@ -97,7 +97,7 @@ Public Class BD_CrabEscal_Cht
       Dim base As Double
       ' base is the largest even height not above the entry, and htr the remainder in [0, 2).
       ' Example: 5.5 gives base 4 and htr 1.5.
-      base = 2 * Int(CDbl(CDbl(TB_HtEsc.Text) / 2))
+      base = 2 * Int(CDbl(TB_HtEsc.Text) / 2)
       htr = CDbl(TB_HtEsc.Text) - base
 
       Dim htmi As Double
