@@ -140,10 +140,10 @@ Public Class BD_Usine_Bois
     End Sub
 
     Private Sub BTINV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTINV.Click
-        Dim T1 As String = TBHauteur.Text
+        Dim ancienne_Hauteur As String = TBHauteur.Text
         ' Each assignment raises TextChanged, so the preview and attributes are recomputed twice.
         TBHauteur.Text = TBLargeur.Text
-        TBLargeur.Text = T1
+        TBLargeur.Text = ancienne_Hauteur
     End Sub
 
     Private Sub BTSection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTSection.Click
@@ -170,12 +170,12 @@ Public Class BD_Usine_Bois
 
     Private Sub BTCreer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTCreer.Click
         If test_point(LLongFinale, Pt1, Pt2, True, CHAttributs, TBCode) AndAlso IsNumeric(CBLong.Text) Then
-            Dim STR5 As String             'Reco
-            If CHRecouvrement.Checked = True Then STR5 = Chr(34) & "R" & Chr(34) Else STR5 = Chr(34) & "L" & Chr(34)
-            Dim STR1 As String             'Attributs
-            If CHAttributs.Checked = True Then STR1 = Replace(TBCode.Text, ",", ".") Else STR1 = ""
-            Dim STR6 As String             'Diago
-            If CHDiag.Checked = True Then STR6 = Chr(34) & "T" & Chr(34) Else STR6 = "nil"
+            Dim str_Reco As String             'Reco
+            If CHRecouvrement.Checked = True Then str_Reco = Chr(34) & "R" & Chr(34) Else str_Reco = Chr(34) & "L" & Chr(34)
+            Dim str_Attributs As String             'Attributs
+            If CHAttributs.Checked = True Then str_Attributs = Replace(TBCode.Text, ",", ".") Else str_Attributs = ""
+            Dim str_Diago As String             'Diago
+            If CHDiag.Checked = True Then str_Diago = Chr(34) & "T" & Chr(34) Else str_Diago = "nil"
 
             Me.Hide()
             'Envoi de la commande à AutoCAD
@@ -187,14 +187,14 @@ Public Class BD_Usine_Bois
                                 & " " & Replace(Pt2(0), ",", ".") _
                                 & " " & Replace(Pt2(1), ",", ".") _
                                 & " " & Replace(Pt2(2), ",", ".") _
-                                & " " & STR5 _
+                                & " " & str_Reco _
                                 & " " & CBLong.Text _
                                 & " " & TBLg_recouvrement.Text _
-                                & " " & Chr(34) & Texte_Lisp(STR1) & Chr(34) _
+                                & " " & Chr(34) & Texte_Lisp(str_Attributs) & Chr(34) _
                                 & Chr(34) & Texte_Lisp(Replace(TBDesignation.Text, ",", ".")) & Chr(34) _
                                 & " " & Chr(34) & Texte_Lisp(Replace(TBPoids.Text, ",", ".")) & Chr(34) _
                                 & " " & Chr(34) & Texte_Lisp(Replace(TBType.Text, ",", ".")) & Chr(34) _
-                                & " " & STR6 & ")")
+                                & " " & str_Diago & ")")
         End If
     End Sub
 
