@@ -19,16 +19,16 @@ Public Class BD_Liens
         lancer_command("(Scaff_Fleche " + Chr(34) + ichoix + Chr(34) + ")")
     End Sub
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Créer_lien.Click
+    Private Sub Créer_lien_Click(sender As System.Object, e As System.EventArgs) Handles Créer_lien.Click
         lancer_command("(Scaff-Lien-volee)")
     End Sub
 
 
-    Private Sub Button1_Click_1(sender As System.Object, e As System.EventArgs) Handles Voir_Liens.Click
+    Private Sub Voir_Liens_Click(sender As System.Object, e As System.EventArgs) Handles Voir_Liens.Click
         lancer_command("(Scaff_Voir_Liens)")
     End Sub
 
-    Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Plusvoir_liens.Click
+    Private Sub Plusvoir_liens_Click(sender As System.Object, e As System.EventArgs) Handles Plusvoir_liens.Click
         lancer_command("(Scaff_supp-Vue-lien)")
     End Sub
 
@@ -36,7 +36,7 @@ Public Class BD_Liens
         lancer_command("(Scaff_MAJ_Liens)")
     End Sub
 
-    Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Supprimer_liens.Click
+    Private Sub Supprimer_liens_Click(sender As System.Object, e As System.EventArgs) Handles Supprimer_liens.Click
         Dim Msg As String = "Etes-vous sûr de vouloir supprimer TOUS les Liens ?"
         ' DefaultButton2 makes Cancel the default, so pressing Enter does not delete; on Cancel
         ' the form stays hidden and nothing runs.
@@ -104,7 +104,7 @@ Public Class BD_Liens
         lancer_command("(majniv)")
     End Sub
 
-    Private Sub Button3_Click_1(sender As System.Object, e As System.EventArgs) Handles Button3.Click
+    Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
         Dim Msg As String = "Etes-vous sûr de vouloir supprimer TOUS les Liens des Niveaux ?"
         Dim Style As String = MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.DefaultButton2
         Dim Titre As String = "Suppression de TOUS les Liens de Niveaux !"
