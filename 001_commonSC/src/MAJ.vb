@@ -229,7 +229,7 @@ Public Class MAJ
 #Region "Fonctions de mise à jour physique"
 
     Public Shared Sub MAJ_raccourci()
-        Dim res As String
+        Dim chemin_install As String
         Dim Lien As String
         Dim nom_menu As String
 
@@ -237,32 +237,32 @@ Public Class MAJ
             nom_menu = "Scaff'CAD" & Microsoft.VisualBasic.Right(Commun.MyVersion, 2)
             Lien = "C:\Documents and Settings\All Users\Menu Démarrer\Programmes\" & nom_menu & "\"
 
-            res = Registre.GetKeyValueLMSC("Path")
+            chemin_install = Registre.GetKeyValueLMSC("Path")
 
             If Directory.Exists(Lien) Then Commun.supprimer_fichier(Lien)
 
             ' TELTARIX
 
-            create_shortcut(Lien & "TELTARIX\Page d'accueil de NOEMI+ (note de calcul).lnk", "http://www.partner-one.example/index2.php?goto=calcul", res & "Ico\ie.ico")
-            create_shortcut(Lien & "TELTARIX\Page d'accueil de www.partner-one.example.lnk", "http://www.partner-one.example", res & "Ico\ie.ico")
+            create_shortcut(Lien & "TELTARIX\Page d'accueil de NOEMI+ (note de calcul).lnk", "http://www.partner-one.example/index2.php?goto=calcul", chemin_install & "Ico\ie.ico")
+            create_shortcut(Lien & "TELTARIX\Page d'accueil de www.partner-one.example.lnk", "http://www.partner-one.example", chemin_install & "Ico\ie.ico")
 
             ' MILLS
 
-            create_shortcut(Lien & "MILLS\Page d'accueil de NOEMI+ (note de calcul).lnk", "http://www.partner-two.example/fr/noemie.html", res & "Ico\ie.ico")
-            create_shortcut(Lien & "MILLS\Page d'accueil de www.partner-two.example.lnk", "http://www.partner-two.example", res & "Ico\ie.ico")
+            create_shortcut(Lien & "MILLS\Page d'accueil de NOEMI+ (note de calcul).lnk", "http://www.partner-two.example/fr/noemie.html", chemin_install & "Ico\ie.ico")
+            create_shortcut(Lien & "MILLS\Page d'accueil de www.partner-two.example.lnk", "http://www.partner-two.example", chemin_install & "Ico\ie.ico")
 
             ' COMMUN
-            create_shortcut(Lien & "Activation de votre licence.lnk", res & Commun.NomProcessParam & ".exe", res & "Ico\lock.ico", "\register")
-            create_shortcut(Lien & "Modifier-Réparer-Désinstaller Scaff'CAD.lnk", res & Commun.NomProcessParam & ".exe")
-            create_shortcut(Lien & "Support de cours Scaff'CAD.lnk", res & "Documents\Support\Support SCAFF 07.pdf")
+            create_shortcut(Lien & "Activation de votre licence.lnk", chemin_install & Commun.NomProcessParam & ".exe", chemin_install & "Ico\lock.ico", "\register")
+            create_shortcut(Lien & "Modifier-Réparer-Désinstaller Scaff'CAD.lnk", chemin_install & Commun.NomProcessParam & ".exe")
+            create_shortcut(Lien & "Support de cours Scaff'CAD.lnk", chemin_install & "Documents\Support\Support SCAFF 07.pdf")
 
-            If Commun.test_SCAFF Then create_shortcut(Lien & "Forum SCAFF.lnk", "http://forum", res & "Ico\ie.ico")
+            If Commun.test_SCAFF Then create_shortcut(Lien & "Forum SCAFF.lnk", "http://forum", chemin_install & "Ico\ie.ico")
 
-            create_shortcut(Lien & "Scaff'CAD" & Microsoft.VisualBasic.Right(Commun.MyVersion, 2) & ".lnk", CStr(Registre.GetKeyValueSC("CheminACAD")), res & "Ico\S'C.ico")
-            create_shortcut(Lien & "Informations licence.lnk", res & Commun.NomProcessParam & ".exe", res & "Ico\info.ico", "\info")
+            create_shortcut(Lien & "Scaff'CAD" & Microsoft.VisualBasic.Right(Commun.MyVersion, 2) & ".lnk", CStr(Registre.GetKeyValueSC("CheminACAD")), chemin_install & "Ico\S'C.ico")
+            create_shortcut(Lien & "Informations licence.lnk", chemin_install & Commun.NomProcessParam & ".exe", chemin_install & "Ico\info.ico", "\info")
 
             ' ON MET UN RACCOURCI SUR LE BUREAU
-            create_shortcut(Commun.Dir_Bureau & nom_menu & ".lnk", CStr(Registre.GetKeyValueSC("CheminACAD")), res & "\Ico\S'C.ico")
+            create_shortcut(Commun.Dir_Bureau & nom_menu & ".lnk", CStr(Registre.GetKeyValueSC("CheminACAD")), chemin_install & "\Ico\S'C.ico")
 
 
         Catch ex As Exception
