@@ -33,21 +33,21 @@ Public Class fonctionACAD
 
        <LispFunction("get_cheminCSV")>
        Public Shared Function get_cheminCSV(ByVal buff As ResultBuffer) As ResultBuffer
-           Dim iStr As String
-           iStr = Environment.GetEnvironmentVariable("Temp") & "\" & FichAtt
-           Registre.SetKeyValueSC("cheminCSV", iStr, RegistryValueKind.String)
+           Dim chemin As String
+           chemin = Environment.GetEnvironmentVariable("Temp") & "\" & FichAtt
+           Registre.SetKeyValueSC("cheminCSV", chemin, RegistryValueKind.String)
 
            ' The registry keeps the backslash form; Lisp gets forward slashes because a backslash
            ' starts an escape in Lisp strings.
-           Return (fonctionACAD.returnACAD(iStr.Replace("\", "/")))
+           Return (fonctionACAD.returnACAD(chemin.Replace("\", "/")))
        End Function
        <LispFunction("get_cheminSC")>
        Public Shared Function get_cheminSC(ByVal buff As ResultBuffer) As ResultBuffer
-           Dim iStr As String
-           iStr = Environment.GetEnvironmentVariable("Temp") & "\" + FichSuiviServeur
-           Registre.SetKeyValueSC("cheminSC", iStr, RegistryValueKind.String)
+           Dim chemin As String
+           chemin = Environment.GetEnvironmentVariable("Temp") & "\" + FichSuiviServeur
+           Registre.SetKeyValueSC("cheminSC", chemin, RegistryValueKind.String)
 
-           Return (fonctionACAD.returnACAD(iStr.Replace("\", "/")))
+           Return (fonctionACAD.returnACAD(chemin.Replace("\", "/")))
        End Function
 
 
