@@ -98,13 +98,13 @@ Public Class Commun
             Dim swr As System.IO.StreamWriter = Nothing
             Try      'on enregistre le rapport d'erreur dans le répertoire suivi de l'atelier des scaffs
 
-                Dim fichier As String = Dir_Suivi & System.Environment.UserName.ToString & " - Erreur.txt"
+                Dim fichier As String = Dir_Suivi & System.Environment.UserName & " - Erreur.txt"
 
                 'si le fichier de rapport n'existe pas encore ... 
                 If System.IO.File.Exists(fichier) = False _
                 Then : swr = New System.IO.StreamWriter(fichier)
                     swr.WriteLine()
-                    swr.WriteLine("***  Rapport d'erreur du poste de '" & System.Environment.UserName.ToString & "'  ***")
+                    swr.WriteLine("***  Rapport d'erreur du poste de '" & System.Environment.UserName & "'  ***")
                 Else : swr = System.IO.File.AppendText(fichier)
                 End If
 

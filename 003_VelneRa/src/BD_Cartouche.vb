@@ -204,7 +204,7 @@ Public Class BD_Cartouche
                     Dim myFax As String = ""
 
                     '*** Recherche de l'adresse
-                    domainEntry.Filter = "(&(!(userAccountControl:1.2.840.113556.1.4.803:=2))(objectCategory=user)(cn=" & EchapperFiltreLdap(Environment.UserName.ToString()) & "))"
+                    domainEntry.Filter = "(&(!(userAccountControl:1.2.840.113556.1.4.803:=2))(objectCategory=user)(cn=" & EchapperFiltreLdap(Environment.UserName) & "))"
                     Using oResults As SearchResultCollection = domainEntry.FindAll
                     For Each oResult As SearchResult In oResults
                         If Not IsNothing(oResult) Then

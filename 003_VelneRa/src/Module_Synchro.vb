@@ -31,7 +31,7 @@ Public Module Module_Synchro
                 If isConnected() Then
                     If Process.GetProcessesByName(NomProcessParam).Length = 0 Then
 
-                        Select Case UCase(Environment.UserName.ToString)
+                        Select Case UCase(Environment.UserName)
 
                             Case "DUPONTJ"
 
@@ -123,7 +123,7 @@ Public Module Module_Synchro
         If test_SCAFF() Then
             Try
                 If IO.File.Exists(ficPlanLocal) Then
-                    Dim ficPlanDist As String = Dir_Suivi & "Plan\" & Environment.UserName.ToString & " - Plan.xls"
+                    Dim ficPlanDist As String = Dir_Suivi & "Plan\" & Environment.UserName & " - Plan.xls"
                     If IO.File.Exists(ficPlanDist) Then
                         Dim objFSO
                         objFSO = CreateObject("Scripting.FileSystemObject")
