@@ -67,15 +67,15 @@ Public Class BD_Usine_Esc_Beton
     test_ComboBox(sender, save_text, False)
   End Sub
   Private Sub ChGC_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChGCG.CheckedChanged, ChGCD.CheckedChanged
-    Dim test As Boolean = False
+    Dim avecGC As Boolean = False
     ' Railing size controls are enabled only while at least one side is checked.
     If Me.ChGCD.Checked Or Me.ChGCG.Checked Then
-      test = True
+      avecGC = True
     End If
-    Me.CBhGC.Enabled = test
-    Me.CBepGC.Enabled = test
-    Me.SelEpGC.Enabled = test
-    Me.SelHGC.Enabled = test
+    Me.CBhGC.Enabled = avecGC
+    Me.CBepGC.Enabled = avecGC
+    Me.SelEpGC.Enabled = avecGC
+    Me.SelHGC.Enabled = avecGC
   End Sub
 
   ''' <summary>
