@@ -393,7 +393,7 @@ namespace Noemi.Presentation.Facadier
 			// on crée les niveaux niveau courant par niveau courant
 
 			int k = x;
-			int maxHauteur = 0;
+			int largeurMaille = 0;
 			for (int i = 0; i < listeInfoMaille.Count; i++)
 			{
 				int l = y;
@@ -409,9 +409,9 @@ namespace Noemi.Presentation.Facadier
 
 					l = l + iNiveau.Rectangle.Height;
 
-					// Despite its name, this keeps the pixel width of the maille and moves k to
-					// the next column after the inner loop.
-					maxHauteur = iNiveau.Rectangle.Width;
+					// The pixel width of the maille; k moves by it to the next column after the
+					// inner loop.
+					largeurMaille = iNiveau.Rectangle.Width;
 
 
 					#region Niveaux Profil
@@ -513,7 +513,7 @@ namespace Noemi.Presentation.Facadier
 					#endregion  Amarrages
 				}
 
-				k += maxHauteur;
+				k += largeurMaille;
 				ecart = l;
 			}
 
