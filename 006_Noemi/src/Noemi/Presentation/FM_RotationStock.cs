@@ -1021,12 +1021,11 @@ namespace Noemi.Presentation
                     {
                         String lstPieces = "";
                         int startIndex = i;
-                        // Despite its name, endIndex holds the size of the current batch, capped
-                        // at 98. The inner loop then advances i itself until it reaches startIndex
-                        // plus that size.
-                        int endIndex = arrCodes.Length - i;
-                        if (endIndex > 98) endIndex = 98;
-                        for (int j = startIndex + endIndex; i < j; i++)
+                        // The size of the current batch, capped at 98. The inner loop then
+                        // advances i itself until it reaches startIndex plus that size.
+                        int tailleLot = arrCodes.Length - i;
+                        if (tailleLot > 98) tailleLot = 98;
+                        for (int j = startIndex + tailleLot; i < j; i++)
                         {
                             // A comma goes after every code except the last one of the batch, so
                             // no batch string ends with a separator.
