@@ -257,11 +257,9 @@ namespace Noemi.Presentation.TaldaNor
             this.numericWidth.Value = largeurStruct / 100;
             this.numericHeight.Value = hauteurStruct / 100;
 
-            // Despite the names, hauteurStructTotal comes from the total width and
-            // largeurStructTotal from the total height. Each includes a 30 cm margin for the row
-            // labels.
-            decimal hauteurStructTotal = largeurStruct + 30; //(+30: pour les labelRange gauche et droit    )
-            decimal largeurStructTotal = hauteurStruct + 30; //(+30: pour les labelRange haut et bas       )
+            // Each total includes a 30 cm margin for the row labels.
+            decimal largeurStructTotal = largeurStruct + 30; //(+30: pour les labelRange gauche et droit    )
+            decimal hauteurStructTotal = hauteurStruct + 30; //(+30: pour les labelRange haut et bas       )
             int minLeft = 55;
             int minTop = 55;
             int marge = 15;
@@ -277,20 +275,20 @@ namespace Noemi.Presentation.TaldaNor
             // height of 300, 800/630 ≈ 1.27 is greater than 400/330 ≈ 1.21. Height limits, so
             // rapportXsurY = 330/400 = 0.825 and oneCm = round(15/0.825) = 18. The drawing is
             // centred horizontally.
-            if (((decimal)acW / hauteurStructTotal) > ((decimal)acH / largeurStructTotal))
+            if (((decimal)acW / largeurStructTotal) > ((decimal)acH / hauteurStructTotal))
             {
-                rapportXsurY = largeurStructTotal / acH;
+                rapportXsurY = hauteurStructTotal / acH;
                 // oneCm is the pixel size of the 15 cm label margin, not of one centimetre. The
                 // grid origin is shifted by it so labels fit above and to the left.
                 oneCm = (int)Math.Round(15 / rapportXsurY);
                 posY = (int)minLeft + oneCm;
-                posX = (int)((decimal)acW / 2 - hauteurStructTotal / (rapportXsurY * 2)) + minTop + oneCm;
+                posX = (int)((decimal)acW / 2 - largeurStructTotal / (rapportXsurY * 2)) + minTop + oneCm;
             }
             else
             {
-                rapportXsurY = hauteurStructTotal / acW;
+                rapportXsurY = largeurStructTotal / acW;
                 oneCm = (int)Math.Round(15 / rapportXsurY);
-                posY = (int)((decimal)acH / 2 - largeurStructTotal / (rapportXsurY * 2)) + minLeft + oneCm;
+                posY = (int)((decimal)acH / 2 - hauteurStructTotal / (rapportXsurY * 2)) + minLeft + oneCm;
                 posX = (int)minTop + oneCm;
             }
 
@@ -300,14 +298,14 @@ namespace Noemi.Presentation.TaldaNor
             {
                 controlMurTop.Top = posY - oneCm;
                 controlMurTop.Left = posX - oneCm;
-                controlMurTop.Width = (int)(hauteurStructTotal / rapportXsurY);
+                controlMurTop.Width = (int)(largeurStructTotal / rapportXsurY);
                 controlMurTop.Height = 5;
             }
             if (controlMurBottom != null)
             {
-                controlMurBottom.Top = posY + (int)(largeurStructTotal / rapportXsurY) - oneCm - 5;
+                controlMurBottom.Top = posY + (int)(hauteurStructTotal / rapportXsurY) - oneCm - 5;
                 controlMurBottom.Left = posX - oneCm;
-                controlMurBottom.Width = (int)(hauteurStructTotal / rapportXsurY);
+                controlMurBottom.Width = (int)(largeurStructTotal / rapportXsurY);
                 controlMurBottom.Height = 5;
             }
             if (controlMurLeft != null)
@@ -315,14 +313,14 @@ namespace Noemi.Presentation.TaldaNor
                 controlMurLeft.Top = posY - oneCm;
                 controlMurLeft.Left = posX - oneCm;
                 controlMurLeft.Width = 5;
-                controlMurLeft.Height = (int)(largeurStructTotal / rapportXsurY);
+                controlMurLeft.Height = (int)(hauteurStructTotal / rapportXsurY);
             }
             if (controlMurRight != null)
             {
                 controlMurRight.Top = posY - oneCm;
-                controlMurRight.Left = posX + (int)(hauteurStructTotal / rapportXsurY) - oneCm - 5;
+                controlMurRight.Left = posX + (int)(largeurStructTotal / rapportXsurY) - oneCm - 5;
                 controlMurRight.Width = 5;
-                controlMurRight.Height = (int)(largeurStructTotal / rapportXsurY);
+                controlMurRight.Height = (int)(hauteurStructTotal / rapportXsurY);
             }
 
             // Pens are rebuilt on each layout because their width depends on the scale; the old
