@@ -269,56 +269,56 @@ namespace Noemi.Presentation.TaldaNor
             decimal rapportXsurY;
             int posY;
             int posX;
-            int oneCm;
+            int margeLabels;
             // Picks the limiting axis so the whole grid fits the panel. rapportXsurY is
             // centimetres per pixel. Example: with acW = 800, acH = 400, a width of 600 and a
             // height of 300, 800/630 ≈ 1.27 is greater than 400/330 ≈ 1.21. Height limits, so
-            // rapportXsurY = 330/400 = 0.825 and oneCm = round(15/0.825) = 18. The drawing is
+            // rapportXsurY = 330/400 = 0.825 and margeLabels = round(15/0.825) = 18. The drawing is
             // centred horizontally.
             if (((decimal)acW / largeurStructTotal) > ((decimal)acH / hauteurStructTotal))
             {
                 rapportXsurY = hauteurStructTotal / acH;
-                // oneCm is the pixel size of the 15 cm label margin, not of one centimetre. The
-                // grid origin is shifted by it so labels fit above and to the left.
-                oneCm = (int)Math.Round(15 / rapportXsurY);
-                posY = (int)minLeft + oneCm;
-                posX = (int)((decimal)acW / 2 - largeurStructTotal / (rapportXsurY * 2)) + minTop + oneCm;
+                // margeLabels is the pixel size of the 15 cm label margin. The grid origin is
+                // shifted by it so labels fit above and to the left.
+                margeLabels = (int)Math.Round(15 / rapportXsurY);
+                posY = (int)minLeft + margeLabels;
+                posX = (int)((decimal)acW / 2 - largeurStructTotal / (rapportXsurY * 2)) + minTop + margeLabels;
             }
             else
             {
                 rapportXsurY = largeurStructTotal / acW;
-                oneCm = (int)Math.Round(15 / rapportXsurY);
-                posY = (int)((decimal)acH / 2 - hauteurStructTotal / (rapportXsurY * 2)) + minLeft + oneCm;
-                posX = (int)minTop + oneCm;
+                margeLabels = (int)Math.Round(15 / rapportXsurY);
+                posY = (int)((decimal)acH / 2 - hauteurStructTotal / (rapportXsurY * 2)) + minLeft + margeLabels;
+                posX = (int)minTop + margeLabels;
             }
 
             // Wall bars are 5 px thick and span the full total including margins. The bottom and
             // right bars are pulled back by 5 px so they stay inside the drawing.
             if (controlMurTop != null)
             {
-                controlMurTop.Top = posY - oneCm;
-                controlMurTop.Left = posX - oneCm;
+                controlMurTop.Top = posY - margeLabels;
+                controlMurTop.Left = posX - margeLabels;
                 controlMurTop.Width = (int)(largeurStructTotal / rapportXsurY);
                 controlMurTop.Height = 5;
             }
             if (controlMurBottom != null)
             {
-                controlMurBottom.Top = posY + (int)(hauteurStructTotal / rapportXsurY) - oneCm - 5;
-                controlMurBottom.Left = posX - oneCm;
+                controlMurBottom.Top = posY + (int)(hauteurStructTotal / rapportXsurY) - margeLabels - 5;
+                controlMurBottom.Left = posX - margeLabels;
                 controlMurBottom.Width = (int)(largeurStructTotal / rapportXsurY);
                 controlMurBottom.Height = 5;
             }
             if (controlMurLeft != null)
             {
-                controlMurLeft.Top = posY - oneCm;
-                controlMurLeft.Left = posX - oneCm;
+                controlMurLeft.Top = posY - margeLabels;
+                controlMurLeft.Left = posX - margeLabels;
                 controlMurLeft.Width = 5;
                 controlMurLeft.Height = (int)(hauteurStructTotal / rapportXsurY);
             }
             if (controlMurRight != null)
             {
-                controlMurRight.Top = posY - oneCm;
-                controlMurRight.Left = posX + (int)(largeurStructTotal / rapportXsurY) - oneCm - 5;
+                controlMurRight.Top = posY - margeLabels;
+                controlMurRight.Left = posX + (int)(largeurStructTotal / rapportXsurY) - margeLabels - 5;
                 controlMurRight.Width = 5;
                 controlMurRight.Height = (int)(hauteurStructTotal / rapportXsurY);
             }
