@@ -26,7 +26,7 @@ namespace Noemi.Presentation{
 		/// </summary>
 		private int cpt;
 		private int tailleTotale;
-		private int tempon;
+		private int positionX;
 		private int nbMailleTotal;
 		/// <summary>
 		/// Snapshots of the ENT_Automatique counters taken on load, indexed 0..8 by length.
@@ -756,38 +756,38 @@ namespace Noemi.Presentation{
 			pan_Longueur.Controls.Clear();
 			pan_Numero.Controls.Clear();
 
-			tempon = 0;
+			positionX = 0;
 
 			//Calcule la taille affiche
 			for(int i = 0;i <= cpt;i++){ taille = taille + listeDesPictureBox[i].Size.Width; }
 
 			if(taille < pan_Maille.Width){
 				for(int i = 0;i <= cpt;i++){
-					listeDesPictureBox[i].Location = new Point(tempon, 0);
-					listeDesLabelsNumero[i].Location = new Point(tempon, 0);
-					listeDesLabelsLongueur[i].Location = new Point(tempon, 0);
+					listeDesPictureBox[i].Location = new Point(positionX, 0);
+					listeDesLabelsNumero[i].Location = new Point(positionX, 0);
+					listeDesLabelsLongueur[i].Location = new Point(positionX, 0);
 
 					pan_Numero.Controls.Add(listeDesLabelsNumero[i]);
 					pan_Maille.Controls.Add(listeDesPictureBox[i]);
 					pan_Longueur.Controls.Add(listeDesLabelsLongueur[i]);
-					// tempon is the running x position, advanced with the same 1 px overlap as
+					// The running x position advances with the same 1 px overlap as
 					// AfficherImage.
-					tempon = tempon + (listeDesPictureBox[i].Size.Width - 1);
+					positionX = positionX + (listeDesPictureBox[i].Size.Width - 1);
 				}
 			}
 			else{
 				int index = 0;
 				int tailleIncomplete = listeDesPictureBox[index].Size.Width;
 				while(tailleIncomplete <= 535 - 288){
-					listeDesPictureBox[index].Location = new Point(tempon,0);
-					listeDesLabelsNumero[index].Location = new Point(tempon,0);
-					listeDesLabelsLongueur[index].Location = new Point(tempon,0);
+					listeDesPictureBox[index].Location = new Point(positionX,0);
+					listeDesLabelsNumero[index].Location = new Point(positionX,0);
+					listeDesLabelsLongueur[index].Location = new Point(positionX,0);
 
 					pan_Numero.Controls.Add(listeDesLabelsNumero[index]);
 					pan_Maille.Controls.Add(listeDesPictureBox[index]);
 					pan_Longueur.Controls.Add(listeDesLabelsLongueur[index]);
 
-					tempon = tempon + (listeDesPictureBox[index].Size.Width - 1) ;
+					positionX = positionX + (listeDesPictureBox[index].Size.Width - 1) ;
 					index++;
 
 					tailleIncomplete = tailleIncomplete + listeDesPictureBox[index].Size.Width;
@@ -796,11 +796,11 @@ namespace Noemi.Presentation{
 				PictureBox separateurImage = new PictureBox();
 				separateurImage.Image = Resources.separateurMaille;
 				separateurImage.Size = new Size(20, 56);
-				separateurImage.Location = new Point(tempon,0);
+				separateurImage.Location = new Point(positionX,0);
 
 				pan_Maille.Controls.Add(separateurImage);
 
-				tempon = tempon + 20;
+				positionX = positionX + 20;
 
 				int tailleZoneSeparateur = taille + 20 - 535;
 				while(tailleZoneSeparateur > 0){
@@ -809,15 +809,15 @@ namespace Noemi.Presentation{
 				}
 
 				for(int i = index; i <= cpt;i++){
-					listeDesPictureBox[i].Location = new Point(tempon,0);
-					listeDesLabelsNumero[i].Location = new Point(tempon,0);
-					listeDesLabelsLongueur[i].Location = new Point(tempon,0);
+					listeDesPictureBox[i].Location = new Point(positionX,0);
+					listeDesLabelsNumero[i].Location = new Point(positionX,0);
+					listeDesLabelsLongueur[i].Location = new Point(positionX,0);
 	
 					pan_Numero.Controls.Add(listeDesLabelsNumero[i]);
 					pan_Maille.Controls.Add(listeDesPictureBox[i]);
 					pan_Longueur.Controls.Add(listeDesLabelsLongueur[i]);
 	
-					tempon = tempon + (listeDesPictureBox[i].Size.Width - 1);
+					positionX = positionX + (listeDesPictureBox[i].Size.Width - 1);
 				}
 			}
 		}
