@@ -329,7 +329,7 @@ namespace Noemi.Presentation.Circulaire
 
             omCirculaire.typeDiag = (string)comboBoxDiag.SelectedValue;
 
-            omCirculaire.typeGC = (string)comboBoxTypeGC.SelectedValue.ToString();
+            omCirculaire.typeGC = comboBoxTypeGC.SelectedValue.ToString();
 
             omCirculaire.typeRaccord = (TypeRaccord)cbb_AmarrageRaccord.SelectedItem;
 
@@ -566,7 +566,7 @@ namespace Noemi.Presentation.Circulaire
             }
             // Must follow the resets so the start controls show the new heights.
             uC_SocleDepart1.Maj_departMontant();
-            omCirculaire.typeGC = (string)comboBoxTypeGC.SelectedValue.ToString();
+            omCirculaire.typeGC = comboBoxTypeGC.SelectedValue.ToString();
 
             //onChange
             onChange_refresh_table(sender, e);
