@@ -323,8 +323,8 @@ namespace Noemi.Presentation
                 int[] tempOrdDegag;
 
                 // On vérifie si les mailles sont disponibles pour chaque CombBox
-                string tempMaille1 = Convert.ToString(cbb_Maille1.SelectedValue.ToString());
-                string tempMaille2 = Convert.ToString(cbb_Maille2.SelectedValue.ToString());
+                string tempMaille1 = cbb_Maille1.SelectedValue.ToString();
+                string tempMaille2 = cbb_Maille2.SelectedValue.ToString();
 
                 // Hauteur lue avant toute modification de la structure
                 float _hauteurChoisie = float.Parse(cbb_Hauteur.SelectedValue.ToString());
