@@ -237,9 +237,9 @@ namespace Noemi.Presentation.Circulaire
             // refreshNbAcces.
             if (!lgAcces) uC_TableauConfigCirculaire1.calculAndRefreshNbAcces();
 
-            double longueurFm = Convert.ToDouble((Convert.ToDecimal(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur))));
+            double hauteurPlancher = Convert.ToDouble((Convert.ToDecimal(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur))));
             double diametreChoisie = double.Parse(textBoxDiametre.Text.Replace(".", Separateur).Replace(",", Separateur));
-            bool structureValide = lgDiametre & lgFacade & lgHauteur && (longueurFm >= 1.5) && (longueurFm <= 50);
+            bool structureValide = lgDiametre & lgFacade & lgHauteur && (hauteurPlancher >= 1.5) && (hauteurPlancher <= 50);
 
             // The bay length checks only apply to a full 360° ring. On Yes the structure is saved
             // but marked as not valid.
@@ -446,13 +446,13 @@ namespace Noemi.Presentation.Circulaire
             if (textBoxHauteur.Text != "")
             {
                 //on verifie que la valeur est correcte sinon on ne fait rien
-                float longueurFm = (float)Convert.ToDecimal(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur));
-                if (longueurFm >= 1.5)
+                float hauteurPlancher = (float)Convert.ToDecimal(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur));
+                if (hauteurPlancher >= 1.5)
                 {
-                    omCirculaire.HauteurPlancher = longueurFm;
-                    omCirculaire.configurationPoteau.calcul_SortieSR(longueurFm);
-                    uC_SocleDepart1.setAffichageCalage(longueurFm);
-                    uC_SocleDepart1.setLabelDepartOption(longueurFm);
+                    omCirculaire.HauteurPlancher = hauteurPlancher;
+                    omCirculaire.configurationPoteau.calcul_SortieSR(hauteurPlancher);
+                    uC_SocleDepart1.setAffichageCalage(hauteurPlancher);
+                    uC_SocleDepart1.setLabelDepartOption(hauteurPlancher);
                 }
             }
 
