@@ -739,30 +739,30 @@ namespace Noemi.Presentation.TaldaNor
 		}
 
 		/// <summary>
-		/// Beam check used to count reinforced beams. Dimensions are turned into metres: num is the
-		/// beam span and num3 is half the panel depth carried from each side. changerMaille tests
+		/// Beam check used to count reinforced beams. Dimensions are turned into metres: portee is the
+		/// beam span and largeurChargee is half the panel depth carried from each side. changerMaille tests
 		/// the cell as if its direction were flipped. With no load on this side the beam is normal.
 		/// </summary>
 		private bool isMoiseNormale(InfoMaille iMaille, InfoMaille mailleVoisine, bool maillesVerticales, bool changerMaille)
 		{
-			float num = 0f;
+			float portee = 0f;
 			float num2 = 0f;
-			float num3 = 0f;
-			float num4 = 0f;
+			float largeurChargee = 0f;
+			float charge = 0f;
 			if (maillesVerticales && changerMaille)
 			{
 				if (iMaille.isRotationPlancher && (mailleVoisine == null || !mailleVoisine.isLiaison || !mailleVoisine.isPlancher || !mailleVoisine.isRotationPlancher))
 				{
 					return true;
 				}
-				num = (float)iMaille.rWidth.cmDimension / 100f;
+				portee = (float)iMaille.rWidth.cmDimension / 100f;
 				if (!iMaille.isRotationPlancher)
 				{
-					num3 = (float)iMaille.rHeight.cmDimension / 100f / 2f;
+					largeurChargee = (float)iMaille.rHeight.cmDimension / 100f / 2f;
 				}
 				if (mailleVoisine != null && mailleVoisine.isLiaison && mailleVoisine.isPlancher && mailleVoisine.isRotationPlancher)
 				{
-					num3 += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
+					largeurChargee += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
 				}
 			}
 			else if (maillesVerticales && !changerMaille)
@@ -771,14 +771,14 @@ namespace Noemi.Presentation.TaldaNor
 				{
 					return true;
 				}
-				num = (float)iMaille.rWidth.cmDimension / 100f;
+				portee = (float)iMaille.rWidth.cmDimension / 100f;
 				if (iMaille.isRotationPlancher)
 				{
-					num3 = (float)iMaille.rHeight.cmDimension / 100f / 2f;
+					largeurChargee = (float)iMaille.rHeight.cmDimension / 100f / 2f;
 				}
 				if (mailleVoisine != null && mailleVoisine.isLiaison && mailleVoisine.isPlancher && mailleVoisine.isRotationPlancher)
 				{
-					num3 += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
+					largeurChargee += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
 				}
 			}
 			else if (!maillesVerticales && changerMaille)
@@ -787,14 +787,14 @@ namespace Noemi.Presentation.TaldaNor
 				{
 					return true;
 				}
-				num = (float)iMaille.rHeight.cmDimension / 100f;
+				portee = (float)iMaille.rHeight.cmDimension / 100f;
 				if (iMaille.isRotationPlancher)
 				{
-					num3 = (float)iMaille.rWidth.cmDimension / 100f / 2f;
+					largeurChargee = (float)iMaille.rWidth.cmDimension / 100f / 2f;
 				}
 				if (mailleVoisine != null && mailleVoisine.isLiaison && mailleVoisine.isPlancher && !mailleVoisine.isRotationPlancher)
 				{
-					num3 += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
+					largeurChargee += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
 				}
 			}
 			else if (!maillesVerticales && !changerMaille)
@@ -803,69 +803,69 @@ namespace Noemi.Presentation.TaldaNor
 				{
 					return true;
 				}
-				num = (float)iMaille.rHeight.cmDimension / 100f;
+				portee = (float)iMaille.rHeight.cmDimension / 100f;
 				if (!iMaille.isRotationPlancher)
 				{
-					num3 = (float)iMaille.rWidth.cmDimension / 100f / 2f;
+					largeurChargee = (float)iMaille.rWidth.cmDimension / 100f / 2f;
 				}
 				if (mailleVoisine != null && mailleVoisine.isLiaison && mailleVoisine.isPlancher && !mailleVoisine.isRotationPlancher)
 				{
-					num3 += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
+					largeurChargee += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
 				}
 			}
 			// num2 stays 0, so this branch never runs and the load always uses factor 200. For
-			// example, num3 = 1.5 gives 1.5*200 + 1.5*22 = 333.
-			if (num == 3f && num2 == 3f)
+			// example, largeurChargee = 1.5 gives 1.5*200 + 1.5*22 = 333.
+			if (portee == 3f && num2 == 3f)
 			{
-				num4 = num3 * 150f + num3 * 22f;
+				charge = largeurChargee * 150f + largeurChargee * 22f;
 			}
 			else
 			{
-				num4 = num3 * 200f + num3 * 22f;
+				charge = largeurChargee * 200f + largeurChargee * 22f;
 			}
 			// Exact float comparisons. 0.7f, 1.5f and 2.5f match only when the division by 100
 			// gives the same float, and any span not listed uses the smallest limit, 65.
-			if (num == 0.7f)
+			if (portee == 0.7f)
 			{
-				if (num4 > 1900f)
+				if (charge > 1900f)
 				{
 					return false;
 				}
 				return true;
 			}
-			if (num == 1f)
+			if (portee == 1f)
 			{
-				if (num4 > 950f)
+				if (charge > 950f)
 				{
 					return false;
 				}
 				return true;
 			}
-			if (num == 1.5f)
+			if (portee == 1.5f)
 			{
-				if (num4 > 465f)
+				if (charge > 465f)
 				{
 					return false;
 				}
 				return true;
 			}
-			if (num == 2f)
+			if (portee == 2f)
 			{
-				if (num4 > 179f)
+				if (charge > 179f)
 				{
 					return false;
 				}
 				return true;
 			}
-			if (num == 2.5f)
+			if (portee == 2.5f)
 			{
-				if (num4 > 98f)
+				if (charge > 98f)
 				{
 					return false;
 				}
 				return true;
 			}
-			if (num4 > 65f)
+			if (charge > 65f)
 			{
 				return false;
 			}
@@ -875,15 +875,15 @@ namespace Noemi.Presentation.TaldaNor
 		/// <summary>
 		/// Load check for a beam shared by two cells with panels, with the same metre conversion as
 		/// isMoiseNormale. A 300 by 300 panel on either side lowers the factor to 150. For example,
-		/// two 300 cm panels give num2 = 1.5 + 1.5 = 3, so 3*150 + 3*22 = 516; over a 2 m span this
+		/// two 300 cm panels give largeurChargee = 1.5 + 1.5 = 3, so 3*150 + 3*22 = 516; over a 2 m span this
 		/// passes, since 516 is no more than 817. mailleVoisine must not be null.
 		/// </summary>
 		private bool isChargeValide(InfoMaille iMaille, InfoMaille mailleVoisine, bool maillesVerticales, bool changerMaille)
 		{
-			float num = 0f;
-			float num2 = 0f;
-			float num3 = 0f;
-			bool flag = false;
+			float portee = 0f;
+			float largeurChargee = 0f;
+			float charge = 0f;
+			bool panneau300 = false;
 			// If either cell has no panel, no shared load is checked.
 			if (!iMaille.isPlancher || !mailleVoisine.isPlancher)
 			{
@@ -895,21 +895,21 @@ namespace Noemi.Presentation.TaldaNor
 				{
 					return true;
 				}
-				num = (float)iMaille.rWidth.cmDimension / 100f;
+				portee = (float)iMaille.rWidth.cmDimension / 100f;
 				if (!iMaille.isRotationPlancher)
 				{
-					num2 = (float)iMaille.rHeight.cmDimension / 100f / 2f;
+					largeurChargee = (float)iMaille.rHeight.cmDimension / 100f / 2f;
 					if (iMaille.rWidth.cmDimension == 300 && iMaille.rHeight.cmDimension == 300)
 					{
-						flag = true;
+						panneau300 = true;
 					}
 				}
 				if (mailleVoisine.isRotationPlancher)
 				{
-					num2 += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
+					largeurChargee += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
 					if (mailleVoisine.rWidth.cmDimension == 300 && mailleVoisine.rHeight.cmDimension == 300)
 					{
-						flag = true;
+						panneau300 = true;
 					}
 				}
 			}
@@ -919,21 +919,21 @@ namespace Noemi.Presentation.TaldaNor
 				{
 					return true;
 				}
-				num = (float)iMaille.rWidth.cmDimension / 100f;
+				portee = (float)iMaille.rWidth.cmDimension / 100f;
 				if (iMaille.isRotationPlancher)
 				{
-					num2 = (float)iMaille.rHeight.cmDimension / 100f / 2f;
+					largeurChargee = (float)iMaille.rHeight.cmDimension / 100f / 2f;
 					if (iMaille.rWidth.cmDimension == 300 && iMaille.rHeight.cmDimension == 300)
 					{
-						flag = true;
+						panneau300 = true;
 					}
 				}
 				if (mailleVoisine.isRotationPlancher)
 				{
-					num2 += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
+					largeurChargee += (float)mailleVoisine.rHeight.cmDimension / 100f / 2f;
 					if (mailleVoisine.rWidth.cmDimension == 300 && mailleVoisine.rHeight.cmDimension == 300)
 					{
-						flag = true;
+						panneau300 = true;
 					}
 				}
 			}
@@ -943,21 +943,21 @@ namespace Noemi.Presentation.TaldaNor
 				{
 					return true;
 				}
-				num = (float)iMaille.rHeight.cmDimension / 100f;
+				portee = (float)iMaille.rHeight.cmDimension / 100f;
 				if (iMaille.isRotationPlancher)
 				{
-					num2 = (float)iMaille.rWidth.cmDimension / 100f / 2f;
+					largeurChargee = (float)iMaille.rWidth.cmDimension / 100f / 2f;
 					if (iMaille.rWidth.cmDimension == 300 && iMaille.rHeight.cmDimension == 300)
 					{
-						flag = true;
+						panneau300 = true;
 					}
 				}
 				if (!mailleVoisine.isRotationPlancher)
 				{
-					num2 += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
+					largeurChargee += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
 					if (mailleVoisine.rWidth.cmDimension == 300 && mailleVoisine.rHeight.cmDimension == 300)
 					{
-						flag = true;
+						panneau300 = true;
 					}
 				}
 			}
@@ -967,71 +967,71 @@ namespace Noemi.Presentation.TaldaNor
 				{
 					return true;
 				}
-				num = (float)iMaille.rHeight.cmDimension / 100f;
+				portee = (float)iMaille.rHeight.cmDimension / 100f;
 				if (!iMaille.isRotationPlancher)
 				{
-					num2 = (float)iMaille.rWidth.cmDimension / 100f / 2f;
+					largeurChargee = (float)iMaille.rWidth.cmDimension / 100f / 2f;
 					if (iMaille.rWidth.cmDimension == 300 && iMaille.rHeight.cmDimension == 300)
 					{
-						flag = true;
+						panneau300 = true;
 					}
 				}
 				if (!mailleVoisine.isRotationPlancher)
 				{
-					num2 += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
+					largeurChargee += (float)mailleVoisine.rWidth.cmDimension / 100f / 2f;
 					if (mailleVoisine.rWidth.cmDimension == 300 && mailleVoisine.rHeight.cmDimension == 300)
 					{
-						flag = true;
+						panneau300 = true;
 					}
 				}
 			}
-			if (flag)
+			if (panneau300)
 			{
-				num3 = num2 * 150f + num2 * 22f;
+				charge = largeurChargee * 150f + largeurChargee * 22f;
 			}
 			else
 			{
-				num3 = num2 * 200f + num2 * 22f;
+				charge = largeurChargee * 200f + largeurChargee * 22f;
 			}
 			// Spans of 70 cm or less always pass. Other unlisted spans use the strictest limit,
 			// 305.
-			if (num <= 0.7f)
+			if (portee <= 0.7f)
 			{
 				return true;
 			}
-			if (num == 1f)
+			if (portee == 1f)
 			{
-				if (num3 > 1510f)
+				if (charge > 1510f)
 				{
 					return false;
 				}
 				return true;
 			}
-			if (num == 1.5f)
+			if (portee == 1.5f)
 			{
-				if (num3 > 1370f)
+				if (charge > 1370f)
 				{
 					return false;
 				}
 				return true;
 			}
-			if (num == 2f)
+			if (portee == 2f)
 			{
-				if (num3 > 817f)
+				if (charge > 817f)
 				{
 					return false;
 				}
 				return true;
 			}
-			if (num == 2.5f)
+			if (portee == 2.5f)
 			{
-				if (num3 > 545f)
+				if (charge > 545f)
 				{
 					return false;
 				}
 				return true;
 			}
-			if (num3 > 305f)
+			if (charge > 305f)
 			{
 				return false;
 			}
