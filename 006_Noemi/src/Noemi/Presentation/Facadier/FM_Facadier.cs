@@ -947,19 +947,19 @@ namespace Noemi.Presentation.Facadier
 		public void majLl(float longueur, float hauteur)
 		{
 
-			double v1 = Math.Round(longueur, 1);
-			double v2 = Math.Round(hauteur + 1, 1);
-			double v3 = Math.Round(v1 * v2, 1);
-			double v4 = Math.Round(hauteur + 2, 1);
-			double v5 = Math.Round(longueur + 1, 1);
-			double v6 = Math.Round(v4 * v5, 1);
+			double longueurEchafau = Math.Round(longueur, 1);
+			double hauteurEchafau = Math.Round(hauteur + 1, 1);
+			double surfaceEchafau = Math.Round(longueurEchafau * hauteurEchafau, 1);
+			double hauteurTravail = Math.Round(hauteur + 2, 1);
+			double longueurTravail = Math.Round(longueur + 1, 1);
+			double surfaceTravail = Math.Round(hauteurTravail * longueurTravail, 1);
 
-			lb_LongueurEchafau.Text = v1.ToString() + " m";
-			lb_HauteurEchafau.Text = v2.ToString() + " m";
-			lb_LongueurTravail.Text = v5.ToString() + " m";
-			lb_HauteurTravail.Text = v4.ToString() + " m";
-			lb_surfaceEchafau.Text = v3.ToString() + " m" + "²";
-			lb_SurfaceTravail.Text = v6.ToString() + " m" + "²";
+			lb_LongueurEchafau.Text = longueurEchafau.ToString() + " m";
+			lb_HauteurEchafau.Text = hauteurEchafau.ToString() + " m";
+			lb_LongueurTravail.Text = longueurTravail.ToString() + " m";
+			lb_HauteurTravail.Text = hauteurTravail.ToString() + " m";
+			lb_surfaceEchafau.Text = surfaceEchafau.ToString() + " m" + "²";
+			lb_SurfaceTravail.Text = surfaceTravail.ToString() + " m" + "²";
 		}
 
 		private void updateControlWidth(int y)
