@@ -121,7 +121,7 @@ namespace Noemi.Presentation
     private bool CalculDegagementPossible() //method to calculate the no. of possible degagements based on no. of mailles, each degag uses up 3 mailles
     {
         bool possible = false;
-        int tott = 0;
+        int totalMailles = 0;
         // The current clearance count is read back from the label text, so that text must hold a
         // plain integer.
         int nbDegagsPossib = int.Parse(lb_NbDegagement.Text);
@@ -130,10 +130,10 @@ namespace Noemi.Presentation
         // spinners.
         foreach (NumericUpDown num in pan_mailles.Controls) //calculation based on how many mailles existed in NOEMI
         {
-            tott += (int)num.Value;
+            totalMailles += (int)num.Value;
         }
         nbDegagsPossib = (nbDegagsPossib * 3) + 1;
-        if (nbDegagsPossib < tott)
+        if (nbDegagsPossib < totalMailles)
         {
             possible = true;
         }
