@@ -541,17 +541,17 @@ namespace Noemi.Presentation
         /// </summary>
         private void BT_Annuler_Click(object sender, EventArgs e)
         {
-            bool rien = false;
+            bool auMoinsUnDegagement = false;
 
             foreach(bool elt in Ent_Auto.uneStructure.degagementMaille)
             {
                 if(elt)
                 {
-                    rien = true;
+                    auMoinsUnDegagement = true;
                 }
             }
 
-            if(!rien)
+            if(!auMoinsUnDegagement)
             {
                 Ent_Auto.uneStructure.degagementMaille = null;
             }
