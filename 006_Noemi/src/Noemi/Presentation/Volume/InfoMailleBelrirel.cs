@@ -10,21 +10,21 @@ namespace Noemi.Presentation.Volume {
 
         #region Principe Plancher
         public override bool isPlancherPosible() {
-            bool flag = true;
+            bool isPossible = true;
             // A bay 35 long or shorter never takes a floor; a 180 length refuses one only for
             // widths 35, 50 and 180.
             if (longueur <= 35) {
-                flag = false;
+                isPossible = false;
             } else {
                 if (longueur == 180) {
                     if (largeur == 35
                         || largeur == 50
                         || largeur == 180) {
-                        flag = false;
+                        isPossible = false;
                     }
                 }
             }
-            return flag;
+            return isPossible;
         }
         #endregion
 

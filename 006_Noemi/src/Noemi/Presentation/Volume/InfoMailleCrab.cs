@@ -11,35 +11,35 @@ namespace Noemi.Presentation.Volume {
 
         #region Principe Plancher
         public override bool isPlancherPosible() {
-            bool flag = true;
+            bool isPossible = true;
             // Same pattern as the other bay type but with a 50 minimum: a length of 50 refuses a
             // floor, 51 allows it.
             if (longueur <= 50) {
-                flag = false;
+                isPossible = false;
             } else {
                 if (longueur == 180) {
                     if (largeur == 35
                         || largeur == 50
                         || largeur == 180) {
-                        flag = false;
+                        isPossible = false;
                     }
                 }
             }
-            return flag;
+            return isPossible;
         }
         #endregion
 
         #region Principe Access
         public override bool isAccesPosible(int idTypeAcces) {
             bool isOk = true;
-            bool flag = false;
+            bool isPossible = false;
 
-            // Type 0 refuses a 180 length and type 1 a 180 width; any other type id leaves flag
+            // Type 0 refuses a 180 length and type 1 a 180 width; any other type id leaves isPossible
             // false, so access is refused.
             if (idTypeAcces == 0) {
-                flag = longueur != 180;
+                isPossible = longueur != 180;
             } else if (idTypeAcces == 1) {
-                flag = largeur != 180;
+                isPossible = largeur != 180;
             }
 
             // Either 150 long by at least 70 wide, or 100 long by at least 150 wide; for example
@@ -49,7 +49,7 @@ namespace Noemi.Presentation.Volume {
                             && largeur >= 70) || 
                          (longueur >= 100
                             && largeur >= 150))
-                     && flag)) 
+                     && isPossible)) 
                 isOk = true;
             else
                 isOk = false;
