@@ -388,8 +388,8 @@ namespace Noemi.Presentation
             {
                 // The editor is reopened in a loop for as long as the row holds a lifting volume
                 // heavier than 3600. The user has to bring the weight down to leave.
-                bool flag = true;
-                while (flag)
+                bool rouvrir = true;
+                while (rouvrir)
                 {
                     // A new form is built on each pass of the loop, from the same structure
                     // object, so edits carry over between passes.
@@ -441,12 +441,12 @@ namespace Noemi.Presentation
                     // the row still holds its placeholder, so the loop ends.
                     if (MaListe.MesStructures[idStructure] is om_Volume && ((om_Volume)MaListe.MesStructures[idStructure]).isLevage && MaListe.MesStructures[idStructure].PoidsStructure > 3600)
                     {
-                        flag = true;
+                        rouvrir = true;
                         MessageBox.Show(maRM.GetString("InfoVolumeLevage"), maRM.GetString("Attention"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     }
                     else
                     {
-                        flag = false;
+                        rouvrir = false;
                     }
                 }
                 
