@@ -530,88 +530,88 @@ namespace Noemi.Presentation.Volume
             // Layout is suspended while every bay is moved, so the panel relayouts once at
             // ResumeLayout.
             panelStruct.SuspendLayout();
-            decimal d = widthRangeeList.Sum((InfoRangee iRangee) => iRangee.cmDimension);
-            decimal d2 = heightRangeeList.Sum((InfoRangee iRangee) => iRangee.cmDimension);
-            numericWidth.Value = d / 100m;
-            numericHeight.Value = d2 / 100m;
-            int num = 55;
+            decimal largTotal = widthRangeeList.Sum((InfoRangee iRangee) => iRangee.cmDimension);
+            decimal hautTotal = heightRangeeList.Sum((InfoRangee iRangee) => iRangee.cmDimension);
+            numericWidth.Value = largTotal / 100m;
+            numericHeight.Value = hautTotal / 100m;
+            int minLeft = 55;
             int top = 55;
-            int num2 = 15;
-            int num3 = 15;
-            int num4 = panelStruct.Width - num - num2;
-            int num5 = panelStruct.Height - top - num3;
-            decimal d4;
-            int num8;
-            int num7;
+            int margeDroite = 15;
+            int margeBas = 15;
+            int widthDispo = panelStruct.Width - minLeft - margeDroite;
+            int heightDispo = panelStruct.Height - top - margeBas;
+            decimal echelle;
+            int y;
+            int x;
             // Pick the scale from whichever axis is tighter, so the whole grid fits and is centred
-            // on the other axis. d4 is centimetres per pixel. For example, a drawing area of
-            // 400x200 px for a 1000x1000 cm structure gives 400/1000 > 200/1000, so d4 = 5 cm/px
-            // and the 200 px wide grid is shifted right by 100 px.
-            if ((decimal)num4 / d > (decimal)num5 / d2)
+            // on the other axis. echelle is centimetres per pixel. For example, a drawing area of
+            // 400x200 px for a 1000x1000 cm structure gives 400/1000 > 200/1000, so echelle =
+            // 5 cm/px and the 200 px wide grid is shifted right by 100 px.
+            if ((decimal)widthDispo / largTotal > (decimal)heightDispo / hautTotal)
             {
-                d4 = d2 / (decimal)num5;
-                num8 = num;
-                num7 = (int)((decimal)num4 / 2m - d / (d4 * 2m)) + top;
+                echelle = hautTotal / (decimal)heightDispo;
+                y = minLeft;
+                x = (int)((decimal)widthDispo / 2m - largTotal / (echelle * 2m)) + top;
             }
             else
             {
-                d4 = d / (decimal)num4;
-                num8 = (int)((decimal)num5 / 2m - d2 / (d4 * 2m)) + num;
-                num7 = top;
+                echelle = largTotal / (decimal)widthDispo;
+                y = (int)((decimal)heightDispo / 2m - hautTotal / (echelle * 2m)) + minLeft;
+                x = top;
             }
             if (controlMurTop != null)
             {
-                controlMurTop.Top = num8 - 25;
-                controlMurTop.Left = num7 - 5;
-                controlMurTop.Width = (int)(d / d4) + 10;
+                controlMurTop.Top = y - 25;
+                controlMurTop.Left = x - 5;
+                controlMurTop.Width = (int)(largTotal / echelle) + 10;
                 controlMurTop.Height = 20;
             }
             if (controlMurBottom != null)
             {
-                controlMurBottom.Top = num8 + (int)(d2 / d4) + 5;
-                controlMurBottom.Left = num7 - 5;
-                controlMurBottom.Width = (int)(d / d4) + 10;
+                controlMurBottom.Top = y + (int)(hautTotal / echelle) + 5;
+                controlMurBottom.Left = x - 5;
+                controlMurBottom.Width = (int)(largTotal / echelle) + 10;
                 controlMurBottom.Height = 20;
             }
             if (controlMurLeft != null)
             {
-                controlMurLeft.Top = num8 - 5;
-                controlMurLeft.Left = num7 - 25;
+                controlMurLeft.Top = y - 5;
+                controlMurLeft.Left = x - 25;
                 controlMurLeft.Width = 20;
-                controlMurLeft.Height = (int)(d2 / d4) + 10;
+                controlMurLeft.Height = (int)(hautTotal / echelle) + 10;
             }
             if (controlMurRight != null)
             {
-                controlMurRight.Top = num8 - 5;
-                controlMurRight.Left = num7 + (int)(d / d4) + 5;
+                controlMurRight.Top = y - 5;
+                controlMurRight.Left = x + (int)(largTotal / echelle) + 5;
                 controlMurRight.Width = 20;
-                controlMurRight.Height = (int)(d2 / d4) + 10;
+                controlMurRight.Height = (int)(hautTotal / echelle) + 10;
             }
-            int num9 = num8;
+            int yCourant = y;
             for (int i = 0; i < heightRangeeList.Count; i++)
             {
-                int num12 = num7;
+                int xCourant = x;
                 for (int j = 0; j < widthRangeeList.Count; j++)
                 {
                     InfoMaille infoMaille = listInfoMaille[i][j];
                     Control controlMaille = infoMaille.controlMaille;
                     infoMaille.tMaille = getMailleVoisine(i, j);
-                    int cmDimension = infoMaille.height.cmDimension;
-                    int cmDimension2 = infoMaille.width.cmDimension;
-                    controlMaille.Left = num12;
-                    controlMaille.Top = num9;
-                    controlMaille.Width = (int)((decimal)cmDimension2 / d4);
-                    controlMaille.Height = (int)((decimal)cmDimension / d4);
+                    int cmHauteur = infoMaille.height.cmDimension;
+                    int cmLargeur = infoMaille.width.cmDimension;
+                    controlMaille.Left = xCourant;
+                    controlMaille.Top = yCourant;
+                    controlMaille.Width = (int)((decimal)cmLargeur / echelle);
+                    controlMaille.Height = (int)((decimal)cmHauteur / echelle);
                     if (uneStructure.isPlancherAuto)
                     {
                         majPl(infoMaille, i, j);
                     }
                     infoMaille.majControl();
-                    num12 += controlMaille.Width;
+                    xCourant += controlMaille.Width;
                     // Move down one row only after the last column, using that bay's height.
                     if (widthRangeeList.Count.Equals(j + 1))
                     {
-                        num9 += controlMaille.Height;
+                        yCourant += controlMaille.Height;
                     }
                     // Every structure bay owns its left and top edges. Non-structure bays drop any
                     // brace controls they had.
@@ -696,7 +696,7 @@ namespace Noemi.Presentation.Volume
             verifEscalier();
             updateControlWidth(3);
             updateControlHeight(2);
-            majLl(Convert.ToSingle(d / 100m), Convert.ToSingle(d2 / 100m));
+            majLl(Convert.ToSingle(largTotal / 100m), Convert.ToSingle(hautTotal / 100m));
         }
 
         /// <summary>
