@@ -157,8 +157,8 @@ namespace Noemi.Presentation.Volume
                     // IndexOf returns -1 when the linked row is not in the list, and the clearance
                     // then links neither way. Otherwise it links to the previous or next column
                     // depending on which side of j the row lies.
-                    int num = widthRangeeList.IndexOf(iMaille.width.rangee2Degagement);
-                    if (num < 0)
+                    int indexAutre = widthRangeeList.IndexOf(iMaille.width.rangee2Degagement);
+                    if (indexAutre < 0)
                     {
                         mailleVolume.degagementX.precedent = false;
                         mailleVolume.degagementX.suivant = false;
@@ -166,7 +166,7 @@ namespace Noemi.Presentation.Volume
                     else
                     {
                         // Equal indexes count as next.
-                        if (num < j)
+                        if (indexAutre < j)
                         {
                             mailleVolume.degagementX.precedent = true;
                         }
@@ -190,15 +190,15 @@ namespace Noemi.Presentation.Volume
                 mailleVolume.degagementY.idTypeDegagement = iMaille.height.idTypeDegagement;
                 if (iMaille.height.rangee2Degagement != null)
                 {
-                    int num2 = heightRangeeList.IndexOf(iMaille.height.rangee2Degagement);
-                    if (num2 < 0)
+                    int indexAutre = heightRangeeList.IndexOf(iMaille.height.rangee2Degagement);
+                    if (indexAutre < 0)
                     {
                         mailleVolume.degagementY.precedent = false;
                         mailleVolume.degagementY.suivant = false;
                     }
                     else
                     {
-                        if (num2 < i)
+                        if (indexAutre < i)
                         {
                             mailleVolume.degagementY.precedent = true;
                         }
@@ -223,15 +223,15 @@ namespace Noemi.Presentation.Volume
             {
                 // The same fixed amount is removed from the height again in line 322, so both
                 // calculations start from the same reference.
-                float num = (float)hauteur - 0.0192f;
-                Maj_labelsSortieSR(0, lb_DepFacAucun, num - (float)val_DP);
-                Maj_labelsSortieSR(1, lb_DepFacCP, num - (float)val_DP - 0.018f);
-                Maj_labelsSortieSR(2, lb_DepFacMadrier, num - (float)val_DP - 0.07f);
-                Maj_labelsSortieSR(3, lb_DepFacCamar, num - (float)val_DP - 0.14f);
-                Maj_labelsSortieSR(10, lb_BaseAucun, num - (float)val_base);
-                Maj_labelsSortieSR(11, lb_BaseCP, num - (float)val_base - 0.018f);
-                Maj_labelsSortieSR(12, lb_BaseMadrier, num - (float)val_base - 0.07f);
-                Maj_labelsSortieSR(13, lb_BaseCamar, num - (float)val_base - 0.14f);
+                float hauteurMoins = (float)hauteur - 0.0192f;
+                Maj_labelsSortieSR(0, lb_DepFacAucun, hauteurMoins - (float)val_DP);
+                Maj_labelsSortieSR(1, lb_DepFacCP, hauteurMoins - (float)val_DP - 0.018f);
+                Maj_labelsSortieSR(2, lb_DepFacMadrier, hauteurMoins - (float)val_DP - 0.07f);
+                Maj_labelsSortieSR(3, lb_DepFacCamar, hauteurMoins - (float)val_DP - 0.14f);
+                Maj_labelsSortieSR(10, lb_BaseAucun, hauteurMoins - (float)val_base);
+                Maj_labelsSortieSR(11, lb_BaseCP, hauteurMoins - (float)val_base - 0.018f);
+                Maj_labelsSortieSR(12, lb_BaseMadrier, hauteurMoins - (float)val_base - 0.07f);
+                Maj_labelsSortieSR(13, lb_BaseCamar, hauteurMoins - (float)val_base - 0.14f);
                 // This compares the exact ARGB value set for the selected label. Any other colour,
                 // including Color.Red, does not count as over the limit here.
                 if (lb_AffichSortieSR.ForeColor == Color.FromArgb(160, 0, 0) && cbb_ChoixSR.SelectedIndex < 1)
@@ -260,27 +260,27 @@ namespace Noemi.Presentation.Volume
         private void Maj_labelsSortieSR(int unTest, Label unLabel, float myHauteur)
         {
             float val_Sortie_Max = 0f;
-            float num = myHauteur;
+            float hauteurNette = myHauteur;
             try
             {
-                num = hauteurApresVerin(num, out val_Sortie_Max);
+                hauteurNette = hauteurApresVerin(hauteurNette, out val_Sortie_Max);
                 // Round to five decimals first so float noise, such as 2.9999998, does not push
                 // the fraction to just under 1 and produce a value near 50 cm.
-                num = (float)Math.Round(num, 5);
+                hauteurNette = (float)Math.Round(hauteurNette, 5);
                 // Keep only the part of the height beyond the last whole half metre, then turn it
                 // into centimetres. For example, 3.37 m gives 0.37 and then 37 cm, and 2.82 m
                 // gives 0.82, then 0.32, then 32 cm. The result is always below 50 cm.
-                float num2 = num % 1f;
-                while (num2 >= 0.5f)
+                float DemiCoteA = hauteurNette % 1f;
+                while (DemiCoteA >= 0.5f)
                 {
-                    num2 -= 0.5f;
+                    DemiCoteA -= 0.5f;
                 }
-                num2 *= 100f;
-                decimal d = decimal.Round(Convert.ToDecimal(num2), 2);
-                unLabel.Text = d.ToString() + " cm";
+                DemiCoteA *= 100f;
+                decimal dc = decimal.Round(Convert.ToDecimal(DemiCoteA), 2);
+                unLabel.Text = dc.ToString() + " cm";
                 // val_Sortie_Max is 0 for every cbb_ChoixSR choice except the first, so any
                 // non-zero extension shows in red for those choices.
-                if (num2 > val_Sortie_Max)
+                if (DemiCoteA > val_Sortie_Max)
                 {
                     unLabel.ForeColor = Color.Red;
                 }
@@ -288,23 +288,23 @@ namespace Noemi.Presentation.Volume
                 {
                     unLabel.ForeColor = Color.FromArgb(30, 130, 30);
                 }
-                int num3;
+                int orientFac;
                 if (cbb_ChoixDepFacade.SelectedIndex == 0)
                 {
-                    num3 = 0;
+                    orientFac = 0;
                 }
                 else
                 {
-                    num3 = 10;
+                    orientFac = 10;
                 }
                 // Label codes are 0 to 3 for the facade start and 10 to 13 for the base, and the
                 // offset within each group matches the cbb_Calage index. Only the label matching
                 // the current choices drives the summary label, the min/max heights and the post
                 // configuration. The other labels only get coloured.
-                if (unTest == num3 + cbb_Calage.SelectedIndex)
+                if (unTest == orientFac + cbb_Calage.SelectedIndex)
                 {
                     lb_AffichSortieSR.Text = unLabel.Text;
-                    if (num2 > val_Sortie_Max)
+                    if (DemiCoteA > val_Sortie_Max)
                     {
                         unLabel.ForeColor = Color.FromArgb(160, 0, 0);
                         lb_AffichSortieSR.ForeColor = Color.FromArgb(160, 0, 0);
@@ -315,24 +315,24 @@ namespace Noemi.Presentation.Volume
                         lb_AffichSortieSR.ForeColor = Color.Black;
                     }
                     bool enabled;
-                    decimal num4 = hauteur;
+                    decimal hauteurTemp = hauteur;
                     if (cbb_ChoixSR.SelectedIndex < 1)
                     {
                         // In the first cbb_ChoixSR mode the suggested range depends on the rounded
-                        // extension d. Above 25 cm the range runs from the height plus the
+                        // extension dc. Above 25 cm the range runs from the height plus the
                         // remaining margin up to the height minus the maximum plus 0.5 m.
-                        // Otherwise it runs from the height minus d up to the height plus the
+                        // Otherwise it runs from the height minus dc up to the height plus the
                         // remaining margin. All values are in metres, so centimetres are divided
                         // by 100.
-                        if (d > 25m)
+                        if (dc > 25m)
                         {
-                            hauteurInf = decimal.Round(num4 + Convert.ToDecimal(val_Sortie_Max - num2) / 100m, 3);
-                            hauteurSup = decimal.Round(num4 - Convert.ToDecimal(val_Sortie_Max / 100f) + Convert.ToDecimal(0.5), 3);
+                            hauteurInf = decimal.Round(hauteurTemp + Convert.ToDecimal(val_Sortie_Max - DemiCoteA) / 100m, 3);
+                            hauteurSup = decimal.Round(hauteurTemp - Convert.ToDecimal(val_Sortie_Max / 100f) + Convert.ToDecimal(0.5), 3);
                         }
                         else
                         {
-                            hauteurInf = decimal.Round(num4 - d / 100m, 3);
-                            hauteurSup = decimal.Round(num4 + Convert.ToDecimal(val_Sortie_Max - num2) / 100m, 3);
+                            hauteurInf = decimal.Round(hauteurTemp - dc / 100m, 3);
+                            hauteurSup = decimal.Round(hauteurTemp + Convert.ToDecimal(val_Sortie_Max - DemiCoteA) / 100m, 3);
                         }
                         enabled = true;
                     }
@@ -341,8 +341,8 @@ namespace Noemi.Presentation.Volume
                         // In the other modes the range starts at the height minus the extension
                         // and spans 0.5 m. The simulation controls are disabled because the
                         // extension is not adjustable there.
-                        hauteurInf = decimal.Round(num4 - Convert.ToDecimal(num2 / 100f), 4);
-                        hauteurSup = decimal.Round(num4 - d / 100m + 0.5m, 4);
+                        hauteurInf = decimal.Round(hauteurTemp - Convert.ToDecimal(DemiCoteA / 100f), 4);
+                        hauteurSup = decimal.Round(hauteurTemp - dc / 100m + 0.5m, 4);
                         enabled = false;
                     }
                     lb_AffichHauteurMin.Text = hauteurInf.ToString("0.00") + " m";
@@ -352,35 +352,35 @@ namespace Noemi.Presentation.Volume
                     grpb_SimulatSR.Enabled = enabled;
                     // This is the height with the extension removed, rounded to the centimetre.
                     // With cbb_ChoixDepFacade at index 2 it is raised by 0.5 m.
-                    float myHauteur2 = (float)Math.Round(num - num2 / 100f, 2);
+                    float myHauteur2 = (float)Math.Round(hauteurNette - DemiCoteA / 100f, 2);
                     if (cbb_ChoixDepFacade.SelectedIndex == 2)
                     {
                         myHauteur2 += 0.5f;
                     }
                     uneStructure.configurationPoteau.initConfig(cbb_Calage.SelectedIndex, cbb_ChoixSR.SelectedIndex, cbb_ChoixDepFacade.SelectedIndex, cbb_DepartExt.SelectedIndex, cbb_DepartInt.SelectedIndex, 0, 0);
                     uneStructure.configurationPoteau.calculSR_Apres_select((float)hauteurText);
-                    float num5 = 0f;
+                    float ajoutDepart = 0f;
                     // The extra 0.5 m applies only to the "Montant classique" start with a jack
                     // whose idp is neither "galemb" nor "embgal".
                     if (uneStructure.configurationPoteau.typeDepart == "Montant classique" && uneStructure.configurationPoteau.Verin.idp != "galemb" && uneStructure.configurationPoteau.Verin.idp != "embgal")
                     {
-                        num5 = 0.5f;
+                        ajoutDepart = 0.5f;
                     }
                     // The floor-to-post height is reduced modulo 2 m. For example, 5.3 gives 3.3
                     // and then 1.3, and the Ext start is then 2.3. An exact multiple of 2 stays at
                     // 2, not 0. A remainder of 1.5 maps the Ext start to 0.5 instead of 2.5.
-                    float num6 = (float)hauteurText - uneStructure.configurationPoteau.hauteurPlancherBas - 0.0192f + num5;
-                    num6 = (float)Math.Round(num6, 1);
-                    while (num6 > 2f)
+                    float hauteurCycle = (float)hauteurText - uneStructure.configurationPoteau.hauteurPlancherBas - 0.0192f + ajoutDepart;
+                    hauteurCycle = (float)Math.Round(hauteurCycle, 1);
+                    while (hauteurCycle > 2f)
                     {
-                        num6 -= 2f;
+                        hauteurCycle -= 2f;
                     }
-                    float num7 = num6 + 1f;
-                    if (num6 == 1.5)
+                    float departExt = hauteurCycle + 1f;
+                    if (hauteurCycle == 1.5)
                     {
-                        num7 = 0.5f;
+                        departExt = 0.5f;
                     }
-                    float num8 = (float)Math.Round(num6, 1);
+                    float departInt = (float)Math.Round(hauteurCycle, 1);
                     // The handlers are detached so that setting SelectedIndex from code does not
                     // run the user-change handlers, which could re-enter this calculation. They
                     // are reattached right after, before the guard-rail sync below.
@@ -388,19 +388,19 @@ namespace Noemi.Presentation.Volume
                     cbb_DepartInt.SelectedIndexChanged -= cbb_DepartInt_SelectedIndexChanged;
                     // The float values are compared for exact equality. Any value that matches
                     // none of 0.5, 1, 1.5 or 3 falls back to index 3.
-                    if (num7 == 0.5)
+                    if (departExt == 0.5)
                     {
                         cbb_DepartExt.SelectedIndex = 0;
                     }
-                    else if (num7 == 1f)
+                    else if (departExt == 1f)
                     {
                         cbb_DepartExt.SelectedIndex = 1;
                     }
-                    else if (num7 == 1.5f)
+                    else if (departExt == 1.5f)
                     {
                         cbb_DepartExt.SelectedIndex = 2;
                     }
-                    else if (num7 == 3f)
+                    else if (departExt == 3f)
                     {
                         cbb_DepartExt.SelectedIndex = 4;
                     }
@@ -408,19 +408,19 @@ namespace Noemi.Presentation.Volume
                     {
                         cbb_DepartExt.SelectedIndex = 3;
                     }
-                    if (num8 == 0.5)
+                    if (departInt == 0.5)
                     {
                         cbb_DepartInt.SelectedIndex = 0;
                     }
-                    else if (num8 == 1f)
+                    else if (departInt == 1f)
                     {
                         cbb_DepartInt.SelectedIndex = 1;
                     }
-                    else if (num8 == 1.5f)
+                    else if (departInt == 1.5f)
                     {
                         cbb_DepartInt.SelectedIndex = 2;
                     }
-                    else if (num8 == 3f)
+                    else if (departInt == 3f)
                     {
                         cbb_DepartInt.SelectedIndex = 4;
                     }
@@ -456,34 +456,34 @@ namespace Noemi.Presentation.Volume
         /// </summary>
         private float hauteurApresVerin(float myHauteur, out float val_Sortie_Max)
         {
-            float num = myHauteur;
+            float hauteurNette = myHauteur;
             switch (cbb_ChoixSR.SelectedIndex)
             {
                 case 0:
                     val_Sortie_Max = 35.6f;
-                    num -= ht_maneton;
+                    hauteurNette -= ht_maneton;
                     break;
                 case 1:
                     val_Sortie_Max = 0f;
-                    num -= 0.008f;
+                    hauteurNette -= 0.008f;
                     break;
                 case 2:
                     val_Sortie_Max = 0f;
-                    num -= 0.178f;
+                    hauteurNette -= 0.178f;
                     break;
                 case 3:
                     val_Sortie_Max = 0f;
-                    num -= 0.42f;
+                    hauteurNette -= 0.42f;
                     break;
                 case 4:
                     val_Sortie_Max = 0f;
-                    num -= 0.366f;
+                    hauteurNette -= 0.366f;
                     break;
                 default:
                     val_Sortie_Max = 0f;
                     break;
             }
-            return num;
+            return hauteurNette;
         }
 
         private PictureBox createPictureBoxMore()
