@@ -704,24 +704,24 @@ namespace Noemi.Presentation.Volume
         /// </summary>
         private void verifEscalier()
         {
-            bool flag = false;
+            bool contientEscalier = false;
             for (int i = 0; i < listInfoMaille.Count; i++)
             {
                 for (int j = 0; j < listInfoMaille[i].Count; j++)
                 {
                     if (listInfoMaille[i][j].isEscalier)
                     {
-                        flag = true;
+                        contientEscalier = true;
                         break;
                     }
                 }
-                if (flag)
+                if (contientEscalier)
                 {
                     break;
                 }
             }
-            cbb_DepartInt.Enabled = !flag;
-            cbb_DepartExt.Enabled = !flag;
+            cbb_DepartInt.Enabled = !contientEscalier;
+            cbb_DepartExt.Enabled = !contientEscalier;
         }
 
         /// <summary>
@@ -735,8 +735,8 @@ namespace Noemi.Presentation.Volume
                 if (listInfoMaille.Count > 0)
                 {
                     Control controlMaille = listInfoMaille[0][i].controlMaille;
-                    int num = controlMaille.Left + controlMaille.Width / 2;
-                    widthRangeeList[i].labelRangee.Left = num - widthRangeeList[i].labelRangee.Width / 2;
+                    int centerX = controlMaille.Left + controlMaille.Width / 2;
+                    widthRangeeList[i].labelRangee.Left = centerX - widthRangeeList[i].labelRangee.Width / 2;
                     widthPbMore[i].Location = new Point(controlMaille.Left - widthPbMore[i].Width / 2, y);
                     if (i == widthRangeeList.Count - 1)
                     {
@@ -756,8 +756,8 @@ namespace Noemi.Presentation.Volume
                 if (listInfoMaille[0].Count > 0)
                 {
                     Control controlMaille = listInfoMaille[i][0].controlMaille;
-                    int num = controlMaille.Top + controlMaille.Height / 2;
-                    heightRangeeList[i].labelRangee.Top = num - heightRangeeList[i].labelRangee.Height / 2;
+                    int centerY = controlMaille.Top + controlMaille.Height / 2;
+                    heightRangeeList[i].labelRangee.Top = centerY - heightRangeeList[i].labelRangee.Height / 2;
                     heightPbMore[i].Location = new Point(x, controlMaille.Top - heightPbMore[i].Height / 2);
                     if (i == heightRangeeList.Count - 1)
                     {
