@@ -430,8 +430,8 @@ namespace Noemi.Controleur {
 
             structureMulti.majPlancherBas();
 
-            List<Shape> test = new List<Shape>();
-            List<Shape> test2 = new List<Shape>();
+            List<Shape> shapesNiveaux = new List<Shape>();
+            List<Shape> shapesAmarrages = new List<Shape>();
 
             float X = Xinit;
             float Y;
@@ -457,8 +457,8 @@ namespace Noemi.Controleur {
                 Niveau2DFace niv = new Niveau2DFace(X, Y + ht, ht, lg, (int)(n.hauteur / 0.5), n, this, ratioEchelle, i == 0);
 
                 n.ParamNiveau2DFace(niv);
-                test.AddRange(niv.retourListeShape());
-                test2.AddRange(niv.retourListeShapeSecond());
+                shapesNiveaux.AddRange(niv.retourListeShape());
+                shapesAmarrages.AddRange(niv.retourListeShapeSecond());
 
                 Y = Y + (n.hauteur * ratioEchelle);
                 i--;
@@ -481,8 +481,8 @@ namespace Noemi.Controleur {
 
                             Niveau2DFace niv = new Niveau2DFace(X, Y + ht, ht, lg, (int)(n.hauteur / 0.5), n, this, ratioEchelle, i == 0);
                             n.ParamNiveau2DFace(niv);
-                            test.AddRange(niv.retourListeShape());
-                            test2.AddRange(niv.retourListeShapeSecond());
+                            shapesNiveaux.AddRange(niv.retourListeShape());
+                            shapesAmarrages.AddRange(niv.retourListeShapeSecond());
                             Y = Y + (n.hauteur * ratioEchelle);
                             i--;
                         }
@@ -503,8 +503,8 @@ namespace Noemi.Controleur {
 
                 Niveau2DFace niv = new Niveau2DFace(X, Y + ht, ht, lg, (int)(n.hauteur / 0.5), n, this, ratioEchelle, i == 0);
                 n.ParamNiveau2DFace(niv);
-                test.AddRange(niv.retourListeShape());
-                test2.AddRange(niv.retourListeShapeSecond());
+                shapesNiveaux.AddRange(niv.retourListeShape());
+                shapesAmarrages.AddRange(niv.retourListeShapeSecond());
 
                 Y = Y + (n.hauteur * ratioEchelle);
                 i--;
@@ -513,8 +513,7 @@ namespace Noemi.Controleur {
             #endregion
 
 
-            Tuple<List<Shape>, List<Shape>> tmp = new Tuple<List<Shape>, List<Shape>>(test, test2);
-            return tmp;
+            return new Tuple<List<Shape>, List<Shape>>(shapesNiveaux, shapesAmarrages);
         }
 
         /// <summary>
