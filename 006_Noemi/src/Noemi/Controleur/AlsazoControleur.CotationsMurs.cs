@@ -506,9 +506,9 @@ namespace Noemi.Controleur
 
             float maxLargeurPiedDroit = structureMulti.structure.rows[2].getLargeurMaxRowSiVide();
             float Xoffset = Xinit + maxLargeurPiedDroit / 100 * ratioEchelle - largeur2 * ratioEchelle - 0.15f * ratioEchelle;
-            float Xtmp = Xoffset + largeur2 * ratioEchelle;
+            float XfinMur = Xoffset + largeur2 * ratioEchelle;
 
-            Mur2D mur1 = new Mur2D(Xoffset, Xtmp, Yinit - structureMulti.configurationPoteau.HauteurDepartFacade * ratioEchelle - 0.20f * ratioEchelle, Yinit - structureMulti.configurationPoteau.HauteurDepartFacade * ratioEchelle);
+            Mur2D mur1 = new Mur2D(Xoffset, XfinMur, Yinit - structureMulti.configurationPoteau.HauteurDepartFacade * ratioEchelle - 0.20f * ratioEchelle, Yinit - structureMulti.configurationPoteau.HauteurDepartFacade * ratioEchelle);
 
             myMap.AddRange(mur1.retourListeShape());
 
