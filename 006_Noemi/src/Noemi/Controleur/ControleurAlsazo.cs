@@ -468,10 +468,10 @@ namespace Noemi.Controleur
                     }
                     niv.myMaille.isDiagoExt = !isdiagoExt;
                     //En fonction de si la maille contient déjà ou pas des diaginales 
-                    bool b2 = niv.myMaille.isDiagoExt;
+                    bool mailleDiagoExt = niv.myMaille.isDiagoExt;
                     foreach (IMultidirectionnel n in niv.myMaille.niveaux)
                     {
-                        if (!b2)
+                        if (!mailleDiagoExt)
                         {
                             n.rmDiagoExt();
                             if (structureMulti.structure.isDiagInt)
