@@ -56,7 +56,7 @@ namespace Noemi.Views.Alsazo.Pages_Outils
             this.cb_emplacement.DisplayMemberPath = "Key";
             this.cb_emplacement.SelectedValuePath = "Value";
             this.cb_emplacement.SelectionChanged -= new SelectionChangedEventHandler(this.cb_emplacement_SelectionChanged);
-            this.cb_emplacement.SelectedValue = (object)this.controleur.getEmplacementDiag(this.controleur.structureMulti.isPalee);
+            this.cb_emplacement.SelectedValue = this.controleur.getEmplacementDiag(this.controleur.structureMulti.isPalee);
             this.cb_emplacement.SelectionChanged += new SelectionChangedEventHandler(this.cb_emplacement_SelectionChanged);
         }
         /// <summary>

@@ -32,7 +32,7 @@ namespace Noemi.Views.Alsazo.Pages_Outils {
             // Detached while the stored id is selected so opening the page does not recompute
             // heights or redraw.
             this.cbb_protectionCouvreur.SelectionChanged -= new SelectionChangedEventHandler(this.cbb_protectionCouvreur_SelectionChanged);
-            this.cbb_protectionCouvreur.SelectedValue = (object)this.controleur.structureMulti.idProtecCouvreur;
+            this.cbb_protectionCouvreur.SelectedValue = this.controleur.structureMulti.idProtecCouvreur;
             this.cbb_protectionCouvreur.SelectionChanged += new SelectionChangedEventHandler(this.cbb_protectionCouvreur_SelectionChanged);
 
             List<KeyValuePair<int, string>> source2 = new List<KeyValuePair<int, string>>();
@@ -43,7 +43,7 @@ namespace Noemi.Views.Alsazo.Pages_Outils {
             this.cbbJonctionPoteau.DisplayMemberPath = "Value";
             this.cbbJonctionPoteau.SelectedValuePath = "Key";
             this.cbbJonctionPoteau.SelectionChanged -= new SelectionChangedEventHandler(this.cbbJonctionPoteau_SelectionChanged);
-            this.cbbJonctionPoteau.SelectedValue = (object)this.controleur.structureMulti.idGoupilles;
+            this.cbbJonctionPoteau.SelectedValue = this.controleur.structureMulti.idGoupilles;
             this.cbbJonctionPoteau.SelectionChanged += new SelectionChangedEventHandler(this.cbbJonctionPoteau_SelectionChanged);
         }
 

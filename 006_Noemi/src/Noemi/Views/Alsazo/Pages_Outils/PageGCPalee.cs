@@ -47,7 +47,7 @@ namespace Noemi.Views.Alsazo.Pages_Outils {
             // The handler is detached while the stored value is selected so that loading the page
             // does not write the same value back or trigger a controller update.
             this.cb_typeGC.SelectionChanged -= new SelectionChangedEventHandler(this.cb_typeGC_SelectionChanged);
-            this.cb_typeGC.SelectedValue = (object) this.controleur.getTypeGCId(this.controleur.structureMulti.structure.idTypeGC);
+            this.cb_typeGC.SelectedValue = this.controleur.getTypeGCId(this.controleur.structureMulti.structure.idTypeGC);
             this.cb_typeGC.SelectionChanged += new SelectionChangedEventHandler(this.cb_typeGC_SelectionChanged);
             List<KeyValuePair<string, string>> source = new List<KeyValuePair<string, string>>();
             source.Add(new KeyValuePair<string, string>((string) this.controleur.maRM.GetString("Ext"), "ext"));
