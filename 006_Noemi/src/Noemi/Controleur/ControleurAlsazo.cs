@@ -133,11 +133,11 @@ namespace Noemi.Controleur
             // The front posts are compared rounded to 2 decimals, so a front post whose total
             // differs from the maximum only past the second decimal still counts as most loaded.
             // Example: 12.344 and 12.341 both round to 12.34 and match.
-            float poidsTromper = structureMulti.poidsPoteau.calculTotal;
+            float poidsPoteauMax = structureMulti.poidsPoteau.calculTotal;
             listePoteauxAvPlusCharges.Clear();
             foreach (PoidsDetails p in listePoteauxAv)
             {
-                if (Math.Round(p.calculTotal, 2) == Math.Round(poidsTromper, 2))
+                if (Math.Round(p.calculTotal, 2) == Math.Round(poidsPoteauMax, 2))
                 {
                     listePoteauxAvPlusCharges.Add(p);
                 }
@@ -150,14 +150,14 @@ namespace Noemi.Controleur
         /// </summary>
         public void getListePoteauxArPlusCharges()
         {
-            float poidsTromper = structureMulti.poidsPoteau.calculTotal;
+            float poidsPoteauMax = structureMulti.poidsPoteau.calculTotal;
             listePoteauxArPlusCharges.Clear();
             foreach (PoidsDetails p in listePoteauxAr)
             {
                 // Unlike the front list, the back posts are compared with exact float equality, so
                 // a back post is listed only if its total equals
                 // structureMulti.poidsPoteau.calculTotal bit for bit.
-                if (p.calculTotal == poidsTromper)
+                if (p.calculTotal == poidsPoteauMax)
                 {
                     listePoteauxArPlusCharges.Add(p);
                 }
