@@ -350,12 +350,12 @@ namespace Noemi.Utilitaires
                     new SqlParameter("@societe", societe)
                 ))
                 {
-                    StringBuilder sbutter = new StringBuilder();
+                    StringBuilder xmlTarifs = new StringBuilder();
                     // The file is stamped with month and year only, for example "03/2024" style
                     // MM/yyyy.
                     string date = DateTime.Today.ToString("MM/yyyy");
-                    _ = sbutter.AppendLine(@"<?xml version=""1.0"" encoding=""UTF-8""?>");
-                    _ = sbutter.AppendLine(@"<PIECE Date=""" + date + @""">");
+                    _ = xmlTarifs.AppendLine(@"<?xml version=""1.0"" encoding=""UTF-8""?>");
+                    _ = xmlTarifs.AppendLine(@"<PIECE Date=""" + date + @""">");
 
                     while (lecture.Read())
                     {
@@ -402,12 +402,12 @@ namespace Noemi.Utilitaires
 
                         // The values are concatenated directly into XML attributes without
                         // escaping. Decimal formatting follows the current culture.
-                        _ = sbutter.AppendLine(@"<Piece Reference=""" + cle + @""" PrixVenteHT=""" + tarifV + @""" PrixLocHT=""" + tarifL + @"""/>");
+                        _ = xmlTarifs.AppendLine(@"<Piece Reference=""" + cle + @""" PrixVenteHT=""" + tarifV + @""" PrixLocHT=""" + tarifL + @"""/>");
                     }
 
-                    _ = sbutter.AppendLine(@"</PIECE>");
+                    _ = xmlTarifs.AppendLine(@"</PIECE>");
 
-                    pieceTarifs = sbutter.ToString();
+                    pieceTarifs = xmlTarifs.ToString();
                 }
             }
 
@@ -477,10 +477,10 @@ namespace Noemi.Utilitaires
                             Or Art_Soc.ArtSoc_Top_Vente = 'O')"
                 ))
                 {
-                    StringBuilder sbutter = new StringBuilder();
+                    StringBuilder xmlTarifs = new StringBuilder();
                     string date = DateTime.Today.ToString("MM/yyyy");
-                    _ = sbutter.AppendLine(@"<?xml version=""1.0"" encoding=""UTF-8""?>");
-                    _ = sbutter.AppendLine(@"<PIECE Date=""" + date + @""">");
+                    _ = xmlTarifs.AppendLine(@"<?xml version=""1.0"" encoding=""UTF-8""?>");
+                    _ = xmlTarifs.AppendLine(@"<PIECE Date=""" + date + @""">");
 
                     while (lecture.Read())
                     {
@@ -525,12 +525,12 @@ namespace Noemi.Utilitaires
                         this.setTarifTube(article, tarifTube);
 
                         // The same value goes into both the sale and the rental attribute.
-                        _ = sbutter.AppendLine(@"<Piece Reference=""" + article.code + @""" PrixVenteHT=""" + article.tarif + @""" PrixLocHT=""" + article.tarif + @"""/>");
+                        _ = xmlTarifs.AppendLine(@"<Piece Reference=""" + article.code + @""" PrixVenteHT=""" + article.tarif + @""" PrixLocHT=""" + article.tarif + @"""/>");
                     }
 
-                    _ = sbutter.AppendLine(@"</PIECE>");
+                    _ = xmlTarifs.AppendLine(@"</PIECE>");
 
-                    return sbutter.ToString();
+                    return xmlTarifs.ToString();
                 }
             }
         }
