@@ -38,8 +38,8 @@ namespace Noemi.Views.Alsazo.Pages_Outils
         public void remplirValeur()
         {
             List<KeyValuePair<string, string>> source1 = new List<KeyValuePair<string, string>>();
-            source1.Add(new KeyValuePair<string, string>((string)this.controleur.maRM.GetString("Ext"), "ext"));
-            source1.Add(new KeyValuePair<string, string>((string)this.controleur.maRM.GetString("int_ext"), "int_ext"));
+            source1.Add(new KeyValuePair<string, string>(this.controleur.maRM.GetString("Ext"), "ext"));
+            source1.Add(new KeyValuePair<string, string>(this.controleur.maRM.GetString("int_ext"), "int_ext"));
             this.cb_positionnement.ItemsSource = source1;
             this.cb_positionnement.DisplayMemberPath = "Key";
             this.cb_positionnement.SelectedValuePath = "Value";
@@ -50,8 +50,8 @@ namespace Noemi.Views.Alsazo.Pages_Outils
             this.cb_positionnement.SelectionChanged += new SelectionChangedEventHandler(this.cb_positionnement_SelectionChanged);
 
             List<KeyValuePair<string, string>> source2 = new List<KeyValuePair<string, string>>();
-            source2.Add(new KeyValuePair<string, string>((string)this.controleur.maRM.GetString("palee"), "palee"));
-            source2.Add(new KeyValuePair<string, string>((string)this.controleur.maRM.GetString("contreventement"), "contreventement"));
+            source2.Add(new KeyValuePair<string, string>(this.controleur.maRM.GetString("palee"), "palee"));
+            source2.Add(new KeyValuePair<string, string>(this.controleur.maRM.GetString("contreventement"), "contreventement"));
             this.cb_emplacement.ItemsSource = source2;
             this.cb_emplacement.DisplayMemberPath = "Key";
             this.cb_emplacement.SelectedValuePath = "Value";

@@ -39,8 +39,8 @@ namespace Noemi.Views.Alsazo.Pages_Outils {
         /// </summary>
         private void remplirComponent() {
             List<KeyValuePair<string, string>> list = new List<KeyValuePair<string, string>>();
-            list.Add(new KeyValuePair<string, string>((string) this.controleur.maRM.GetString("mds"), "mds"));
-            list.Add(new KeyValuePair<string, string>((string) this.controleur.maRM.GetString("epi"), "epi"));
+            list.Add(new KeyValuePair<string, string>(this.controleur.maRM.GetString("mds"), "mds"));
+            list.Add(new KeyValuePair<string, string>(this.controleur.maRM.GetString("epi"), "epi"));
             this.cb_typeGC.ItemsSource = (IEnumerable) list;
             this.cb_typeGC.DisplayMemberPath = "Key";
             this.cb_typeGC.SelectedValuePath = "Value";
@@ -50,8 +50,8 @@ namespace Noemi.Views.Alsazo.Pages_Outils {
             this.cb_typeGC.SelectedValue = this.controleur.getTypeGCId(this.controleur.structureMulti.structure.idTypeGC);
             this.cb_typeGC.SelectionChanged += new SelectionChangedEventHandler(this.cb_typeGC_SelectionChanged);
             List<KeyValuePair<string, string>> source = new List<KeyValuePair<string, string>>();
-            source.Add(new KeyValuePair<string, string>((string) this.controleur.maRM.GetString("Ext"), "ext"));
-            source.Add(new KeyValuePair<string, string>((string) this.controleur.maRM.GetString("int_ext"), "int_ext"));
+            source.Add(new KeyValuePair<string, string>(this.controleur.maRM.GetString("Ext"), "ext"));
+            source.Add(new KeyValuePair<string, string>(this.controleur.maRM.GetString("int_ext"), "int_ext"));
             this.cb_positionGC.ItemsSource = (IEnumerable) source;
             this.cb_positionGC.DisplayMemberPath = "Key";
             this.cb_positionGC.SelectedValuePath = "Value";
