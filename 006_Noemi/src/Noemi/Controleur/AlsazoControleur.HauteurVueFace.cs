@@ -26,7 +26,7 @@ namespace Noemi.Controleur {
             int oldNbrNiv = structureMulti.getNbNiveau();
 
             structureMulti.HauteurPlancher = newHauteur;
-            structureMulti.configurationPoteau.calculSR_Apres_select((float)newHauteur);
+            structureMulti.configurationPoteau.calculSR_Apres_select(newHauteur);
 
             // In simplified mode, a bottom floor above 0.348 moves the whole floor up 0.2, and the
             // pole configuration is computed again for that height.
@@ -120,10 +120,10 @@ namespace Noemi.Controleur {
                     // The first level takes the new height and starts at the bottom floor. The
                     // loop below then stacks each level's Z1 on the sum of the heights below it,
                     // before any level is added or removed.
-                    m.niveaux.First().hauteur = (float)dernierNivInt;
+                    m.niveaux.First().hauteur = dernierNivInt;
                     m.niveaux.First().Z1 = structureMulti.configurationPoteau.hauteurPlancherBas;
                     if (m.niveaux.First() is NiveauPoutreCrab) {
-                        ((NiveauPoutreCrab)m.niveaux.First()).decalagePoutreX = (float)dernierNivInt;
+                        ((NiveauPoutreCrab)m.niveaux.First()).decalagePoutreX = dernierNivInt;
                     }
 
                     int i = 0;

@@ -576,7 +576,7 @@ namespace Belsalix.Controleur
 
             // The wall's X is the scaled maximum width of row 2 minus its empty-row width.
             // decalagelargeurTropPlein is always zero here.
-            float posXMurHaut = Xinit + (structureMulti.structure.rows[2].getLargeurMaxRowSiVide() / 100 * ratioEchelle) - ((float)largeurRowDroite * ratioEchelle) - decalagelargeurTropPlein;
+            float posXMurHaut = Xinit + (structureMulti.structure.rows[2].getLargeurMaxRowSiVide() / 100 * ratioEchelle) - (largeurRowDroite * ratioEchelle) - decalagelargeurTropPlein;
 
             float hauteurPointGauche = structureMulti.configurationPoteau.hauteurPlancherBas;
 

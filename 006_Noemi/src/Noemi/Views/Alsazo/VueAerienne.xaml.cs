@@ -118,7 +118,7 @@ namespace Noemi.Views.Alsazo
             // scaled left end) and canvaXinit the vertical start. They are passed to the
             // controller in that order.
             float canvaYinit = windowWidth / 2 + origineXt;
-            float canvaXinit = (float)windowHeigth / 2;
+            float canvaXinit = windowHeigth / 2;
 
             WidthStructureRatio = structWidth;
             HeighthStructureRatio = structHeit;

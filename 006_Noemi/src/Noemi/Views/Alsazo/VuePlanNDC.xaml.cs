@@ -118,13 +118,13 @@ namespace Noemi.Views.Alsazo
             float origineXt = origineX * ratio;
 
             float windowWidth = (float)this.plan.ActualWidth - structTotWidth;
-            float windowHeigth = (float)this.plan.ActualHeight - (float)structHeight;
+            float windowHeigth = (float)this.plan.ActualHeight - structHeight;
 
             // The leftover space is split evenly on both sides. Shifting by the scaled left end
             // length puts the origin where the main facade starts, not at the outer edge.
             float canvaXinit = windowWidth / 2 + origineXt;
 
-            float canvaYinit = (float)windowHeigth / 2;
+            float canvaYinit = windowHeigth / 2;
 
             System.Tuple<System.Collections.Generic.List<System.Windows.Shapes.Shape>, System.Collections.Generic.List<System.Windows.Shapes.Shape>>
                 couchePlan = controleurAlsazo.createListeShapeFace(canvaXinit, canvaYinit, ratio);
