@@ -91,11 +91,11 @@ namespace Noemi.Views.Alsazo
 
             float epaissCote = 1;
 
-            float hauteurTotale = longueurStruct;
+            float longueurTotale = longueurStruct;
 
             // Length is scaled against the canvas width and structure width against its height.
             // The smaller ratio keeps both inside the margins.
-            float ratIWidth = (canvaWidth - (2 * margeX)) / hauteurTotale;
+            float ratIWidth = (canvaWidth - (2 * margeX)) / longueurTotale;
 
             float ratIHeight = (canvaHeight - (2 * margeY)) / (largeurStruct);
 
@@ -114,29 +114,28 @@ namespace Noemi.Views.Alsazo
             float windowWidth = (float)this.plan.ActualWidth - structWidth;
             float windowHeigth = (float)this.plan.ActualHeight - structHeit;
 
-            // The names are swapped here: canvaYinit is the horizontal start (centred, plus the
-            // scaled left end) and canvaXinit the vertical start. They are passed to the
-            // controller in that order.
-            float canvaYinit = windowWidth / 2 + origineXt;
-            float canvaXinit = windowHeigth / 2;
+            // canvaXinit is the horizontal start (centred, plus the scaled left end) and canvaYinit
+            // the vertical start. The window fields below store them crosswise.
+            float canvaXinit = windowWidth / 2 + origineXt;
+            float canvaYinit = windowHeigth / 2;
 
             WidthStructureRatio = structWidth;
             HeighthStructureRatio = structHeit;
-            YinitWindow = canvaYinit;
-            XinitWindow = canvaXinit;
+            YinitWindow = canvaXinit;
+            XinitWindow = canvaYinit;
 
             // Every layer below is drawn for this same couple index, so they all describe one
             // surface.
             int indexCouple = controleurAlsazo.structureMulti.findIndexGrandeSurfaceStructure();
 
-            float cotationTopX = canvaXinit;
+            float cotationTopY = canvaYinit;
 
             hauteurCotation = 40;
             
             
             List<FrameworkElement> couchePlanCote = new List<FrameworkElement>();
 
-            couchePlanCote = controleurAlsazo.createListeCotationDessus( canvaYinit , cotationTopX , ratio, (float)this.plan.ActualWidth, (float)this.plan.ActualHeight, hauteurCotation , indexCouple );
+            couchePlanCote = controleurAlsazo.createListeCotationDessus( canvaXinit , cotationTopY , ratio, (float)this.plan.ActualWidth, (float)this.plan.ActualHeight, hauteurCotation , indexCouple );
 
             foreach (FrameworkElement val in couchePlanCote)
             {
@@ -144,11 +143,11 @@ namespace Noemi.Views.Alsazo
             }
 
             // The structure layers start below the 40 px band used by the dimension lines.
-            cotationTopX += hauteurCotation;
+            cotationTopY += hauteurCotation;
 
             List<Shape> couchePlan = new List<Shape>();
 
-            couchePlan = controleurAlsazo.createListeShapeDessus( canvaYinit , cotationTopX , ratio , indexCouple );
+            couchePlan = controleurAlsazo.createListeShapeDessus( canvaXinit , cotationTopY , ratio , indexCouple );
 
             foreach (Shape val in couchePlan)
             {
@@ -157,7 +156,7 @@ namespace Noemi.Views.Alsazo
 
             List<FrameworkElement> couchePlanPoteaux = new List<FrameworkElement>();
 
-            couchePlanPoteaux = controleurAlsazo.createListeShapePoteau( canvaYinit , cotationTopX , ratio , indexCouple );
+            couchePlanPoteaux = controleurAlsazo.createListeShapePoteau( canvaXinit , cotationTopY , ratio , indexCouple );
 
             foreach (FrameworkElement val in couchePlanPoteaux)
             {
@@ -170,7 +169,7 @@ namespace Noemi.Views.Alsazo
             {
                 List<FrameworkElement> couchePlanBache = new List<FrameworkElement>();
 
-                couchePlanBache = controleurAlsazo.createListeShapeBache( canvaYinit , cotationTopX , ratio , indexCouple );
+                couchePlanBache = controleurAlsazo.createListeShapeBache( canvaXinit , cotationTopY , ratio , indexCouple );
 
                 foreach (FrameworkElement val in couchePlanBache)
                 {
