@@ -370,15 +370,15 @@ namespace Noemi.Controleur
         }
 
         /// <summary>
-        /// longueur is the post number, not a length. nbChifNbTrav is computed but the layout does
+        /// numeroPoteau is the post number. nbChifNbTrav is computed but the layout does
         /// not use it. The label offsets are fixed, so they centre one or two digits.
         /// </summary>
-        private void tracerCadrePoteau(int longueur, float X, float Y, float ratioEchelle, List<FrameworkElement> res)
+        private void tracerCadrePoteau(int numeroPoteau, float X, float Y, float ratioEchelle, List<FrameworkElement> res)
         {
 
 
 
-            string chaineNbTrav = longueur.ToString();
+            string chaineNbTrav = numeroPoteau.ToString();
 
             long nbChifNbTrav = chaineNbTrav.LongCount();
 

@@ -285,12 +285,12 @@ namespace Belsalix.Controleur
         }
 
         /// <summary>
-        /// The int parameter is the post number, not a length. It is drawn as a 40 px stem, then a
+        /// numeroPoteau is the post number. It is drawn as a 40 px stem, then a
         /// 26 px square centred on X (hence X - 13), then the label "P" + number.
         /// </summary>
-        private void tracerCadrePoteau(int longueur, float X, float Y, float ratioEchelle, List<FrameworkElement> res)
+        private void tracerCadrePoteau(int numeroPoteau, float X, float Y, float ratioEchelle, List<FrameworkElement> res)
         {
-            string longueur2 = longueur.ToString();
+            string textePoteau = numeroPoteau.ToString();
             Line line = new()
             {
                 X1 = X,
@@ -316,7 +316,7 @@ namespace Belsalix.Controleur
 
             TextBlock txtLongueur = new TextBlock
             {
-                Text = "P"+longueur2,
+                Text = "P"+textePoteau,
                 FontSize = 15,
                 HorizontalAlignment = HorizontalAlignment.Stretch,
                 VerticalAlignment = VerticalAlignment.Stretch,
