@@ -92,11 +92,10 @@ namespace Noemi.Views.Alsazo
             float epaissCote = 1;
 
             // This is the total horizontal extent in model units: facade length, a gap of 1 + 0.15
-            // between the views, then the side width. The name says height, but the value runs
-            // across the canvas.
-            float hauteurTotale = longStruct + epaissCote + ratioEntreMarge + largStruct;
+            // between the views, then the side width.
+            float largeurTotale = longStruct + epaissCote + ratioEntreMarge + largStruct;
 
-            float ratIWidth = (canvaWidth - (2 * margeX)) / hauteurTotale;
+            float ratIWidth = (canvaWidth - (2 * margeX)) / largeurTotale;
 
             float ratIHeight = (canvaHeight - (2 * margeY)) / (hautStruct);
 
@@ -111,7 +110,7 @@ namespace Noemi.Views.Alsazo
             }
 
             float structWidth = longStruct * ratio;
-            float structTotWidth = hauteurTotale * ratio;
+            float structTotWidth = largeurTotale * ratio;
             float epaissCoteT = epaissCote * ratio;
 
             float structHeight = hautStruct * ratio;
