@@ -29,10 +29,9 @@ namespace Noemi.Controleur
             VueDessus vueDessus = new VueDessus(this);
             vueDessus.Show();
 
-            // Width and height are read crosswise; the first crop uses CrabHeight as its width and
-            // CrabWidth as its height, so it keeps the whole plan.
-            double CrabHeight = vueDessus.plan.ActualWidth;
-            double CrabWidth = vueDessus.plan.ActualHeight;
+            // The first crop keeps the whole plan.
+            double largeurPlan = vueDessus.plan.ActualWidth;
+            double hauteurPlan = vueDessus.plan.ActualHeight;
             float HeigthStruct = vueDessus.HeighthStructureRatio;
             float WidthStruct = vueDessus.WidthStructureRatio;
             float StructX0 = vueDessus.XinitWindow;
@@ -49,7 +48,7 @@ namespace Noemi.Controleur
 
 
             bmp.Render(vueDessus);
-            CroppedBitmap croppedBitmap = new CroppedBitmap(bmp, new Int32Rect(0, 0, (int)CrabHeight, (int)CrabWidth));
+            CroppedBitmap croppedBitmap = new CroppedBitmap(bmp, new Int32Rect(0, 0, (int)largeurPlan, (int)hauteurPlan));
             CroppedBitmap cropped2;
 
             ImageParam imgParam = new ImageParam();
@@ -59,16 +58,16 @@ namespace Noemi.Controleur
             // after the structure and the dimension zone.
             if (HeigthStruct > WidthStruct)
             {
-                cropped2 = new CroppedBitmap(croppedBitmap, new Int32Rect((int)StructY0 - 20, 0, (int)(WidthStruct) + 30 + (int)(zoneCotation), (int)CrabWidth));
+                cropped2 = new CroppedBitmap(croppedBitmap, new Int32Rect((int)StructY0 - 20, 0, (int)(WidthStruct) + 30 + (int)(zoneCotation), (int)hauteurPlan));
                 // The reported size always matches the second crop rectangle.
                 imgParam.Width = (int)(WidthStruct) + 30 + (int)(zoneCotation);
-                imgParam.Height = (int)(CrabWidth);
+                imgParam.Height = (int)(hauteurPlan);
 
             }
             else
             {
-                cropped2 = new CroppedBitmap(croppedBitmap, new Int32Rect(0, (int)StructX0 - 20, (int)CrabHeight, (int)(HeigthStruct) + 30 + (int)(zoneCotation)));
-                imgParam.Width = (int)(CrabHeight);
+                cropped2 = new CroppedBitmap(croppedBitmap, new Int32Rect(0, (int)StructX0 - 20, (int)largeurPlan, (int)(HeigthStruct) + 30 + (int)(zoneCotation)));
+                imgParam.Width = (int)(largeurPlan);
                 imgParam.Height = (int)(HeigthStruct) + 30 + (int)(zoneCotation);
             }
 
