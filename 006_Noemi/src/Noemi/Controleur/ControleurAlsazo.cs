@@ -72,8 +72,8 @@ namespace Noemi.Controleur
         public string poteauxIntExtPlusCharges()
         {
             string result = "";
-            getListePoteauxAvPlusCharges();
-            getListePoteauxArPlusCharges();
+            majListePoteauxAvPlusCharges();
+            majListePoteauxArPlusCharges();
             // The plural is chosen from the combined count of both lists, so one back post plus
             // one front post already gives "poteaux".
             if (listePoteauxAvPlusCharges.Count + listePoteauxArPlusCharges.Count > 1)
@@ -114,8 +114,8 @@ namespace Noemi.Controleur
         public int countPoteauxIntExtPlusCharges()
         {
             int count = 0;
-            getListePoteauxAvPlusCharges();
-            getListePoteauxArPlusCharges();
+            majListePoteauxAvPlusCharges();
+            majListePoteauxArPlusCharges();
 
 
             count += listePoteauxArPlusCharges.Count;
@@ -128,7 +128,7 @@ namespace Noemi.Controleur
         /// Rebuilds listePoteauxAvPlusCharges from scratch with the front posts whose total equals
         /// the structure's heaviest post weight; duplicates of that weight are all kept.
         /// </summary>
-        public void getListePoteauxAvPlusCharges()
+        public void majListePoteauxAvPlusCharges()
         {
             // The front posts are compared rounded to 2 decimals, so a front post whose total
             // differs from the maximum only past the second decimal still counts as most loaded.
@@ -148,7 +148,7 @@ namespace Noemi.Controleur
         /// Rebuilds listePoteauxArPlusCharges from scratch with the back posts whose total equals
         /// the structure's heaviest post weight.
         /// </summary>
-        public void getListePoteauxArPlusCharges()
+        public void majListePoteauxArPlusCharges()
         {
             float poidsPoteauMax = structureMulti.poidsPoteau.calculTotal;
             listePoteauxArPlusCharges.Clear();
