@@ -14,7 +14,7 @@ namespace Noemi.DXF
         public List<Element> elements = new List<Element>();
         public List<int> dataAcceptanceList = new List<int>();
         // Raw text written in place of the whole element.
-        public string s = null;
+        public string texteBrut = null;
         // Block texts written just before the ENDBLK end tag.
         public string Entitees = null;
 

@@ -83,11 +83,11 @@ namespace Noemi.DXF
             }
 
             // There is unparsable string, write it and retun without parsing
-            if (e.s != null)
+            if (e.texteBrut != null)
             {
                 // A raw string replaces the whole element, so its tags, data and children are not
                 // written.
-                sw.Write(e.s);
+                sw.Write(e.texteBrut);
                 return;
             }
 
@@ -158,9 +158,9 @@ namespace Noemi.DXF
             }
 
             // There is unparsable string, write it and retun without parsing
-            if (e.s != null)
+            if (e.texteBrut != null)
             {
-                sw.Write(e.s);
+                sw.Write(e.texteBrut);
                 return;
             }
 
