@@ -666,23 +666,20 @@ namespace VALRATIA.Bibliotheque
                     {
                         string prefix = namePart.Substring(0, secondZeroPosition + 1);
                         string suffix = namePart.Substring(secondZeroPosition + 1);
-                        string newTypeName = "d" + lengthInCm + suffix;  // Return adjusted name without '-'
-                        return newTypeName;
+                        return "d" + lengthInCm + suffix;  // Return adjusted name without '-'
                     }
                     else if (typeName.EndsWith("0"))
                     {
                         string prefix = namePart.Substring(0, zeroPosition + 1);
                         string suffix = namePart.Substring(zeroPosition + 1);
-                        string newTypeName = "d" + lengthInCm + suffix;  // Return adjusted name without '-'
-                        return newTypeName;
+                        return "d" + lengthInCm + suffix;  // Return adjusted name without '-'
 
                     }
                     else
                     {
                         string prefix = namePart.Substring(0, zeroPosition + 1);
                         string suffix = namePart.Substring(zeroPosition + 1);
-                        string newTypeName = "d" + lengthInCm + suffix;  // Return adjusted name without '-'
-                        return newTypeName;
+                        return "d" + lengthInCm + suffix;  // Return adjusted name without '-'
 
                     }
                 }
@@ -746,8 +743,7 @@ namespace VALRATIA.Bibliotheque
                         // and Substring throws. The branch therefore always ends in the catch
                         // block.
                         string suffix = namePart.Substring(typeName.Length - 1);
-                        string newTypeName = newFamilyname + lengthInCm + suffix + lastLetter;  // Return adjusted name without '-'
-                        return newTypeName;
+                        return newFamilyname + lengthInCm + suffix + lastLetter;  // Return adjusted name without '-'
 
                     }
                     else
@@ -812,8 +808,7 @@ namespace VALRATIA.Bibliotheque
                     {
                         string prefix = namePart.Substring(0, 3);
                         string suffix = namePart.Substring(zeroPosition + 1);
-                        string newTypeName = newFamilyname + lengthInCm + suffix + lastLetter;  // Return adjusted name without '-'
-                        return newTypeName;
+                        return newFamilyname + lengthInCm + suffix + lastLetter;  // Return adjusted name without '-'
 
                     }
                     else
@@ -872,8 +867,7 @@ namespace VALRATIA.Bibliotheque
                     {
                         string prefix = namePart.Substring(0, 3);
                         string suffix = namePart.Substring(zeroPosition + 1);
-                        string newTypeName = newFamilyname + lengthInCm + suffix + lastLetter;  // Return adjusted name without '-'
-                        return newTypeName;
+                        return newFamilyname + lengthInCm + suffix + lastLetter;  // Return adjusted name without '-'
 
                     }
                     else
