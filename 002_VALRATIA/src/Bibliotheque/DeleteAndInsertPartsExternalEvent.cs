@@ -590,12 +590,12 @@ namespace VALRATIA.Bibliotheque
             if (projFirst > projSecond || egaleACero)
                 return XYZ.Zero;
 
-            XYZ angle = direction * Math.Abs(lengthDifference);
+            XYZ translation = direction * Math.Abs(lengthDifference);
             if (lengthDifference < 0)
-                angle = -angle;
+                translation = -translation;
 
             // Invert the direction
-            return -angle;
+            return -translation;
         }
 
 
