@@ -211,7 +211,7 @@ namespace VALRATIA.Bibliotheque
                                 {
 
                                     // Collect rotation values of all FamilyInstances in the first selection
-                                    List<(string Name, double Rotation, bool IsReversed, bool Diagintheright, bool shouldReflect, string Hauteur)> rotationValues = new List<(string Name, double Rotation, bool IsReversed, bool Diagintheright,bool reflect, string Hauteur)>();
+                                    List<(string Name, double Rotation, bool IsReversed, bool IsParallel, bool shouldReflect, string Hauteur)> rotationValues = new List<(string Name, double Rotation, bool IsReversed, bool IsParallel,bool reflect, string Hauteur)>();
                                     foreach (FamilyInstance instance in FirstSelection.OfType<FamilyInstance>())
                                     {
                                         LocationPoint locationPoint = instance.Location as LocationPoint;
@@ -274,9 +274,9 @@ namespace VALRATIA.Bibliotheque
                                         // Extra parts reuse the last entry. If rotationValues is
                                         // empty, the index becomes -1 and this throws.
                                         var data = rotationValues[Math.Min(rotationIndex, rotationValues.Count - 1)];
-                                        double originalRotationDeg = data.Rotation;
+                                        double originalRotationRad = data.Rotation;
                                         bool isReversed = data.IsReversed;
-                                        bool areParallel = data.Diagintheright;
+                                        bool areParallel = data.IsParallel;
                                         bool shouldMirror = data.shouldReflect;
                                         bool isDiagonal = part.TypeName.StartsWith("panta") || part.TypeName.StartsWith("pantb") || (part.TypeName.StartsWith("pl") && (part.TypeName.EndsWith("t") || part.TypeName.EndsWith("a")));
 
@@ -286,10 +286,9 @@ namespace VALRATIA.Bibliotheque
                                         bool isSpecial = triangleCount > 2 && isDiagonal && rotationIndex % 2 != 0;
 
                                         XYZ newLocation = part.Location;
-                                        // Location rotation is already in radians, despite the
-                                        // "Deg" in the name, so newRotationRad is assigned to Psi
-                                        // unchanged.
-                                        double newRotationRad = originalRotationDeg;
+                                        // Location rotation is already in radians, so
+                                        // newRotationRad is assigned to Psi unchanged.
+                                        double newRotationRad = originalRotationRad;
 
                                         // Each branch below picks one of three shift rules for a
                                         // replacement, based on orientation and on which side the
