@@ -437,10 +437,9 @@ namespace VALRATIA.Bibliotheque
                                         // rotation axis passes through the new instance.
                                         // newLocation is used if it has no LocationPoint.
                                         XYZ linestart = (doc.GetElement(insertedTriangleId).Location as LocationPoint)?.Point ?? newLocation;
-                                        XYZ lineEnd = linestart;
                                        XYZ endPoint = new XYZ(linestart.X , linestart.Y , linestart.Z + 1);
 
-                                       Line axis = Line.CreateBound(lineEnd , endPoint);
+                                       Line axis = Line.CreateBound(linestart , endPoint);
                                         if (shouldMirror)
                                         {
                                         // Mirroring across the YZ plane through the insertion
