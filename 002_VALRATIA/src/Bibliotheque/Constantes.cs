@@ -10,7 +10,7 @@ namespace VALRATIA.Bibliotheque
         public const double LIMITE_INTERSECTION_POURCENTAGE = 0.5;
 
         /// <summary>Tolerance around a part's box when a snap point is tested against it, in feet.</summary>
-        public const double MARGIN_OFFSET_POURCENTAGE_MARGE_ERREUR = 0.05;
+        public const double MARGE_ERREUR_PIED = 0.05;
     }
 
     public static class SCUConstant

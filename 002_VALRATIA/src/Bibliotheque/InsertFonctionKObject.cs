@@ -615,8 +615,8 @@ namespace VALRATIA.Bibliotheque
                               bbPlinthe.Min.Y - 0.05f,
                               bbPlinthe.Min.Z + 0.1f);
 
-                double SUP_HAUTEUR_POUR_INTERSECTION_METRE = IConstante.LARGEUR_PLINTHE_STANDARD_PIED;
-                max = new XYZ(bbPlinthe.Max.X + 0.05f, bbPlinthe.Max.Y + 0.05f, bbPlinthe.Max.Z + 0.05f + SUP_HAUTEUR_POUR_INTERSECTION_METRE);
+                double SUP_HAUTEUR_POUR_INTERSECTION_PIED = IConstante.LARGEUR_PLINTHE_STANDARD_PIED;
+                max = new XYZ(bbPlinthe.Max.X + 0.05f, bbPlinthe.Max.Y + 0.05f, bbPlinthe.Max.Z + 0.05f + SUP_HAUTEUR_POUR_INTERSECTION_PIED);
 
                 BoundingBoxXYZ bb = new BoundingBoxXYZ();
                 bb.Min = min;
@@ -761,11 +761,11 @@ namespace VALRATIA.Bibliotheque
                     XYZ min = bound.Min;
                     XYZ max = bound.Max;
 
-                    double Z_MARGIN_METRE = IConstante.MARGIN_OFFSET_POURCENTAGE_MARGE_ERREUR;
+                    double MARGE_PIED = IConstante.MARGE_ERREUR_PIED;
 
-                    bool isInBoxXControl = Math.Round(pSnap.X, 3) <= Math.Round(max.X + Z_MARGIN_METRE, 3) && Math.Round(pSnap.X, 3) >= Math.Round(min.X - Z_MARGIN_METRE, 3);
-                    bool isInBoxYControl = Math.Round(pSnap.Y, 3) <= Math.Round(max.Y + Z_MARGIN_METRE, 3) && Math.Round(pSnap.Y, 3) >= Math.Round(min.Y - Z_MARGIN_METRE, 3);
-                    bool isInBoxZControl = Math.Round(pSnap.Z, 3) <= Math.Round(max.Z + Z_MARGIN_METRE, 3) && Math.Round(pSnap.Z, 3) >= Math.Round(min.Z - Z_MARGIN_METRE, 3);
+                    bool isInBoxXControl = Math.Round(pSnap.X, 3) <= Math.Round(max.X + MARGE_PIED, 3) && Math.Round(pSnap.X, 3) >= Math.Round(min.X - MARGE_PIED, 3);
+                    bool isInBoxYControl = Math.Round(pSnap.Y, 3) <= Math.Round(max.Y + MARGE_PIED, 3) && Math.Round(pSnap.Y, 3) >= Math.Round(min.Y - MARGE_PIED, 3);
+                    bool isInBoxZControl = Math.Round(pSnap.Z, 3) <= Math.Round(max.Z + MARGE_PIED, 3) && Math.Round(pSnap.Z, 3) >= Math.Round(min.Z - MARGE_PIED, 3);
 
                     if (isInBoxXControl && isInBoxYControl && isInBoxZControl)
                     {
