@@ -673,7 +673,7 @@ namespace VALRATIA.DescenteDeCharges
                     {
                         if (element is FamilyInstance instance && !parentOnTheList(instance, liste))
                         {
-                            Element element1 = instance.Symbol as Element;
+                            Element element1 = instance.Symbol;
                             Parameter productParam = element1.LookupParameter("supplier_weight");
                             Parameter cdtParam = element1.LookupParameter("supplier_code");
                             if (productParam != null && cdtParam != null)
@@ -719,7 +719,7 @@ namespace VALRATIA.DescenteDeCharges
                     Element element1 = doc.GetElement(id);
                     if (element1 is FamilyInstance instance1)
                     {
-                        Element element2 = instance1.Symbol as Element;
+                        Element element2 = instance1.Symbol;
                         Parameter productParam = element2.LookupParameter("supplier_weight");
                         Parameter cdtParam = element2.LookupParameter("supplier_code");
                         if (productParam != null && cdtParam != null)
@@ -781,7 +781,7 @@ namespace VALRATIA.DescenteDeCharges
                 {
                     TempPieceNOEMI tempsPieceNOEMI = new TempPieceNOEMI();
 
-                    Element symboleElement = instance.Symbol as Element;
+                    Element symboleElement = instance.Symbol;
                     Parameter productParam = symboleElement.LookupParameter("supplier_weight");
                     Parameter productParam2 = symboleElement.LookupParameter("supplier_description");
                     Parameter cdtParam = symboleElement.LookupParameter("supplier_code");
