@@ -826,10 +826,10 @@ namespace VALRATIA.DescenteDeCharges
         public static string CreateChargeFile(Dictionary<string, TempPieceNOEMI> listeExport, double chargeExp, double surfaceInfluence, double nbNiveau)
         {
             string tempPath = Path.GetTempPath();
-            DateTime timeStampString = DateTime.Now;
+            DateTime timeStamp = DateTime.Now;
             // The file name is stamped to the second in the user's temp folder. Each export writes
             // a new file there and leaves earlier ones in place.
-            string tempPathFileName = Path.Combine(tempPath, $"descente_de_charge{timeStampString:yyyy-MM-dd_HH'h'mm'm'ss}.xlsx");
+            string tempPathFileName = Path.Combine(tempPath, $"descente_de_charge{timeStamp:yyyy-MM-dd_HH'h'mm'm'ss}.xlsx");
             // Part rows start at row 12, just below the header in row 11. The SUM in F3 depends on
             // this value. With 3 parts the parts occupy F12:F14, and F3 becomes SUM(F12:F14).
             int index = 12;
