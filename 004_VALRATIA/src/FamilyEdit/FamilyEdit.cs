@@ -245,7 +245,7 @@ namespace VALRATIA.FamilyEdit
             Family fam = doc.FindFamilyByName(familyName);
             // Démarrer la première transaction
             ElementId familySymbolId = fam.GetFamilySymbolIds().First();
-            FamilySymbol SymbolID = doc.GetElement(familySymbolId) as FamilySymbol;
+            FamilySymbol familySymbol = doc.GetElement(familySymbolId) as FamilySymbol;
 
             // The label and stored data go on before placement so the placed instances carry them.
             using (Transaction transaction = new Transaction(doc, "Définit l'étiquette et insère la famille")
@@ -255,7 +255,7 @@ namespace VALRATIA.FamilyEdit
                 {
                     try
                     {
-                        SymbolID.LookupParameter("MILLS_ETIQUETTE_TXT").Set(etiquette);
+                        familySymbol.LookupParameter("MILLS_ETIQUETTE_TXT").Set(etiquette);
                         exStorage.setDataInDocument(fam, data);
                     }
                     catch (Exception ex)
@@ -277,7 +277,7 @@ namespace VALRATIA.FamilyEdit
             // Insérer la famille dans le document
             try
             {
-                uiDocument.PromptForFamilyInstancePlacement(SymbolID);
+                uiDocument.PromptForFamilyInstancePlacement(familySymbol);
 
             }
             // Ignorer les exceptions de type OperationCanceledException si l'utilisateur annule l'insertion
@@ -293,7 +293,7 @@ namespace VALRATIA.FamilyEdit
             Family fam = doc.FindFamilyByName(familyName);
             // Démarrer la première transaction
             ElementId familySymbolId = fam.GetFamilySymbolIds().First();
-            FamilySymbol SymbolID = doc.GetElement(familySymbolId) as FamilySymbol;
+            FamilySymbol familySymbol = doc.GetElement(familySymbolId) as FamilySymbol;
             try
             {
                 // Loops until Enter is held when a check runs or until the pick throws; the outer
@@ -336,7 +336,7 @@ namespace VALRATIA.FamilyEdit
                                 {
                                     try
                                     {
-                                        SymbolID.LookupParameter("MILLS_ETIQUETTE_TXT").Set(etiquette);
+                                        familySymbol.LookupParameter("MILLS_ETIQUETTE_TXT").Set(etiquette);
                                         exStorage.setDataInDocument(fam, data);
                                     }
                                     catch (Exception ex)
@@ -347,9 +347,9 @@ namespace VALRATIA.FamilyEdit
 
                                     // A symbol must be active before NewFamilyInstance can place
                                     // it.
-                                    if (!SymbolID.IsActive)
+                                    if (!familySymbol.IsActive)
                                     {
-                                        SymbolID.Activate();
+                                        familySymbol.Activate();
                                     }
                                     // The four lists share one index, so instance i is recreated
                                     // at its old point, facing and level; a failed placement is
@@ -358,7 +358,7 @@ namespace VALRATIA.FamilyEdit
                                     {
                                         try
                                         {
-                                            doc.Create.NewFamilyInstance(listLocations[i], SymbolID, listDirections[i], listLvl[i], Autodesk.Revit.DB.Structure.StructuralType.NonStructural);
+                                            doc.Create.NewFamilyInstance(listLocations[i], familySymbol, listDirections[i], listLvl[i], Autodesk.Revit.DB.Structure.StructuralType.NonStructural);
                                         }
                                         catch (Exception ex)
                                         {
@@ -460,7 +460,7 @@ namespace VALRATIA.FamilyEdit
             Family fam = doc.FindFamilyByName(familyName);
             // Démarrer la première transaction
             ElementId familySymbolId = fam.GetFamilySymbolIds().First();
-            FamilySymbol SymbolID = doc.GetElement(familySymbolId) as FamilySymbol;
+            FamilySymbol familySymbol = doc.GetElement(familySymbolId) as FamilySymbol;
             // The swapped family is taken from the current selection, so exactly one instance must
             // be selected.
             string FamName = getSelectedFamily(uiDocument, doc);
@@ -476,7 +476,7 @@ namespace VALRATIA.FamilyEdit
                 {
                     try
                     {
-                        SymbolID.LookupParameter("MILLS_ETIQUETTE_TXT").Set(etiquette);
+                        familySymbol.LookupParameter("MILLS_ETIQUETTE_TXT").Set(etiquette);
                         exStorage.setDataInDocument(fam, data);
                     }
                     catch (Exception ex)
@@ -485,15 +485,15 @@ namespace VALRATIA.FamilyEdit
 
                     }
 
-                    if (!SymbolID.IsActive)
+                    if (!familySymbol.IsActive)
                     {
-                        SymbolID.Activate();
+                        familySymbol.Activate();
                     }
                     for (int i = 0; i < listInstance.Count; i++)
                     {
                         try
                         {
-                            doc.Create.NewFamilyInstance(listLocations[i], SymbolID, listDirections[i], listLvl[i], Autodesk.Revit.DB.Structure.StructuralType.NonStructural);
+                            doc.Create.NewFamilyInstance(listLocations[i], familySymbol, listDirections[i], listLvl[i], Autodesk.Revit.DB.Structure.StructuralType.NonStructural);
                         }
                         catch (Exception ex)
                         {
