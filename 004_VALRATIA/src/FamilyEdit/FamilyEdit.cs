@@ -313,22 +313,22 @@ namespace VALRATIA.FamilyEdit
                     var elem = doc.GetElement(pickedRef);
                     if (elem is FamilyInstance)
                     {
-                        FamilyInstance symbol = (FamilyInstance)elem;
-                        Family fam0 = symbol.Symbol.Family;
+                        FamilyInstance instance = (FamilyInstance)elem;
+                        Family fam0 = instance.Symbol.Family;
                         // Only towers of another family are replaced; picking an instance of the
                         // new family is ignored.
-                        if (symbol.Name.Contains("NOEMI_TOEC") && fam0.Name != fam.Name)
+                        if (instance.Name.Contains("NOEMI_TOEC") && fam0.Name != fam.Name)
                         {
-                            string symbolName = fam0.Name;
+                            string pickedFamilyName = fam0.Name;
                             // The family name of the picked instance drives both the lookup and
                             // the delete.
-                            var listInstance = getListFamilyInstances(doc, symbolName);
+                            var listInstance = getListFamilyInstances(doc, pickedFamilyName);
                             var listLocations = getListLocations(listInstance);
                             var listDirections = getListDirections(listInstance);
                             var listLvl = getListLvl(doc, listInstance);
                             // Locations, directions and levels are captured first because deleting
                             // the family removes its instances.
-                            DeleteFamily(doc, symbolName);
+                            DeleteFamily(doc, pickedFamilyName);
                             using (Transaction transaction = new Transaction(doc, "Définit l'étiquette et insère la famille")
 )
                             {
