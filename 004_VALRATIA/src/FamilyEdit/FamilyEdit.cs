@@ -88,8 +88,7 @@ namespace VALRATIA.FamilyEdit
             // match is on the exact, case-sensitive family name.
             foreach (FamilyInstance instance in collector)
             {
-                var familyInstance = instance as FamilyInstance;
-                if (familyInstance != null && familyInstance.Symbol.Family.Name.Equals(familyName))
+                if (instance != null && instance.Symbol.Family.Name.Equals(familyName))
                 {
                     ListFamilyInstance.Add(instance);
                 }
