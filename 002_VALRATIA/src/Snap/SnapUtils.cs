@@ -35,7 +35,7 @@ namespace VALRATIA.Snap
             XYZ globalRefPoint = reference.GlobalPoint;
 
             // Construit la liste des FamilyInstances à partir de l'élément sélectionné, y compris sous-éléments récursifs
-            List<FamilyInstance> familyInstances = BuildList3(new List<Element> { selectedElement });
+            List<FamilyInstance> familyInstances = BuildFamilyInstanceList(new List<Element> { selectedElement });
 
             double closestDistance = double.MaxValue;
             XYZ closestSnap = null;
@@ -76,7 +76,7 @@ namespace VALRATIA.Snap
         /// </summary>
         /// <param name="elements">Collection d'éléments Revit à traiter.</param>
         /// <returns>Liste complète des FamilyInstances détectées.</returns>
-        protected List<FamilyInstance> BuildList3(IEnumerable<Element> elements)
+        protected List<FamilyInstance> BuildFamilyInstanceList(IEnumerable<Element> elements)
         {
             List<FamilyInstance> familyInstances = new List<FamilyInstance>();
             // The list is created before the null check. A null input throws and never returns an
@@ -89,7 +89,7 @@ namespace VALRATIA.Snap
                 {
                     // Récupère les éléments membres de l'assemblage et appelle récursivement
                     var subElements = assembly.GetMemberIds().Select(r => document.GetElement(r));
-                    familyInstances.AddRange(BuildList3(subElements));
+                    familyInstances.AddRange(BuildFamilyInstanceList(subElements));
                 }
                 else if (element is Group group)
                 {
@@ -99,7 +99,7 @@ namespace VALRATIA.Snap
                     // group. Removing them stops a sub-component from being counted both alone and
                     // through its parent.
                     subElements = SubFamilyInstanceFilter(subElements);
-                    familyInstances.AddRange(BuildList3(subElements));
+                    familyInstances.AddRange(BuildFamilyInstanceList(subElements));
                 }
                 else if (element is FamilyInstance fi)
                 {
@@ -117,7 +117,7 @@ namespace VALRATIA.Snap
                         // before the recursion, which would otherwise skip them via pattern
                         // matching anyway.
                         var subElements = fi.GetSubComponentIds().Select(r => document.GetElement(r)).Where(e => e != null);
-                        familyInstances.AddRange(BuildList3(subElements));
+                        familyInstances.AddRange(BuildFamilyInstanceList(subElements));
                     }
                 }
             }
@@ -140,7 +140,7 @@ namespace VALRATIA.Snap
                     subElements.AddRange(fi.GetSubComponentIds());
                 }
             }
-            // The filter is lazy. It is evaluated while BuildList3 iterates, and List.Contains
+            // The filter is lazy. It is evaluated while BuildFamilyInstanceList iterates, and List.Contains
             // makes it O(n·m).
             return elements.Where(e => !subElements.Contains(e.Id));
         }

@@ -30,7 +30,7 @@ namespace VALRATIA.Snap
 
             // Assemblies, groups and nested families are flattened here, so the loop below only
             // sees instances that have snaps in the library.
-            List<FamilyInstance> finalElements = BuildList3(new List<Element> { element });
+            List<FamilyInstance> finalElements = BuildFamilyInstanceList(new List<Element> { element });
             double minDistanceToSelection = double.MaxValue;
             XYZ pointLePlusProche = null;
             string typeLePlusProche = null;
@@ -68,7 +68,7 @@ namespace VALRATIA.Snap
         /// </summary>
         /// <param name="elements">initial de Elements</param>
         /// <returns>Hiearchie de FamilyInstance</returns>
-        protected List<FamilyInstance> BuildList3(IEnumerable<Element> elements)
+        protected List<FamilyInstance> BuildFamilyInstanceList(IEnumerable<Element> elements)
         {
             List<FamilyInstance> famInst = new List<FamilyInstance>();
 
@@ -80,7 +80,7 @@ namespace VALRATIA.Snap
                 if (element is AssemblyInstance assemblyInst)
                 {
                     var subElements = assemblyInst.GetMemberIds().Select(r => document.GetElement(r));
-                    famInst.AddRange(BuildList3(subElements));
+                    famInst.AddRange(BuildFamilyInstanceList(subElements));
                 }
                 else if (element is Group group)
                 {
@@ -88,7 +88,7 @@ namespace VALRATIA.Snap
                     // Group members that are also sub-components of another member are removed
                     // before recursing, so the same instance is not reached twice.
                     subElements = SubFamilyInstanceFilter(subElements);
-                    famInst.AddRange(BuildList3(subElements));
+                    famInst.AddRange(BuildFamilyInstanceList(subElements));
                 }
                 else if (element is FamilyInstance familyInst)
                 {
@@ -106,7 +106,7 @@ namespace VALRATIA.Snap
                     {
 
                         IEnumerable<Element> subElements = familyInst.GetSubComponentIds().Select(r => document.GetElement(r)).Where(e => e != null);
-                        famInst.AddRange(BuildList3(subElements));
+                        famInst.AddRange(BuildFamilyInstanceList(subElements));
                     }
                 }
             }
