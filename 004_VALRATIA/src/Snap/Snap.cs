@@ -25,7 +25,7 @@ namespace VALRATIA.Snap
         /// </summary>
         public XYZ getSnap(Reference reference, ref List<string> lTypeSnap)
         {
-            var element = document.GetElement(reference) as Element;
+            var element = document.GetElement(reference);
             var pointCurseur = reference.GlobalPoint;
 
             // Assemblies, groups and nested families are flattened here, so the loop below only
