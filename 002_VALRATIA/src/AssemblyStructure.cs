@@ -175,15 +175,15 @@ namespace VALRATIA
             var dicPiece = Application.thisApp.gestionBib.DicPiecePath;
 
             // On recherche l'objet structurant dans les arguments possibles.
-            string familyName = fields[1];
-            string famillyFullName;
+            string typeName = fields[1];
+            string familyName;
             string path;
             // The type must be a key of the library dictionary, compared as that dictionary
             // compares keys.
-            if (dicPiece.ContainsKey(familyName))
+            if (dicPiece.ContainsKey(typeName))
             {
-                famillyFullName = dicPiece[familyName].Famille.Name;
-                path = dicPiece[familyName].Famille.PathFile;
+                familyName = dicPiece[typeName].Famille.Name;
+                path = dicPiece[typeName].Famille.PathFile;
             }
             else
             {
@@ -224,7 +224,7 @@ namespace VALRATIA
                 ConvertUtils.ConvertToInternalUnits(y),
                 ConvertUtils.ConvertToInternalUnits(z));
 
-            PartData data = new PartData(famillyFullName, familyName, point, path);
+            PartData data = new PartData(familyName, typeName, point, path);
             if (fields.Length > 5)
             {
                 double psi;
