@@ -168,12 +168,12 @@ namespace VALRATIA.Structure
                     {
                         // Each line holds id, Nom, then X,Y,Z per point at four decimals, e.g.
                         // "123,B1,0.0000,2.5000,3.0000". An existing file is overwritten.
-                        string crx = pts.id +"," + pts.Nom;
+                        string ligne = pts.id +"," + pts.Nom;
                         foreach (XYZ xYZ in pts.ListPoints)
                         {                            
-                            crx = crx +"," + xYZ.X.ToString("F4", culture) + "," + xYZ.Y.ToString("F4", culture) + "," + xYZ.Z.ToString("F4", culture);
+                            ligne = ligne +"," + xYZ.X.ToString("F4", culture) + "," + xYZ.Y.ToString("F4", culture) + "," + xYZ.Z.ToString("F4", culture);
                         }
-                        file.WriteLine(crx);
+                        file.WriteLine(ligne);
                     }
                 }
 
