@@ -43,11 +43,11 @@ namespace VALRATIA
                 var _2p = new Location2p();
                 _2p.calculer(new Noemi.Utilitaires.DAO.Point(pickedPoint1.X, pickedPoint1.Y), new Noemi.Utilitaires.DAO.Point(pickedPoint2.X, pickedPoint2.Y));
 
-                string CP = Constante.CheminBase + @"\base_piece.xml";
-                var listPiecePiece = bd_Pieces.ChargerPiecePiece(CP);
+                string cheminBasePiece = Constante.CheminBase + @"\base_piece.xml";
+                var listPiecePiece = bd_Pieces.ChargerPiecePiece(cheminBasePiece);
 
-                var NonRef = Constante.CheminBase + @"\NonRef.xml";
-                var listNonRef = bd_Pieces.ChargerPieceNonRef(NonRef);
+                var cheminPiecesNonRef = Constante.CheminBase + @"\NonRef.xml";
+                var listNonRef = bd_Pieces.ChargerPieceNonRef(cheminPiecesNonRef);
 
                 var MesPieces = new CollectionPiece();
                 MesPieces.AddRange(listPiecePiece);

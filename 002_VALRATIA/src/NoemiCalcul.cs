@@ -49,11 +49,11 @@ namespace VALRATIA
 
             // Both part catalogues are reloaded from disk on every call; referenced parts come
             // first, then the non-referenced ones.
-            string CP = Constante.CheminBase + @"\base_piece.xml";
-            var listPiecePiece = bd_Pieces.ChargerPiecePiece(CP);
+            string cheminBasePiece = Constante.CheminBase + @"\base_piece.xml";
+            var listPiecePiece = bd_Pieces.ChargerPiecePiece(cheminBasePiece);
 
-            var NonRef = Constante.CheminBase + @"\NonRef.xml";
-            var listNonRef = bd_Pieces.ChargerPieceNonRef(NonRef);
+            var cheminPiecesNonRef = Constante.CheminBase + @"\NonRef.xml";
+            var listNonRef = bd_Pieces.ChargerPieceNonRef(cheminPiecesNonRef);
 
             var MesPieces = new CollectionPiece();
             MesPieces.AddRange(listPiecePiece);
@@ -96,11 +96,11 @@ namespace VALRATIA
                 return;
             }
 
-            string CP = Constante.CheminBase + @"\base_piece.xml";
-            var listPiecePiece = bd_Pieces.ChargerPiecePiece(CP);
+            string cheminBasePiece = Constante.CheminBase + @"\base_piece.xml";
+            var listPiecePiece = bd_Pieces.ChargerPiecePiece(cheminBasePiece);
 
-            var NonRef = Constante.CheminBase + @"\NonRef.xml";
-            var listNonRef = bd_Pieces.ChargerPieceNonRef(NonRef);
+            var cheminPiecesNonRef = Constante.CheminBase + @"\NonRef.xml";
+            var listNonRef = bd_Pieces.ChargerPieceNonRef(cheminPiecesNonRef);
 
             var MesPieces = new CollectionPiece();
             MesPieces.AddRange(listPiecePiece);
@@ -154,11 +154,11 @@ namespace VALRATIA
                 return;
             }
 
-            string CP = Constante.CheminBase + @"\base_piece.xml";
-            var listPiecePiece = bd_Pieces.ChargerPiecePiece(CP);
+            string cheminBasePiece = Constante.CheminBase + @"\base_piece.xml";
+            var listPiecePiece = bd_Pieces.ChargerPiecePiece(cheminBasePiece);
 
-            var NonRef = Constante.CheminBase + @"\NonRef.xml";
-            var listNonRef = bd_Pieces.ChargerPieceNonRef(NonRef);
+            var cheminPiecesNonRef = Constante.CheminBase + @"\NonRef.xml";
+            var listNonRef = bd_Pieces.ChargerPieceNonRef(cheminPiecesNonRef);
 
             var MesPieces = new CollectionPiece();
             MesPieces.AddRange(listPiecePiece);
