@@ -40,8 +40,8 @@ namespace VALRATIA
 
             if (pickedPoint1.DistanceTo(pickedPoint2) != 0)
             {
-                var _2p = new Location2p();
-                _2p.calculer(new Noemi.Utilitaires.DAO.Point(pickedPoint1.X, pickedPoint1.Y), new Noemi.Utilitaires.DAO.Point(pickedPoint2.X, pickedPoint2.Y));
+                var location2p = new Location2p();
+                location2p.calculer(new Noemi.Utilitaires.DAO.Point(pickedPoint1.X, pickedPoint1.Y), new Noemi.Utilitaires.DAO.Point(pickedPoint2.X, pickedPoint2.Y));
 
                 string cheminBasePiece = Constante.CheminBase + @"\base_piece.xml";
                 var listPiecePiece = bd_Pieces.ChargerPiecePiece(cheminBasePiece);
@@ -58,7 +58,7 @@ namespace VALRATIA
                 var monStructure = new om_AlsazoV2(0, MesPieces, liste_MesPieces.MonDecompte);
                 liste_MesPieces.MesStructures.Add(monStructure);
 
-                var dimenExt = ConvertUtils.ConvertFromInternalUnits(_2p.distance);
+                var dimenExt = ConvertUtils.ConvertFromInternalUnits(location2p.distance);
                 var controleur = new AlsazoControleur(monStructure, liste_MesPieces);
                 // The first argument is passed as 250; the line length is converted to float and
                 // loses precision.
@@ -75,7 +75,7 @@ namespace VALRATIA
                 {
                     monStructure.CreerDocumentDxf();
 
-                    double width = ConvertUtils.ConvertFromInternalUnits(_2p.distance);
+                    double width = ConvertUtils.ConvertFromInternalUnits(location2p.distance);
                     double positionLongu = (width - monStructure.LongueurStructure) / 2;
                     // The real width adds the outer row, the inner row and the empty gap of row 2.
                     float ext_Large = monStructure.largeurRow(0);
@@ -99,17 +99,17 @@ namespace VALRATIA
                     var xCotes = ConvertUtils.ConvertToInternalUnits(positionLongu);
                     var yCotes = ConvertUtils.ConvertToInternalUnits(positionLargu);
                     XYZ offset = new XYZ(xCotes, yCotes, 0);
-                    offset = Transform.CreateRotation(XYZ.BasisZ, _2p.angle).OfPoint(offset);
+                    offset = Transform.CreateRotation(XYZ.BasisZ, location2p.angle).OfPoint(offset);
                     XYZ location = new XYZ(pickedPoint1.X + offset.X, pickedPoint1.Y + offset.Y, pickedPoint1.Z);
-                    DessinerStructure(monStructure, location, _2p.angle);
+                    DessinerStructure(monStructure, location, location2p.angle);
                 }
             }
         }
 
         private void DessinerStructure(om_Structure myStructure, XYZ location, double angle)
         {
-            string wF = "NOEMI - TEC " + DateTime.Now.ToString("yyyyMMddTHHmmss");
-            var filename = Constante.tempPath + @"\" + wF + ".entr";
+            string nomFichier = "NOEMI - TEC " + DateTime.Now.ToString("yyyyMMddTHHmmss");
+            var filename = Constante.tempPath + @"\" + nomFichier + ".entr";
             myStructure.mesPlans.docRvt.writeDocument(filename);
             var assemblyStructure = new AssemblyStructure(document);
             assemblyStructure.CreateAssemblyInstance(filename, location, angle);

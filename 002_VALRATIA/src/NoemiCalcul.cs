@@ -241,8 +241,8 @@ namespace VALRATIA
         /// </summary>
         private void DessinerStructure(om_Structure myStructure, XYZ location, double angle)
         {
-            string wF = "NOEMI - CEP " + DateTime.Now.ToString("yyyyMMddTHHmmss");
-            string filename = Constante.tempPath + @"\" + wF + ".mlsr";
+            string nomFichier = "NOEMI - CEP " + DateTime.Now.ToString("yyyyMMddTHHmmss");
+            string filename = Constante.tempPath + @"\" + nomFichier + ".mlsr";
             myStructure.mesPlans.docRvt.writeDocument(filename);
             var assemblyStructure = new AssemblyStructure(document);
             // The file is deleted only if the insertion returns; when an exception is raised, the

@@ -49,9 +49,9 @@ namespace VALRATIA
                     return;
                 }
 
-                var _2p = new Location2p();
+                var location2p = new Location2p();
                 // The angle is computed from X and Y only; Z is ignored.
-                _2p.calculer(new Noemi.Utilitaires.DAO.Point(pickedPoint1.X, pickedPoint1.Y), new Noemi.Utilitaires.DAO.Point(pickedPoint2.X, pickedPoint2.Y));
+                location2p.calculer(new Noemi.Utilitaires.DAO.Point(pickedPoint1.X, pickedPoint1.Y), new Noemi.Utilitaires.DAO.Point(pickedPoint2.X, pickedPoint2.Y));
 
                 string cheminBasePiece = Constante.CheminBase + @"\base_piece.xml";
                 var listPiecePiece = bd_Pieces.ChargerPiecePiece(cheminBasePiece);
@@ -75,7 +75,7 @@ namespace VALRATIA
                         // The drawing is rebuilt from the dialog settings before it is written to
                         // the temporary file.
                         monStructure.CreerDocumentDxf();
-                        DessinerStructure(monStructure, pickedPoint1, _2p.angle);
+                        DessinerStructure(monStructure, pickedPoint1, location2p.angle);
                     }
                 }
             }
@@ -83,8 +83,8 @@ namespace VALRATIA
 
         private void DessinerStructure(om_Structure myStructure, XYZ location, double angle)
         {
-            string wF = "NOEMI - TEC " + DateTime.Now.ToString("yyyyMMddTHHmmss");
-            string filename = Constante.tempPath + @"\" + wF + ".entr";
+            string nomFichier = "NOEMI - TEC " + DateTime.Now.ToString("yyyyMMddTHHmmss");
+            string filename = Constante.tempPath + @"\" + nomFichier + ".entr";
             myStructure.mesPlans.docRvt.writeDocument(filename);
             AssemblyStructure assemblyStructure = new AssemblyStructure(document);
             assemblyStructure.CreateAssemblyInstance(filename, location, angle);

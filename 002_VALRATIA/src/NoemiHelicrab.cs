@@ -39,8 +39,8 @@ namespace VALRATIA
 
             if (pickedPoint1.DistanceTo(pickedPoint2) != 0)
             {
-                var _2p = new Location2p();
-                _2p.calculer(new Noemi.Utilitaires.DAO.Point(pickedPoint1.X, pickedPoint1.Y),
+                var location2p = new Location2p();
+                location2p.calculer(new Noemi.Utilitaires.DAO.Point(pickedPoint1.X, pickedPoint1.Y),
                     new Noemi.Utilitaires.DAO.Point(pickedPoint2.X, pickedPoint2.Y));
 
                 string cheminBasePiece = Constante.CheminBase + @"\base_piece.xml";
@@ -71,7 +71,7 @@ namespace VALRATIA
 
                     // The structure is centred along the line: for example a 10 m line with an 8 m
                     // structure gives a 1 m start offset.
-                    var positionLongu = (ConvertUtils.ConvertFromInternalUnits(_2p.distance) -
+                    var positionLongu = (ConvertUtils.ConvertFromInternalUnits(location2p.distance) -
                                          monStructure.LongueurStructure) / 2;
                     // The structure is placed on the negative Y side of the line, with a 0.15 m
                     // gap plus its own width.
@@ -81,19 +81,19 @@ namespace VALRATIA
                     var yCotes = ConvertUtils.ConvertToInternalUnits(positionLargu);
 
                     var offset = new XYZ(xCotes, yCotes, 0);
-                    offset = Transform.CreateRotation(XYZ.BasisZ, _2p.angle).OfPoint(offset);
+                    offset = Transform.CreateRotation(XYZ.BasisZ, location2p.angle).OfPoint(offset);
 
                     // The picked Z is kept; only X and Y take the rotated offset.
                     var location = new XYZ(pickedPoint1.X + offset.X, pickedPoint1.Y + offset.Y, pickedPoint1.Z);
-                    DessinerStructure(monStructure, location, _2p.angle);
+                    DessinerStructure(monStructure, location, location2p.angle);
                 }
             }
         }
 
         private void DessinerStructure(om_Structure myStructure, XYZ location, double angle)
         {
-            string wF = "NOEMI - TEC " + DateTime.Now.ToString("yyyyMMddTHHmmss");
-            string filename = Constante.tempPath + @"\" + wF + ".entr";
+            string nomFichier = "NOEMI - TEC " + DateTime.Now.ToString("yyyyMMddTHHmmss");
+            string filename = Constante.tempPath + @"\" + nomFichier + ".entr";
             myStructure.mesPlans.docRvt.writeDocument(filename);
             var assemblyStructure = new AssemblyStructure(document);
             assemblyStructure.CreateAssemblyInstance(filename, location, angle);
