@@ -171,15 +171,15 @@ namespace VALRATIA
             var date = "NOEMI - TEC " + DateTime.Now.ToString("yyyyMMddTHHmmss");
             // Unlike the TEC variant, this uses the ".entr" extension but keeps the same "NOEMI -
             // TEC" timestamped name.
-            var cheminMlsr = Constante.tempPath + "\\" + date + ".entr";
+            var cheminEntr = Constante.tempPath + "\\" + date + ".entr";
 
-            myStructure.mesPlans.docRvt.writeDocument(cheminMlsr);
+            myStructure.mesPlans.docRvt.writeDocument(cheminEntr);
 
             AssemblyStructure dessin = new AssemblyStructure(document);
-            dessin.CreateAssemblyInstance(cheminMlsr, location, angle);
+            dessin.CreateAssemblyInstance(cheminEntr, location, angle);
 
             // The temporary file is removed after the assembly instance is created from it.
-            File.Delete(cheminMlsr);
+            File.Delete(cheminEntr);
         }
     }
 }
