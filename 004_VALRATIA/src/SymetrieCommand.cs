@@ -68,9 +68,9 @@ namespace VALRATIA
                 // distance from a frame's hook point to the line from A, B and lgAB.
                 double m = (pointB.Y - pointA.Y) / (pointB.X - pointA.X);
                 double b = (pointA.Y) - (m * pointA.X);
-                XYZ fct = (pointB - pointA);
+                XYZ vecteurAB = (pointB - pointA);
                 // This is the plan direction of AB in radians, in (-π, π]. Z is ignored.
-                double angleAB = System.Math.Atan2(fct.Y, fct.X);
+                double angleAB = System.Math.Atan2(vecteurAB.Y, vecteurAB.X);
                 // This is the plan length of AB with Z ignored. MirrorCadre uses it as a side of
                 // the triangle A, B, hook point.
                 double lgAB = System.Math.Sqrt((pointB.Y - pointA.Y) * (pointB.Y - pointA.Y) + (pointB.X - pointA.X) * (pointB.X - pointA.X));
