@@ -44,10 +44,10 @@ namespace VALRATIA
         public static string GetImageNameDef<T>()
           where T : IExternalCommand
         {
-            string typeFullName = typeof(T).Name;
+            string typeName = typeof(T).Name;
             // This strips the last seven characters, the length of "Command", so "Volume2Command"
             // gives "Volume2". A shorter name throws.
-            return typeFullName.Substring(0,typeFullName.Length-"Command".Length);
+            return typeName.Substring(0,typeName.Length-"Command".Length);
         }
         #endregion
 
