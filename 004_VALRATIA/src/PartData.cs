@@ -17,7 +17,7 @@ namespace VALRATIA
         /// </summary>
         private string familyName; // in the case of an instance this is not the name of the symbol but of the family
         private string typeName;
-        private string typePath;
+        private string familyPath;
         /// <summary>
         /// Cette propriété permet de contenir le nom de la famille présente dans le projet Revit
         /// </summary>
@@ -30,7 +30,7 @@ namespace VALRATIA
         /// Cette propriété permet de contenir le chemin d'accès local au fichier de la famille présente dans le projet Revit,
         /// ou alors, si aucun fichier n'a été trouver pour cette famille, nous mettrons par défaut des informations basiques.
         /// </summary>
-        public string FamilyPath { get { return typePath; } }
+        public string FamilyPath { get { return familyPath; } }
 
         /// <summary>
         /// Mise à l'origine du plan de travail Revit
@@ -162,11 +162,11 @@ namespace VALRATIA
             var lesFamilles = Application.thisApp.gestionBib.DicPiecePath;
             if (lesFamilles.ContainsKey(typeName))
             {
-                typePath = lesFamilles[typeName].Famille.PathFile;
+                familyPath = lesFamilles[typeName].Famille.PathFile;
             }
             else
             {
-                typePath = Path.Combine(VALRATIA.Insertion.NoemiFamily.ResourcesDirectoryName, this.familyName + ".rfa");
+                familyPath = Path.Combine(VALRATIA.Insertion.NoemiFamily.ResourcesDirectoryName, this.familyName + ".rfa");
             }
         }
 
@@ -185,7 +185,7 @@ namespace VALRATIA
             var lesFamilles = Application.thisApp.gestionBib.DicPiecePath;
             if (lesFamilles.ContainsKey(typeName))
             {
-                typePath = lesFamilles[typeName].Famille.PathFile;
+                familyPath = lesFamilles[typeName].Famille.PathFile;
                 // Here the family name is taken from the library entry rather than passed in.
                 familyName = lesFamilles[typeName].Famille.Name;
             }
@@ -193,7 +193,7 @@ namespace VALRATIA
             {
                 // An unknown type gets a readable text instead of a path, so FamilyPath cannot be
                 // opened as a file in that case.
-                typePath = "(pas de fichier pour " + typeName + ")";
+                familyPath = "(pas de fichier pour " + typeName + ")";
                 familyName = "(pas de fichier pour " + typeName + ")";
             }
         }
@@ -208,12 +208,12 @@ namespace VALRATIA
             var lesFamilles = Application.thisApp.gestionBib.DicPiecePath;
             if (lesFamilles.ContainsKey(typeName))
             {
-                typePath = lesFamilles[typeName].Famille.PathFile;
+                familyPath = lesFamilles[typeName].Famille.PathFile;
                 familyName = lesFamilles[typeName].Famille.Name;
             }
             else
             {
-                typePath = "(pas de fichier pour " + typeName + ")";
+                familyPath = "(pas de fichier pour " + typeName + ")";
                 familyName = "(pas de fichier pour " + typeName + ")";
             }
         }
@@ -226,7 +226,7 @@ namespace VALRATIA
             this.location = location;
             this.familyName = familyName;
             this.typeName = typeName;
-            typePath = familyPath;
+            this.familyPath = familyPath;
         }
         #endregion
     }
