@@ -135,8 +135,8 @@ namespace VALRATIA
             {
                 if (e is FamilyInstance)
                 {
-                    FamilyInstance ai = (FamilyInstance)e;
-                    subElements.AddRange(ai.GetSubComponentIds());
+                    FamilyInstance fi = (FamilyInstance)e;
+                    subElements.AddRange(fi.GetSubComponentIds());
                 }
             }
 
