@@ -45,11 +45,11 @@ namespace VALRATIA
                 if (pstart.DistanceTo(pend) != 0)
                 {
                     //axe de localisation des rectangles
-                    System.Windows.Media.Media3D.Point3D end = scu.getNewCoordonees(new System.Windows.Media.Media3D.Point3D(pstart.X, pstart.Y, pstart.Z));
-                    System.Windows.Media.Media3D.Point3D start = scu.getNewCoordonees(new System.Windows.Media.Media3D.Point3D(pend.X, pend.Y, pend.Z));
+                    System.Windows.Media.Media3D.Point3D startScu = scu.getNewCoordonees(new System.Windows.Media.Media3D.Point3D(pstart.X, pstart.Y, pstart.Z));
+                    System.Windows.Media.Media3D.Point3D endScu = scu.getNewCoordonees(new System.Windows.Media.Media3D.Point3D(pend.X, pend.Y, pend.Z));
 
                     Noemi.Utilitaires.DAO.LocationRec2p location = new Noemi.Utilitaires.DAO.LocationRec2p();
-                    Noemi.Utilitaires.DAO.Rec rec = location.calculerRec(new Noemi.Utilitaires.DAO.Point(end.X, end.Y), new Noemi.Utilitaires.DAO.Point(start.X, start.Y));
+                    Noemi.Utilitaires.DAO.Rec rec = location.calculerRec(new Noemi.Utilitaires.DAO.Point(startScu.X, startScu.Y), new Noemi.Utilitaires.DAO.Point(endScu.X, endScu.Y));
                     // The SCU rotation is added back so the angle is in model axes.
                     rec.Angle = rec.Angle + rd;
                     NoemiVolume noemiVolume = new NoemiVolume(commandData, this.document);
