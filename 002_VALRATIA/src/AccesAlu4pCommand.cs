@@ -26,15 +26,15 @@ namespace VALRATIA
         private Autodesk.Revit.UI.Result InternalExecute(
             ExternalCommandData cd, ref string msg, Autodesk.Revit.DB.ElementSet els)
         {
-            Document m_doc = cd.Application.ActiveUIDocument.Document;
+            Document doc = cd.Application.ActiveUIDocument.Document;
             try
             {
                 if (!NoemiLicence.getIsLicence())
                 {
                     return Autodesk.Revit.UI.Result.Cancelled;
                 }
-                VALRATIA.Bibliotheque.SCU m_scu = VALRATIA.Application.thisApp.gestionSCU.scu;
-                double angleRotation = m_scu.getAngleRotationSCURad();
+                VALRATIA.Bibliotheque.SCU scu = VALRATIA.Application.thisApp.gestionSCU.scu;
+                double angleRotation = scu.getAngleRotationSCURad();
 
                 // PickPoint throws OperationCanceledException when the user presses Escape, caught
                 // below as Cancelled; the null test is a second guard.
@@ -46,7 +46,7 @@ namespace VALRATIA
 
                 // The picked point is converted into the user coordinate system before the
                 // rectangle is computed, so the rectangle is expressed in that system.
-                System.Windows.Media.Media3D.Point3D ptnew = m_scu.getNewCoordonees(new System.Windows.Media.Media3D.Point3D((pt2.X), (pt2.Y), (pt2.Z)));
+                System.Windows.Media.Media3D.Point3D ptnew = scu.getNewCoordonees(new System.Windows.Media.Media3D.Point3D((pt2.X), (pt2.Y), (pt2.Z)));
 
                 Noemi.Utilitaires.DAO.LocationRec2p l2p = new Noemi.Utilitaires.DAO.LocationRec2p();
                 // Both corners are the same point, so the rectangle is degenerate and only the
@@ -56,7 +56,7 @@ namespace VALRATIA
                 // orientation rather than the project axes.
                 recs.Angle = recs.Angle + angleRotation;
 
-                NoemiVolume vol = new VALRATIA.NoemiVolume(cd, m_doc);
+                NoemiVolume vol = new VALRATIA.NoemiVolume(cd, doc);
 
                 // The original Revit point, not the converted one, is passed as the placement
                 // location.
