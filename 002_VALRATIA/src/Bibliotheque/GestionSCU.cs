@@ -36,10 +36,10 @@ namespace VALRATIA.Bibliotheque
                 Reference rLineX = null;
                 XYZ p;
                 XYZ pX;
-                ElementVerouillerFilterSelection test = new ElementVerouillerFilterSelection();
-                rLineFirst = application.ActiveUIDocument.Selection.PickObject(ObjectType.Element, test, "SCU : Spécifiez l origine du SCU");
+                ElementVerouillerFilterSelection filter = new ElementVerouillerFilterSelection();
+                rLineFirst = application.ActiveUIDocument.Selection.PickObject(ObjectType.Element, filter, "SCU : Spécifiez l origine du SCU");
                 p = su.getSnap(rLineFirst, ref types);
-                rLineX = application.ActiveUIDocument.Selection.PickObject(ObjectType.Element, test, "SCU : Spécifiez l'axe X");
+                rLineX = application.ActiveUIDocument.Selection.PickObject(ObjectType.Element, filter, "SCU : Spécifiez l'axe X");
                 pX = su.getSnap(rLineX, ref typesX);
                 // Revit coordinates are in feet and are converted to metres here. For example, 10
                 // ft becomes 3.048 m.
