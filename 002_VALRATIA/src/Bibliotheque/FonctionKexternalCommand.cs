@@ -24,8 +24,8 @@ namespace VALRATIA.Bibliotheque
         public XYZ AskForLocationAccroche(string msg, string type, UIApplication app)
         {
             SnapUtils su = new SnapUtils(app.ActiveUIDocument.Document);
-            ElementVerouillerFilterSelection test = new ElementVerouillerFilterSelection();
-            Reference r = app.ActiveUIDocument.Selection.PickObject(ObjectType.Element, test, msg);
+            ElementVerouillerFilterSelection filter = new ElementVerouillerFilterSelection();
+            Reference r = app.ActiveUIDocument.Selection.PickObject(ObjectType.Element, filter, msg);
             List<string> types = new List<string> { type };
 
             return su.getSnap(r, ref types);

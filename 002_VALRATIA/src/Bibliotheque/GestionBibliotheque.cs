@@ -211,8 +211,8 @@ namespace VALRATIA.Bibliotheque
         private XYZ AskForLocationAccroche(string msg, string type)
         {
             SnapUtils su = new SnapUtils(application.ActiveUIDocument.Document);
-            ElementVerouillerFilterSelection test = new ElementVerouillerFilterSelection();
-            Reference r = application.ActiveUIDocument.Selection.PickObject(ObjectType.Element, test, msg);
+            ElementVerouillerFilterSelection filter = new ElementVerouillerFilterSelection();
+            Reference r = application.ActiveUIDocument.Selection.PickObject(ObjectType.Element, filter, msg);
             List<string> types = new List<string> { type };
 
             return su.getSnap(r, ref types);

@@ -40,8 +40,8 @@ namespace VALRATIA.Bibliotheque
                             // Get Snap info from VALRATIA / S_BibSnaps / bd_FamilySnaps
                             SnapUtils su = new SnapUtils(app.ActiveUIDocument.Document);
                             List<string> types = new List<string>();
-                            ElementVerouillerFilterSelection test = new ElementVerouillerFilterSelection();
-                            Reference r = app.ActiveUIDocument.Selection.PickObject(ObjectType.Element, test, "Spécifiez le SmartSnap NOEMI");
+                            ElementVerouillerFilterSelection filter = new ElementVerouillerFilterSelection();
+                            Reference r = app.ActiveUIDocument.Selection.PickObject(ObjectType.Element, filter, "Spécifiez le SmartSnap NOEMI");
 
                             result = su.getSnap(r, ref types);
                             // Among the family's snaps of the matched types, the one nearest the
