@@ -51,9 +51,9 @@ namespace VALRATIA.ViewFilters
             // it is read as no colour.
             if (entity.SchemaGUID != schema.GUID) { return Autodesk.Revit.DB.Color.InvalidColorValue; }
             Field field = schema.GetField("BELSALIX_COLOR");
-            IDictionary<string, byte> test = entity.Get<IDictionary<string, byte>>(field);
+            IDictionary<string, byte> colorMap = entity.Get<IDictionary<string, byte>>(field);
             // The keys must be the three written by setDataInDocument.
-            Autodesk.Revit.DB.Color colorTest = new Autodesk.Revit.DB.Color((byte)test["COLOR_R"], (byte)test["COLOR_G"], (byte)test["COLOR_B"]);
+            Autodesk.Revit.DB.Color colorTest = new Autodesk.Revit.DB.Color(colorMap["COLOR_R"], colorMap["COLOR_G"], colorMap["COLOR_B"]);
             return (colorTest);
         }
 

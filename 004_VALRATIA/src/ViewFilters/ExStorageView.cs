@@ -29,11 +29,11 @@ namespace VALRATIA.ViewFilters
             Field field = schema.GetField("BELSALIX_VIEW");
 
             // Use the dictionary type to set the map.
-            IDictionary<string, byte> colorMap = new Dictionary<string, byte>();
+            IDictionary<string, byte> filterMap = new Dictionary<string, byte>();
             // The flag is stored as 1 or 0 in a byte map, with the same layout as the colour
             // schema.
-            colorMap.Add("FILTER_OVERRIDE", (byte)(isFilter? 1:0));
-            entity.Set<IDictionary<string, byte>>(field, colorMap);
+            filterMap.Add("FILTER_OVERRIDE", (byte)(isFilter? 1:0));
+            entity.Set<IDictionary<string, byte>>(field, filterMap);
             // This overwrites any earlier flag on the element and needs an open transaction.
             e.SetEntity(entity);
         }
@@ -47,9 +47,9 @@ namespace VALRATIA.ViewFilters
             Entity entity = e.GetEntity(schema);
             if (entity.SchemaGUID != schema.GUID) { return false; }
             Field field = schema.GetField("BELSALIX_VIEW");
-            IDictionary<string, byte> test = entity.Get<IDictionary<string, byte>>(field);
+            IDictionary<string, byte> filterMap = entity.Get<IDictionary<string, byte>>(field);
             // Any stored byte other than 1 reads as false.
-            return (test["FILTER_OVERRIDE"] == 1);
+            return (filterMap["FILTER_OVERRIDE"] == 1);
         }
 
         private Schema CreateSchema()
