@@ -53,8 +53,7 @@ namespace VALRATIA.ViewFilters
             Field field = schema.GetField("BELSALIX_COLOR");
             IDictionary<string, byte> colorMap = entity.Get<IDictionary<string, byte>>(field);
             // The keys must be the three written by setDataInDocument.
-            Autodesk.Revit.DB.Color colorTest = new Autodesk.Revit.DB.Color(colorMap["COLOR_R"], colorMap["COLOR_G"], colorMap["COLOR_B"]);
-            return (colorTest);
+            return new Autodesk.Revit.DB.Color(colorMap["COLOR_R"], colorMap["COLOR_G"], colorMap["COLOR_B"]);
         }
 
         private Schema CreateSchema()
