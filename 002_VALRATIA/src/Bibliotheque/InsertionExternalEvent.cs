@@ -39,8 +39,7 @@ namespace VALRATIA.Bibliotheque
 		public XYZ AskForLocation(string msg, UIApplication app)
 		{
 	
-			XYZ posselectionner = app.ActiveUIDocument.Selection.PickPoint(msg);
-			return posselectionner;
+			return app.ActiveUIDocument.Selection.PickPoint(msg);
 		}
 
 		/// <summary>

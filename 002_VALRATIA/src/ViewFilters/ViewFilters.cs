@@ -272,8 +272,7 @@ namespace VALRATIA.ViewFilters
                 
         private FilterRuleBuilder CreateNewFilterRule(string criteria, string ruleValue, bool caseSensitive)
         {
-            var frb = new FilterRuleBuilder(m_paramId, criteria, ruleValue, caseSensitive);
-            return frb;
+            return new FilterRuleBuilder(m_paramId, criteria, ruleValue, caseSensitive);
         }
         public static void MyMessageBox(String strMsg)
         {
