@@ -262,10 +262,10 @@ namespace VALRATIA.ViewFilters
         private ElementFilter GetFilter(ICollection<FilterRule> filterRules)
         {
             IList<ElementFilter> paramFilters = new List<ElementFilter>();
-            foreach (FilterRule filter in filterRules)
+            foreach (FilterRule rule in filterRules)
             {
-                ElementParameterFilter tmp = new ElementParameterFilter(filter);
-                paramFilters.Add(tmp);
+                ElementParameterFilter paramFilter = new ElementParameterFilter(rule);
+                paramFilters.Add(paramFilter);
             }
             return new LogicalAndFilter(paramFilters);
         }
