@@ -31,7 +31,7 @@ namespace VALRATIA
         return Autodesk.Revit.UI.Result.Cancelled;
       }
 
-      Dictionary<string, VALRATIA.Bibliotheque.TypeItem> dicPathDoor = Application.thisApp.gestionBib.DicPiecePath;
+      Dictionary<string, VALRATIA.Bibliotheque.TypeItem> dicPiecePath = Application.thisApp.gestionBib.DicPiecePath;
 
       Document doc = commandData.Application.ActiveUIDocument.Document;
       IEnumerable<Element> elementsTarget;
@@ -60,9 +60,9 @@ namespace VALRATIA
         {
           string name = famInstance.Symbol.Name;
           // Types are looked up by type name only; types missing from the library are skipped.
-          if (dicPathDoor.ContainsKey(name))
+          if (dicPiecePath.ContainsKey(name))
           {
-            string path = dicPathDoor[name].Famille.PathFile;
+            string path = dicPiecePath[name].Famille.PathFile;
             if (!paths.Contains(path))
             {
               paths.Add(path);
