@@ -79,9 +79,7 @@ namespace VALRATIA
 
         private XYZ AskForLocation()
         {
-            XYZ location = commandData.Application.ActiveUIDocument.Selection.PickPoint("Emplacement où la tour doit être insérée");
-
-            return location;
+            return commandData.Application.ActiveUIDocument.Selection.PickPoint("Emplacement où la tour doit être insérée");
         }
     }
 }
