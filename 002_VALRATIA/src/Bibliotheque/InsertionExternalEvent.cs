@@ -54,11 +54,7 @@ namespace VALRATIA.Bibliotheque
 			Reference r1 = app.ActiveUIDocument.Selection.PickObject(ObjectType.Face, elementVerouillerFilterSelection, msg);
 			List<string> typeSnappes = new List<string> { type };
 
-			XYZ pSnap1 = snapUtils.getSnap(r1, ref typeSnappes);
-
-
-
-			return pSnap1;
+			return snapUtils.getSnap(r1, ref typeSnappes);
 		}
 
 
