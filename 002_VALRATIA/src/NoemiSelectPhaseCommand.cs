@@ -67,17 +67,17 @@ namespace VALRATIA
                     var selection = new SelectionNoemi(pickedElements, doc);
                     // The parameter is written on the expanded element set from SelectionNoemi,
                     // not only on the picked elements.
-                    var hideElements = selection.GetFullElements();
+                    var fullElements = selection.GetFullElements();
 
                     using (Transaction tran = new Transaction(doc, "Change NOEMI parameter"))
                     {
                         tran.Start();
 
                         // Affectation du paramètre aux éléments retournés
-                        foreach (var girder in hideElements)
+                        foreach (var element in fullElements)
                         {
                             Parameter param;
-                            param = girder.LookupParameter("NOEMI");
+                            param = element.LookupParameter("NOEMI");
 
                             // Elements without a "NOEMI" parameter are skipped silently.
                             if (param != null)
