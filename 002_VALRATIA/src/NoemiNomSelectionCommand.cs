@@ -52,14 +52,14 @@ namespace VALRATIA
 
                 // Uses the current selection when there is one; otherwise the user draws a
                 // rectangle.
-                IEnumerable<Element> ptcol;
+                IEnumerable<Element> selectedElements;
                 if (ids.Count > 0)
-                    ptcol = ids.Select(r => doc.GetElement(r));
+                    selectedElements = ids.Select(r => doc.GetElement(r));
                 else
-                    ptcol = commandData.Application.ActiveUIDocument.Selection
+                    selectedElements = commandData.Application.ActiveUIDocument.Selection
                         .PickElementsByRectangle("Sélectionnez les éléments.");
 
-                ExportUtils.ExportNomS(ptcol, doc);
+                ExportUtils.ExportNomS(selectedElements, doc);
             }
             catch (Autodesk.Revit.Exceptions.OperationCanceledException)
             {
