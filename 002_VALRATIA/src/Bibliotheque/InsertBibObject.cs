@@ -47,14 +47,14 @@ namespace VALRATIA.Bibliotheque
                             // Among the family's snaps of the matched types, the one nearest the
                             // family origin is chosen. Its offset is subtracted so that this snap
                             // lands on the picked point.
-                            double angleViewMin = double.MaxValue;
+                            double distanceMin = double.MaxValue;
                             XYZ v = null;
                             foreach (Snap.Snap snap in S_BibSnaps.Instance.bd_FamilySnaps.getAllSnaps(this.nom.ToUpper(), types))
                             {
-                                double angleRad = snap.DistanceTo(0,0,0);
-                                if (angleRad < angleViewMin)
+                                double distance = snap.DistanceTo(0,0,0);
+                                if (distance < distanceMin)
                                 {
-                                    angleViewMin = angleRad;
+                                    distanceMin = distance;
                                     v = snap.Loc;
                                 }
                             }
