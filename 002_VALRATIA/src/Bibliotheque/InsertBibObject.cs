@@ -87,8 +87,7 @@ namespace VALRATIA.Bibliotheque
                                 {
                                     // If the transaction cannot start, nothing is created and the
                                     // error ends the loop through the general catch.
-                                    TransactionGroupCannotStartException ex = new TransactionGroupCannotStartException();
-                                    throw ex;
+                                    throw new TransactionGroupCannotStartException();
                                 }
                                 trans.Commit();
                             }
