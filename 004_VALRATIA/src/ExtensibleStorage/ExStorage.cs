@@ -56,10 +56,10 @@ namespace VALRATIA.ExtensibleStorage
             Entity entity = new Entity(schema);
             // The entity holds a single string field. Setting it replaces any entity of this
             // schema already on the element.
-            Field xyzField = schema.GetField(this.FieldName);
+            Field dataField = schema.GetField(this.FieldName);
 
             // assigne la valeur de l'élément à l'élément dans le champ de l'entité 
-            entity.Set(xyzField, data);
+            entity.Set(dataField, data);
             
             // assigne l'entité à l'élément
             e.SetEntity(entity);
