@@ -68,12 +68,12 @@ namespace VALRATIA
                             def = myGroup.Definitions.Create(extDefCrOp);
                         }
 
-                        Category panels = doc.Settings.Categories.get_Item(BuiltInCategory.OST_SpecialityEquipment);
+                        Category specialityEquipment = doc.Settings.Categories.get_Item(BuiltInCategory.OST_SpecialityEquipment);
                         Category genericModels = doc.Settings.Categories.get_Item(BuiltInCategory.OST_GenericModel);
                         Category structuralFraming = doc.Settings.Categories.get_Item(BuiltInCategory.OST_StructuralFraming);
                         Category structuralColumns = doc.Settings.Categories.get_Item(BuiltInCategory.OST_StructuralColumns);
                         CategorySet catSet = app.Create.NewCategorySet();
-                        catSet.Insert(panels);
+                        catSet.Insert(specialityEquipment);
                         catSet.Insert(genericModels);
                         catSet.Insert(structuralFraming);
                         catSet.Insert(structuralColumns);

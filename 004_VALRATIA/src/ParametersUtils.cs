@@ -103,18 +103,18 @@ namespace VALRATIA
                         }
 
                         //Categorie
-                        Category ptCategory = doc.Settings.Categories.get_Item(BuiltInCategory.OST_SpecialityEquipment);
-                        Category verCategory = doc.Settings.Categories.get_Item(BuiltInCategory.OST_GenericModel);
-                        Category elecCategory = doc.Settings.Categories.get_Item(BuiltInCategory.OST_StructuralFraming);
-                        Category plmbgCategory = doc.Settings.Categories.get_Item(BuiltInCategory.OST_StructuralColumns);
+                        Category specialityEquipment = doc.Settings.Categories.get_Item(BuiltInCategory.OST_SpecialityEquipment);
+                        Category genericModels = doc.Settings.Categories.get_Item(BuiltInCategory.OST_GenericModel);
+                        Category structuralFraming = doc.Settings.Categories.get_Item(BuiltInCategory.OST_StructuralFraming);
+                        Category structuralColumns = doc.Settings.Categories.get_Item(BuiltInCategory.OST_StructuralColumns);
                         // The parameter is bound to specialty equipment, generic models,
                         // structural framing and structural columns as an instance parameter under
                         // the Data group.
                         CategorySet categories = app.Create.NewCategorySet();
-                        categories.Insert(ptCategory);
-                        categories.Insert(verCategory);
-                        categories.Insert(elecCategory);
-                        categories.Insert(plmbgCategory);
+                        categories.Insert(specialityEquipment);
+                        categories.Insert(genericModels);
+                        categories.Insert(structuralFraming);
+                        categories.Insert(structuralColumns);
 
 
                         InstanceBinding insBinding = app.Create.NewInstanceBinding(categories);
