@@ -151,13 +151,13 @@ namespace VALRATIA.Snap
             // when the instance has no LocationPoint.
             var transform = fi.GetTransform();
 
-            XYZ location = new XYZ(paramX, paramY, paramZ);
+            XYZ paramOffset = new XYZ(paramX, paramY, paramZ);
 
             // Localisation propre de l'élément (centre ou point insertion)
             XYZ pLoc = GetElementLocation(fi) ?? transform.Origin;
 
             // Localisation du snap tenant compte des paramètres, puis application des transformées de l'instance
-            var loc = transform.OfVector(Loc + location);
+            var loc = transform.OfVector(Loc + paramOffset);
 
             // Ajout du décalage à la position de l'élément
             return pLoc.Add(loc);
