@@ -68,23 +68,23 @@ namespace VALRATIA.Snap
         {
             // First() throws InvalidOperationException when the block has no snaps. Callers must
             // ensure at least one snap.
-            var firstValidSnap = Snaps.First();
+            var closestSnap = Snaps.First();
             foreach (var snap in Snaps)
             {
                 double currentDistance = snap.DistanceToOrigine();
 
                 // The best distance is recomputed on each pass. It stays correct because it is
                 // read from the current best.
-                double bestDistance = firstValidSnap.DistanceToOrigine();
+                double bestDistance = closestSnap.DistanceToOrigine();
 
                 // The comparison is strict, so on a tie the earliest snap in list order is kept.
                 if (currentDistance < bestDistance)
                 {
-                    firstValidSnap = snap;
+                    closestSnap = snap;
                 }
             }
 
-            return firstValidSnap;
+            return closestSnap;
         }
     }
 }
