@@ -62,13 +62,13 @@ namespace VALRATIA.Structure
                     while (!sr.EndOfStream)
                     {
                         cptLigne++;
-                        var textLine = sr.ReadLine().Split(';');
+                        var fields = sr.ReadLine().Split(';');
 
-                        string nomFam = textLine[0];
+                        string nomFam = fields[0];
 
                         // A line with fewer than four fields throws here, and the message reports
                         // its number from cptLigne.
-                        Snap.Snap snap = new Snap.Snap("str", textLine[1], textLine[2], textLine[3]);
+                        Snap.Snap snap = new Snap.Snap("str", fields[1], fields[2], fields[3]);
 
                         if (!bdStructure.DicoPointsStr.ContainsKey(nomFam))
                         {
