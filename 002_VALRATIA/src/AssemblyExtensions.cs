@@ -72,11 +72,11 @@ namespace VALRATIA
                 fileStream.Read(buffer, 0, 2048);
             }
             int headerOffset = BitConverter.ToInt32(buffer, PeHeaderOffset);
-            int linkTimestampOffset = BitConverter.ToInt32(buffer, headerOffset + LinkageTimestampOffset);
+            int linkTimestamp = BitConverter.ToInt32(buffer, headerOffset + LinkageTimestampOffset);
             // The stored value counts seconds since the Unix epoch in UTC, converted to local time
             // on return.
             DateTime utcEpoch = new DateTime(1970, 1, 1, 0, 0, 0);
-            utcEpoch = utcEpoch.AddSeconds(linkTimestampOffset);
+            utcEpoch = utcEpoch.AddSeconds(linkTimestamp);
             return utcEpoch.ToLocalTime();
         }
     }
