@@ -28,8 +28,8 @@ namespace VALRATIA
 
             try
             {
-                var h = new NoemiAlsazo(commandData, document);
-                h.ModalDialogAlsazo();
+                var alsazo = new NoemiAlsazo(commandData, document);
+                alsazo.ModalDialogAlsazo();
             }
             catch (Autodesk.Revit.Exceptions.OperationCanceledException)
             {

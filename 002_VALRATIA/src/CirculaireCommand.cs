@@ -32,8 +32,8 @@ namespace VALRATIA
 
             try
             {
-                NoemiCirculaire calcul = new NoemiCirculaire(this.commandData, this.document);
-                calcul.ModalDialogCirculaire();
+                NoemiCirculaire circulaire = new NoemiCirculaire(this.commandData, this.document);
+                circulaire.ModalDialogCirculaire();
             }
             catch (Autodesk.Revit.Exceptions.OperationCanceledException)
             {

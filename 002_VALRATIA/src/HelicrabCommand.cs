@@ -28,8 +28,8 @@ namespace VALRATIA
             document = commandData.Application.ActiveUIDocument.Document;
             try
             {
-                var h = new NoemiHelicrab(commandData, document);
-                h.ModalDialogHelicrab();
+                var helicrab = new NoemiHelicrab(commandData, document);
+                helicrab.ModalDialogHelicrab();
             }
             catch (Autodesk.Revit.Exceptions.OperationCanceledException)
             {
