@@ -16,7 +16,6 @@ namespace Noemi.Metier
         /// <summary>
         /// fonction qui determine la plus grande longueur de console ou de stab sur le coté Droit
         /// </summary>
-        /// <returns>OM_ENT-1260</returns>
         public float longueurConsoleStabDroit()
         {
             float longueurConsole = 0;
@@ -37,7 +36,6 @@ namespace Noemi.Metier
         /// <summary>
         /// fonction qui determine la plus grande longueur de console ou de stab sur le coté Gauche
         /// </summary>
-        /// <returns>OM_ENT-1260</returns>
         public float longueurConsoleStabGauche()
         {
             float longueurConsole = 0;
@@ -55,7 +53,6 @@ namespace Noemi.Metier
         /// <summary>
         /// fonction qui determine la plus grande largeur de console ou de stab sur le coté Interieur
         /// </summary>
-        /// <returns>OM_ENT-1260</returns>
         public float largeurConsoleStabInt()
         {
             float largeurConsole = 0;
@@ -73,7 +70,6 @@ namespace Noemi.Metier
         /// <summary>
         /// fonction qui determine la plus grande largeur de console ou de stab sur le coté Exterieur
         /// </summary>
-        /// // OM_ENT-1260
         public float largeurConsoleStabExt()
         {
             float largeurConsole = 0;

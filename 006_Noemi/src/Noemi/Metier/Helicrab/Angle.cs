@@ -1,7 +1,6 @@
 namespace Noemi.Metier.Helicrab
 {
     /// <summary>
-    /// OM_ENT-955
     /// Helper class permettant de génerer des angles de rotation pour utiliser avec AutoCAD
     /// </summary>
     public class Angle

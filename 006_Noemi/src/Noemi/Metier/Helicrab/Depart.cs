@@ -8,7 +8,6 @@ using System.Xml.Serialization;
 namespace Noemi.Metier.Helicrab
 {
     /// <summary>
-    /// OM_ENT-955
     /// Classe pièce départ complémentaire à la classe Depart représenant un départ des niveaux Helicrab
     /// On utilise cette classe afin de stocker des informations de couleur pour buttons, variables intermédiaires ...
     /// </summary>
@@ -48,7 +47,6 @@ namespace Noemi.Metier.Helicrab
     }
 
     /// <summary>
-    /// OM_ENT-955
     /// Classe Depart représentant un départ des niveaux Helicrab
     /// </summary>
     public class Depart

@@ -3,7 +3,6 @@ using System;
 namespace Noemi.Metier.Helicrab
 {
     /// <summary>
-    /// OM_ENT-955
     /// Classe FaceEtage qui regroupe les characteristiques d'une face d'un étage d'un Helicrab
     /// </summary>
     internal class FaceEtage
@@ -14,7 +13,7 @@ namespace Noemi.Metier.Helicrab
         /// phaseDepart is not set by the parameterised constructor and keeps its default false.
         /// </summary>
         public bool isDiago1, isDiago2, isDiago3, isMDS, isGrandeDiago, isLisse, phaseDepart;
-        public int niveauHelicrabParRotation; // OM_ENT-1045
+        public int niveauHelicrabParRotation;
         public string nomFace, nomFaceOppose;
 
         #endregion
@@ -47,7 +46,6 @@ namespace Noemi.Metier.Helicrab
         }
 
         /// <summary>
-        /// OM_ENT-1045
         /// Méthode qui trouve la face opposé par rapport au nom de face en entrée
         /// </summary>
         /// <param name="nomFace">nom de face en entrée</param>

@@ -3,10 +3,9 @@ namespace Noemi.Metier.Helicrab
     /// <summary>
     /// enumeration avec les faces possibles d'une sortie 
     /// </summary>
-    public enum faceSortie { AB, BC, CD, DA }; // OM_ENT-1045
+    public enum faceSortie { AB, BC, CD, DA };
 
     /// <summary>
-    /// OM_ENT-955
     /// Classe représentant les sorties des Alsazo
     /// </summary>
     public class Sortie
@@ -26,7 +25,7 @@ namespace Noemi.Metier.Helicrab
 
         public float hauteurSortie;
         public bool isSortie3marches;
-        public faceSortie faceDeSortie; // OM_ENT-1045
+        public faceSortie faceDeSortie;
         /// <summary>
         /// Constructeur par défaut de la classe Sortie
         /// </summary>
@@ -47,7 +46,7 @@ namespace Noemi.Metier.Helicrab
                 hauteurSortie = this.hauteurSortie,
                 isSortie3marches = this.isSortie3marches,
                 faceDeSortie = this.faceDeSortie
-            }; // OM_ENT-1045
+            };
         }
 
     }

@@ -284,7 +284,6 @@ namespace Noemi.Metier.Volume
         #region méthode publique
 
         /// <summary>
-        /// OM_ENT-767
         /// methode qui permet de retourner une valeur de charge total au pied de la maille
         /// </summary>
         /// <returns></returns>
@@ -312,29 +311,27 @@ namespace Noemi.Metier.Volume
             charge2accroches = 0;
             chargeUnique = 0;
             // Goes through the setter; a zero value stores zero whatever the previous state.
-            chargePoteau = 0; // OM_ENT-1199
+            chargePoteau = 0;
             charge4accroches = 0;
-            _consoleG_D = 0;// OM_ENT-1199
-            _consoleInt_Ext = 0;// OM_ENT-1199
+            _consoleG_D = 0;
+            _consoleInt_Ext = 0;
             _chargeMoisePlancherD = new PoidsDetails();
             _chargeMoisePlancherG = new PoidsDetails();
             _chargeMoisePlancherInt = new PoidsDetails();
             _chargeMoisePlancherExt = new PoidsDetails();
-            _chargePoteau = 0;// OM_ENT-1199
-            _chargePoteletConsole = 0;// OM_ENT-1199
+            _chargePoteau = 0;
+            _chargePoteletConsole = 0;
             chargeConsoleRepartie = new PoidsDetails();
             _chargeDegagement = new PoidsDetails();
         }
     }
 
     /// <summary>
-    /// OM_ENT-549
     /// Classe représentant la liste des types de petits poteaux 
     /// </summary>
     public class ListePetitPoteau : List<PetitPoteau>
     {
         /// <summary>
-        /// OM_ENT-1151
         /// Tableau de description de la descente de charges des petits poteaux
         /// </summary>
         public DescenteDeChargePoteaux descenteDeCharge;
@@ -346,7 +343,6 @@ namespace Noemi.Metier.Volume
             descenteDeCharge = new DescenteDeChargePoteaux();
         }
         /// <summary>
-        /// OM_ENT-767
         /// Méthode qui ajoute le poids des Petits poteaux à la descente de charges
         /// </summary>
         /// <param name="catalogue">le catalogue contenant les poids des Petits poteaux</param>

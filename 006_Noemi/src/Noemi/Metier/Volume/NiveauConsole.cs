@@ -53,7 +53,6 @@ namespace Noemi.Metier.Volume
         /// </summary>
         protected string blocGCEscB = "escalu650gcpalb";
 
-        // OM_ENT-998
         public bool isVoleeMarche { get { return this.et != null; } }
 
         /// <summary>
@@ -82,7 +81,6 @@ namespace Noemi.Metier.Volume
 
         #region ajout garde corps coté escalier aluminium
         /// <summary>
-        /// OM_ENT-1232
         /// ajout des garde corps coté escalier aluminium pour niveau console
         /// </summary>
         /// <param name="isMirrorZ">si l on doit ajouter les garde corps miroir sur Z</param>
@@ -126,7 +124,6 @@ namespace Noemi.Metier.Volume
         }
 
         /// <summary>
-        /// OM_ENT-773
         /// Méthode qui insère les paramètres l'ID du niveau console
         /// </summary>
         /// <param name="largeurMaille">la largeur du niveau console</param>
@@ -139,7 +136,6 @@ namespace Noemi.Metier.Volume
         }
 
         /// <summary>
-        /// OM_ENT-773
         /// Méthode qui insère les paramètres d'un niveau console
         /// </summary>
         /// <param name="largeurMaille">la largeur du niveau console</param>
@@ -152,7 +148,7 @@ namespace Noemi.Metier.Volume
         }
         #endregion
 
-        #region OM_ENT-773
+        #region ajout ou suppression de diagonales, garde-corps et amarrages
         #region ajout ou suppression de diagonale de façade
         /// <summary>
         /// ajouter une diagonale de façade interieur pour le niveau console
@@ -551,7 +547,7 @@ namespace Noemi.Metier.Volume
             }
         }
         #endregion
-        #endregion OM_ENT-773
+        #endregion
 
         #region traçage dxf
         /// <summary>
@@ -631,7 +627,6 @@ namespace Noemi.Metier.Volume
 
         #region NIV2D
 
-        // OM_ENT-1543
         public override void ParamNiveau2DFace(IParamNiveau2D niv2Df)
         {
             // Treated as last visible when no level sits above, or when this is the last level in
@@ -645,13 +640,12 @@ namespace Noemi.Metier.Volume
             }
         }
 
-        // OM_ENT-1543
         public override void ParamNiveau2DCote(IParamNiveau2D niv2Dc)
         {
             var lastVisibleNiveau = myMaille.getUpperNiveau(this) == null || myMaille.niveaux.Last() == this;
             if (lastVisibleNiveau && this.hauteur >= 1.5 || this != null && lastVisibleNiveau)
             {
-                niv2Dc.createProtectionCOuvreur(hauteur - 1f); //OM_ENT-1750
+                niv2Dc.createProtectionCOuvreur(hauteur - 1f);
             }
         }
 
@@ -659,7 +653,6 @@ namespace Noemi.Metier.Volume
 
 
         /// <summary>
-        /// OM_ENT-1112
         /// méthode pour tracer les moises en X
         /// </summary>
         /// <param name="myPlan"> Plan</param>
@@ -705,7 +698,6 @@ namespace Noemi.Metier.Volume
         }
 
         /// <summary>
-        /// OM_ENT-1112
         /// méthode pour tracer les moises en Y
         /// </summary>
         /// <param name="myPlan"> Plan</param>
@@ -747,7 +739,6 @@ namespace Noemi.Metier.Volume
         }
 
         /// <summary>
-        /// OM_ENT-1112
         ///  méthode pour tracer la moise de 1m en X
         /// </summary>
         /// <param name="myPlan"> Plan</param> 
@@ -774,7 +765,6 @@ namespace Noemi.Metier.Volume
         }
 
         /// <summary>
-        /// OM_ENT-1112
         /// méthode pour tracer la moise de 1m en Y
         /// </summary>
         /// <param name="myPlan"> Plan</param>
@@ -799,7 +789,6 @@ namespace Noemi.Metier.Volume
         }
 
         /// <summary>
-        /// OM_ENT-1024
         /// Methode virtuelle de copie d'un NiveauConsole
         /// </summary>
         /// <returns> une nouvelle instance de NiveauConsole</returns>
