@@ -63,8 +63,7 @@ namespace Noemi.Metier
         /// </summary>
         public PointInsert DeepCopy()
         {
-            PointInsert other = MemberwiseClone() as PointInsert;
-            return other;
+            return MemberwiseClone() as PointInsert;
         }
 
         public PointInsert copier()

@@ -1854,8 +1854,7 @@ namespace Noemi.Metier
 
             public Point copier()
             {
-                Point ptemp = new Point() { X = this.X, Y = this.Y };
-                return ptemp;
+                return new Point() { X = this.X, Y = this.Y };
             }
         }
         #endregion

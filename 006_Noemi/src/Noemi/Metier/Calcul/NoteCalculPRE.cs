@@ -164,8 +164,7 @@ namespace Noemi.Metier.Calcul
         {
             dessinPoutrelle.dessiner(maPoutrelle, false);
 
-            System.Drawing.Bitmap maBitmap = dessinPoutrelle.GetBitmapCanva();
-            return maBitmap;
+            return dessinPoutrelle.GetBitmapCanva();
         }
     }
 }

@@ -132,8 +132,7 @@ namespace Noemi.Metier.Calcul
                 XmlSerializer serializer = new XmlSerializer(typeof(Prix));
                 using (StreamReader reader = new StreamReader(filePath))
                 {
-                    Prix prix = (Prix)serializer.Deserialize(reader);
-                    return prix;
+                    return (Prix)serializer.Deserialize(reader);
                 }
             }
             catch (Exception)

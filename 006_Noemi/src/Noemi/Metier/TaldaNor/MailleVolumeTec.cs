@@ -516,8 +516,7 @@ namespace Noemi.Metier.TaldaNor
         /// </summary>
         public static bool isNotTec(MailleVolumeTec maille)
         {
-            bool descriptionType = maille == null || maille.isVide || maille.isMur || maille.isPoutre || maille.isPoteau || maille.isLiaison;
-            return descriptionType;
+            return maille == null || maille.isVide || maille.isMur || maille.isPoutre || maille.isPoteau || maille.isLiaison;
         }
 
     }
