@@ -507,9 +507,9 @@ namespace Noemi.Metier
         {
             Block MyBlock = new Block(blockName);
 
-            Line CoteGauche = new Line((string)"1Cotation", X1, Y1 - (0.15f), X1, Y2 - (0.1f));		// Ligne coté a gauche decalé sur la gauche
-            Line CoteDroite = new Line((string)"1Cotation", X2, Y1 - (0.15f), X2, Y2 - (0.1f));		// Ligne de coté a droite décalé sur la droite
-            Line Reference = new Line((string)"1Cotation", X1, Y2, X2, Y2);						// Ligne de référence pour le texte
+            Line CoteGauche = new Line("1Cotation", X1, Y1 - (0.15f), X1, Y2 - (0.1f));		// Ligne coté a gauche decalé sur la gauche
+            Line CoteDroite = new Line("1Cotation", X2, Y1 - (0.15f), X2, Y2 - (0.1f));		// Ligne de coté a droite décalé sur la droite
+            Line Reference = new Line("1Cotation", X1, Y2, X2, Y2);						// Ligne de référence pour le texte
             Solid flechegauche = new Solid(X1 + (0.15f), Y2 + (0.04f), X1 + (0.15f), Y2 - (0.04f), X1, Y2);
             Solid flechedroite = new Solid(X2 - (0.15f), Y2 + (0.04f), X2 - (0.15f), Y2 - (0.04f), X2, Y2);
             float XMoittext = X1 + ((X2 - X1) / 2);
@@ -541,9 +541,9 @@ namespace Noemi.Metier
         {
             Block MyBlock = new Block(blockName);
 
-            Line CoteHaut = new Line((string)"1Cotation", X1 + (0.15f), Y2, X2 + (0.1f), Y2);		// Ligne coté au dessus a gauche et decalé a droite
-            Line CoteBas = new Line((string)"1Cotation", X1 + (0.15f), Y1, X2 + (0.1f), Y1);		// Ligne de coté en dessous décalé a droite
-            Line Reference = new Line((string)"1Cotation", X2, Y1, X2, Y2);						// Ligne de référence pour le texte
+            Line CoteHaut = new Line("1Cotation", X1 + (0.15f), Y2, X2 + (0.1f), Y2);		// Ligne coté au dessus a gauche et decalé a droite
+            Line CoteBas = new Line("1Cotation", X1 + (0.15f), Y1, X2 + (0.1f), Y1);		// Ligne de coté en dessous décalé a droite
+            Line Reference = new Line("1Cotation", X2, Y1, X2, Y2);						// Ligne de référence pour le texte
             Solid flechebas = new Solid(X2 - (0.04f), Y1 + (0.15f), X2 + (0.04f), Y1 + (0.15f), X2, Y1);
             Solid flechehaut = new Solid(X2 - (0.04f), Y2 - (0.15f), X2 + (0.04f), Y2 - (0.15f), X2, Y2);
             float YMoittext = Y1 + ((Y2 - Y1) / 2);
