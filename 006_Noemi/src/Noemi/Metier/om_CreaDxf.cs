@@ -624,7 +624,7 @@ namespace Noemi.Metier
              * Extrait les blocs imbriqués ([Block] ... [EndBlk]).
              * Récupère le nom, les attributs et les contenus des blocs imbriqués.
              * Ajoute ces blocs à la structure de données documentDxf.blocks.
-             * Appelle CreaBlockImbriques(sr, nomBlok, tab, tempO, stemp) pour générer les blocs imbriqués proprement dits.
+             * Appelle CreaBlockImbriques(sr, nomBlok, tab, sousPieces, stemp) pour générer les blocs imbriqués proprement dits.
              */
 			string attribut;
 			string valeur;
@@ -632,7 +632,7 @@ namespace Noemi.Metier
 
             int pieceSimple = 0;
             int num = 0;
-            List<string> tempO = new List<string>();
+            List<string> sousPieces = new List<string>();
 
             // Row 0 holds the designation, row 1 the part code and row 2 the block name. With 40
             // columns, a library file can describe at most 40 blocks.
@@ -720,12 +720,12 @@ namespace Noemi.Metier
 
                             // Tags other than the listed descriptive ones, and anything starting
                             // with "A$", are taken as names of sub-parts used. Each occurrence
-                            // adds one entry to tempO.
+                            // adds one entry to sousPieces.
                             if (valeur.ToLower() != "Designation".ToLower() && valeur.ToLower() != "Poids".ToLower()
                                && valeur.ToLower() != "Type".ToLower() && valeur.ToLower() != "Code".ToLower()
                                && !valeur.StartsWith("A$") && valeur.ToLower() != "panpatte".ToLower())
                             {
-                                tempO.Add(valeur);
+                                sousPieces.Add(valeur);
                             }
 						}
                         str.Append(attribut);
@@ -759,10 +759,10 @@ namespace Noemi.Metier
             }
             // The rest of the file is the main block. It gets the collected tags and the part
             // table so that it can count quantities.
-            CreaBlockImbriques(sr, nomBlok, tab, tempO, stemp);
+            CreaBlockImbriques(sr, nomBlok, tab, sousPieces, stemp);
         }
 
-        private void CreaBlockImbriques(StreamReader sr, string nom, Liste_Imbrik tab, List<string> tempO, string[,] stemp)
+        private void CreaBlockImbriques(StreamReader sr, string nom, Liste_Imbrik tab, List<string> sousPieces, string[,] stemp)
         {
             /* 
              * Charge un bloc imbriqué à partir du second fichier DXF.
@@ -878,12 +878,12 @@ namespace Noemi.Metier
 			int total = 0;
 
             // Détermine le nombre réel de pièces utilisées.
-			foreach(string truc in tempO)
+			foreach(string sousPiece in sousPieces)
 			{
-				if (truc != null)
+				if (sousPiece != null)
 				{
                     total++;
-					if (truc.Equals("epingent") || truc.Equals("epingMills"))
+					if (sousPiece.Equals("epingent") || sousPiece.Equals("epingMills"))
 					{
 						total++;
 					}
@@ -925,12 +925,12 @@ namespace Noemi.Metier
             }
             else
             {
-                // Si la pièce est trouvée dans la liste (li2.design est comparé avec tempO.ToString()),
+                // Si la pièce est trouvée dans la liste (li2.design est comparé avec sousPieces.ToString()),
                 // Si c’est la première occurrence (li2.nb == 1), on évite d’incrémenter deux fois.
                 // Si epingent ou epingMills, double le nombre.
                 foreach (Liste_Imbrik li2 in tab.mesPiecesImbriquees)
 				{
-                    foreach (string str in tempO)
+                    foreach (string str in sousPieces)
                     {
                         if (str!=null && li2.Design == str)
 						{
