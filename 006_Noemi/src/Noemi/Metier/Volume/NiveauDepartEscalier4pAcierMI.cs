@@ -573,16 +573,16 @@ public class NiveauDepartEscalier4pAcierMI : NiveauBelrirelDepart
         // Height plus one metre, in centimetres, names the short post. For example, 1.5 gives 250,
         // which has no single block, so it is built from ap100 at the base with ap150 stacked 1 m
         // higher. Other heights give "ap" plus the value, such as ap300 for 2.
-        int temp = (int)((this.hauteur + 1) * 100);
+        int hauteurPoteauCm = (int)((this.hauteur + 1) * 100);
 
-        if (temp == 250)
+        if (hauteurPoteauCm == 250)
         {
             addPoteauListe("ap150", listePetitsPoteauxAvantGauche, this.Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
             addPoteauListe("ap100", listePetitsPoteauxAvantGauche, this.Z1 + decalage, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
         }
         else
         {
-            bloc = "ap" + temp;
+            bloc = "ap" + hauteurPoteauCm;
             addPoteauListe(bloc, listePetitsPoteauxAvantGauche, this.Z1 + decalage, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
         }
 
@@ -597,16 +597,16 @@ public class NiveauDepartEscalier4pAcierMI : NiveauBelrirelDepart
     public override float addPoteauAvantDroit(string embase, float decalage, MontantDepart premierMontantListe, float decalageFutur)
     {
         string bloc;
-        int temp = (int)((this.hauteur + 1) * 100);
+        int hauteurPoteauCm = (int)((this.hauteur + 1) * 100);
 
-        if (temp == 250)
+        if (hauteurPoteauCm == 250)
         {
             addPoteauListe("ap150", listePetitsPoteauxAvantDroit, this.Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
             addPoteauListe("ap100", listePetitsPoteauxAvantDroit, this.Z1 + decalage, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
         }
         else
         {
-            bloc = "ap" + temp;
+            bloc = "ap" + hauteurPoteauCm;
             addPoteauListe(bloc, listePetitsPoteauxAvantDroit, this.Z1 + decalage, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
         }
 
@@ -619,16 +619,16 @@ public class NiveauDepartEscalier4pAcierMI : NiveauBelrirelDepart
     public override float addPoteauArriereGauche(string embase, float decalage, MontantDepart premierMontantListe, float decalageFutur)
     {
         string bloc;
-        int temp = (int)((this.hauteur + 1) * 100);
+        int hauteurPoteauCm = (int)((this.hauteur + 1) * 100);
 
-        if (temp == 250)
+        if (hauteurPoteauCm == 250)
         {
             addPoteauListe("ap150", listePetitsPoteauxArriereGauche, this.Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
             addPoteauListe("ap100", listePetitsPoteauxArriereGauche, this.Z1 + decalage, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
         }
         else
         {
-            bloc = "ap" + temp;
+            bloc = "ap" + hauteurPoteauCm;
             addPoteauListe(bloc, listePetitsPoteauxArriereGauche, this.Z1 + decalage, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
         }
 
@@ -641,16 +641,16 @@ public class NiveauDepartEscalier4pAcierMI : NiveauBelrirelDepart
     public override float addPoteauArriereDroit(string embase, float decalage, MontantDepart premierMontantListe, float decalageFutur)
     {
         string bloc;
-        int temp = (int)((this.hauteur + 1) * 100);
+        int hauteurPoteauCm = (int)((this.hauteur + 1) * 100);
 
-        if (temp == 250)
+        if (hauteurPoteauCm == 250)
         {
             addPoteauListe("ap150", listePetitsPoteauxArriereDroit, this.Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
             addPoteauListe("ap100", listePetitsPoteauxArriereDroit, this.Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
         }
         else
         {
-            bloc = "ap" + temp;
+            bloc = "ap" + hauteurPoteauCm;
             addPoteauListe(bloc, listePetitsPoteauxArriereDroit, this.Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
         }
 
