@@ -65,14 +65,14 @@ namespace Noemi.Metier.Calcul
             double locTour = (this.ratLocMat / Prix.minJoure) * this.majorerMat(tMat) * nbJoure;
             double locP1 = (this.ratLocP1 / Prix.minJoure) * lP1 * nbJoure;
             double locM20 = (this.ratLocM20 / Prix.minJoure) * lM20 * nbJoure;
-            double tmp = locTour + locP1 + locM20;
+            double totalLoc = locTour + locP1 + locM20;
             // Totals under 150 are billed at 150.
-            if (tmp < Prix.minFact)
+            if (totalLoc < Prix.minFact)
             {
                 this.prixLoc = Prix.minFact;
                 return;
             }
-            this.prixLoc = tmp;
+            this.prixLoc = totalLoc;
         }
 
         public void calculMont(double tMat, int nbPS, int nbPP)
