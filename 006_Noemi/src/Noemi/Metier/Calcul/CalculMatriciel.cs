@@ -681,10 +681,10 @@ namespace Noemi.Metier.Calcul
         /// </summary>
         public void VerifSoulevement(ref double[] Coordonnees, double[,] Repartie, double[,] Ponctuelle, double EI, ref double[,] MatResult, ref double[] Fext)
         {
-            int aa = 1;
-            while (aa == 1)
+            int recommencer = 1;
+            while (recommencer == 1)
             {
-                aa = 0;
+                recommencer = 0;
 
                 for (int i = 0; i < Coordonnees.Length; i++)
                 {
@@ -693,7 +693,7 @@ namespace Noemi.Metier.Calcul
                     {
                         // With two supports, removing one would leave no span to compute.
                         if (Coordonnees.Length == 2) { throw new AppuisNotFoundException("Problème d'appuis"); }
-                        aa = 1;     // [a] La comparaison il faut être recommencer
+                        recommencer = 1;     // [a] La comparaison il faut être recommencer
 
 
                         // These are fresh 2×1 and 3×1 arrays because TriCharge writes into the
