@@ -650,15 +650,15 @@ namespace Noemi.Metier
             float valeurE = 0f;
             float valeurI = 0f;
 
-            // test is the walkway complement width that makes the structure plus outer side add up
+            // complementPassage is the walkway complement width that makes the structure plus outer side add up
             // to 1.4 m. It stays 0 for any other structure width.
-            float test = 0f;
+            float complementPassage = 0f;
             if (this.LargeurStructure == 0.7f) 
             {
-                test = 0.7f;
+                complementPassage = 0.7f;
             }else if(this.LargeurStructure == 1f)
             {
-                test = 0.4f;
+                complementPassage = 0.4f;
             }
 
             if (this.isConsole)
@@ -679,10 +679,10 @@ namespace Noemi.Metier
                 }
 
                 // This check is repeated after the stabiliser step, so a walkway always gives the
-                // outer side at least test even without consoles.
-                if (this.isPassagePieton && valeurE < test)
+                // outer side at least complementPassage even without consoles.
+                if (this.isPassagePieton && valeurE < complementPassage)
                 {
-                    valeurE = test;
+                    valeurE = complementPassage;
                 }
             }
             if (this.isStabilisateur)
@@ -697,9 +697,9 @@ namespace Noemi.Metier
                     valeurI= this.stabInterieur.largeur;
                 }
             }
-            if (this.isPassagePieton && valeurE < test)
+            if (this.isPassagePieton && valeurE < complementPassage)
             {
-                valeurE = test;
+                valeurE = complementPassage;
             }
 
             // Example: a 1.0 m structure with a walkway and a 0.5 m inner console gives 0.4 + 0.5
