@@ -33,7 +33,7 @@ namespace Noemi.Metier.CalculStructure
             // Parsing always rebuilds the list from scratch; elements from an earlier formula are
             // discarded.
             Clear();
-            bool temp = false;
+            bool finitParOperateur = false;
             // The operator stored with each element is the one that came before it, so the first
             // element gets 'first' and each later character is saved for the next identifier.
             Operande op = new Operande(Operande.operande.first);
@@ -49,20 +49,20 @@ namespace Noemi.Metier.CalculStructure
                     Add(scr);
                     op = new Operande(chr);
                     strId = "";
-                    temp = true;
+                    finitParOperateur = true;
                 }
                 else
                 {
                     // Identifiers are upper-cased, so lookup in verifStructureID matches only
                     // structures whose idStructure is stored in upper case.
                     strId += chr.ToString().ToUpper();
-                    temp = false;
+                    finitParOperateur = false;
                 }
             }
             // A formula ending with an operator adds no trailing element. An empty formula still
             // adds one element with an empty identifier and the 'first' operator. Example: "a+b-c"
             // gives A(first), B(add), C(sub).
-            if (!temp)
+            if (!finitParOperateur)
             {
                 ElementOperation scr = new ElementOperation(verifStructureID(strId, liste), op);
                 Add(scr);
