@@ -40,7 +40,7 @@ namespace Noemi.Metier.Facadier
         /// Copies the guard-rail block file named from a prefix and the width in cm. Widths under
         /// 100 get a leading zero, so 73 becomes "45MDS073". An unknown idConfig copies nothing.
         /// </summary>
-        public void getBlocGC(int cmDimLargeur, om_CreaDxf ecrireDxf)
+        public void copierBlocGC(int cmDimLargeur, om_CreaDxf ecrireDxf)
         {
             if (idConfig == "classiqueMDS" || idConfig == "departMDS")
             {

@@ -250,10 +250,10 @@ namespace Noemi.Metier.Facadier
 
             // These calls copy the guardrail files for the bay width and the fixed 80 and 45
             // sizes; their return values are not used.
-            configFacadier.getBlocGC(cmLargeurMaille,ecrireDxf); // ne remplit plus bloc mais met on copie le fichier directement
+            configFacadier.copierBlocGC(cmLargeurMaille,ecrireDxf); // ne remplit plus bloc mais met on copie le fichier directement
 
-            configFacadier.getBlocGC(80, ecrireDxf);
-            configFacadier.getBlocGC(45, ecrireDxf);
+            configFacadier.copierBlocGC(80, ecrireDxf);
+            configFacadier.copierBlocGC(45, ecrireDxf);
         }
 
         private string getBlocAcces()
