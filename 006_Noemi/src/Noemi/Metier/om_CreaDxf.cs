@@ -2302,13 +2302,13 @@ namespace Noemi.Metier
                 y = 0;
             }
             // Changement dynamique du point de vue
-            viewportTemp.AddReplace(17, (float)x);
-            viewportTemp.AddReplace(27, (float)y);       
+            viewportTemp.AddReplace(17, x);
+            viewportTemp.AddReplace(27, y);       
             viewportTemp.AddReplace(37, hauteur / 2);
 
-            viewportTemp.AddReplace(16, (float)dx);
-            viewportTemp.AddReplace(26, (float)dy);
-            viewportTemp.AddReplace(36, (float)dz);
+            viewportTemp.AddReplace(16, dx);
+            viewportTemp.AddReplace(26, dy);
+            viewportTemp.AddReplace(36, dz);
 
             // The view height is scaled by the smaller of the two paper ratios, so the structure
             // fits both ways.

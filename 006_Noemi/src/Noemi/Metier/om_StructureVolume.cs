@@ -2450,7 +2450,7 @@ namespace Noemi.Metier
                 float maillePixel = tailleMaille * Coef;
 
                 Xd2 += maillePixel;
-                AjouterBlockCotationBas(this.ecrireDxf.documentDxf, ("*DD" + ((int)posDim).ToString()), tailleMaille, Xd1, Yd1, Xd2, Yd2);
+                AjouterBlockCotationBas(this.ecrireDxf.documentDxf, ("*DD" + posDim.ToString()), tailleMaille, Xd1, Yd1, Xd2, Yd2);
                 posDim += 1;
                 Xd1 = Xd1 + maillePixel;
             }
@@ -2460,7 +2460,7 @@ namespace Noemi.Metier
                 Yd1 = tempY1Dim;
                 Yd2 = Yd1 - 0.85f;
 
-                AjouterBlockCotationBas(this.ecrireDxf.documentDxf, ("*DD" + ((int)posDim).ToString()), LongueurStructure, Xd1, Yd1, Xd2, Yd2);
+                AjouterBlockCotationBas(this.ecrireDxf.documentDxf, ("*DD" + posDim.ToString()), LongueurStructure, Xd1, Yd1, Xd2, Yd2);
                 posDim += 1;
             }
 
@@ -2474,7 +2474,7 @@ namespace Noemi.Metier
                 float maillePixel = tailleMaille * Coef;
 
                 Yd2 += maillePixel;
-                AjouterBlockCotationGauche(this.ecrireDxf.documentDxf, ("*DD" + ((int)posDim).ToString()), tailleMaille, Xd1, Yd1, Xd2, Yd2);
+                AjouterBlockCotationGauche(this.ecrireDxf.documentDxf, ("*DD" + posDim.ToString()), tailleMaille, Xd1, Yd1, Xd2, Yd2);
                 posDim += 1;
                 Yd1 = Yd1 + maillePixel;
             }
@@ -2483,7 +2483,7 @@ namespace Noemi.Metier
                 Yd1 = tempY1Dim;
                 Xd2 = Xd1 + 0.85f;
 
-                AjouterBlockCotationGauche(this.ecrireDxf.documentDxf, ("*DD" + ((int)posDim).ToString()), LargeurStructure, Xd1, Yd1, Xd2, Yd2);
+                AjouterBlockCotationGauche(this.ecrireDxf.documentDxf, ("*DD" + posDim.ToString()), LargeurStructure, Xd1, Yd1, Xd2, Yd2);
                 posDim += 1;
             }
         }
@@ -2511,14 +2511,14 @@ namespace Noemi.Metier
                 float maillePixel = tailleMaille * Coef;
 
                 Yd2 += maillePixel;
-                AjouterBlockCotationGauche(this.ecrireDxf.documentDxf, ("*DF" + ((int)posDim).ToString()), tailleMaille, Xd1, Yd1, Xd2, Yd2);
+                AjouterBlockCotationGauche(this.ecrireDxf.documentDxf, ("*DF" + posDim.ToString()), tailleMaille, Xd1, Yd1, Xd2, Yd2);
                 posDim += 1;
                 Yd1 = Yd1 + maillePixel;
             }
             Yd1 = tempY1Dim;
             Xd2 = Xd1 + 0.85f;
 
-            AjouterBlockCotationGauche(this.ecrireDxf.documentDxf, ("*DF" + ((int)posDim).ToString()), hauteurCouvreur, Xd1, Yd1, Xd2, Yd2);
+            AjouterBlockCotationGauche(this.ecrireDxf.documentDxf, ("*DF" + posDim.ToString()), hauteurCouvreur, Xd1, Yd1, Xd2, Yd2);
             posDim += 1;
         }
 

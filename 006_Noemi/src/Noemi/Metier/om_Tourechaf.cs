@@ -302,7 +302,7 @@ namespace Noemi.Metier
 
             for (int i = 0; i < nbCadres; i++)
             {
-                ecrireDxf.AddEntity(new Insert("TOEC-C" + (LG * 100).ToString(), (float)X, (float)Y, hauteur, angle));
+                ecrireDxf.AddEntity(new Insert("TOEC-C" + (LG * 100).ToString(), X, Y, hauteur, angle));
                 hauteur++;
             }
         }
@@ -321,8 +321,8 @@ namespace Noemi.Metier
             }
             else if (nbPieds == 2)
             {
-                ecrireDxf.AddEntity(new Insert("VerrinPied", (float)decalage, 0.0F, 0.0F));
-                ecrireDxf.AddEntity(new Insert("VerrinPied", (float)decalage, Y, 0.0F));
+                ecrireDxf.AddEntity(new Insert("VerrinPied", decalage, 0.0F, 0.0F));
+                ecrireDxf.AddEntity(new Insert("VerrinPied", decalage, Y, 0.0F));
             }
 
             // Insertion des 2 autres pieds suivant le X ou la longeur
@@ -1313,7 +1313,7 @@ namespace Noemi.Metier
             {
                 // The two 0.38 dimensions above and below the width use block indices 2 and 3,
                 // which follow index 1 of the width itself.
-                ecrireDxf.AjouterBlockCotationCoupeDessus((float)t2Longeur, LngFoot, Ygauche, longValue, YCoteDessus, YBas, 0);
+                ecrireDxf.AjouterBlockCotationCoupeDessus(t2Longeur, LngFoot, Ygauche, longValue, YCoteDessus, YBas, 0);
                 YBas = YCoteDessus;
                 YCoteDessus = YCoteDessus - 0.38f / Coef;
                 TracerCotationLargeur(longValue, YBas, YCoteDessus, 0.38f, 0f, Coef, 2);
@@ -1330,7 +1330,7 @@ namespace Noemi.Metier
         {
             float valMax = 0.0F;
             float FootVal = (float)LargeurStructure;
-            float posX = (float)HtVueDessus + HtVueFace / 2 + 7 - hauteurMaxi / Coef / 2;
+            float posX = HtVueDessus + HtVueFace / 2 + 7 - hauteurMaxi / Coef / 2;
             float foot = 0.5f + largVueGauche / 2 + LargeVueFacade + FootVal / Coef / 2;
             float upVal, Prise;
 

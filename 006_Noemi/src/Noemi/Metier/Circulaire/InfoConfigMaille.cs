@@ -95,7 +95,7 @@ namespace Noemi.Metier.Circulaire
             double longueurConcernI = (longueurMaille / 2) / (float)Math.Sin(this.angleMaille);
             // Gap angle for a 0.75 half-gap between bays; if longueurConcernI is below 0.75, Asin
             // returns NaN.
-            this.angleVario = Math.Asin(0.75F / (double)longueurConcernI);
+            this.angleVario = Math.Asin(0.75F / longueurConcernI);
             // Number of bays plus gaps that fit in the covered angle after one bay is set aside.
             this.nbMailleNonArrondi = ((angleCouvertureStructure * (Math.PI / 180)) - 2 * this.angleMaille) / (2 * this.angleMaille + 2 * this.angleVario);
             // One more bay than gaps, so bays close both ends of the arc.
@@ -137,7 +137,7 @@ namespace Noemi.Metier.Circulaire
             this.rayonPlusDistancePlancher = diametre / 2 + distancePlancherFacade;
             this.angleMaille = Math.Atan((longueurMaille / 2) / (this.rayonPlusDistancePlancher + 0.7F));
             double longueurConcernI = (longueurMaille / 2) / (float)Math.Sin(this.angleMaille);
-            this.angleVario = Math.Asin(0.75F / (double)longueurConcernI);
+            this.angleVario = Math.Asin(0.75F / longueurConcernI);
             this.nbMailleNonArrondi = ((angleCouvertureStructure * (Math.PI / 180)) - 2 * this.angleMaille) / (2 * this.angleMaille + 2 * this.angleVario);
             this.nbMailleCellule = ((int)Math.Truncate(this.nbMailleNonArrondi)) + 1;
             this.nbMailleVariopan = (int)Math.Truncate(this.nbMailleNonArrondi);

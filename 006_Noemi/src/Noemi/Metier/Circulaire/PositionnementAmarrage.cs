@@ -41,7 +41,7 @@ namespace Noemi.Metier.Circulaire
                 if (typeAmarrage.idp == "demiMoise")
                 {
                     if (!isAmarrageCourt) blocAmarrage = "SC_Amarrage_long";
-                    myplan.AddEntity(blocAmarrage, (float)pos.X, (float)pos.Y, (float)hauteurAmarrage - 0.1f, rotationBache + rotationBloc);
+                    myplan.AddEntity(blocAmarrage, (float)pos.X, (float)pos.Y, hauteurAmarrage - 0.1f, rotationBache + rotationBloc);
                 }
                 else
                 {
@@ -59,17 +59,17 @@ namespace Noemi.Metier.Circulaire
                     {
                         case "buteEmbase":
                             blocAmarrage = "emb" + epaisseurEmbase;
-                            myplan.AddEntity(typeRaccord, (float)pos.X, (float)pos.Y, (float)hauteurAmarrage - 0.1f, rotationBache + 180);
+                            myplan.AddEntity(typeRaccord, (float)pos.X, (float)pos.Y, hauteurAmarrage - 0.1f, rotationBache + 180);
                             rotationBloc = 180;
                             break;
                         case "buteCale":
                             blocAmarrage = blocCaleButon;
-                            myplan.AddEntity(typeRaccord, (float)pos.X, (float)pos.Y, (float)hauteurAmarrage - 0.1f, rotationBache + 180);
+                            myplan.AddEntity(typeRaccord, (float)pos.X, (float)pos.Y, hauteurAmarrage - 0.1f, rotationBache + 180);
                             rotationBloc = 180;
                             break;
                         case "traverse":
                             blocAmarrage = "TAM100";
-                            myplan.AddEntity(typeRaccord, (float)pos.X, (float)pos.Y, (float)hauteurAmarrage - 0.1f, rotationBache + 180);
+                            myplan.AddEntity(typeRaccord, (float)pos.X, (float)pos.Y, hauteurAmarrage - 0.1f, rotationBache + 180);
                             rotationBloc = 90;
                             break;
                     }
@@ -77,7 +77,7 @@ namespace Noemi.Metier.Circulaire
                     // The tie block is placed at half the diameter from the origin, along the
                     // rotated direction, not at pos.
                     distanceCompleteAmarrage = distanceCompleteAmarrage.rotate(rotationBache * (float)Math.PI / 180f);
-                    myplan.AddEntity(blocAmarrage, (float)distanceCompleteAmarrage.X, (float)distanceCompleteAmarrage.Y, (float)hauteurAmarrage - 0.1f, rotationBache + rotationBloc);
+                    myplan.AddEntity(blocAmarrage, (float)distanceCompleteAmarrage.X, (float)distanceCompleteAmarrage.Y, hauteurAmarrage - 0.1f, rotationBache + rotationBloc);
                 }
             }
         }

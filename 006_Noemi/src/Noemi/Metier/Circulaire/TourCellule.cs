@@ -185,7 +185,7 @@ namespace Noemi.Metier.Circulaire
                 // drawn at the top level.
                 if (hauteurInitiale + 2 < hauteurPlancherHaut)
                 {
-                    placerDiago(myPlan, (float)longueurCellule, A, B, C, D, (float)hauteurInitiale, (float)rotationTour, isDiagoAC, posDiag);
+                    placerDiago(myPlan, (float)longueurCellule, A, B, C, D, hauteurInitiale, (float)rotationTour, isDiagoAC, posDiag);
                 }
 
                 string bloc;

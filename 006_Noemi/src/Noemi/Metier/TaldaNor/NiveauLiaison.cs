@@ -212,7 +212,7 @@ namespace Noemi.Metier.TaldaNor
             float longueurMaille = (float)(myMaille.cmLongeurMaille / 100f);
             // The offset is read from the bay to the right, so that bay must exist when this runs.
             float deltCote = (float)myMaille.myFile.GetMailleDroite(myMaille).decalageY1;
-            pointTubeCollier.angle = 180 - calculerAngle((float)deltCote / 100.0f, longueurMaille);
+            pointTubeCollier.angle = 180 - calculerAngle(deltCote / 100.0f, longueurMaille);
             tubeColInt = new TubeCollier(pointTubeCollier, GetBlocContreventementTC(hauteur), longueur, hauteur);
         }
 
@@ -230,7 +230,7 @@ namespace Noemi.Metier.TaldaNor
             // The outer side uses decalageY2 and a negated angle with no mirror. The inner side
             // uses decalageY1, 180 minus the angle, and a mirror on X, so the two tubes come out
             // as reflections.
-            pointTubeCollier.angle = -calculerAngle((float)deltCote / 100.0f, longueurMaille);
+            pointTubeCollier.angle = -calculerAngle(deltCote / 100.0f, longueurMaille);
 
             tubeColExt = new TubeCollier(pointTubeCollier, GetBlocContreventementTC(hauteur), longueur, hauteur);
         }
