@@ -1117,12 +1117,11 @@ namespace Noemi.Metier.Volume
                 }
             }
 
-            // Although named nivPrev, this reads the after level. The front ledger is skipped next
-            // to a 10p steel stair.
-            INiveau nivPrev = myMaille.getAfterNiveau(this);
-            if (nivPrev == null || !(nivPrev is NiveauEscalier10pAcier) || !(myMaille.longueur < myMaille.myFile.largeur))
+            // The front ledger is skipped next to a 10p steel stair.
+            INiveau nivAfter2 = myMaille.getAfterNiveau(this);
+            if (nivAfter2 == null || !(nivAfter2 is NiveauEscalier10pAcier) || !(myMaille.longueur < myMaille.myFile.largeur))
             {
-                if (!(nivPrev is NiveauEscalier10pAcier) && !(nivPrev is NiveauEscalier10pAcierHaut))
+                if (!(nivAfter2 is NiveauEscalier10pAcier) && !(nivAfter2 is NiveauEscalier10pAcierHaut))
                 {
                     myPlan.AddEntity(isRenforcement ? myMaille.BlocMoiseR_X : myMaille.BlocMoise_X, myMaille.X1, myMaille.myFile.Y1, Z1, 0);
                 }
