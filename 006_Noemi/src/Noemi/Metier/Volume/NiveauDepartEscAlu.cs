@@ -352,15 +352,13 @@ namespace Noemi.Metier.Volume
             float longueur = myMaille.longueur;
             float largeur = myMaille.myFile.largeur;
 
-            // Despite its name, this flag is true when the bay is shorter along X than the file
-            // width.
-            bool isLongBiggerThanlarg = longueur < largeur;
+            bool isLargBiggerThanLong = longueur < largeur;
 
             PointInsert point = new PointInsert();
 
             //diago horizontale
 
-            if (!isLongBiggerThanlarg)//diago horizontale cas ou longueur > largeur
+            if (!isLargBiggerThanLong)//diago horizontale cas ou longueur > largeur
             {
                 point.X = myMaille.X1;
                 point.Y = myMaille.myFile.Y1;
