@@ -846,16 +846,16 @@ namespace Noemi.Metier
 
         public bool containDegagementPieton()
         {
-            bool test = false;
+            bool trouve = false;
             foreach (INiveau niv in structure.rows[1].mailles.First().niveaux)
             {
                 if (niv is NiveauPassagePieton)
                 {
-                    test = true;
+                    trouve = true;
                     break;
                 }
             }
-            return test;
+            return trouve;
         }
 
         /// <summary>
@@ -1378,47 +1378,47 @@ namespace Noemi.Metier
         /// </summary>
         public bool containDegagementPietonMur()
         {
-            bool test = false;
+            bool trouve = false;
             foreach (INiveau niv in structure.rows[1].mailles.First().niveaux)
             {
                 if (niv is NiveauPassagePieton)
                 {
                     if (((NiveauPassagePieton)niv).decalageOptionIntExt == 0f)
                     {
-                        test = false;
+                        trouve = false;
                     }
                     else
                     {
-                        test = true;
+                        trouve = true;
                         break;
                     }
                 }
             }
-            return test;
+            return trouve;
         }
 
         public bool containConsole()
         {
-            bool test = false;
+            bool trouve = false;
             foreach (INiveau niv in structure.rows[2].mailles.First().niveaux)
             {
                 if (niv is NiveauConsole)
                 {
-                    test = true;
+                    trouve = true;
                     break;
                 }
             }
-            return test;
+            return trouve;
         }
 
         public bool containConsoleIntExt()
         {
-            bool test = false;
+            bool trouve = false;
             foreach (INiveau niv in structure.rows[2].mailles.First().niveaux)
             {
                 if (niv is NiveauConsole)
                 {
-                    test = true;
+                    trouve = true;
                     break;
                 }
             }
@@ -1426,16 +1426,16 @@ namespace Noemi.Metier
             {
                 if (niv is NiveauConsole)
                 {
-                    test = true;
+                    trouve = true;
                     break;
                 }
             }
-            return test;
+            return trouve;
         }
 
         public bool containConsoleAll()
         {
-            bool test = false;
+            bool trouve = false;
             foreach (INiveau niv in structure.rows[2].mailles.First().niveaux)
             {
                 if (niv is NiveauConsole)
@@ -1470,12 +1470,12 @@ namespace Noemi.Metier
                     }
                 }
             }
-            return test;
+            return trouve;
         }
 
         public bool containFranchissement()
         {
-            bool test = false;
+            bool trouve = false;
             foreach (MailleVolume uneMaille in structure.rows[1].mailles)
             {
                 foreach (INiveau niv in uneMaille.niveaux)
@@ -1486,7 +1486,7 @@ namespace Noemi.Metier
                     }
                 }
             }
-            return test;
+            return trouve;
         }
 
         /// <summary>

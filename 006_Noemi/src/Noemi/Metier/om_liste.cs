@@ -60,14 +60,14 @@ namespace Noemi.Metier
 
         public bool Exists(string uneRef)
         {
-            bool test = false;
+            bool trouve = false;
 
-            for (int i = 0; (!test) && i < this.Count; i++)
+            for (int i = 0; (!trouve) && i < this.Count; i++)
             {
-                test = uneRef == this[i].Reference;
+                trouve = uneRef == this[i].Reference;
 
             }
-            return test;
+            return trouve;
         }
         public void reinitialisation()
         {
