@@ -137,13 +137,13 @@ namespace Noemi.Metier.Volume
         /// </summary>
         public bool isPair(float nombre)
         {
-            bool test = false;
+            bool pair = false;
             float reste = nombre;
             while (reste >= 2)
                 reste -= 2;
             if (reste >= 0 && reste < 1)
-                test = true;
-            return test;
+                pair = true;
+            return pair;
         }
         /// <summary>
         /// Draws the X-direction ledgers at the floor level Z1. Nothing is drawn when the level
