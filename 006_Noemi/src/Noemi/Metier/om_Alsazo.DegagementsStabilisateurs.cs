@@ -521,7 +521,7 @@ namespace Noemi.Metier
         /// </summary>
         private void Tracer_Diagonale_Passage_Pieton()
         {
-            float X = 0, Y = 0;
+            float X = 0, XFin = 0;
             bool[] Cond = new bool[OrdreMailles.Length - 1];
             if (Diag1sur2 == 0) //1 diagonale sur 2
             {
@@ -548,35 +548,35 @@ namespace Noemi.Metier
             #region Traçage des Diagonales
             for (int i = 0; i < Cond.Length; i++)
             {
-                // Y here is the end of the current bay along the length, not a width. It holds the
-                // mirrored diagonal, while X holds the start of the bay.
-                Y += mailleSizes[OrdreMailles[i] - 1];
+                // XFin is the end of the current bay along the length. It holds the mirrored
+                // diagonal, while X holds the start of the bay.
+                XFin += mailleSizes[OrdreMailles[i] - 1];
                 if (Cond[i])
                 {
                     if (orientationPP == 0)
                     {
                         if (Constante.societe == "EE")
                         {
-                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200", Y, LargeurStructure, Z_moise_sol, 0, true, false, false);
-                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200", Y, LargeurStructure, Z_moise_sol + 1.0f, 0, true, false, false);
+                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200", XFin, LargeurStructure, Z_moise_sol, 0, true, false, false);
+                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200", XFin, LargeurStructure, Z_moise_sol + 1.0f, 0, true, false, false);
                         }
                         else
                         {
-                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200EE", Y, LargeurStructure, Z_moise_sol, 0, true, false, false);
-                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200EE", Y, LargeurStructure, Z_moise_sol + 1.0f, 0, true, false, false);
+                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200EE", XFin, LargeurStructure, Z_moise_sol, 0, true, false, false);
+                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200EE", XFin, LargeurStructure, Z_moise_sol + 1.0f, 0, true, false, false);
                         }
                     }
                     else
                     {
                         if (Constante.societe == "EE")
                         {
-                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200", Y, 0, Z_moise_sol, 0, true, false, false);
-                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200", Y, 0, Z_moise_sol + 1.0f, 0, true, false, false);
+                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200", XFin, 0, Z_moise_sol, 0, true, false, false);
+                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200", XFin, 0, Z_moise_sol + 1.0f, 0, true, false, false);
                         }
                         else
                         {
-                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200EE", Y, 0, Z_moise_sol, 0, true, false, false);
-                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200EE", Y, 0, Z_moise_sol + 1.0f, 0, true, false, false);
+                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200EE", XFin, 0, Z_moise_sol, 0, true, false, false);
+                            mesPlans.AddEntity("d" + cmMailleSizes[OrdreMailles[i] - 1].ToString() + "200EE", XFin, 0, Z_moise_sol + 1.0f, 0, true, false, false);
                         }
                     }
 
@@ -592,7 +592,7 @@ namespace Noemi.Metier
                     }
                 }
                 // The next bay starts where this one ended.
-                X = Y;
+                X = XFin;
             }
             #endregion
         }
