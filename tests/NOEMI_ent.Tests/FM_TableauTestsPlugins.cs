@@ -127,14 +127,14 @@ namespace NOEMI_ent.Tests
                     j.Puis(j.Apres<TEC_TourEchaf>(f => { Appel(f, "bt_RentrerHauteurClick", null, EventArgs.Empty); Appel(f, "bt_Ok_Click", null, EventArgs.Empty); }))
                      .Puis(Dans<TEC_HauteurTourechaf>(h => { Champ<TextBox>(h, "tb_Hauteur").Text = "4.5"; Appel(h, "bt_Ok_Click", null, EventArgs.Empty); }))
                      .Puis(Dans<FM_DemandeColisage>(f => f.DialogResult = DialogResult.No))
-                     .Job(() => Editors2.Ouvrir(j.F, "openTec", new om_Tourechaf(0, Editors2.Catalogue(j.F), j.F.MaListe.MonDecompte)));
+                     .Job(() => Editors.Ouvrir(j.F, "openTec", new om_Tourechaf(0, Editors.Catalogue(j.F), j.F.MaListe.MonDecompte)));
                     j.Puis(j.Apres<Noemi.Presentation.Helicrab.FM_Helicrab>(f =>
                     {
                         Champ<ComboBox>(f, "cbbVerin").SelectedValue = "srv";
                         Champ<ComboBox>(f, "cbbCale").SelectedValue = "cp";
                         Champ<TextBox>(f, "textBoxHauteur").Text = "10.35";
                         Appel(f, "bt_Ok_Click", null, EventArgs.Empty);
-                    })).Job(() => Editors2.Ouvrir(j.F, "openHelicrab", new om_Helicrab(1, Editors2.Catalogue(j.F), j.F.MaListe.MonDecompte)));
+                    })).Job(() => Editors.Ouvrir(j.F, "openHelicrab", new om_Helicrab(1, Editors.Catalogue(j.F), j.F.MaListe.MonDecompte)));
                     var tour = Assert.IsType<om_Tourechaf>(j.F.MaListe.MesStructures[0]);
                     Assert.IsType<om_Helicrab>(j.F.MaListe.MesStructures[1]);
 
@@ -144,7 +144,7 @@ namespace NOEMI_ent.Tests
                     foreach (string f in new[] { entr, ents }) if (File.Exists(f)) File.Delete(f);
 
                     Plan(j, 1, PlanType.Rvt);
-                    var blocs = Editeurs1.RevitBlocs(File.ReadAllText(entr));
+                    var blocs = EditeursJeu.RevitBlocs(File.ReadAllText(entr));
                     // The Helicrab's 16 uprights of 2 m, as in its DXF plan.
                     Assert.Equal(16, blocs.Count(b => b == "25m200"));
                     Assert.Equal(4, blocs.Count(b => b == "TORT4049"));

@@ -6,7 +6,7 @@ using Noemi.Presentation;
 using Noemi.Presentation.Activ;
 using Noemi.Presentation.Calcul;
 using Xunit;
-using static NOEMI_ent.Tests.Editeurs1;
+using static NOEMI_ent.Tests.EditeursJeu;
 
 namespace NOEMI_ent.Tests
 {
@@ -17,7 +17,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void Licence_Ok_grise_tant_que_la_case_n_est_pas_cochee()
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 e.Quand<FM_ValidLicence>(f =>
                 {
@@ -39,7 +39,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void PRE_dessine_son_plan()
         {
-            using (var e = new Editeurs1("MILLS", "CALCUL"))
+            using (var e = new EditeursJeu("MILLS", "CALCUL"))
             {
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, om_Structure.typeStructure.volumeTecPRE));
                 e.Quand<FM_CalculPRE>(f =>

@@ -20,32 +20,32 @@ namespace NOEMI_ent.Tests
         {
             return f =>
             {
-                Editors2.Champ<TextBox>(f, "textBoxHauteur").Text = hauteur;
-                Editors2.Clic(f, bouton);
+                Editors.Champ<TextBox>(f, "textBoxHauteur").Text = hauteur;
+                Editors.Clic(f, bouton);
             };
         }
 
         [Fact]
         public void HelicrabRouvertGardeSaNouvelleHauteur()
         {
-            using (FM_Tableau t = Editors2.Tableau())
+            using (FM_Tableau t = Editors.Tableau())
             using (var m = new Modales(Modales.Choix(om_Structure.typeStructure.helicrab), Hauteur("14.35", "bt_Ok_Click"),
                 Hauteur("20.35", "bt_Ok_Click"), Hauteur("8.35", "bt_Annule_Click")))
             {
-                Editors2.Bouton(t, 1).PerformClick();
-                var pieces14 = Editors2.Pieces(t.MaListe.MesStructures[1]);
-                Editors2.Bouton(t, 1).PerformClick();
+                Editors.Bouton(t, 1).PerformClick();
+                var pieces14 = Editors.Pieces(t.MaListe.MesStructures[1]);
+                Editors.Bouton(t, 1).PerformClick();
                 m.Verifier();
                 Assert.Equal(20.35f, t.MaListe.MesStructures[1].HauteurPlancher, 3);
-                var pieces20 = Editors2.Pieces(t.MaListe.MesStructures[1]);
+                var pieces20 = Editors.Pieces(t.MaListe.MesStructures[1]);
                 Assert.NotEqual(pieces14, pieces20);
 
-                Editors2.Bouton(t, 1).PerformClick();
+                Editors.Bouton(t, 1).PerformClick();
                 m.Verifier();
                 Assert.Empty(m.Textes);
                 var s = Assert.IsType<om_Helicrab>(t.MaListe.MesStructures[1]);
                 Assert.Equal(20.35f, s.HauteurPlancher, 3);
-                Assert.Equal(pieces20, Editors2.Pieces(s));
+                Assert.Equal(pieces20, Editors.Pieces(s));
                 // Its parts stay in its own column of the parts grid.
                 Assert.Equal(1, s.indexStruct);
             }
@@ -90,8 +90,8 @@ namespace NOEMI_ent.Tests
                 if (menu.StartsWith("installer"))
                 {
                     j.Licence("VOLUME");
-                    j.Puis(j.Apres<FM_ParamPluginCAD>(f => { Editors2.Clic(f, "BT_install_Click"); f.Close(); }))
-                     .Puis(Dans<Parametrage>(p => Editors2.Clic(p, "bt_Ok_Click")));
+                    j.Puis(j.Apres<FM_ParamPluginCAD>(f => { Editors.Clic(f, "BT_install_Click"); f.Close(); }))
+                     .Puis(Dans<Parametrage>(p => Editors.Clic(p, "bt_Ok_Click")));
                 }
                 int appels = service.Appels.Length;
                 j.Clic(menu);

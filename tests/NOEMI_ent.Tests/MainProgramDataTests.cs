@@ -83,39 +83,39 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void un_Circulaire_et_un_Helicrab_avec_colisage_donnent_leurs_colis_et_une_longueur_de_transport()
         {
-            using (FM_Tableau t = Editors2.Tableau(colonneEnPlus: false))
+            using (FM_Tableau t = Editors.Tableau(colonneEnPlus: false))
             {
                 using (var m = new Modales(Modales.Choix(om_Structure.typeStructure.circulaire), f =>
                 {
-                    Editors2.Champ<TextBox>(f, "textBoxHauteur").Text = "6";
-                    Editors2.Champ<TextBox>(f, "textBoxDiametre").Text = "10";
-                    Editors2.Clic(f, "bt_Ok_Click");
-                }, d => Editors2.Champ<Button>(d, "buttonOui").PerformClick()))
+                    Editors.Champ<TextBox>(f, "textBoxHauteur").Text = "6";
+                    Editors.Champ<TextBox>(f, "textBoxDiametre").Text = "10";
+                    Editors.Clic(f, "bt_Ok_Click");
+                }, d => Editors.Champ<Button>(d, "buttonOui").PerformClick()))
                 {
-                    Editors2.Bouton(t, 0).PerformClick();
+                    Editors.Bouton(t, 0).PerformClick();
                     m.Verifier();
                 }
                 var colis = Assert.IsType<om_Colisage>(t.MaListe.MesStructures[1]);
                 int suivante = t.MaListe.MesStructures.Count - 1;
                 using (var m = new Modales(Modales.Choix(om_Structure.typeStructure.helicrab), f =>
                 {
-                    Editors2.Champ<ComboBox>(f, "cbbVerin").SelectedValue = "srv";
-                    Editors2.Champ<ComboBox>(f, "cbbCale").SelectedValue = "cp";
-                    Editors2.Champ<TextBox>(f, "textBoxHauteur").Text = "10.35";
-                    Editors2.Clic(f, "bt_Ok_Click");
+                    Editors.Champ<ComboBox>(f, "cbbVerin").SelectedValue = "srv";
+                    Editors.Champ<ComboBox>(f, "cbbCale").SelectedValue = "cp";
+                    Editors.Champ<TextBox>(f, "textBoxHauteur").Text = "10.35";
+                    Editors.Clic(f, "bt_Ok_Click");
                 }))
                 {
-                    Editors2.Bouton(t, suivante).PerformClick();
+                    Editors.Bouton(t, suivante).PerformClick();
                     m.Verifier();
                 }
                 Assert.IsType<om_Helicrab>(t.MaListe.MesStructures[suivante]);
                 // By the shipped rules: 8 pins, 6 couplers and 12 NC parts make 2.6 crates (3), the
                 // Helicrab's trap door a deck cradle.
-                Assert.Equal("011158-3=1 011165-8=3", string.Join(" ", Editors2.Pieces(colis).OrderBy(p => p.Key).Select(p => p.Key + "=" + p.Value)));
-                Button plan = Editors2.Champ<Panel>(t, "pan_boutons").Controls.OfType<Button>().First(b => b.Name.StartsWith("bt_Plan3D") && (int)b.Tag == 1);
-                Editors2.Appel(t, "bt_Plan3D_Click", plan, EventArgs.Empty);
-                var transport = Editors2.Champ<FM_Transport>(t, "fmTransport");
-                Assert.Equal("4 ml", Editors2.Champ<Label>(transport, "lb_ValMl").Text);
+                Assert.Equal("011158-3=1 011165-8=3", string.Join(" ", Editors.Pieces(colis).OrderBy(p => p.Key).Select(p => p.Key + "=" + p.Value)));
+                Button plan = Editors.Champ<Panel>(t, "pan_boutons").Controls.OfType<Button>().First(b => b.Name.StartsWith("bt_Plan3D") && (int)b.Tag == 1);
+                Editors.Appel(t, "bt_Plan3D_Click", plan, EventArgs.Empty);
+                var transport = Editors.Champ<FM_Transport>(t, "fmTransport");
+                Assert.Equal("4 ml", Editors.Champ<Label>(transport, "lb_ValMl").Text);
                 transport.Dispose();
             }
         }

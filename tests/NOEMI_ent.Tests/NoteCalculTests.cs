@@ -11,7 +11,7 @@ using Noemi.Metier.Calcul;
 using Noemi.Presentation;
 using Noemi.Presentation.Calcul;
 using Xunit;
-using static NOEMI_ent.Tests.Editeurs1;
+using static NOEMI_ent.Tests.EditeursJeu;
 
 namespace NOEMI_ent.Tests
 {
@@ -62,7 +62,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void note_CEP_porte_la_dalle_et_ses_verdicts()
         {
-            using (var e = new Editeurs1("EE", "CALCUL"))
+            using (var e = new EditeursJeu("EE", "CALCUL"))
             {
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, "TOURECHAF CEP"));
                 e.Quand<FM_CalculVolume>(f => { Dalle(Champ<object>(f, "uC_CEP_Param1")); Clic(f, "bt_Valider_Click"); });
@@ -99,7 +99,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void note_PRE_dit_quelle_piece_ne_tient_pas()
         {
-            using (var e = new Editeurs1("MILLS", "CALCUL"))
+            using (var e = new EditeursJeu("MILLS", "CALCUL"))
             {
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, om_Structure.typeStructure.volumeTecPRE));
                 e.Quand<FM_CalculPRE>(f => { Dalle(Champ<object>(f, "uC_PRE_Param1")); Clic(f, "bt_Valider_Click"); });
@@ -128,7 +128,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void note_CLA_remplit_les_poutres_presentes()
         {
-            using (var e = new Editeurs1("MILLS", "CALCUL"))
+            using (var e = new EditeursJeu("MILLS", "CALCUL"))
             {
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, om_Structure.typeStructure.volumeTecCLA));
                 e.Quand<FM_CalculCLA>(f =>
@@ -195,10 +195,10 @@ namespace NOEMI_ent.Tests
         public void note_Alsazo_porte_le_vent_et_les_elements_specifiques()
         {
             string fichier = Path.Combine(Path.GetTempPath(), "NC-alsazo-" + Guid.NewGuid().ToString("N") + ".docx");
-            using (FM_Tableau t = Editors2.Tableau())
+            using (FM_Tableau t = Editors.Tableau())
             using (new Modales())
             {
-                var s = new om_AlsazoV2(1, Editors2.Catalogue(t), t.MaListe.MonDecompte);
+                var s = new om_AlsazoV2(1, Editors.Catalogue(t), t.MaListe.MonDecompte);
                 om_CalculVent v = s.calculVent;
                 v.toutCalculer();
                 // The default structure has neither console nor crossing: no specific element.

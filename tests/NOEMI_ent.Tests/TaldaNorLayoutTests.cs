@@ -2,7 +2,7 @@ using System.Windows.Forms;
 using Noemi.Presentation;
 using Noemi.Presentation.TaldaNor;
 using Xunit;
-using static NOEMI_ent.Tests.Editeurs1;
+using static NOEMI_ent.Tests.EditeursJeu;
 
 namespace NOEMI_ent.Tests
 {
@@ -12,7 +12,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void TaldaNor_montre_le_panneau_du_mode_choisi()
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 bool[] volume = null, clavetage = null;
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, "TOURECHAF"));

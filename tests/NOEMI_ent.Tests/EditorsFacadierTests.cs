@@ -3,7 +3,7 @@ using System.Windows.Forms;
 using Noemi.Metier;
 using Noemi.Presentation;
 using Xunit;
-using static NOEMI_ent.Tests.Editors2;
+using static NOEMI_ent.Tests.Editors;
 
 namespace NOEMI_ent.Tests
 {
@@ -11,7 +11,7 @@ namespace NOEMI_ent.Tests
     /// Facadier: FM_ChoixMateriel "FACADIER" -> FM_Tableau.openFacadier -> FM_Facadier, its
     /// automatic generation (FM_Facadier_auto_simple / _complexe, om_CalculFacadierAuto) -> om_Facadier.
     /// </summary>
-    public class Editors2FacadierTests
+    public class EditorsFacadierTests
     {
         private static om_Facadier Generer(FM_Tableau t, string menu, System.Action<Form> auto, out Modales boites)
         {

@@ -3,12 +3,12 @@ using System.Windows.Forms;
 using Noemi.Metier;
 using Noemi.Presentation;
 using Xunit;
-using static NOEMI_ent.Tests.Editors2;
+using static NOEMI_ent.Tests.Editors;
 
 namespace NOEMI_ent.Tests
 {
     /// <summary>Pylone (MI edition): FM_Tableau.openPylone -> FM_Pylone -> om_Pylone, its PDF plan.</summary>
-    public class Editors2PyloneTests
+    public class EditorsPyloneTests
     {
         [Fact]
         public void Pylone_hauteur_hors_bandes_bloque_OK_puis_pylone_S_0_1_compte_et_plan_PDF()

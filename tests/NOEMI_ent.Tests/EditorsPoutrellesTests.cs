@@ -8,7 +8,7 @@ using Noemi.Presentation;
 using Noemi.Presentation.Calcul;
 using Noemi.Utilitaires;
 using Xunit;
-using static NOEMI_ent.Tests.Editeurs1;
+using static NOEMI_ent.Tests.EditeursJeu;
 
 namespace NOEMI_ent.Tests
 {
@@ -17,7 +17,7 @@ namespace NOEMI_ent.Tests
     /// user library user_BibPoutrelle.xml), opened from FM_CalculVolume's beam button as a user of the
     /// group has it (the registered mail of the group: ToolBox.isSOLTADEXDomain).
     /// </summary>
-    public class Editors1PoutrellesTests
+    public class EditorsPoutrellesTests
     {
         private const string Cle = @"Software\NOEMI";
 
@@ -70,7 +70,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void CEP_poutrelle_utilisateur_creee_enregistree_puis_proposee_et_calculee()
         {
-            using (var e = new Editeurs1("EE", "CALCUL"))
+            using (var e = new EditeursJeu("EE", "CALCUL"))
             using (new Registre(Cle + @"\mail"))
             {
                 S_WinReg.Instance.setNoemiReg("mail", "jean.test@group.example");
@@ -134,7 +134,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void CEP_poutrelles_utilisateur_modifiee_annulee_puis_validee_et_supprimee()
         {
-            using (var e = new Editeurs1("EE", "CALCUL"))
+            using (var e = new EditeursJeu("EE", "CALCUL"))
             using (new Registre(Cle + @"\mail"))
             {
                 S_WinReg.Instance.setNoemiReg("mail", "jean.test@group.example");

@@ -17,7 +17,7 @@ namespace NOEMI_ent.Tests
     /// Helpers of the structure editor tests: the main window as the program makes it
     /// after the licence check, its "+" button, and the answers to the modal forms it opens.
     /// </summary>
-    internal static class Editors2
+    internal static class Editors
     {
         public static string Dossier => AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\');
 
@@ -237,7 +237,7 @@ namespace NOEMI_ent.Tests
             return f =>
             {
                 UC_Materiel uc = f.Controls.Cast<Control>().SelectMany(Tous).OfType<UC_Materiel>().First(u => u.TypeMat == type);
-                Editors2.Appel(uc, "pictureBoxMateriel_Click", null, EventArgs.Empty);
+                Editors.Appel(uc, "pictureBoxMateriel_Click", null, EventArgs.Empty);
             };
         }
 

@@ -3,7 +3,7 @@ using System.Windows.Forms;
 using Noemi.Metier;
 using Noemi.Presentation;
 using Xunit;
-using static NOEMI_ent.Tests.Editors2;
+using static NOEMI_ent.Tests.Editors;
 
 namespace NOEMI_ent.Tests
 {
@@ -11,7 +11,7 @@ namespace NOEMI_ent.Tests
     /// Tourechaf, old files: FM_Tableau.openTec (the tourechaf branch of bt_nouveau_Click, and
     /// the reopening of a filed one) -> TEC_TourEchaf with TEC_HauteurTourechaf -> om_Tourechaf.
     /// </summary>
-    public class Editors2TourechafTests
+    public class EditorsTourechafTests
     {
         [Fact]
         public void Tourechaf_hauteur_saisie_donne_les_niveaux_de_cadres_puis_la_tour_est_comptee_et_tracee()

@@ -3,7 +3,7 @@ using System.Windows.Forms;
 using Noemi.Metier;
 using Noemi.Presentation;
 using Xunit;
-using static NOEMI_ent.Tests.Editors2;
+using static NOEMI_ent.Tests.Editors;
 
 namespace NOEMI_ent.Tests
 {
@@ -11,7 +11,7 @@ namespace NOEMI_ent.Tests
     /// Alsazo v1, old files: FM_Tableau.openCrab (the alsazo branch of bt_nouveau_Click, and the
     /// reopening of a filed one) -> ENT_Automatique and its ENT_* dialogs -> om_Alsazo.
     /// </summary>
-    public class Editors2AlsazoV1Tests
+    public class EditorsAlsazoV1Tests
     {
         [Fact]
         public void Alsazo_v1_hauteur_vide_refusee_puis_trop_haute_pour_la_base_refusee_puis_5_mailles_classees()

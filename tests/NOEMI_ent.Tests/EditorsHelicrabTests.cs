@@ -3,12 +3,12 @@ using System.Windows.Forms;
 using Noemi.Metier;
 using Noemi.Presentation;
 using Xunit;
-using static NOEMI_ent.Tests.Editors2;
+using static NOEMI_ent.Tests.Editors;
 
 namespace NOEMI_ent.Tests
 {
     /// <summary>Helicrab: FM_ChoixMateriel "HELICRAB" -> FM_Tableau.openHelicrab -> FM_Helicrab -> om_Helicrab.</summary>
-    public class Editors2HelicrabTests
+    public class EditorsHelicrabTests
     {
         [Fact]
         public void Helicrab_refuse_30m_puis_compte_et_trace_une_tour_de_10m35()

@@ -3,7 +3,7 @@ using System.Windows.Forms;
 using Noemi.Metier;
 using Noemi.Presentation;
 using Xunit;
-using static NOEMI_ent.Tests.Editors2;
+using static NOEMI_ent.Tests.Editors;
 
 namespace NOEMI_ent.Tests
 {
@@ -14,7 +14,7 @@ namespace NOEMI_ent.Tests
     /// (CreerDocumentDxf): that part, the wind calculation of the load page (om_CalculVent) and
     /// the WinForms wind dialogs run here.
     /// </summary>
-    public class Editors2AlsazoV2Tests
+    public class EditorsAlsazoV2Tests
     {
         [Fact]
         public void Alsazo_v2_structure_neuve_tracee_comme_openCrabv2_la_trace()

@@ -4,7 +4,7 @@ using Noemi.Metier;
 using Noemi.Metier.Volume;
 using Noemi.Presentation;
 using Xunit;
-using static NOEMI_ent.Tests.Editors2;
+using static NOEMI_ent.Tests.Editors;
 
 namespace NOEMI_ent.Tests
 {
@@ -16,7 +16,7 @@ namespace NOEMI_ent.Tests
     /// failed om_AlsazoV2 (field controleur) fails too in that process. These tests therefore run
     /// the Metier calls the controller and the pages make, never the controller itself.
     /// </summary>
-    public class Editors2AlsazoV2ReglesTests
+    public class EditorsAlsazoV2ReglesTests
     {
         private static om_AlsazoV2 Alsazo(FM_Tableau t) => new om_AlsazoV2(1, Catalogue(t), t.MaListe.MonDecompte);
 

@@ -11,7 +11,7 @@ namespace NOEMI_ent.Tests
     /// a reopened editor (openCrabv2 puts back the copy taken at opening) both go through
     /// om_AlsazoV2.copier, and the copy is drawn again from its settings.
     /// </summary>
-    public class Editors2AlsazoV2CopieTests
+    public class EditorsAlsazoV2CopieTests
     {
         [Fact]
         public void colonne_copiee_collee_garde_ses_diagonales_en_zigzag_et_ses_options()
@@ -46,8 +46,8 @@ namespace NOEMI_ent.Tests
                 j.Colonne(1, "collerContextToolStripMenuItem_Click_1");
                 var copie = (om_AlsazoV2)j.F.MaListe.MesStructures[1];
 
-                var plan = Editors2.Inserts(Editors2.PlanDxf(j.F, s));
-                Assert.Equal(plan, Editors2.Inserts(Editors2.PlanDxf(j.F, copie)));
+                var plan = Editors.Inserts(Editors.PlanDxf(j.F, s));
+                Assert.Equal(plan, Editors.Inserts(Editors.PlanDxf(j.F, copie)));
                 Assert.Equal(s.structure.rows[1].mailles.Select(m => m.niveaux.Count(n => n.isDiagoExt)),
                     copie.structure.rows[1].mailles.Select(m => m.niveaux.Count(n => n.isDiagoExt)));
                 Assert.Equal("bache", copie.calculVent.paramDescente.couverture);

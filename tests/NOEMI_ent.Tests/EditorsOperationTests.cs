@@ -5,17 +5,17 @@ using Noemi.Metier;
 using Noemi.Presentation;
 using Noemi.Presentation.CalculStructure;
 using Xunit;
-using static NOEMI_ent.Tests.Editeurs1;
+using static NOEMI_ent.Tests.EditeursJeu;
 
 namespace NOEMI_ent.Tests
 {
     /// <summary>Operation on structures: a column computed from other columns.</summary>
-    public class Editors1OperationTests
+    public class EditorsOperationTests
     {
         [Fact]
         public void Operation_A_moins_B_puis_max()
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 e.Volume(0, 7.5m, 5m);
                 e.Volume(1, 2.5m, 2.5m);
@@ -71,7 +71,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void Operation_rouverte_puis_annulee_garde_ses_quantites_dans_sa_colonne()
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 e.Volume(0, 7.5m, 5m);
                 e.Volume(1, 2.5m, 2.5m);

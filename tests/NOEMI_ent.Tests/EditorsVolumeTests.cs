@@ -6,17 +6,17 @@ using Noemi.Metier.Volume;
 using Noemi.Presentation;
 using Noemi.Presentation.Volume;
 using Xunit;
-using static NOEMI_ent.Tests.Editeurs1;
+using static NOEMI_ent.Tests.EditeursJeu;
 
 namespace NOEMI_ent.Tests
 {
     /// <summary>Volume (with its load calculation) and Belrirel, opened from FM_ChoixMateriel.</summary>
-    public class Editors1VolumeTests
+    public class EditorsVolumeTests
     {
         [Fact]
         public void Volume_5x2_50_a_4m_donne_ses_pieces_et_son_plan()
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
                 e.Quand<FM_Volume>(f =>
@@ -64,7 +64,7 @@ namespace NOEMI_ent.Tests
         [InlineData("ACCES CHANTIER 4P", "ESCALU650", 2, 4)]
         public void escaliers_de_chantier_a_6m(string tuile, string volee, int nbVolees, int nbPoteaux)
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, tuile));
                 e.Toujours<ENT_Hauteur_Roues>(f => Clic(f, "lb_hauteurInf_Click"));
@@ -91,7 +91,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void ajouter_une_colonne_puis_une_rangee_apres_les_avoir_toutes_retirees()
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
                 e.Quand<FM_Volume>(f =>
@@ -123,7 +123,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void stabilisateurs_en_ligne()
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
                 e.Quand<FM_Volume>(f =>
@@ -183,7 +183,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void descente_de_charge_du_volume()
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 om_Volume a300 = null, a600 = null;
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
@@ -227,7 +227,7 @@ namespace NOEMI_ent.Tests
         [InlineData(om_Structure.typeStructure.escalier_acier4p_mills, 4.3, "esc150nvol", "ESCACHAN-ESC150VOLEE", 2, 4)]
         public void Belrirel_a_5m(om_Structure.typeStructure type, double hauteur, string bloc, string blocRevit, int nb, int nbPoteaux)
         {
-            using (var e = new Editeurs1("MILLS"))
+            using (var e = new EditeursJeu("MILLS"))
             {
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, type));
                 e.Toujours<ENT_Hauteur_Roues>(f => Clic(f, "lb_hauteurInf_Click"));

@@ -4,7 +4,7 @@ using System.Windows.Forms;
 using Noemi.Metier;
 using Noemi.Presentation;
 using Xunit;
-using static NOEMI_ent.Tests.Editors2;
+using static NOEMI_ent.Tests.Editors;
 
 namespace NOEMI_ent.Tests
 {
@@ -13,7 +13,7 @@ namespace NOEMI_ent.Tests
     /// its pick tables TableauHauteur and TableauFace -> om_Talsavik_MDS; Talsavik Hexa
     /// (FM_TalsavikHexa, om_TalsavikHexa); their PDF plan (PlanPDF).
     /// </summary>
-    public class Editors2TalsavikTests
+    public class EditorsTalsavikTests
     {
         [Fact]
         public void Talsavik_MDS_choisi_dans_les_tableaux_compte_ses_modules_et_sort_son_plan_PDF()

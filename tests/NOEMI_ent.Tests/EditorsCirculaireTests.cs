@@ -3,12 +3,12 @@ using System.Windows.Forms;
 using Noemi.Metier;
 using Noemi.Presentation;
 using Xunit;
-using static NOEMI_ent.Tests.Editors2;
+using static NOEMI_ent.Tests.Editors;
 
 namespace NOEMI_ent.Tests
 {
     /// <summary>Circular scaffold: FM_ChoixMateriel "CIRCULAIRE" -> FM_Tableau.openCirculaire -> FM_Circulaire -> om_Circulaire.</summary>
-    public class Editors2CirculaireTests
+    public class EditorsCirculaireTests
     {
         [Fact]
         public void Circulaire_refuse_un_diametre_trop_petit_puis_compte_et_trace_une_tour_de_10m_de_diametre()

@@ -7,17 +7,17 @@ using Noemi.Presentation;
 using Noemi.Presentation.TaldaNor;
 using Noemi.Presentation.Tec;
 using Xunit;
-using static NOEMI_ent.Tests.Editeurs1;
+using static NOEMI_ent.Tests.EditeursJeu;
 
 namespace NOEMI_ent.Tests
 {
     /// <summary>TaldaNor tower volume (free drawing), opened from FM_ChoixMateriel.</summary>
-    public class Editors1TaldaNorTests
+    public class EditorsTaldaNorTests
     {
         [Fact]
         public void TaldaNor_tour_4_pieds()
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 FM_Verins verins = null;
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, "TOURECHAF"));
@@ -61,7 +61,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void TaldaNor_platelage_ne_double_ni_ne_perd_les_hauteurs_decoffrees()
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 int[] apresDouble = null, apresPerte = null;
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, "TOURECHAF"));
@@ -95,7 +95,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void TaldaNor_plan_refait_ne_double_pas_les_niveaux()
         {
-            using (var e = new Editeurs1())
+            using (var e = new EditeursJeu())
             {
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, "TOURECHAF"));
                 e.Quand<FM_TaldaNor>(f =>

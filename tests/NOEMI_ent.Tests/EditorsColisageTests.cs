@@ -5,7 +5,7 @@ using Noemi.Metier;
 using Noemi.Presentation;
 using Noemi.Presentation.Transport;
 using Xunit;
-using static NOEMI_ent.Tests.Editors2;
+using static NOEMI_ent.Tests.Editors;
 
 namespace NOEMI_ent.Tests
 {
@@ -14,7 +14,7 @@ namespace NOEMI_ent.Tests
     /// (FM_DemandeColisage) and files an om_Colisage; its plan button shows FM_Transport, its "+"
     /// button FM_InfoColisage.
     /// </summary>
-    public class Editors2ColisageTests
+    public class EditorsColisageTests
     {
         [Fact]
         public void Colisage_demande_apres_la_premiere_structure_compte_les_bacs_et_le_transport()

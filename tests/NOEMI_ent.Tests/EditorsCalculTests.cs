@@ -7,12 +7,12 @@ using Noemi.Metier.Calcul;
 using Noemi.Presentation;
 using Noemi.Presentation.Calcul;
 using Xunit;
-using static NOEMI_ent.Tests.Editeurs1;
+using static NOEMI_ent.Tests.EditeursJeu;
 
 namespace NOEMI_ent.Tests
 {
     /// <summary>The slab shoring calculations (CEP, PRE, CLA), opened from FM_ChoixMateriel behind the calculation licence.</summary>
-    public class Editors1CalculTests
+    public class EditorsCalculTests
     {
         /// <summary>Types into a TextBoxNum of a parameters control and lets its timer read it.</summary>
         private static void Saisir(object uc, string champ, string minuteur, string texte)
@@ -62,7 +62,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void CEP_dalle_6x4_50_a_3m()
         {
-            using (var e = new Editeurs1("EE", "CALCUL"))
+            using (var e = new EditeursJeu("EE", "CALCUL"))
             {
                 Bibliotheques();
                 string prix = Path.Combine(e.Dossier, "prix.xlsx");
@@ -146,7 +146,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void PRE_predalles_6x4_50_a_3m()
         {
-            using (var e = new Editeurs1("MILLS", "CALCUL"))
+            using (var e = new EditeursJeu("MILLS", "CALCUL"))
             {
                 Bibliotheques();
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, om_Structure.typeStructure.volumeTecPRE));
@@ -202,7 +202,7 @@ namespace NOEMI_ent.Tests
         [Fact]
         public void CLA_deux_poutres_a_4m()
         {
-            using (var e = new Editeurs1("MILLS", "CALCUL"))
+            using (var e = new EditeursJeu("MILLS", "CALCUL"))
             {
                 Bibliotheques();
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, om_Structure.typeStructure.volumeTecCLA));
