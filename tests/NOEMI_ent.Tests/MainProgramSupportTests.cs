@@ -18,17 +18,17 @@ using Xunit;
 namespace NOEMI_ent.Tests
 {
     /// <summary>
-    /// The gaps of the main program that jobs rest on (classes and data files that were missing):
+    /// What the main program's jobs rest on (classes and data files that were missing):
     /// the DXF writer's blocks in a plan, the parts database, the activation without its keys,
     /// the CAD count read through XmlFilterStreamReader. Modal windows are answered "No" and kept.
     /// </summary>
-    public class MainProgramGapsTests : IDisposable
+    public class MainProgramSupportTests : IDisposable
     {
         private static readonly string Dossier = AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\');
         private readonly List<string> boites = new List<string>();
         private readonly Timer timer = new Timer { Interval = 100 };
 
-        public MainProgramGapsTests()
+        public MainProgramSupportTests()
         {
             Constante.initConstante(Dossier, "EE");
             Directory.CreateDirectory(Constante.noemiAppDataPath);
@@ -65,7 +65,7 @@ namespace NOEMI_ent.Tests
             s.ecrireDxf.AddEntity(new Insert("ti100", 0f, 0f, 0f));
             s.ecrireDxf.AddEntity(new Insert("CotationBas_1", 0f, 0f, 2f));
             s.InitCartouche("P1", "01/02/2026", "Client", "Chantier");
-            string fichier = Path.Combine(Constante.tempPath, "gaps-plan.dxf");
+            string fichier = Path.Combine(Constante.tempPath, "support-plan.dxf");
             s.EcrireFichierDxf(fichier);
 
             // Read back: code/value pairs, sections closed, each block closed, each insert of a defined block.
@@ -119,7 +119,7 @@ namespace NOEMI_ent.Tests
             Assert.True(s.ecrireDxf.CopierFichier("ti100"));
             s.ecrireDxf.AddEntity(new Insert("ti100", 0f, 0f, 0f));
             s.InitCartouche("P1", "01/02/2026", "Client", "Chantier");
-            string fichier = Path.Combine(Constante.tempPath, "gaps-plan-imbrique.dxf");
+            string fichier = Path.Combine(Constante.tempPath, "support-plan-imbrique.dxf");
             s.EcrireFichierDxf(fichier);
 
             string[] l = File.ReadAllText(fichier).Replace("\r", "").Split('\n');
@@ -185,7 +185,7 @@ namespace NOEMI_ent.Tests
                 Application.DoEvents();
                 boites.Clear();
                 // The count the CAD add-in hands over ("dec FILE"), with characters XML 1.0 forbids.
-                string dec = Path.Combine(Constante.tempPath, "gaps-noemi_dec.xml");
+                string dec = Path.Combine(Constante.tempPath, "support-noemi_dec.xml");
                 File.WriteAllText(dec, "<?xml version=\"1.0\"?><dec><phases><phase id=\"Phase 1\"><pieces><piece><code>023699-2</code>"
                     + "<designation>GC\u0001de montage</designation><quantite>4</quantite><poids>0</poids><type>p</type></piece></pieces>"
                     + "<color>1</color></phase></phases><attributs><client>Client</client><chantier>Quai\u000Bnord</chantier><plan>P1</plan></attributs></dec>", Encoding.Default);
