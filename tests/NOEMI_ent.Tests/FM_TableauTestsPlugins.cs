@@ -119,8 +119,8 @@ namespace NOEMI_ent.Tests
                     string skp = Chemin(new VersionSKP().getPathFileInstallPlugin("2024"));
                     Directory.CreateDirectory(Path.GetDirectoryName(skp));
                     File.WriteAllText(skp, "");
-                    Champ<TextBox>(j.F, "tb_client").Text = "Client M31";
-                    Champ<TextBox>(j.F, "tb_Chantier").Text = "Chantier M31";
+                    Champ<TextBox>(j.F, "tb_client").Text = "Client Plans";
+                    Champ<TextBox>(j.F, "tb_Chantier").Text = "Chantier Plans";
 
                     // Two columns: a Tourechaf tower of 4.50 m (DXF, Revit and PDF plans), a
                     // Helicrab tower of 10.35 m (DXF, SketchUp and Revit plans).
@@ -162,8 +162,8 @@ namespace NOEMI_ent.Tests
                     using (var page = doc.GetPageReader(0))
                     {
                         Assert.Equal(1, doc.GetPageCount());
-                        Assert.Contains("Client M31", page.GetText());
-                        Assert.Contains("Chantier M31", page.GetText());
+                        Assert.Contains("Client Plans", page.GetText());
+                        Assert.Contains("Chantier Plans", page.GetText());
                     }
                 }
             }, @"C:\Program Files\Autodesk\Revit 2023", @"C:\Program Files\SketchUp\SketchUp 2024");
