@@ -60,7 +60,7 @@ namespace NOEMI_ent.Tests
 
                 // The old file: saved, then opened in a new main window; its column reopens the
                 // form on the scaffold as saved.
-                string fichier = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "e2-alsazo.ent");
+                string fichier = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "editeur-alsazo.ent");
                 t.sauve(fichier);
                 using (FM_Tableau t2 = Tableau(colonneEnPlus: false))
                 {

@@ -102,7 +102,6 @@ namespace NOEMI_ent.Tests
 
         public static void Clic(object f, string gestionnaire) => Appel(f, gestionnaire, null, EventArgs.Empty);
 
-        /// <summary>The "+" button of column index.</summary>
         /// <summary>What bt_nouveau_Click does for a structure type the EE menu does not offer.</summary>
         public static void Ouvrir(FM_Tableau t, string methode, om_Structure s)
         {
@@ -111,6 +110,7 @@ namespace NOEMI_ent.Tests
 
         public static CollectionPiece Catalogue(FM_Tableau t) => Champ<CollectionPiece>(t, "Piece_collec_All");
 
+        /// <summary>The "+" button of column index.</summary>
         public static Button Bouton(FM_Tableau t, int index)
         {
             return Champ<Panel>(t, "pan_boutons").Controls.OfType<Button>().First(b => b.Name.StartsWith("bt_Vert") && (int)b.Tag == index);
@@ -119,7 +119,7 @@ namespace NOEMI_ent.Tests
         /// <summary>The plan as "save the plan as DXF" writes it (FM_Tableau.enregistrerSousPlan).</summary>
         public static string PlanDxf(FM_Tableau t, om_Structure s)
         {
-            string fichier = Path.Combine(Path.GetTempPath(), "e2-" + Guid.NewGuid().ToString("N") + ".dxf");
+            string fichier = Path.Combine(Path.GetTempPath(), "editeur-" + Guid.NewGuid().ToString("N") + ".dxf");
             t.enregistrerSousPlan(s, fichier);
             string texte = File.ReadAllText(fichier);
             File.Delete(fichier);
@@ -129,7 +129,7 @@ namespace NOEMI_ent.Tests
         /// <summary>The PDF plan as FM_Tableau.ouvrirPlanPDF writes it (before showing it): its first bytes.</summary>
         public static string PlanPdf(FM_Tableau t, om_Structure s)
         {
-            string fichier = Path.Combine(Path.GetTempPath(), "e2-" + Guid.NewGuid().ToString("N") + ".pdf");
+            string fichier = Path.Combine(Path.GetTempPath(), "editeur-" + Guid.NewGuid().ToString("N") + ".pdf");
             s.InitCartouche("P1", "15/12/2026", "Client", "Chantier");
             s.EcrireFichierPDF(fichier);
             byte[] octets = File.ReadAllBytes(fichier);
@@ -153,11 +153,11 @@ namespace NOEMI_ent.Tests
             return res;
         }
 
-        /// <summary>Parts of column index: reference -> automatic count.</summary>
+        /// <summary>Parts of the structure: reference -> automatic count.</summary>
         public static Dictionary<string, int> Pieces(om_Structure s)
         {
             return s.mesCompteursPiece.Where(c => c.nombreAuto != 0)
-                .GroupBy(c => c.piece.Reference).ToDictionary(g => g.Key, g => (int)g.Sum(c => c.nombreAuto));
+                .GroupBy(c => c.piece.Reference).ToDictionary(g => g.Key, g => g.Sum(c => c.nombreAuto));
         }
     }
 

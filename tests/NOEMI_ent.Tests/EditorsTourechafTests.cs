@@ -50,7 +50,7 @@ namespace NOEMI_ent.Tests
 
                 // The old file: saved, then opened in a new main window; its column reopens the
                 // form on the tower as saved.
-                string fichier = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "e2-tourechaf.ent");
+                string fichier = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "editeur-tourechaf.ent");
                 t.sauve(fichier);
                 using (FM_Tableau t2 = Tableau(colonneEnPlus: false))
                 {
