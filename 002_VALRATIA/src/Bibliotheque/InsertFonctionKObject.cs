@@ -317,14 +317,14 @@ namespace VALRATIA.Bibliotheque
                                 Location3p location3P = new Location3p();
                                 Rec rec = location3P.calculerRec(new Noemi.Utilitaires.DAO.Point(pSnap1.X, pSnap1.Y), new Noemi.Utilitaires.DAO.Point(pSnap2.X, pSnap2.Y), new Noemi.Utilitaires.DAO.Point(p3.X, p3.Y));
 
-                                double d1 = Math.Round(ConvertUtils.ConvertFromInternalUnits(rec.D1), 2);
-                                double d2 = Math.Round(ConvertUtils.ConvertFromInternalUnits(rec.D2), 2);
+                                double longueur = Math.Round(ConvertUtils.ConvertFromInternalUnits(rec.D1), 2);
+                                double largeur = Math.Round(ConvertUtils.ConvertFromInternalUnits(rec.D2), 2);
 
-                                // The name is built both ways, d1 by d2 and d2 by d1, because an
-                                // existing deck may be named in either order.
-                                typeMoise = getTypePlancher(d1, d2);
+                                // The name is built both ways, longueur by largeur and largeur by
+                                // longueur, because an existing deck may be named in either order.
+                                typeMoise = getTypePlancher(longueur, largeur);
                                 typeMsg = "Planchers (" + typeMoise + ")";
-                                string typeMoise2 = getTypePlancher(d2, d1);
+                                string typeMoise2 = getTypePlancher(largeur, longueur);
 
                                 foreach (Element element in filteredElementList)
                                 {
@@ -338,14 +338,14 @@ namespace VALRATIA.Bibliotheque
                                             if (ShouldDeletePant(element, Math.Round(pSnap1.Z, 3)))
                                             {
                                                 elementList.Add(element);
-                                                typeMoise = getTypePlancher(d1, d2);
+                                                typeMoise = getTypePlancher(longueur, largeur);
                                                 typeMsg = "Planchers (" + typeMoise + ")";
                                             }
 
                                             continue;
                                         }
                                         elementList.Add(element);
-                                        typeMoise = getTypeTrappe(d1, d2);
+                                        typeMoise = getTypeTrappe(longueur, largeur);
                                         // A 70 cm wide deck named "pl70xxx0a" or "plxxx070a"
                                         // becomes the trapdoor "pantbxxx060e" of the same length.
                                         int? result = ExtractValueFromString(typeMoise);
