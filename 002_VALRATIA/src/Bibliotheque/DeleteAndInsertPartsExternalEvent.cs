@@ -1026,9 +1026,9 @@ namespace VALRATIA.Bibliotheque
             GeometryElement geo = elem.get_Geometry(opts);
             if (geo == null) return null;
 
-            foreach (GeometryObject obj in geo)
+            foreach (GeometryObject geometryObject in geo)
             {
-                if (obj is GeometryInstance gi)
+                if (geometryObject is GeometryInstance gi)
                 {
                     return gi.Transform;
                 }
