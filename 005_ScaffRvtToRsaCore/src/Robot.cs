@@ -197,8 +197,8 @@ namespace ScaffRvtToRsa.Core
 
                 objectsServer.CreateContour(objectNumber, arr);
 
-                var obj = (RobotOM.IRobotObjObject)objectsServer.Get(objectNumber);
-                obj.Initialize();
+                var contour = (RobotOM.IRobotObjObject)objectsServer.Get(objectNumber);
+                contour.Initialize();
 
                 // AJOUT : label directionnel pour directionX/Y
                 string typeUpper = elem.Type.ToUpperInvariant();
@@ -213,8 +213,8 @@ namespace ScaffRvtToRsa.Core
                 {
                     direction = "Direction X"; // Unidirectionnel pour autres types
                 }
-                obj.SetLabel(RobotOM.IRobotLabelType.I_LT_CLADDING, direction);
-                obj.Update();
+                contour.SetLabel(RobotOM.IRobotLabelType.I_LT_CLADDING, direction);
+                contour.Update();
 
                 objectNumber++;
             }
