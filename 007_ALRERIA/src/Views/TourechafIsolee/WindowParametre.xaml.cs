@@ -55,15 +55,15 @@ namespace ALRERIA.Views.TourechafIsolee
 
         private void supprimer_Click(object sender, RoutedEventArgs e)
         {
-            List<Parametre> list = new List<Parametre>();
+            List<Parametre> parametresSelectionnes = new List<Parametre>();
             // The selected items are copied first, because removing from parametreList while
             // walking SelectedItems would change that list mid-loop.
             for (int i = 0; i < maDataGrid.SelectedItems.Count; i++)
             {
-                list.Add((Parametre)maDataGrid.SelectedItems[i]);
+                parametresSelectionnes.Add((Parametre)maDataGrid.SelectedItems[i]);
             }
 
-            foreach (var parametre in list)
+            foreach (var parametre in parametresSelectionnes)
             {
                 parametreList.Remove(parametre);
             }
