@@ -307,14 +307,14 @@ namespace VALRATIA.DescenteDeCharges
                     foreach (Autodesk.Revit.DB.ElementId id in instance.GetSubComponentIds())
                     {
                         Autodesk.Revit.DB.Element element = doc.GetElement(id);
-                        Autodesk.Revit.DB.FamilyInstance instance1 = element as Autodesk.Revit.DB.FamilyInstance;
+                        Autodesk.Revit.DB.FamilyInstance sousInstance = element as Autodesk.Revit.DB.FamilyInstance;
 
-                        if (instance1 != null)
+                        if (sousInstance != null)
                         {
                             // Parts already in any group are neither re-added nor descended into.
-                            if (instance1 != null && !elementOnTheList(id, listeratio1_1) && !elementOnTheList(id, listeratio1_2) && !elementOnTheList(id, listeratio1_4))
+                            if (sousInstance != null && !elementOnTheList(id, listeratio1_1) && !elementOnTheList(id, listeratio1_2) && !elementOnTheList(id, listeratio1_4))
                             {
-                                if (instance1.Symbol.LookupParameter("supplier_code") != null)
+                                if (sousInstance.Symbol.LookupParameter("supplier_code") != null)
                                 {
 
                                     selectedElements.Add(element);
@@ -357,13 +357,13 @@ namespace VALRATIA.DescenteDeCharges
                     {
                         Autodesk.Revit.DB.Element element = doc.GetElement(id);
 
-                        Autodesk.Revit.DB.FamilyInstance instance1 = element as Autodesk.Revit.DB.FamilyInstance;
-                        if (instance1 != null)
+                        Autodesk.Revit.DB.FamilyInstance sousInstance = element as Autodesk.Revit.DB.FamilyInstance;
+                        if (sousInstance != null)
                         {
-                            if (instance1 != null && !elementOnTheList(id, listeratio1_1) && !elementOnTheList(id, listeratio1_2) && !elementOnTheList(id, listeratio1_4))
+                            if (sousInstance != null && !elementOnTheList(id, listeratio1_1) && !elementOnTheList(id, listeratio1_2) && !elementOnTheList(id, listeratio1_4))
                             {
                                 string codes = "";
-                                Parameter p = instance1.Symbol.LookupParameter("supplier_code");
+                                Parameter p = sousInstance.Symbol.LookupParameter("supplier_code");
                                 if (p != null)
                                 {
                                     codes = p.AsString();
@@ -511,9 +511,9 @@ namespace VALRATIA.DescenteDeCharges
         private bool elementOnTheList(Autodesk.Revit.DB.ElementId id, List<Autodesk.Revit.DB.Element> liste)
         {
             bool isOnTheList = false;
-            foreach (Autodesk.Revit.DB.Element element1 in liste)
+            foreach (Autodesk.Revit.DB.Element element in liste)
             {
-                Autodesk.Revit.DB.ElementId sId = element1?.Id;
+                Autodesk.Revit.DB.ElementId sId = element?.Id;
                 isOnTheList = isOnTheList || sId == id;
             }
 
@@ -673,9 +673,9 @@ namespace VALRATIA.DescenteDeCharges
                     {
                         if (element is FamilyInstance instance && !parentOnTheList(instance, liste))
                         {
-                            Element element1 = instance.Symbol;
-                            Parameter productParam = element1.LookupParameter("supplier_weight");
-                            Parameter cdtParam = element1.LookupParameter("supplier_code");
+                            Element symbole = instance.Symbol;
+                            Parameter productParam = symbole.LookupParameter("supplier_weight");
+                            Parameter cdtParam = symbole.LookupParameter("supplier_code");
                             if (productParam != null && cdtParam != null)
                             {
                                 total += productParam.AsDouble();
@@ -716,12 +716,12 @@ namespace VALRATIA.DescenteDeCharges
             {
                 foreach (ElementId id in instance.GetSubComponentIds())
                 {
-                    Element element1 = doc.GetElement(id);
-                    if (element1 is FamilyInstance instance1)
+                    Element sousElement = doc.GetElement(id);
+                    if (sousElement is FamilyInstance sousInstance)
                     {
-                        Element element2 = instance1.Symbol;
-                        Parameter productParam = element2.LookupParameter("supplier_weight");
-                        Parameter cdtParam = element2.LookupParameter("supplier_code");
+                        Element symbole = sousInstance.Symbol;
+                        Parameter productParam = symbole.LookupParameter("supplier_weight");
+                        Parameter cdtParam = symbole.LookupParameter("supplier_code");
                         if (productParam != null && cdtParam != null)
                         {
                             total += productParam.AsDouble();
