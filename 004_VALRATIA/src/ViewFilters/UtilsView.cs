@@ -240,10 +240,10 @@ namespace VALRATIA.ViewFilters
             {
                 inverted = true;
                 FilterRule innerRule = (srcRule as FilterInverseRule).GetInnerRule();
-                bool invert2 = false;
-                FilterRule result = ReflectToInnerRule(innerRule, out invert2);
+                bool innerInverted = false;
+                FilterRule result = ReflectToInnerRule(innerRule, out innerInverted);
                 // An inverted inner result flips this level back to not inverted.
-                if (invert2)
+                if (innerInverted)
                 {
                     inverted = false;
                 }
