@@ -313,12 +313,12 @@ namespace VALRATIA.FamilyEdit
                     if (elem is FamilyInstance)
                     {
                         FamilyInstance instance = (FamilyInstance)elem;
-                        Family fam0 = instance.Symbol.Family;
+                        Family pickedFamily = instance.Symbol.Family;
                         // Only towers of another family are replaced; picking an instance of the
                         // new family is ignored.
-                        if (instance.Name.Contains("NOEMI_TOEC") && fam0.Name != fam.Name)
+                        if (instance.Name.Contains("NOEMI_TOEC") && pickedFamily.Name != fam.Name)
                         {
-                            string pickedFamilyName = fam0.Name;
+                            string pickedFamilyName = pickedFamily.Name;
                             // The family name of the picked instance drives both the lookup and
                             // the delete.
                             var listInstance = getListFamilyInstances(doc, pickedFamilyName);
