@@ -116,12 +116,12 @@ public partial class FM_TaldaNor : Form
 		{
 			// There is one more post row than bay rows because posts sit on both edges of each
 			// bay, e.g. 3 bay rows need 4 post rows. With no bay rows nothing is inserted.
-			int num = heightRangeeList.Count;
-			if (num > 0)
+			int hCount = heightRangeeList.Count;
+			if (hCount > 0)
 			{
-				num++;
+				hCount++;
 			}
-			for (int i = 0; i < num; i++)
+			for (int i = 0; i < hCount; i++)
 			{
 				InfoPoteau value = new InfoPoteau();
 				listInfoPoteau[i].Insert(pos, value);
@@ -188,9 +188,9 @@ public partial class FM_TaldaNor : Form
 				// column. The column is blocked when a tower or extension cell has a link on one
 				// side and a non-tower cell on the other, so removing it would leave that link
 				// hanging.
-				bool flag = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[3]) && InfoMaille.MailleIsLiaison(infoMaille.tMaille[7]);
-				bool flag2 = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[7]) && InfoMaille.MailleIsLiaison(infoMaille.tMaille[3]);
-				if (flag || flag2)
+				bool ext = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[3]) && InfoMaille.MailleIsLiaison(infoMaille.tMaille[7]);
+				bool inter = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[7]) && InfoMaille.MailleIsLiaison(infoMaille.tMaille[3]);
+				if (ext || inter)
 				{
 					result = true;
 					break;
@@ -210,9 +210,9 @@ public partial class FM_TaldaNor : Form
 		for (int i = 0; i < heightRangeeList.Count; i++)
 		{
 			bool isTec = listInfoMaille[i][index].isTec;
-			bool flag = index != 0 && listInfoMaille[i][index - 1].isLiaison;
-			bool flag2 = index != widthRangeeList.Count - 1 && listInfoMaille[i][index + 1].isLiaison;
-			if (isTec && (flag || flag2))
+			bool prec = index != 0 && listInfoMaille[i][index - 1].isLiaison;
+			bool next = index != widthRangeeList.Count - 1 && listInfoMaille[i][index + 1].isLiaison;
+			if (isTec && (prec || next))
 			{
 				result = true;
 				break;
@@ -314,9 +314,9 @@ public partial class FM_TaldaNor : Form
 			{
 				// As in isAttLiaisonWidth, either order matches: a bracket on one side and a
 				// non-tower cell on the other.
-				bool flag = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[3]) && InfoMaille.MailleIsConsole(infoMaille.tMaille[7]);
-				bool flag2 = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[7]) && InfoMaille.MailleIsConsole(infoMaille.tMaille[3]);
-				if (flag || flag2)
+				bool ext = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[3]) && InfoMaille.MailleIsConsole(infoMaille.tMaille[7]);
+				bool inter = InfoMaille.MailleIsNotStructTec(infoMaille.tMaille[7]) && InfoMaille.MailleIsConsole(infoMaille.tMaille[3]);
+				if (ext || inter)
 				{
 					result = true;
 					break;
@@ -337,13 +337,13 @@ public partial class FM_TaldaNor : Form
 		{
 			return true;
 		}
-		bool flag2 = true;
-		bool flag3 = true;
+		bool vide1 = true;
+		bool vide2 = true;
 		for (int i = 0; i < heightRangeeList.Count; i++)
 		{
 			if (!listInfoMaille[i][index - 1].isVide && !listInfoMaille[i][index - 1].isMur)
 			{
-				flag2 = false;
+				vide1 = false;
 				break;
 			}
 		}
@@ -351,58 +351,58 @@ public partial class FM_TaldaNor : Form
 		{
 			if (!listInfoMaille[j][index + 1].isVide && !listInfoMaille[j][index + 1].isMur)
 			{
-				flag3 = false;
+				vide2 = false;
 				break;
 			}
 		}
-		return flag2 ^ flag3;
+		return vide1 ^ vide2;
 	}
 
 	private void bt_morePanelWidth_Click(object sender, EventArgs e)
 	{
 		// The clicked "+" button's position in widthPbMore is the insertion index: button k
 		// inserts before current column k, and the last button appends.
-		int num = widthPbMore.IndexOf((Control)sender);
-		if (num < 0)
+		int index = widthPbMore.IndexOf((Control)sender);
+		if (index < 0)
 		{
 			return;
 		}
-		int num2 = (int)cbb_LongueurTec.SelectedValue;
-		insertWidthLabelMaille(num, num2);
-		insertWidthControlPoteau(num);
-		insertWidthControlMaille(num);
+		int value = (int)cbb_LongueurTec.SelectedValue;
+		insertWidthLabelMaille(index, value);
+		insertWidthControlPoteau(index);
+		insertWidthControlMaille(index);
 		// A column inserted next to an extension becomes an extension too, at the 35 cm used for
 		// extensions. For index 0 only the east neighbour is checked, otherwise only the west one.
-		if (num > 0)
+		if (index > 0)
 		{
-			if (widthRangeeList[num - 1].isExtension)
+			if (widthRangeeList[index - 1].isExtension)
 			{
-				widthRangeeList[num].isExtension = true;
-				widthRangeeList[num].cmDimension = 35;
+				widthRangeeList[index].isExtension = true;
+				widthRangeeList[index].cmDimension = 35;
 			}
 		}
-		else if (num < widthRangeeList.Count - 1 && widthRangeeList[num + 1].isExtension)
+		else if (index < widthRangeeList.Count - 1 && widthRangeeList[index + 1].isExtension)
 		{
-			widthRangeeList[num].isExtension = true;
-			widthRangeeList[num].cmDimension = 35;
+			widthRangeeList[index].isExtension = true;
+			widthRangeeList[index].cmDimension = 35;
 		}
 		// Each new cell is set up from its west and east neighbours in the same row, and is an
 		// extension or bracket when either its column or its row is one.
 		int count = heightRangeeList.Count;
 		for (int i = 0; i < count; i++)
 		{
-			InfoMaille infoMaille = listInfoMaille[i][num];
+			InfoMaille infoMaille = listInfoMaille[i][index];
 			InfoMaille tMailleWest = null;
 			InfoMaille tMailleEast = null;
-			if (num > 0)
+			if (index > 0)
 			{
-				tMailleWest = listInfoMaille[i][num - 1];
+				tMailleWest = listInfoMaille[i][index - 1];
 			}
-			if (num < widthRangeeList.Count - 1)
+			if (index < widthRangeeList.Count - 1)
 			{
-				tMailleEast = listInfoMaille[i][num + 1];
+				tMailleEast = listInfoMaille[i][index + 1];
 			}
-			infoMaille.paramInsertMaille(tMailleWest, tMailleEast, widthRangeeList[num].isExtension || heightRangeeList[i].isExtension, widthRangeeList[num].isConsole || heightRangeeList[i].isConsole, cb_Platelage.Checked);
+			infoMaille.paramInsertMaille(tMailleWest, tMailleEast, widthRangeeList[index].isExtension || heightRangeeList[i].isExtension, widthRangeeList[index].isConsole || heightRangeeList[i].isConsole, cb_Platelage.Checked);
 		}
 		// The extra "+" button is added only after the column, so button and column counts stay
 		// one apart.
@@ -443,43 +443,43 @@ public partial class FM_TaldaNor : Form
 	/// </summary>
 	private void bt_morePanelHeight_Click(object sender, EventArgs e)
 	{
-		int num = heightPbMore.IndexOf((Control)sender);
-		if (num < 0)
+		int index = heightPbMore.IndexOf((Control)sender);
+		if (index < 0)
 		{
 			return;
 		}
-		int num2 = (int)cbb_LargeurTec.SelectedValue;
-		insertHeightLabelMaille(num, num2);
-		insertHeightControlPoteau(num);
-		insertHeightControlMaille(num);
-		if (num > 0)
+		int value = (int)cbb_LargeurTec.SelectedValue;
+		insertHeightLabelMaille(index, value);
+		insertHeightControlPoteau(index);
+		insertHeightControlMaille(index);
+		if (index > 0)
 		{
-			if (heightRangeeList[num - 1].isExtension)
+			if (heightRangeeList[index - 1].isExtension)
 			{
-				heightRangeeList[num].isExtension = true;
-				heightRangeeList[num].cmDimension = 35;
+				heightRangeeList[index].isExtension = true;
+				heightRangeeList[index].cmDimension = 35;
 			}
 		}
-		else if (num < heightRangeeList.Count - 1 && heightRangeeList[num + 1].isExtension)
+		else if (index < heightRangeeList.Count - 1 && heightRangeeList[index + 1].isExtension)
 		{
-			heightRangeeList[num].isExtension = true;
-			heightRangeeList[num].cmDimension = 35;
+			heightRangeeList[index].isExtension = true;
+			heightRangeeList[index].cmDimension = 35;
 		}
 		int count = widthRangeeList.Count;
 		for (int i = 0; i < count; i++)
 		{
-			InfoMaille infoMaille = listInfoMaille[num][i];
+			InfoMaille infoMaille = listInfoMaille[index][i];
 			InfoMaille tMailleWest = null;
 			InfoMaille tMailleEast = null;
-			if (num > 0)
+			if (index > 0)
 			{
-				tMailleWest = listInfoMaille[num - 1][i];
+				tMailleWest = listInfoMaille[index - 1][i];
 			}
-			if (num < heightRangeeList.Count - 1)
+			if (index < heightRangeeList.Count - 1)
 			{
-				tMailleEast = listInfoMaille[num + 1][i];
+				tMailleEast = listInfoMaille[index + 1][i];
 			}
-			infoMaille.paramInsertMaille(tMailleWest, tMailleEast, heightRangeeList[num].isExtension || widthRangeeList[i].isExtension, heightRangeeList[num].isConsole || widthRangeeList[i].isConsole, cb_Platelage.Checked, isHeight: true);
+			infoMaille.paramInsertMaille(tMailleWest, tMailleEast, heightRangeeList[index].isExtension || widthRangeeList[i].isExtension, heightRangeeList[index].isConsole || widthRangeeList[i].isConsole, cb_Platelage.Checked, isHeight: true);
 		}
 		insertHeightPbMore(heightPbMore.Count);
 		updatePanel();
@@ -622,15 +622,15 @@ public partial class FM_TaldaNor : Form
 
 	private void rotationPlancherToolStripMenuItem_Click(object sender, EventArgs e)
 	{
-		InfoMaille obj = currentMaille;
-		obj.isRotationPlancher = !obj.isRotationPlancher;
+		InfoMaille iMaille = currentMaille;
+		iMaille.isRotationPlancher = !iMaille.isRotationPlancher;
 		updatePanel(isLiaison: false);
 	}
 
 	private void ajouterPlancherToolStripMenuItem_Click(object sender, EventArgs e)
 	{
-		InfoMaille obj = currentMaille;
-		obj.isPlancher = !obj.isPlancher;
+		InfoMaille iMaille = currentMaille;
+		iMaille.isPlancher = !iMaille.isPlancher;
 		updatePanel(isLiaison: false);
 	}
 
@@ -679,24 +679,24 @@ public partial class FM_TaldaNor : Form
 	{
 		if (currentRangeeIsWidth)
 		{
-			int num = widthRangeeList.IndexOf(currentRangee);
+			int index = widthRangeeList.IndexOf(currentRangee);
 			for (int i = 0; i < heightRangeeList.Count; i++)
 			{
-				listInfoMaille[i][num].isPlancher = listInfoMaille[i][num].isPlancherPossible();
+				listInfoMaille[i][index].isPlancher = listInfoMaille[i][index].isPlancherPossible();
 			}
 			return;
 		}
-		int num2 = heightRangeeList.IndexOf(currentRangee);
+		int index2 = heightRangeeList.IndexOf(currentRangee);
 		for (int j = 0; j < widthRangeeList.Count; j++)
 		{
-			listInfoMaille[num2][j].isPlancher = listInfoMaille[num2][j].isPlancherPossible();
+			listInfoMaille[index2][j].isPlancher = listInfoMaille[index2][j].isPlancherPossible();
 		}
 	}
 
 	private void dimensionToolStripMenuItem_Click(object sender, EventArgs e)
 	{
-		int num = (int)((ToolStripMenuItem)sender).Tag;
-		currentRangee.cmDimension = num;
+		int cmDim = (int)((ToolStripMenuItem)sender).Tag;
+		currentRangee.cmDimension = cmDim;
 		if (currentRangee.isConsole)
 		{
 			majPlancherConsole();
@@ -747,17 +747,17 @@ public partial class FM_TaldaNor : Form
 	{
 		if (currentRangeeIsWidth)
 		{
-			int num = widthRangeeList.IndexOf(currentRangee);
+			int index = widthRangeeList.IndexOf(currentRangee);
 			// A link row must be an inner row with a size isLiaisonDimPossible accepts, must have
 			// at least one cell where a link can go, and must not touch a tower already bordering
 			// a link.
-			if (isLiaisonPossibleWidth(num) && isAttNotLiaisonWidth(num) && InfoStructureTec.isLiaisonDimPossible(currentRangee.cmDimension) && num > 0 && num < widthRangeeList.Count - 1)
+			if (isLiaisonPossibleWidth(index) && isAttNotLiaisonWidth(index) && InfoStructureTec.isLiaisonDimPossible(currentRangee.cmDimension) && index > 0 && index < widthRangeeList.Count - 1)
 			{
 				currentRangee.isExtension = false;
 				currentRangee.isConsole = false;
 				for (int i = 0; i < heightRangeeList.Count; i++)
 				{
-					listInfoMaille[i][num].addLiaison(cb_Platelage.Checked);
+					listInfoMaille[i][index].addLiaison(cb_Platelage.Checked);
 				}
 			}
 			else
@@ -767,14 +767,14 @@ public partial class FM_TaldaNor : Form
 		}
 		else
 		{
-			int num2 = heightRangeeList.IndexOf(currentRangee);
-			if (isLiaisonPossibleHeight(num2) && isAttNotLiaisonHeight(num2) && InfoStructureTec.isLiaisonDimPossible(currentRangee.cmDimension) && num2 > 0 && num2 < heightRangeeList.Count - 1)
+			int index = heightRangeeList.IndexOf(currentRangee);
+			if (isLiaisonPossibleHeight(index) && isAttNotLiaisonHeight(index) && InfoStructureTec.isLiaisonDimPossible(currentRangee.cmDimension) && index > 0 && index < heightRangeeList.Count - 1)
 			{
 				currentRangee.isExtension = false;
 				currentRangee.isConsole = false;
 				for (int j = 0; j < widthRangeeList.Count; j++)
 				{
-					listInfoMaille[num2][j].addLiaison(cb_Platelage.Checked);
+					listInfoMaille[index][j].addLiaison(cb_Platelage.Checked);
 				}
 			}
 			else
@@ -870,8 +870,8 @@ public partial class FM_TaldaNor : Form
 		bool isDiag = ((ToolStripItem)(ToolStripMenuItem)sender).Name == "extensionAvecDiagonaleToolStripMenuItem";
 		if (currentRangeeIsWidth)
 		{
-			int num = widthRangeeList.IndexOf(currentRangee);
-			if (isExtensionPossibleWidth(num))
+			int index = widthRangeeList.IndexOf(currentRangee);
+			if (isExtensionPossibleWidth(index))
 			{
 				currentRangee.isConsole = false;
 				currentRangee.isExtension = true;
@@ -882,8 +882,8 @@ public partial class FM_TaldaNor : Form
 		}
 		else
 		{
-			int num2 = heightRangeeList.IndexOf(currentRangee);
-			if (isExtensionPossibleHeight(num2))
+			int index = heightRangeeList.IndexOf(currentRangee);
+			if (isExtensionPossibleHeight(index))
 			{
 				currentRangee.isConsole = false;
 				currentRangee.isExtension = true;
@@ -896,24 +896,24 @@ public partial class FM_TaldaNor : Form
 
 	private void ajouterConsoleRangeeToolStripMenuItem_Click(object sender, EventArgs e)
 	{
-		int num = 0;
+		int nbConsoles = 0;
 		if (currentRangeeIsWidth)
 		{
-			int num2 = widthRangeeList.IndexOf(currentRangee);
-			if (!isAttNotLiaisonWidth(num2))
+			int index = widthRangeeList.IndexOf(currentRangee);
+			if (!isAttNotLiaisonWidth(index))
 			{
 				showMsgIsLiaison();
 			}
-			else if (!isConsolePossibleWidth(num2))
+			else if (!isConsolePossibleWidth(index))
 			{
 				showMsgConsoleImpossible();
 			}
 			else
 			{
 				// The row is marked as a bracket only when paramModifConsoleWidth reports through
-				// num that more than zero cells changed; brackets are fixed at 70 cm.
-				paramModifConsoleWidth(currentRangee, ref num);
-				if (num > 0)
+				// nbConsoles that more than zero cells changed; brackets are fixed at 70 cm.
+				paramModifConsoleWidth(currentRangee, ref nbConsoles);
+				if (nbConsoles > 0)
 				{
 					currentRangee.isExtension = false;
 					currentRangee.isConsole = true;
@@ -924,19 +924,19 @@ public partial class FM_TaldaNor : Form
 		}
 		else
 		{
-			int num3 = heightRangeeList.IndexOf(currentRangee);
-			if (!isAttNotLiaisonHeight(num3))
+			int index = heightRangeeList.IndexOf(currentRangee);
+			if (!isAttNotLiaisonHeight(index))
 			{
 				showMsgIsLiaison();
 			}
-			else if (!isConsolePossibleHeight(num3))
+			else if (!isConsolePossibleHeight(index))
 			{
 				showMsgConsoleImpossible();
 			}
 			else
 			{
-				paramModifConsoleHeight(currentRangee, ref num);
-				if (num > 0)
+				paramModifConsoleHeight(currentRangee, ref nbConsoles);
+				if (nbConsoles > 0)
 				{
 					currentRangee.isExtension = false;
 					currentRangee.isConsole = true;
