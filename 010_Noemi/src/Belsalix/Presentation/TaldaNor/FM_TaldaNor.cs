@@ -139,7 +139,7 @@ public partial class FM_TaldaNor : Form
 		Control label = infoRangee.createLabelRangee();
 		label.Click += labelMailleWidth_Click;
 		widthRangeeList.Insert(index, infoRangee);
-		((Control)panelStruct).Controls.Add(label);
+		panelStruct.Controls.Add(label);
 		Control control = iStructureTec.createPictureBoxLess(infoRangee);
 		control.Click += bt_lessPanelWidth_Click;
 		label.Controls.Add(control);
@@ -157,7 +157,7 @@ public partial class FM_TaldaNor : Form
 		Control control = iStructureTec.createPictureBoxMore();
 		control.Click += bt_morePanelWidth_Click;
 		widthPbMore.Insert(index, control);
-		((Control)panelStruct).Controls.Add(control);
+		panelStruct.Controls.Add(control);
 	}
 
 	private void verifiedRmWidthControls(int index)
@@ -244,10 +244,10 @@ public partial class FM_TaldaNor : Form
 		InfoRangee infoRangee = widthRangeeList[index];
 		infoRangee.rmControlRangee();
 		widthRangeeList.Remove(infoRangee);
-		Control item = Enumerable.Last<Control>((IEnumerable<Control>)widthPbMore);
-		((Control)panelStruct).Controls.Remove(item);
+		Control item = widthPbMore.Last();
+		panelStruct.Controls.Remove(item);
 		widthPbMore.Remove(item);
-		((Component)(object)item).Dispose();
+		item.Dispose();
 		// Every post row is trimmed, including the extra post row that insertWidthControlPoteau
 		// fills beyond heightRangeeList.Count.
 		for (int i = 0; i < heightRangeeList.Count; i++)
@@ -427,11 +427,11 @@ public partial class FM_TaldaNor : Form
 	private void labelMailleWidth_Click(object sender, EventArgs e)
 	{
 		InfoRangee rWidth = (InfoRangee)((Control)sender).Tag;
-		if (((MouseEventArgs)(object)e).Button == MouseButtons.Left)
+		if (((MouseEventArgs)e).Button == MouseButtons.Left)
 		{
 			showContextMenuDimensionWidth(rWidth);
 		}
-		else if (((MouseEventArgs)(object)e).Button == MouseButtons.Right)
+		else if (((MouseEventArgs)e).Button == MouseButtons.Right)
 		{
 			showContextMenuDimensionWidth(rWidth);
 		}
@@ -501,11 +501,11 @@ public partial class FM_TaldaNor : Form
 	private void labelMailleHeight_Click(object sender, EventArgs e)
 	{
 		InfoRangee rHeight = (InfoRangee)((Control)sender).Tag;
-		if (((MouseEventArgs)(object)e).Button == MouseButtons.Left)
+		if (((MouseEventArgs)e).Button == MouseButtons.Left)
 		{
 			showContextMenuDimensionHeight(rHeight);
 		}
-		else if (((MouseEventArgs)(object)e).Button == MouseButtons.Right)
+		else if (((MouseEventArgs)e).Button == MouseButtons.Right)
 		{
 			showContextMenuDimensionHeight(rHeight);
 		}
@@ -717,13 +717,13 @@ public partial class FM_TaldaNor : Form
 	{
 		timerUserDim.Stop();
 		int result;
-		if (int.TryParse(((ToolStripItem)contextMenuUserDim).Text, out result))
+		if (int.TryParse(contextMenuUserDim.Text, out result))
 		{
 			// Below 35 cm the text is reset to 35 and nothing is applied; that change restarts the
 			// timer, and 35 is applied on the next tick. Text that does not parse is ignored.
 			if (result < 35)
 			{
-				((ToolStripItem)contextMenuUserDim).Text = "35";
+				contextMenuUserDim.Text = "35";
 				return;
 			}
 			currentRangee.cmDimension = result;
@@ -867,7 +867,7 @@ public partial class FM_TaldaNor : Form
 	{
 		// The menu item's name tells whether the extension uses a diagonal; both entries share
 		// this handler.
-		bool isDiag = ((ToolStripItem)(ToolStripMenuItem)sender).Name == "extensionAvecDiagonaleToolStripMenuItem";
+		bool isDiag = ((ToolStripMenuItem)sender).Name == "extensionAvecDiagonaleToolStripMenuItem";
 		if (currentRangeeIsWidth)
 		{
 			int index = widthRangeeList.IndexOf(currentRangee);
@@ -971,14 +971,14 @@ public partial class FM_TaldaNor : Form
 	private void rb_ModeVolume_CheckedChanged(object sender, EventArgs e)
 	{
 		colorMode(rb_ModeVolume);
-		((Control)panelVolume).Visible = rb_ModeVolume.Checked;
+		panelVolume.Visible = rb_ModeVolume.Checked;
 		iHauteur.calculerHauteur();
 	}
 
 	private void rb_ModeClavetage_CheckedChanged(object sender, EventArgs e)
 	{
 		colorMode(rb_ModeClavetage);
-		((Control)uC_Clavetage).Visible = rb_ModeClavetage.Checked;
+		uC_Clavetage.Visible = rb_ModeClavetage.Checked;
 		iHauteur.calculerHauteur();
 		// 15 with scale 1 is 1.5, so both sizes passed are 1.5; the 6-leg version below passes 3
 		// and 1.5.
@@ -988,7 +988,7 @@ public partial class FM_TaldaNor : Form
 	private void rb_ModeRoulant_CheckedChanged(object sender, EventArgs e)
 	{
 		colorMode(rb_ModeRoulant);
-		((Control)uC_Roulant).Visible = rb_ModeRoulant.Checked;
+		uC_Roulant.Visible = rb_ModeRoulant.Checked;
 		construireStructureAuto(new decimal(15, 0, 0, isNegative: false, 1), new decimal(15, 0, 0, isNegative: false, 1));
 	}
 
@@ -996,11 +996,11 @@ public partial class FM_TaldaNor : Form
 	{
 		if (rb.Checked)
 		{
-			((Control)rb).BackColor = Color.FromArgb(226, 174, 220);
+			rb.BackColor = Color.FromArgb(226, 174, 220);
 		}
 		else
 		{
-			((Control)rb).BackColor = Color.White;
+			rb.BackColor = Color.White;
 		}
 	}
 
@@ -1037,15 +1037,15 @@ public partial class FM_TaldaNor : Form
 	private void expandMode(ButtonBase bt, Image image)
 	{
 		bt.Image = image;
-		((Control)bt).Text = null;
-		((Control)bt).Height = 128;
+		bt.Text = null;
+		bt.Height = 128;
 	}
 
 	private void collapseMode(ButtonBase bt, string nom)
 	{
 		bt.Image = null;
-		((Control)bt).Text = nom;
-		((Control)bt).Height = 32;
+		bt.Text = nom;
+		bt.Height = 32;
 	}
 
 	private void bt_Valider_Click(object sender, EventArgs e)
