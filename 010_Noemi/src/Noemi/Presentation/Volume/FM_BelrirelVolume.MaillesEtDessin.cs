@@ -791,15 +791,15 @@ namespace Noemi.Presentation.Volume
             try
             {
                 listInfoMaille.Insert(pos, new List<InfoMaille>());
-                int num = pos - 1;
+                int oldPos = pos - 1;
                 // A new first row has no row above it, so it copies its braces from the row below.
                 if (pos == 0)
                 {
-                    num = 1;
+                    oldPos = 1;
                 }
-                for (int i = widthRangeeList.Count, num2 = 0; num2 < i; num2++)
+                for (int count = widthRangeeList.Count, j = 0; j < count; j++)
                 {
-                    InfoRangee iRangeeWith = widthRangeeList[num2];
+                    InfoRangee iRangeeWith = widthRangeeList[j];
                     InfoRangee iRangeeHeight = heightRangeeList[pos];
                     InfoMaille newIMaille = new InfoMailleBelrirel(iRangeeWith, iRangeeHeight);
                     // Braces are copied only when another row exists. With at most two columns,
@@ -808,25 +808,25 @@ namespace Noemi.Presentation.Volume
                     {
                         if ((pos == 0 || pos == heightRangeeList.Count - 1) && widthRangeeList.Count - 1 > 1)
                         {
-                            InfoMaille value = listInfoMaille[num][num2];
-                            transfertDiag(value, newIMaille);
+                            InfoMaille oldMaille = listInfoMaille[oldPos][j];
+                            transfertDiag(oldMaille, newIMaille);
                         }
                         else if (widthRangeeList.Count - 1 <= 1)
                         {
-                            InfoMaille value2 = listInfoMaille[num][num2];
-                            transfertDiag(value2, newIMaille);
+                            InfoMaille oldMaille = listInfoMaille[oldPos][j];
+                            transfertDiag(oldMaille, newIMaille);
                             if (pos == 0)
                             {
                                 newIMaille.diagBottom.isDiag = false;
-                                value2.diagBottom.isDiag = true;
+                                oldMaille.diagBottom.isDiag = true;
                             }
                             else if (pos == 1)
                             {
                                 newIMaille.diagTop.isDiag = false;
-                                value2.diagTop.isDiag = true;
+                                oldMaille.diagTop.isDiag = true;
                             }
                             // A stair bay has no side braces, so the copy beside it drops them.
-                            if (value2.isEscalier)
+                            if (oldMaille.isEscalier)
                             {
                                 newIMaille.diagLeft.isDiag = false;
                                 newIMaille.diagRight.isDiag = false;
