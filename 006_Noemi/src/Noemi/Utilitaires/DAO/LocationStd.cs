@@ -128,9 +128,7 @@ namespace Noemi.Utilitaires.DAO
 
         public double calculerAngle(Point v)
         {
-            double angle = Math.Atan2(v.Y, v.X);
-
-            return angle;
+            return Math.Atan2(v.Y, v.X);
         }
 
     }
@@ -182,9 +180,9 @@ namespace Noemi.Utilitaires.DAO
 
         public double DistanceTo(Point point)
         {
-            double dY = Math.Pow(X - point.X, 2);
-            double dX = Math.Pow(Y - point.Y, 2);
-            return Math.Sqrt(dY + dX);
+            double dX = Math.Pow(X - point.X, 2);
+            double dY = Math.Pow(Y - point.Y, 2);
+            return Math.Sqrt(dX + dY);
         }
 
         public Point mooveXPointRotate(double angle, double valX)
