@@ -17,10 +17,10 @@ namespace Noemi.Utilitaires.DAO
         /// </summary>
         public void calculer(Point p1, Point p2)
         {
-            Point tmp = p2 - p1;
+            Point distP1P2 = p2 - p1;
 
             distance = p1.DistanceTo(p2);
-            angle = calculerAngle(tmp);
+            angle = calculerAngle(distP1P2);
 
         }
 

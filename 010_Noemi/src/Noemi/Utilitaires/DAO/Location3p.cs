@@ -29,9 +29,9 @@ namespace Noemi.Utilitaires.DAO
             Point projectionReel = projection + p1;
 
             // This length is from p1 to p2, the hypotenuse of the right triangle.
-            double distP1P3Reel = p1.DistanceTo(p2);
+            double distP1P2Reel = p1.DistanceTo(p2);
             double distP1ProjectionReel = p1.DistanceTo(projectionReel);
-            double distProjectionP3 = Math.Sqrt(Math.Pow(distP1P3Reel, 2) - Math.Pow(distP1ProjectionReel, 2));
+            double distProjectionP3 = Math.Sqrt(Math.Pow(distP1P2Reel, 2) - Math.Pow(distP1ProjectionReel, 2));
 
             Rec rec = new Rec(distP1ProjectionReel, distProjectionP3);
 

@@ -50,15 +50,15 @@ namespace Noemi.Utilitaires.DAO
         /// </summary>
         public Point mooveXPointRotate(double angle, double valX)
         {
-            double val1 = this.X * Math.Cos(-angle) - Math.Sin(-angle) * this.Y;
-            double val2 = this.X * Math.Sin(-angle) + Math.Cos(-angle) * this.Y;
+            double XTempo = this.X * Math.Cos(-angle) - Math.Sin(-angle) * this.Y;
+            double YTempo = this.X * Math.Sin(-angle) + Math.Cos(-angle) * this.Y;
 
-            double val3 = val1 + valX;
+            double valXRotate = XTempo + valX;
 
-            double valX2 = val3 * Math.Cos(angle) - Math.Sin(angle) * val2;
-            double valY2 = val3 * Math.Sin(angle) + Math.Cos(angle) * val2;
+            double newX = valXRotate * Math.Cos(angle) - Math.Sin(angle) * YTempo;
+            double newY = valXRotate * Math.Sin(angle) + Math.Cos(angle) * YTempo;
 
-            return new Point(valX2, valY2);
+            return new Point(newX, newY);
         }
 
         /// <summary>
@@ -66,15 +66,15 @@ namespace Noemi.Utilitaires.DAO
         /// </summary>
         public Point mooveYPointRotate(double angle, double valY)
         {
-            double val1 = this.X * Math.Cos(-angle) - Math.Sin(-angle) * this.Y;
-            double val2 = this.X * Math.Sin(-angle) + Math.Cos(-angle) * this.Y;
+            double XTempo = this.X * Math.Cos(-angle) - Math.Sin(-angle) * this.Y;
+            double YTempo = this.X * Math.Sin(-angle) + Math.Cos(-angle) * this.Y;
 
-            double val3 = val2 + valY;
+            double valYRotate = YTempo + valY;
 
-            double valX2 = val1 * Math.Cos(angle) - Math.Sin(angle) * val3;
-            double valY2 = val1 * Math.Sin(angle) + Math.Cos(angle) * val3;
+            double newX = XTempo * Math.Cos(angle) - Math.Sin(angle) * valYRotate;
+            double newY = XTempo * Math.Sin(angle) + Math.Cos(angle) * valYRotate;
 
-            return new Point(valX2, valY2);
+            return new Point(newX, newY);
         }
 
     }
