@@ -39,7 +39,7 @@ namespace Noemi.Controleur {
             float hauteurSimulee = 0.0f;
             // Height that is left above the bottom floor; the 0.0192 offset is taken off before
             // rounding to three decimals.
-            float hauteurN1 = (float) Math.Round((float)structureMulti.HauteurPlancher - structureMulti.configurationPoteau.hauteurPlancherBas - 0.0192f + hauteurSimulee
+            float hauteurN1 = (float) Math.Round(structureMulti.HauteurPlancher - structureMulti.configurationPoteau.hauteurPlancherBas - 0.0192f + hauteurSimulee
                 , 3);
             int hauteurMinNiv = 2;
                                 // Passage Piéton : 1 NPP couple au PR++
