@@ -2830,12 +2830,12 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
                 int indexMax = 0;
                 double Max = 0;
 
-                for (int num = 1; num < pre.listWidth.Count - 1; num++)
+                for (int i = 1; i < pre.listWidth.Count - 1; i++)
                 {
-                    if (pre.listWidth[num].Dim > Max)
+                    if (pre.listWidth[i].Dim > Max)
                     {
-                        indexMax = num;
-                        Max = pre.listWidth[num].Dim;
+                        indexMax = i;
+                        Max = pre.listWidth[i].Dim;
                     }
                 }
 
