@@ -3005,12 +3005,12 @@ namespace Noemi.Presentation.Calcul
 
             for (int i = 0; i < contextMenuDimension.Count; i++)
             {
-                int d = (int)contextMenuDimension[i].Tag;
-                contextMenuDimension[i].Font = (d == cmDim ?
+                int value = (int)contextMenuDimension[i].Tag;
+                contextMenuDimension[i].Font = (value == cmDim ?
                    new Font(contextMenuDimension[i].Font, FontStyle.Bold) : new Font(contextMenuDimension[i].Font, FontStyle.Regular));
                 // Only sizes within [cmDim1, cmDim2] stay visible, and the current size is shown
                 // in bold.
-                contextMenuDimension[i].Visible = !(d < cmDim1 || d > cmDim2);
+                contextMenuDimension[i].Visible = !(value < cmDim1 || value > cmDim2);
             }
         }
 
