@@ -2488,10 +2488,10 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
 
 
                         // The toggle item's text follows the current floor state of the cell.
-                        string text = maRM.GetString("SupprimerStructureVide");
+                        string txtVide = maRM.GetString("SupprimerStructureVide");
                         if (iMaille.isPlancher)
-                            text = maRM.GetString("AjouterStructureVide");
-                        ajouterPlancherToolStripMenuItem.Text = text;
+                            txtVide = maRM.GetString("AjouterStructureVide");
+                        ajouterPlancherToolStripMenuItem.Text = txtVide;
                     }
                 }
             }
