@@ -100,8 +100,8 @@ public partial class FM_TaldaNor : Form
 			{
 				InfoRangee rWidth = widthRangeeList[pos];
 				InfoRangee rHeight = heightRangeeList[i];
-				InfoMaille value = new InfoMaille(rWidth, rHeight, uneStructure);
-				listInfoMaille[i].Insert(pos, value);
+				InfoMaille iMaille = new InfoMaille(rWidth, rHeight, uneStructure);
+				listInfoMaille[i].Insert(pos, iMaille);
 			}
 		}
 		catch (Exception)
@@ -123,8 +123,8 @@ public partial class FM_TaldaNor : Form
 			}
 			for (int i = 0; i < hCount; i++)
 			{
-				InfoPoteau value = new InfoPoteau();
-				listInfoPoteau[i].Insert(pos, value);
+				InfoPoteau iPoteau = new InfoPoteau();
+				listInfoPoteau[i].Insert(pos, iPoteau);
 			}
 		}
 		catch (Exception)
@@ -244,10 +244,10 @@ public partial class FM_TaldaNor : Form
 		InfoRangee infoRangee = widthRangeeList[index];
 		infoRangee.rmControlRangee();
 		widthRangeeList.Remove(infoRangee);
-		Control item = widthPbMore.Last();
-		panelStruct.Controls.Remove(item);
-		widthPbMore.Remove(item);
-		item.Dispose();
+		Control pbMore = widthPbMore.Last();
+		panelStruct.Controls.Remove(pbMore);
+		widthPbMore.Remove(pbMore);
+		pbMore.Dispose();
 		// Every post row is trimmed, including the extra post row that insertWidthControlPoteau
 		// fills beyond heightRangeeList.Count.
 		for (int i = 0; i < heightRangeeList.Count; i++)
