@@ -3686,8 +3686,8 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
         {
             for (int i = 0; i < width.Count; i++)
             {
-                int value1 = (int)Math.Round(width[i].Dim * 100);
-                this.addWidthControls(value1);
+                int cmValue = (int)Math.Round(width[i].Dim * 100);
+                this.addWidthControls(cmValue);
 
                 // WidthControlPoteau
                 this.insertWidthControlPoteau(widthRangeeList.Count - 1);
@@ -3698,8 +3698,8 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
 
             for (int i = height.Count - 1; i >= 0; i--)
             {
-                int value1 = (int)Math.Round(height[i].Dim * 100);
-                this.addHeightControls(value1);
+                int cmValue = (int)Math.Round(height[i].Dim * 100);
+                this.addHeightControls(cmValue);
 
                 //HeightControlPoteau
                 this.insertHeightControlPoteau(heightRangeeList.Count - 1);
