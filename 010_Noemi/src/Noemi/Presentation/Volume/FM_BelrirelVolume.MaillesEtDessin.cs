@@ -619,18 +619,18 @@ namespace Noemi.Presentation.Volume
                     {
                         if (infoMaille.diagLeft.controlDiag == null)
                         {
-                            Control control = infoMaille.diagLeft.createControlDiag();
-                            control.Click += diag_Click;
-                            panelStruct.Controls.Add(control);
-                            control.BringToFront();
+                            Control newControlDiag = infoMaille.diagLeft.createControlDiag();
+                            newControlDiag.Click += diag_Click;
+                            panelStruct.Controls.Add(newControlDiag);
+                            newControlDiag.BringToFront();
                         }
                         infoMaille.diagLeft.majControlDiag(new Rectangle(controlMaille.Left, controlMaille.Top, 4, controlMaille.Height));
                         if (infoMaille.diagTop.controlDiag == null)
                         {
-                            Control control2 = infoMaille.diagTop.createControlDiag();
-                            control2.Click += diag_Click;
-                            panelStruct.Controls.Add(control2);
-                            control2.BringToFront();
+                            Control newControlDiag = infoMaille.diagTop.createControlDiag();
+                            newControlDiag.Click += diag_Click;
+                            panelStruct.Controls.Add(newControlDiag);
+                            newControlDiag.BringToFront();
                         }
                         infoMaille.diagTop.majControlDiag(new Rectangle(controlMaille.Left, controlMaille.Top, controlMaille.Width, 4));
                     }
@@ -646,10 +646,10 @@ namespace Noemi.Presentation.Volume
                     {
                         if (infoMaille.diagRight.controlDiag == null)
                         {
-                            Control control3 = infoMaille.diagRight.createControlDiag();
-                            control3.Click += diag_Click;
-                            panelStruct.Controls.Add(control3);
-                            control3.BringToFront();
+                            Control newControlDiag = infoMaille.diagRight.createControlDiag();
+                            newControlDiag.Click += diag_Click;
+                            panelStruct.Controls.Add(newControlDiag);
+                            newControlDiag.BringToFront();
                         }
                         infoMaille.diagRight.majControlDiag(new Rectangle(controlMaille.Right, controlMaille.Top, 4, controlMaille.Height));
                     }
@@ -661,10 +661,10 @@ namespace Noemi.Presentation.Volume
                     {
                         if (infoMaille.diagBottom.controlDiag == null)
                         {
-                            Control control4 = infoMaille.diagBottom.createControlDiag();
-                            control4.Click += diag_Click;
-                            panelStruct.Controls.Add(control4);
-                            control4.BringToFront();
+                            Control newControlDiag = infoMaille.diagBottom.createControlDiag();
+                            newControlDiag.Click += diag_Click;
+                            panelStruct.Controls.Add(newControlDiag);
+                            newControlDiag.BringToFront();
                         }
                         infoMaille.diagBottom.majControlDiag(new Rectangle(controlMaille.Left, controlMaille.Bottom, controlMaille.Width, 4));
                     }
@@ -860,11 +860,11 @@ namespace Noemi.Presentation.Volume
             // is removed.
             if (index > 0 && index < heightRangeeList.Count - 1)
             {
-                InfoRangee infoRangee2 = heightRangeeList[index - 1];
-                InfoRangee infoRangee3 = heightRangeeList[index + 1];
-                if (infoRangee2.isDegagement && infoRangee3.isDegagement)
+                InfoRangee rangeePrev = heightRangeeList[index - 1];
+                InfoRangee rangeeNext = heightRangeeList[index + 1];
+                if (rangeePrev.isDegagement && rangeeNext.isDegagement)
                 {
-                    infoRangee2.rmDegagement();
+                    rangeePrev.rmDegagement();
                 }
             }
         }
