@@ -890,13 +890,13 @@ namespace Noemi.Presentation.Volume
             pictureBox.Dispose();
             // The row's bay controls must go before the list is dropped, otherwise they stay on
             // the panel.
-            List<InfoMaille> list = listInfoMaille[index];
-            foreach (InfoMaille item in list)
+            List<InfoMaille> rangeeMailles = listInfoMaille[index];
+            foreach (InfoMaille iMaille in rangeeMailles)
             {
-                item.rmControlMaille();
+                iMaille.rmControlMaille();
             }
-            list.Clear();
-            listInfoMaille.Remove(list);
+            rangeeMailles.Clear();
+            listInfoMaille.Remove(rangeeMailles);
             updatePanel();
         }
 
