@@ -542,40 +542,40 @@ public partial class FM_TaldaNor : Form
 		}
 		if (e.Button == MouseButtons.Right)
 		{
-			((ToolStripDropDown)contextMenuStripMaille).Show(MousePosition.X, MousePosition.Y);
+			contextMenuStripMaille.Show(MousePosition.X, MousePosition.Y);
 			currentMaille = tMaille;
-			((ToolStripItem)ajouterPlancherToolStripMenuItem).Visible = cb_Platelage.Checked && (tMaille.isLiaison || tMaille.isExtension);
-			((ToolStripItem)toolStripSeparator2).Visible = cb_Platelage.Checked && (tMaille.isLiaison || tMaille.isExtension);
+			ajouterPlancherToolStripMenuItem.Visible = cb_Platelage.Checked && (tMaille.isLiaison || tMaille.isExtension);
+			toolStripSeparator2.Visible = cb_Platelage.Checked && (tMaille.isLiaison || tMaille.isExtension);
 			// The board-rotation entry is hidden for a link cell that has boards when either of
 			// its bay sizes is 70 cm or less.
 			if (tMaille.isLiaison && (tMaille.rWidth.cmDimension <= 70 || tMaille.rHeight.cmDimension <= 70) && tMaille.isPlancher)
 			{
-				((ToolStripItem)rotationPlancherToolStripMenuItem).Visible = false;
+				rotationPlancherToolStripMenuItem.Visible = false;
 			}
 			else
 			{
-				((ToolStripItem)rotationPlancherToolStripMenuItem).Visible = tMaille.isPlancher;
+				rotationPlancherToolStripMenuItem.Visible = tMaille.isPlancher;
 			}
 			// This replaces the visibility set just above, so only isPlancherPossible decides
 			// whether the board entry shows.
 			if (tMaille.isPlancherPossible())
 			{
-				((ToolStripItem)ajouterPlancherToolStripMenuItem).Visible = true;
-				((ToolStripItem)toolStripSeparator2).Visible = true;
+				ajouterPlancherToolStripMenuItem.Visible = true;
+				toolStripSeparator2.Visible = true;
 			}
 			else
 			{
-				((ToolStripItem)ajouterPlancherToolStripMenuItem).Visible = false;
-				((ToolStripItem)toolStripSeparator2).Visible = false;
+				ajouterPlancherToolStripMenuItem.Visible = false;
+				toolStripSeparator2.Visible = false;
 			}
 			// The entry's text swaps with the board state; the resource keys are used as they
 			// stand.
-			string text = maRM.GetString("SupprimerStructureVide");
+			string texte = maRM.GetString("SupprimerStructureVide");
 			if (tMaille.isPlancher)
 			{
-				text = maRM.GetString("AjouterStructureVide");
+				texte = maRM.GetString("AjouterStructureVide");
 			}
-			((ToolStripItem)ajouterPlancherToolStripMenuItem).Text = text;
+			ajouterPlancherToolStripMenuItem.Text = texte;
 		}
 		else if (e.Button == MouseButtons.Left && mailleClick is InfoMaille && !tMaille.isMur)
 		{
