@@ -980,16 +980,15 @@ public partial class FM_TaldaNor : Form
 		colorMode(rb_ModeClavetage);
 		uC_Clavetage.Visible = rb_ModeClavetage.Checked;
 		iHauteur.calculerHauteur();
-		// 15 with scale 1 is 1.5, so both sizes passed are 1.5; the 6-leg version below passes 3
-		// and 1.5.
-		construireStructureAuto(new decimal(15, 0, 0, isNegative: false, 1), new decimal(15, 0, 0, isNegative: false, 1));
+		// Both sizes passed are 1.5; the 6-leg version below passes 3 and 1.5.
+		construireStructureAuto(1.5m, 1.5m);
 	}
 
 	private void rb_ModeRoulant_CheckedChanged(object sender, EventArgs e)
 	{
 		colorMode(rb_ModeRoulant);
 		uC_Roulant.Visible = rb_ModeRoulant.Checked;
-		construireStructureAuto(new decimal(15, 0, 0, isNegative: false, 1), new decimal(15, 0, 0, isNegative: false, 1));
+		construireStructureAuto(1.5m, 1.5m);
 	}
 
 	private void colorMode(RadioButton rb)
@@ -1069,7 +1068,7 @@ public partial class FM_TaldaNor : Form
 		{
 			// A mini tower is valid between 0.47 and 0.69 m, or between the rounded min and max
 			// from the height object; for example 0.80 fails if that minimum is above 0.80.
-			if (iHauteur.hauteurFF < new decimal(47, 0, 0, isNegative: false, 2) || (iHauteur.hauteurFF > new decimal(69, 0, 0, isNegative: false, 2) && iHauteur.hauteurFF < Math.Round((decimal)iHauteur.getHauteurMinMiniTour(), 2)) || iHauteur.hauteurFF > Math.Round((decimal)iHauteur.getHauteurMaxMiniTour(), 2))
+			if (iHauteur.hauteurFF < 0.47m || (iHauteur.hauteurFF > 0.69m && iHauteur.hauteurFF < Math.Round((decimal)iHauteur.getHauteurMinMiniTour(), 2)) || iHauteur.hauteurFF > Math.Round((decimal)iHauteur.getHauteurMaxMiniTour(), 2))
 			{
 				MessageBox.Show("La hauteur d'une tour petite hauteur doit être comprise entre 0.47 m et 0.69 m ou entre " + Math.Round(iHauteur.getHauteurMinMiniTour(), 2) + " m et " + Math.Round(iHauteur.getHauteurMaxMiniTour(), 2) + " m", maRM.GetString("ErreurTitreHauteurMinitour"), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 				uC_HauteurFF.focusHauteur();
@@ -1119,11 +1118,11 @@ public partial class FM_TaldaNor : Form
 
 	private void panelImgAuto4p_Click(object sender, EventArgs e)
 	{
-		construireStructureAuto(new decimal(15, 0, 0, isNegative: false, 1), new decimal(15, 0, 0, isNegative: false, 1));
+		construireStructureAuto(1.5m, 1.5m);
 	}
 
 	private void panelImgAuto6p_Click(object sender, EventArgs e)
 	{
-		construireStructureAuto(new decimal(3), new decimal(15, 0, 0, isNegative: false, 1));
+		construireStructureAuto(3m, 1.5m);
 	}
 }
