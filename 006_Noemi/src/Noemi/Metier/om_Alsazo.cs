@@ -288,7 +288,7 @@ namespace Noemi.Metier
 			ecrireDxf.cartouche.ch_Longueur = LongueurStructure.ToString() + " m";
 			ecrireDxf.cartouche.ch_Largeur = Largeur.ToString() + " m";
 			ecrireDxf.cartouche.ch_Hauteur = HauteurTout.ToString() + " m";
-			List<Tuple<string, string>> list = new List<Tuple<string, string>>
+			List<Tuple<string, string>> fieldAndValues = new List<Tuple<string, string>>
 			{
 				new Tuple<string, string>("longueurStructure", LongueurStructure.ToString() + " m"),
 				new Tuple<string, string>("largeurStructure", Largeur.ToString() + " m"),
@@ -297,8 +297,7 @@ namespace Noemi.Metier
 				new Tuple<string, string>("diagoStructure", new object[2] { "Ext.", "Ext./Int." }.GetValue(indexDiago).ToString()),
 				new Tuple<string, string>("isBacheStructure", "test")
 			};
-			List<Tuple<string, string>> fieldAndValues = list;
-			List<Tuple<string, string>> list2 = new List<Tuple<string, string>>
+			List<Tuple<string, string>> textToAdd = new List<Tuple<string, string>>
 			{
 				new Tuple<string, string>("clientChantier", nomClient),
 				new Tuple<string, string>("nomChantier", nomChantier),
@@ -307,7 +306,6 @@ namespace Noemi.Metier
 				new Tuple<string, string>("typeMaterielChantier", "Alsazo"),
 				new Tuple<string, string>("adresseAgence", instance.getParamReg("Agence"))
 			};
-			List<Tuple<string, string>> textToAdd = list2;
 			mesPlans.construireCartouche(fieldAndValues, textToAdd);
 		}
 
