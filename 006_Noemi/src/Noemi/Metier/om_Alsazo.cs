@@ -270,19 +270,19 @@ namespace Noemi.Metier
 		{
 			base.InitCartouche(nomPlan, date, nomClient, nomChantier);
 			ecrireDxf.cartouche.ch_Materiel = "Alsazo";
-			object[] args1 = new object[2]
+			object[] libellesDiago = new object[2]
 			{
 				maRM.GetString("Exterieures"),
 				"Ext. / Int."
 			};
-			object[] args2 = new object[2]
+			object[] libellesGC = new object[2]
 			{
 				maRM.GetString("Exterieurs"),
 				"Ext. / Int."
 			};
-			Noemi.Utilitaires.S_WinReg instance = Noemi.Utilitaires.S_WinReg.Instance;
-			ecrireDxf.cartouche.ch_Diago = args1.GetValue(indexDiago).ToString();
-			ecrireDxf.cartouche.ch_TypeGC = args2.GetValue(idOrientationGC).ToString();
+			Noemi.Utilitaires.S_WinReg registre = Noemi.Utilitaires.S_WinReg.Instance;
+			ecrireDxf.cartouche.ch_Diago = libellesDiago.GetValue(indexDiago).ToString();
+			ecrireDxf.cartouche.ch_TypeGC = libellesGC.GetValue(idOrientationGC).ToString();
 			ecrireDxf.cartouche.ch_Surface = Math.Round(LongueurStructure * HauteurTout, 2)
 				.ToString() + " m²";
 			ecrireDxf.cartouche.ch_Longueur = LongueurStructure.ToString() + " m";
@@ -304,7 +304,7 @@ namespace Noemi.Metier
 				new Tuple<string, string>("noPlanChantier", nomPlan),
 				new Tuple<string, string>("dateChantier", date),
 				new Tuple<string, string>("typeMaterielChantier", "Alsazo"),
-				new Tuple<string, string>("adresseAgence", instance.getParamReg("Agence"))
+				new Tuple<string, string>("adresseAgence", registre.getParamReg("Agence"))
 			};
 			mesPlans.construireCartouche(fieldAndValues, textToAdd);
 		}
