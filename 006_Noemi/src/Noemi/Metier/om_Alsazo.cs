@@ -312,10 +312,10 @@ namespace Noemi.Metier
 		private void Insertion_Entitees()
 		{
 			bloc_mr_y_prec = false;
-			string text = "";
-			string text2 = "";
-			string text3 = "";
-			string text4 = "";
+			string blocMoiseY = "";
+			string blocGardeCorpsY = "";
+			string blocMoiseX = "";
+			string blocGardeCorpsX = "";
 			nbAmarrageSupp = 0;
 			if (isSol)
 			{
@@ -346,10 +346,10 @@ namespace Noemi.Metier
 				Lx = mailleSizes[TypeMaille];
 				X2 = X1 + Lx;
 				CalculNombrePoteauFile();
-				text3 = Constante.BlocMoise[TypeMaille];
+				blocMoiseX = Constante.BlocMoise[TypeMaille];
 				// The cross ledger at the left frame follows what the previous bay chose.
 				// bloc_mr_y_prec carries that choice over one bay and is reset straight after.
-				text = (bloc_mr_y_prec ? Bloc_MR_Y : Bloc_Moise_Y);
+				blocMoiseY = (bloc_mr_y_prec ? Bloc_MR_Y : Bloc_Moise_Y);
 				bloc_mr_y_prec = false;
 				// Only on wide bays (width > 1 m, length > 1.8 m) is a reinforced ledger used. It
 				// goes along X for an access bay with a hatch deck, or for a non-access bay
@@ -359,15 +359,15 @@ namespace Noemi.Metier
 				{
 					if (isAcces && Panatrap == 1)
 					{
-						text3 = Constante.BlocMoiseR[TypeMaille];
+						blocMoiseX = Constante.BlocMoiseR[TypeMaille];
 					}
 					else if (!isAcces && LargeurStructure > Lx)
 					{
-						text3 = Constante.BlocMoiseR[TypeMaille];
+						blocMoiseX = Constante.BlocMoiseR[TypeMaille];
 					}
 					else
 					{
-						text = Bloc_MR_Y;
+						blocMoiseY = Bloc_MR_Y;
 						bloc_mr_y_prec = true;
 					}
 				}
@@ -375,12 +375,12 @@ namespace Noemi.Metier
 				{
 					// With idLargeurMaille above 2, Bloc_GC skips one slot. Width index 0, 1, 2
 					// reads slots 2, 3, 4; index 3 reads slot 6.
-					text2 = ((idLargeurMaille <= 2) ? Bloc_GC[idLargeurMaille + 2] : Bloc_GC[idLargeurMaille + 3]);
-					text4 = Bloc_GC[TypeMaille];
+					blocGardeCorpsY = ((idLargeurMaille <= 2) ? Bloc_GC[idLargeurMaille + 2] : Bloc_GC[idLargeurMaille + 3]);
+					blocGardeCorpsX = Bloc_GC[TypeMaille];
 				}
 				Tracer_Plancher(isAcces);
-				Tracer_Moise_Plancher_X(text3, isAcces);
-				Tracer_Moise_Plancher_Y(text, indexMaille);
+				Tracer_Moise_Plancher_X(blocMoiseX, isAcces);
+				Tracer_Moise_Plancher_Y(blocMoiseY, indexMaille);
 				if (MonContrevt.palee)
 				{
 					if (OrdreDiago[indexMaille])
@@ -397,14 +397,14 @@ namespace Noemi.Metier
 					Tracer_Plinthe_X(Constante.BlocPlinthe[TypeMaille]);
 					if (idTypeGC == 3)
 					{
-						Tracer_Garde_Corps_Y_Sans_Moise(text2, 1f);
+						Tracer_Garde_Corps_Y_Sans_Moise(blocGardeCorpsY, 1f);
 						Tracer_Plinthe_Y();
-						Tracer_Garde_Corps_X_Sans_Moise(text4, 1f);
+						Tracer_Garde_Corps_X_Sans_Moise(blocGardeCorpsX, 1f);
 					}
 					else
 					{
-						Tracer_Garde_Corps_Y_Sans_Moise(text2);
-						Tracer_Garde_Corps_X_Sans_Moise(text4);
+						Tracer_Garde_Corps_Y_Sans_Moise(blocGardeCorpsY);
+						Tracer_Garde_Corps_X_Sans_Moise(blocGardeCorpsX);
 					}
 				}
 				else
@@ -450,17 +450,17 @@ namespace Noemi.Metier
 			// The closing right-hand frame: its posts, its cross ledgers and its end guardrail,
 			// drawn with the same rules as inside the loop.
 			CalculNombrePoteauFile();
-			text = (bloc_mr_y_prec ? Bloc_MR_Y : Bloc_Moise_Y);
+			blocMoiseY = (bloc_mr_y_prec ? Bloc_MR_Y : Bloc_Moise_Y);
 			// The last index of OrdreAcces is passed so the access check looks at the bay just
 			// before this frame.
-			Tracer_Moise_Plancher_Y(text, OrdreAcces.Length - 1);
+			Tracer_Moise_Plancher_Y(blocMoiseY, OrdreAcces.Length - 1);
 			if (idTypeGC == 2)
 			{
-				Tracer_Garde_Corps_Y_Sans_Moise(text2);
+				Tracer_Garde_Corps_Y_Sans_Moise(blocGardeCorpsY);
 			}
 			else if (idTypeGC == 3)
 			{
-				Tracer_Garde_Corps_Y_Sans_Moise(text2, 1f);
+				Tracer_Garde_Corps_Y_Sans_Moise(blocGardeCorpsY, 1f);
 				Tracer_Plinthe_Y();
 			}
 			else
