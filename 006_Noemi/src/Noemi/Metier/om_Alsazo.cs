@@ -520,27 +520,28 @@ namespace Noemi.Metier
 
 		private void CalculNombrePoteauFile()
 		{
-			float num = 0f;
-			float num2 = 0f;
-			float num3 = 0f;
+			float retraitDepExt = 0f;
+			float retraitDepInt = 0f;
+			float decalagePassagePieton = 0f;
 			// Posts at the two end frames (first and last, indexMaille == cpt) are drawn with
 			// outer parts on both lines, unless a console wider than 30 cm stands on that end and
 			// there is no inner guardrail.
-			bool flag = indexMaille == 0 || indexMaille == cpt;
+			bool isAllExt = indexMaille == 0 || indexMaille == cpt;
 			if (isConsole && ((ConsoleG_cm != null && ConsoleG_cm[0] > 30f && !isGC_Int && indexMaille == 0) || (ConsoleD_cm != null && ConsoleD_cm[0] > 30f && !isGC_Int && indexMaille == cpt)))
 			{
-				flag = false;
+				isAllExt = false;
 			}
 			if (isPassagePieton)
 			{
-				num3 = 1f;
+				decalagePassagePieton = 1f;
 				ht_depExt = 3f;
 				hauteurPassagePieton = 3f;
 			}
 			// In a clearance frame the posts stand on the clearance beam, so their height is
-			// measured from hauteurDegag, and the base and starter heights are left out. num and
-			// num2 cancel the starter height again in Z_potE and Z_potI. The index read is
-			// indexMaille - 2, while DessinerPoteau reads hauteurDegagement[indexMaille].
+			// measured from hauteurDegag, and the base and starter heights are left out.
+			// retraitDepExt and retraitDepInt cancel the starter height again in Z_potE and Z_potI.
+			// The index read is indexMaille - 2, while DessinerPoteau reads
+			// hauteurDegagement[indexMaille].
 			if (IsFileDegagement())
 			{
 				hauteurDegag = hauteurDegagement[indexMaille - 2] / 1000f;
@@ -555,17 +556,17 @@ namespace Noemi.Metier
 				{
 					ht_potInt -= 1f;
 				}
-				num = ht_depExt;
-				num2 = ht_depInt;
-				num3 = 0f;
+				retraitDepExt = ht_depExt;
+				retraitDepInt = ht_depInt;
+				decalagePassagePieton = 0f;
 			}
 			else
 			{
 				// A normal frame takes base, starter, finish and roofer-guard heights off the deck
 				// height. The inner line without an inner guardrail also loses 1 m and the
-				// pedestrian-passage offset held in num3.
+				// pedestrian-passage offset held in decalagePassagePieton.
 				ht_potExt = HauteurPlancher - haut_base - ht_depExt - ht_finExt - ht_couv;
-				if (flag)
+				if (isAllExt)
 				{
 					ht_potInt = ht_potExt;
 				}
@@ -575,12 +576,12 @@ namespace Noemi.Metier
 				}
 				else
 				{
-					ht_potInt = HauteurPlancher - haut_base - ht_depInt - ht_finInt - num3 - 1f;
+					ht_potInt = HauteurPlancher - haut_base - ht_depInt - ht_finInt - decalagePassagePieton - 1f;
 				}
 				ht_pot = HauteurPlancher - Math.Abs(haut_base);
 				if (idOrientationGC != 0)
 				{
-					num3 = 0f;
+					decalagePassagePieton = 0f;
 				}
 			}
 			// On an inner frame, a console wider than 30 cm on a side shortens that side's posts
@@ -630,13 +631,13 @@ namespace Noemi.Metier
 			Z_base = Z_moise_sol - Math.Abs(haut_base);
 			z_diago_1erNiv = Z_moise_sol;
 			Z_dep = Z_moise_sol + haut_baseEI;
-			Z_potE = Z_dep + ht_depExt - num + 2f * (float)pot_200E;
+			Z_potE = Z_dep + ht_depExt - retraitDepExt + 2f * (float)pot_200E;
 			Z_e27E = Z_potE + 1.5f * (float)pot_150E + (float)pot_100E + 0.5f * (float)pot_050E;
-			Z_potI = Z_dep + ht_depInt + num3 - num2 + 2f * (float)pot_200I;
+			Z_potI = Z_dep + ht_depInt + decalagePassagePieton - retraitDepInt + 2f * (float)pot_200I;
 			Z_e27I = Z_potI + 1.5f * (float)pot_150I + (float)pot_100I + 0.5f * (float)pot_050I;
 			// When both lines of a post pair are built as outer ones, the inner line reuses the
 			// outer heights so the two stacks match.
-			if (flag)
+			if (isAllExt)
 			{
 				Z_potI = Z_potE;
 				Z_e27I = Z_e27E;
@@ -650,7 +651,7 @@ namespace Noemi.Metier
 				nb_niv_GC = nb_niv_Pl + pot_100 + pot_050;
 			}
 			// Always called last, because DessinerPoteau reads every Z value and count set above.
-			DessinerPoteau(flag);
+			DessinerPoteau(isAllExt);
 		}
 
 		/// <summary>
