@@ -707,20 +707,20 @@ namespace Noemi.Metier
 			// so the top of the 2 m run meets Z_potE.
 			if (pot_200E > 0)
 			{
-				float num = Z_potE;
+				float zPoteauExt = Z_potE;
 				for (int i = 0; i < pot_200E; i++)
 				{
-					num -= 2f;
-					mesPlans.AddEntity("25m200", X1, Y0, num, 0f);
+					zPoteauExt -= 2f;
+					mesPlans.AddEntity("25m200", X1, Y0, zPoteauExt, 0f);
 				}
 			}
 			if (pot_200I > 0)
 			{
-				float num2 = Z_potI;
+				float zPoteauInt = Z_potI;
 				for (int j = 0; j < pot_200I; j++)
 				{
-					num2 -= 2f;
-					mesPlans.AddEntity("25m200", X1, Y1, num2, 0f);
+					zPoteauInt -= 2f;
+					mesPlans.AddEntity("25m200", X1, Y1, zPoteauInt, 0f);
 				}
 			}
 			// A 1.5 m element is drawn as a 1 m element with a 0.5 m one on top. The 1 m part is
