@@ -781,62 +781,62 @@ namespace Noemi.Metier
 
 		private void Tracer_Moise_Plancher_X(string Bloc_Moise_X, bool isAcces)
 		{
-			float num = Z0;
-			int num2 = NombreNiveauPlancherHaut();
-			mesPlans.AddEntity(Bloc_Moise_X, X1, Y0, num, 0f);
-			mesPlans.AddEntity(Bloc_Moise_X, X1, Y1, num, 0f);
-			num -= 2f;
+			float Z = Z0;
+			int Nb_Niv = NombreNiveauPlancherHaut();
+			mesPlans.AddEntity(Bloc_Moise_X, X1, Y0, Z, 0f);
+			mesPlans.AddEntity(Bloc_Moise_X, X1, Y1, Z, 0f);
+			Z -= 2f;
 			if (idPlancherTousNiv != 0)
 			{
 				Bloc_Moise_X = Constante.BlocMoise[TypeMaille];
 			}
-			for (int i = 1; i < num2; i++)
+			for (int i = 1; i < Nb_Niv; i++)
 			{
-				mesPlans.AddEntity(Bloc_Moise_X, X1, Y0, num, 0f);
-				mesPlans.AddEntity(Bloc_Moise_X, X1, Y1, num, 0f);
+				mesPlans.AddEntity(Bloc_Moise_X, X1, Y0, Z, 0f);
+				mesPlans.AddEntity(Bloc_Moise_X, X1, Y1, Z, 0f);
 				if (idPlancherTousNiv == 1 && isMoise1m && i != 0 && !isAcces)
 				{
-					mesPlans.AddEntity(Bloc_Moise_X, X1, Y0, num + 1f, 0f);
-					mesPlans.AddEntity(Bloc_Moise_X, X1, Y1, num + 1f, 0f);
+					mesPlans.AddEntity(Bloc_Moise_X, X1, Y0, Z + 1f, 0f);
+					mesPlans.AddEntity(Bloc_Moise_X, X1, Y1, Z + 1f, 0f);
 				}
-				num -= 2f;
+				Z -= 2f;
 			}
 		}
 
 		private void Tracer_Moise_Plancher_Y(string Bloc_Moise_Y, int indexMaille)
 		{
-			float num = Z0;
-			int num2 = NombreNiveauMoiseY();
-			mesPlans.AddEntity(Bloc_Moise_Y, X1, Y0, num, 90f);
-			num -= 2f;
+			float Z = Z0;
+			int Nb_Niv = NombreNiveauMoiseY();
+			mesPlans.AddEntity(Bloc_Moise_Y, X1, Y0, Z, 90f);
+			Z -= 2f;
 			if (idPlancherTousNiv != 0)
 			{
 				Bloc_Moise_Y = this.Bloc_Moise_Y;
 			}
-			bool flag2;
+			bool isPresAcces;
 			// Extra 1 m ledgers are left off at a frame next to an access bay. Frame 0 looks only
 			// at bay 0, the last frame only at the bay before it, and any other frame at both of
 			// its neighbouring bays.
 			if ((indexMaille == 0 && OrdreAcces[indexMaille]) || (indexMaille == OrdreAcces.Length - 1 && OrdreAcces[indexMaille - 1]))
 			{
-				flag2 = true;
+				isPresAcces = true;
 			}
 			else if (indexMaille > 0 && indexMaille < OrdreAcces.Length - 1)
 			{
-				flag2 = OrdreAcces[indexMaille] || OrdreAcces[indexMaille - 1];
+				isPresAcces = OrdreAcces[indexMaille] || OrdreAcces[indexMaille - 1];
 			}
 			else
 			{
-				flag2 = false;
+				isPresAcces = false;
 			}
-			for (int i = 1; i < num2; i++)
+			for (int i = 1; i < Nb_Niv; i++)
 			{
-				mesPlans.AddEntity(Bloc_Moise_Y, X1, Y0, num, 90f);
-				if (idPlancherTousNiv == 1 && isMoise1m && i != 0 && !flag2)
+				mesPlans.AddEntity(Bloc_Moise_Y, X1, Y0, Z, 90f);
+				if (idPlancherTousNiv == 1 && isMoise1m && i != 0 && !isPresAcces)
 				{
-					mesPlans.AddEntity(Bloc_Moise_Y, X1, Y0, num + 1f, 90f);
+					mesPlans.AddEntity(Bloc_Moise_Y, X1, Y0, Z + 1f, 90f);
 				}
-				num -= 2f;
+				Z -= 2f;
 			}
 		}
 
