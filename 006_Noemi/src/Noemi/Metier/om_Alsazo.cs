@@ -865,63 +865,63 @@ namespace Noemi.Metier
 
 		private void Tracer_Plancher_Acces()
 		{
-			float num = Z0;
-			bool flag = false;
-			int num2 = NombreNiveauMoiseX();
+			float Z = Z0;
+			bool isTrappeInversee = false;
+			int Nb_Niv = NombreNiveauMoiseX();
 			if (isPassagePieton)
 			{
-				num2--;
+				Nb_Niv--;
 			}
-			for (int i = 0; i < num2; i++)
+			for (int i = 0; i < Nb_Niv; i++)
 			{
 				// Hatch decks are only used at levels at or above about 1.88 m. Lower levels get a
 				// 70 cm plain deck instead.
-				if (num >= 1.88085f)
+				if (Z >= 1.88085f)
 				{
-					if (flag)
+					if (isTrappeInversee)
 					{
-						mesPlans.AddEntity(Bloc_Acces[TypeMaille], X2, Y1, num, 180f);
+						mesPlans.AddEntity(Bloc_Acces[TypeMaille], X2, Y1, Z, 180f);
 					}
 					else
 					{
-						mesPlans.AddEntity(Bloc_Acces[TypeMaille], X1, Y1 - LargeurStructure, num, 0f);
+						mesPlans.AddEntity(Bloc_Acces[TypeMaille], X1, Y1 - LargeurStructure, Z, 0f);
 					}
 				}
 				else
 				{
-					mesPlans.AddEntity("pl" + (Lx * 100f) + "70", X1, Y1 - LargeurStructure, num, 0f);
+					mesPlans.AddEntity("pl" + (Lx * 100f) + "70", X1, Y1 - LargeurStructure, Z, 0f);
 				}
-				num -= 2f;
+				Z -= 2f;
 				// Hatches alternate sides from one level to the next. Odd levels are drawn from X2
 				// turned 180°, so the ladders zigzag.
-				flag = !flag;
+				isTrappeInversee = !isTrappeInversee;
 			}
 			if (isPassagePieton)
 			{
 				string blocName = PlancherTrappeSansEchelle();
-				if (flag)
+				if (isTrappeInversee)
 				{
-					mesPlans.AddEntity(blocName, X2, Y1, num, 180f);
+					mesPlans.AddEntity(blocName, X2, Y1, Z, 180f);
 				}
 				else
 				{
-					mesPlans.AddEntity(blocName, X1, Y1 - LargeurStructure, num, 0f);
+					mesPlans.AddEntity(blocName, X1, Y1 - LargeurStructure, Z, 0f);
 				}
 				if ((double)LargeurStructure == 1.0)
 				{
-					mesPlans.AddEntity("pl" + cmMailleSizes[TypeMaille] + "35", X1, 0f, num, 0f);
+					mesPlans.AddEntity("pl" + cmMailleSizes[TypeMaille] + "35", X1, 0f, Z, 0f);
 				}
 			}
 			else if (pot_050 + pot_100 + pot_150 == 0)
 			{
-				string str = "pl" + (Lx * 100f) + "70";
-				if (flag)
+				string blocPlancher70 = "pl" + (Lx * 100f) + "70";
+				if (isTrappeInversee)
 				{
-					mesPlans.AddEntity(str, X1, Y0, Z_1niv, 0f);
+					mesPlans.AddEntity(blocPlancher70, X1, Y0, Z_1niv, 0f);
 				}
 				else
 				{
-					mesPlans.AddEntity(str, X1, Y1 - 0.7f, Z_1niv, 0f);
+					mesPlans.AddEntity(blocPlancher70, X1, Y1 - 0.7f, Z_1niv, 0f);
 				}
 			}
 		}
