@@ -928,15 +928,14 @@ namespace Noemi.Metier
 
 		private string PlancherTrappeSansEchelle()
 		{
-			string text = string.Empty;
-			text = "pantb" + cmMailleSizes[TypeMaille] + "60";
+			string blocName = "pantb" + cmMailleSizes[TypeMaille] + "60";
 			// There is no 100 cm deck of the "pantb" kind, so the "panta" block of the same size
 			// is used.
-			if (text.Equals("pantb10060"))
+			if (blocName.Equals("pantb10060"))
 			{
-				text = "panta10060";
+				blocName = "panta10060";
 			}
-			return text;
+			return blocName;
 		}
 
 		private void Tracer_Plancher_Sans_Acces()
