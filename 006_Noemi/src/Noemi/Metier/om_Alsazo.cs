@@ -940,24 +940,24 @@ namespace Noemi.Metier
 
 		private void Tracer_Plancher_Sans_Acces()
 		{
-			float num = 0f;
-			float num2 = Z0;
-			float num3 = Y0;
-			int num4 = NombreNiveauPlancher();
+			float angle = 0f;
+			float Z = Z0;
+			float Y = Y0;
+			int Nb_Niv = NombreNiveauPlancher();
 			// Decks turn -90° and start from Y1 when the structure is wider than the bay is long,
 			// or for bay type 5.
 			if ((double)LargeurStructure > (double)Lx || TypeMaille == 5)
 			{
-				num = -90f;
-				num3 = Y1;
+				angle = -90f;
+				Y = Y1;
 			}
-			for (int i = 0; i < num4; i++)
+			for (int i = 0; i < Nb_Niv; i++)
 			{
-				if (num2 > 0f)
+				if (Z > 0f)
 				{
-					mesPlans.AddEntity(bloc_plancher[TypeMaille], X1, num3, num2, num);
+					mesPlans.AddEntity(bloc_plancher[TypeMaille], X1, Y, Z, angle);
 				}
-				num2 -= 2f;
+				Z -= 2f;
 			}
 		}
 
