@@ -963,72 +963,72 @@ namespace Noemi.Metier
 
 		private void Tracer_Plancher_Haut_Acces()
 		{
-			float num = Z0;
-			float num2 = 0f;
-			bool flag = false;
+			float Z = Z0;
+			float Y = 0f;
+			bool isTrappeInversee = false;
 			string blocName = string.Empty;
-			int num3 = NombreNiveauPlancherHaut();
-			mesPlans.AddEntity(Bloc_Acces[TypeMaille], X2, Y1, num, 180f);
-			num -= 2f;
+			int Nb_Niv = NombreNiveauPlancherHaut();
+			mesPlans.AddEntity(Bloc_Acces[TypeMaille], X2, Y1, Z, 180f);
+			Z -= 2f;
 			if ((double)LargeurStructure > 1.5)
 			{
-				num2 = Y1 - 0.7f;
+				Y = Y1 - 0.7f;
 				blocName = Bloc_Acces_htNormal[TypeMaille];
 			}
 			else
 			{
-				num2 = Y1 - LargeurStructure;
+				Y = Y1 - LargeurStructure;
 				blocName = Bloc_Acces[TypeMaille];
 			}
-			for (int i = 1; i < num3; i++)
+			for (int i = 1; i < Nb_Niv; i++)
 			{
 				if (Panatrap == 1)
 				{
-					if ((double)LargeurStructure > 1.5 & flag)
+					if ((double)LargeurStructure > 1.5 & isTrappeInversee)
 					{
 						blocName = Bloc_Acces_htNormal[TypeMaille];
 					}
-					else if ((double)LargeurStructure > 1.5 && !flag)
+					else if ((double)LargeurStructure > 1.5 && !isTrappeInversee)
 					{
 						blocName = Bloc_Acces_htInverse[TypeMaille];
 					}
 				}
-				if (num >= 1.88085f)
+				if (Z >= 1.88085f)
 				{
-					if (flag)
+					if (isTrappeInversee)
 					{
-						mesPlans.AddEntity(blocName, X2, Y1, num, 180f);
+						mesPlans.AddEntity(blocName, X2, Y1, Z, 180f);
 					}
 					else
 					{
-						mesPlans.AddEntity(blocName, X1, num2, num, 0f);
+						mesPlans.AddEntity(blocName, X1, Y, Z, 0f);
 					}
 				}
 				else
 				{
-					string str = "pl" + (Lx * 100f) + "70";
-					if (flag)
+					string blocPlancher70 = "pl" + (Lx * 100f) + "70";
+					if (isTrappeInversee)
 					{
-						mesPlans.AddEntity(str, X1, num2, num, 0f);
+						mesPlans.AddEntity(blocPlancher70, X1, Y, Z, 0f);
 					}
 					else
 					{
-						mesPlans.AddEntity(str, X2, Y1, num, 180f);
+						mesPlans.AddEntity(blocPlancher70, X2, Y1, Z, 180f);
 					}
 				}
-				num -= 2f;
-				flag = !flag;
+				Z -= 2f;
+				isTrappeInversee = !isTrappeInversee;
 			}
 			if (pot_050 + pot_100 + pot_150 == 0)
 			{
-				string str2 = "pl" + (Lx * 100f) + "70";
-				if (flag && idLargeurMaille < 3)
+				string blocPlancher70 = "pl" + (Lx * 100f) + "70";
+				if (isTrappeInversee && idLargeurMaille < 3)
 				{
-					mesPlans.AddEntity(str2, X1, Y0, Z_1niv, 0f);
+					mesPlans.AddEntity(blocPlancher70, X1, Y0, Z_1niv, 0f);
 				}
 				else
 				{
-					mesPlans.AddEntity(str2, X1, Y1 - 0.7f, Z_1niv, 0f);
+					mesPlans.AddEntity(blocPlancher70, X1, Y1 - 0.7f, Z_1niv, 0f);
 				}
 			}
 		}
