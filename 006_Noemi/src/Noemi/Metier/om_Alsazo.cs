@@ -1035,49 +1035,49 @@ namespace Noemi.Metier
 
 		private void Tracer_Plancher_Haut_Sans_Acces()
 		{
-			float num = Z0 - 4f;
-			int num2 = 0;
-			float num3 = 0f;
-			string text = cmMailleSizes[TypeMaille].ToString();
+			float Z = Z0 - 4f;
+			int indexDegagement = 0;
+			float hauteurDeg = 0f;
+			string longueurCm = cmMailleSizes[TypeMaille].ToString();
 			// The width is turned into a centimetre code: the decimal point is dropped and zeros
 			// are padded. 1.0 becomes "100" and 0.7 becomes "070", then "70". This assumes at most
 			// one decimal place.
-			string text2 = LargeurStructure.ToString().Replace(".", "").Replace(",", "");
-			int num4 = 0;
-			float num5 = 0f;
+			string codeLargeur = LargeurStructure.ToString().Replace(".", "").Replace(",", "");
+			int angle = 0;
+			float Y = 0f;
 			if ((double)LargeurStructure > (double)Lx || TypeMaille == 5)
 			{
-				num4 = -90;
-				num5 = Y1;
+				angle = -90;
+				Y = Y1;
 			}
-			mesPlans.AddEntity(bloc_plancher[TypeMaille], X1, num5, Z0, num4);
-			text2 = ((text2.Length != 1) ? (text2 + "0") : (text2 + "00"));
-			if (text2 == "035" || text2 == "070")
+			mesPlans.AddEntity(bloc_plancher[TypeMaille], X1, Y, Z0, angle);
+			codeLargeur = ((codeLargeur.Length != 1) ? (codeLargeur + "0") : (codeLargeur + "00"));
+			if (codeLargeur == "035" || codeLargeur == "070")
 			{
-				text2 = text2.Substring(1, text2.Length - 1);
+				codeLargeur = codeLargeur.Substring(1, codeLargeur.Length - 1);
 			}
 			if (indexMaille != 0 && degagementMaille != null)
 			{
-				num2 = tempIndexDegagementGCY();
-				num3 = (float)hauteurDegagement[num2] / 1000f;
+				indexDegagement = tempIndexDegagementGCY();
+				hauteurDeg = hauteurDegagement[indexDegagement] / 1000f;
 			}
 			// Diagonal deck braces go every 4 m, starting 4 m under the top. They are skipped
 			// below the clearance height and inside the pedestrian passage. The shorter dimension
 			// is written first in the block name.
 			for (int i = 0; i < (int)((HauteurPlancher - 1f) / 4f); i++)
 			{
-				if ((!isPassagePieton || (isPassagePieton && num > 3f)) && num > num3)
+				if ((!isPassagePieton || (isPassagePieton && Z > 3f)) && Z > hauteurDeg)
 				{
-					if ((double)float.Parse(text) > (double)float.Parse(text2))
+					if ((double)float.Parse(longueurCm) > (double)float.Parse(codeLargeur))
 					{
-						mesPlans.AddEntity("dpt" + text2 + text, X1, Y0, num + 0.25f, 90f, false, true, false);
+						mesPlans.AddEntity("dpt" + codeLargeur + longueurCm, X1, Y0, Z + 0.25f, 90f, false, true, false);
 					}
 					else
 					{
-						mesPlans.AddEntity("dpt" + text + text2, X1, Y0, num + 0.25f, 0f);
+						mesPlans.AddEntity("dpt" + longueurCm + codeLargeur, X1, Y0, Z + 0.25f, 0f);
 					}
 				}
-				num -= 4f;
+				Z -= 4f;
 			}
 		}
 
