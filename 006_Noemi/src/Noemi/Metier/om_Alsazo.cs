@@ -1083,9 +1083,9 @@ namespace Noemi.Metier
 
 		private void Tracer_Garde_Corps_X(string Bloc_Moise)
 		{
-			float num = Z0;
-			int num2 = NombreNiveauMoiseX();
-			for (int i = 0; i < num2; i++)
+			float Z = Z0;
+			int Nb_Niv = NombreNiveauMoiseX();
+			for (int i = 0; i < Nb_Niv; i++)
 			{
 				// When decks are on every level, guardrails are drawn only at the top level. A
 				// level carrying a console on that side gets no guardrail there, and ConsoleE_cm
@@ -1094,26 +1094,26 @@ namespace Noemi.Metier
 				{
 					if (ConsoleE_cm == null || (ConsoleE_cm != null && ConsoleE_cm[i] == 0f))
 					{
-						mesPlans.AddEntity(Bloc_Moise, X1, Y0, num + 0.5f, 0f);
-						mesPlans.AddEntity(Bloc_Moise, X1, Y0, num + 1f, 0f);
+						mesPlans.AddEntity(Bloc_Moise, X1, Y0, Z + 0.5f, 0f);
+						mesPlans.AddEntity(Bloc_Moise, X1, Y0, Z + 1f, 0f);
 						// The third rail at 1.5 m is only added on access bays, and never above
 						// the top of the structure.
-						if (OrdreAcces[indexMaille] && isGC1m50 && num + 1.5f < HauteurPlancher + 1f)
+						if (OrdreAcces[indexMaille] && isGC1m50 && Z + 1.5f < HauteurPlancher + 1f)
 						{
-							mesPlans.AddEntity(Bloc_Moise, X1, Y0, num + 1.5f, 0f);
+							mesPlans.AddEntity(Bloc_Moise, X1, Y0, Z + 1.5f, 0f);
 						}
 					}
 					if (isGC_Int && ((ConsoleI_cm == null) || (ConsoleI_cm != null && ConsoleI_cm[i] == 0f)))
 					{
-						mesPlans.AddEntity(Bloc_Moise, X1, Y1, num + 0.5f, 0f);
-						mesPlans.AddEntity(Bloc_Moise, X1, Y1, num + 1f, 0f);
-						if (OrdreAcces[indexMaille] && num + 1.5f < HauteurPlancher + 1f)
+						mesPlans.AddEntity(Bloc_Moise, X1, Y1, Z + 0.5f, 0f);
+						mesPlans.AddEntity(Bloc_Moise, X1, Y1, Z + 1f, 0f);
+						if (OrdreAcces[indexMaille] && Z + 1.5f < HauteurPlancher + 1f)
 						{
-							mesPlans.AddEntity(Bloc_Moise, X1, Y1, num + 1.5f, 0f);
+							mesPlans.AddEntity(Bloc_Moise, X1, Y1, Z + 1.5f, 0f);
 						}
 					}
 				}
-				num -= 2f;
+				Z -= 2f;
 			}
 		}
 	}
