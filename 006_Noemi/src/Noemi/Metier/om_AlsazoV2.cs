@@ -1925,7 +1925,7 @@ namespace Noemi.Metier
             // hauteurV 7.9.
             float coefX = CcadreXVue / (longueurTH + largeurTH);
             float coefY = CcadreYVue / (hauteurTH + largeurTH);
-            float coeficient = (float)Math.Min(coefX, coefY);
+            float coeficient = Math.Min(coefX, coefY);
             float longueurR = longueurTH * coeficient;
             float longueurV = CcadreXVue - longueurR;
             float hauteurR = hauteurTH * coeficient;
