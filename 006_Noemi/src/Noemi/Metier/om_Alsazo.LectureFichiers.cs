@@ -647,34 +647,34 @@ namespace Noemi.Metier
             ecrireDxf.CopierFichier("AnneauAncCrab", false);
 
             // idLargeurMaille must be between 0 and 5, or GetValue throws.
-            var temp = new string[6] { "lc100", "lc150", "lc200", "lc250", "lc300", "demi-moise50" };
-            string lgMoise = temp.GetValue(idLargeurMaille).ToString();
+            var blocsMoise = new string[6] { "lc100", "lc150", "lc200", "lc250", "lc300", "demi-moise50" };
+            string lgMoise = blocsMoise.GetValue(idLargeurMaille).ToString();
             ecrireDxf.CopierFichier(lgMoise, false);
 
             // Long ties take two anchors, the second one a structure width apart. Short ties take
             // one anchor and a half standard.
-            Block a1 = new Block("SC_Amarrage_long");
-            Block a2 = new Block("SC_Amarrage_court");
-            a1.AddEntity(new Insert("AnneauAncCrab", 0.053f, 0.15f, -0.086f, 90));
-            a2.AddEntity(new Insert("AnneauAncCrab", 0.053f, 0.15f, -0.086f, 90));
+            Block amarLong = new Block("SC_Amarrage_long");
+            Block amarCourt = new Block("SC_Amarrage_court");
+            amarLong.AddEntity(new Insert("AnneauAncCrab", 0.053f, 0.15f, -0.086f, 90));
+            amarCourt.AddEntity(new Insert("AnneauAncCrab", 0.053f, 0.15f, -0.086f, 90));
 
-            a1.AddEntity(new Insert(am, 0f, 0f, Z_Decalage_am, 90));
-            a1.AddEntity(new Insert(am, 0f, -LargeurStructure, Z_Decalage_am, 90));
-            a2.AddEntity(new Insert(am, 0f, 0f, Z_Decalage_am, 90));
+            amarLong.AddEntity(new Insert(am, 0f, 0f, Z_Decalage_am, 90));
+            amarLong.AddEntity(new Insert(am, 0f, -LargeurStructure, Z_Decalage_am, 90));
+            amarCourt.AddEntity(new Insert(am, 0f, 0f, Z_Decalage_am, 90));
 
-            a1.AddEntity(new Insert(lgMoise, 0.053f, 0.17975001f, -0.086f, -90));
-            a2.AddEntity(new Insert("demi-moise50", 0.053f, 0.17975001f, -0.086f, -90));
+            amarLong.AddEntity(new Insert(lgMoise, 0.053f, 0.17975001f, -0.086f, -90));
+            amarCourt.AddEntity(new Insert("demi-moise50", 0.053f, 0.17975001f, -0.086f, -90));
 
             mesPlans.setAmarageLong(albe, lgMoise, 0.2f);
             mesPlans.setAmarageCourt(albe, lgMoise, 0.2f);
 
             // Group 41 value and extra argument -1 are passed to Insert as given, for the "repam"
             // marker blocks.
-            a1.AddEntity(new Insert("repamlong", 0f, -LargeurStructure, Z_Decalage_am, 41, -1));
-            a2.AddEntity(new Insert("repamcourt", 0f, -LargeurStructure, Z_Decalage_am, 41, -1));
+            amarLong.AddEntity(new Insert("repamlong", 0f, -LargeurStructure, Z_Decalage_am, 41, -1));
+            amarCourt.AddEntity(new Insert("repamcourt", 0f, -LargeurStructure, Z_Decalage_am, 41, -1));
 
-            ecrireDxf.documentDxf.blocks.addBlock(a1);
-            ecrireDxf.documentDxf.blocks.addBlock(a2);
+            ecrireDxf.documentDxf.blocks.addBlock(amarLong);
+            ecrireDxf.documentDxf.blocks.addBlock(amarCourt);
 
             // The nesting lists record child counts per block for the parts list. The counts must
             // match the inserts above: 2 anchors in the long tie.
@@ -695,16 +695,16 @@ namespace Noemi.Metier
             if (isPassagePieton)
             {
                 ecrireDxf.CopierFichier("lc200", false);
-                Block a = new Block("SC_Amarrage_Passage_Pieton");
-                a.AddEntity(new Insert("AnneauAncCrab", 0.053f, 0.15f, -0.086f, 90));
+                Block amarPassage = new Block("SC_Amarrage_Passage_Pieton");
+                amarPassage.AddEntity(new Insert("AnneauAncCrab", 0.053f, 0.15f, -0.086f, 90));
 
-                a.AddEntity(new Insert(am, 0f, 0f, Z_Decalage_am, 90));
-                a.AddEntity(new Insert(am, 0f, -1.4f, Z_Decalage_am, 90));
+                amarPassage.AddEntity(new Insert(am, 0f, 0f, Z_Decalage_am, 90));
+                amarPassage.AddEntity(new Insert(am, 0f, -1.4f, Z_Decalage_am, 90));
 
-                a.AddEntity(new Insert("lc200", 0.053f, 0.17975001f, -0.086f, -90));
+                amarPassage.AddEntity(new Insert("lc200", 0.053f, 0.17975001f, -0.086f, -90));
 
-                a.AddEntity(new Insert("repamlong", 0f, -1.4f, Z_Decalage_am, 41, -1));
-                ecrireDxf.documentDxf.blocks.addBlock(a);
+                amarPassage.AddEntity(new Insert("repamlong", 0f, -1.4f, Z_Decalage_am, 41, -1));
+                ecrireDxf.documentDxf.blocks.addBlock(amarPassage);
                 Liste_Imbrik tempImbrik1 = new Liste_Imbrik("SC_Amarrage_Passage_Pieton", 0);
                 tempImbrik1.Add(new Liste_Imbrik(am, 2));
                 tempImbrik1.Add(new Liste_Imbrik("AnneauAncCrab", 1));
