@@ -130,8 +130,8 @@ namespace Noemi.Metier
                     nomBloc = "lc" + ConsoleG_cm[i].ToString();
                     nomBloc2 = Tracage_Plancher_Console(ConsoleG_cm[i], LargeurStructure);
                     string nomBloc3 = "pl";
-                    float a = LargeurStructure * 100;
-                    nomBloc3 = nomBloc3 + a.ToString();
+                    float largeurStructureCm = LargeurStructure * 100;
+                    nomBloc3 = nomBloc3 + largeurStructureCm.ToString();
                     nomBlocGCInt = "pl" + ConsoleG_cm[i].ToString();
                     decalX = ConsoleG_cm[i];
                     // A 30 cm bracket is drawn with the 35 blocks. The depth string "30" is still
@@ -305,8 +305,8 @@ namespace Noemi.Metier
                         // indices into mailleSizes.
                         nomBloc2 = Tracage_Plancher_Console(ConsoleI_cm[i], mailleSizes[OrdreMailles[j] - 1]);
                         string nomBloc3 = "pl";
-                        float a = mailleSizes[OrdreMailles[j] - 1] * 100;
-                        nomBlocGCInt2 = nomBloc3 + a.ToString();
+                        float longueurMailleCm = mailleSizes[OrdreMailles[j] - 1] * 100;
+                        nomBlocGCInt2 = nomBloc3 + longueurMailleCm.ToString();
 
                         // A bay is drawn in full unless it is cleared at this level. When
                         // degagementMaille is null, the clearance table is ignored.
@@ -583,8 +583,8 @@ namespace Noemi.Metier
                     {
                         nomBloc2 = Tracage_Plancher_Console(ConsoleE_cm[i], mailleSizes[OrdreMailles[j] - 1]);
                         string nomBloc4 = "pl";
-                        float a = mailleSizes[OrdreMailles[j] - 1] * 100;
-                        nomBlocGCInt2 = nomBloc4 + a.ToString();
+                        float longueurMailleCm = mailleSizes[OrdreMailles[j] - 1] * 100;
+                        nomBlocGCInt2 = nomBloc4 + longueurMailleCm.ToString();
                         // Same clearance rule as the inner side: a cleared bay is skipped except
                         // for its boundary.
                         if (degagementMaille == null || tabDegagement[i, j] == false)
@@ -808,8 +808,8 @@ namespace Noemi.Metier
                     // As on the left, the floor plate spans the structure width.
                     nomBloc2 = Tracage_Plancher_Console(ConsoleD_cm[i], LargeurStructure);
                     string nomBloc3 = "pl";
-                    float a = LargeurStructure * 100;
-                    nomBlocGCInt = nomBloc3 + a.ToString();
+                    float largeurStructureCm = LargeurStructure * 100;
+                    nomBlocGCInt = nomBloc3 + largeurStructureCm.ToString();
                     // Two plates are used here: nomBlocGCInt has the width length, and
                     // nomBlocGCInt2 has the bracket depth. Both are raised from 30 to 35.
                     nomBlocGCInt2 = "pl" + ConsoleD_cm[i].ToString();
