@@ -214,10 +214,10 @@ namespace Noemi.Metier
                     }
                     else
                     {
-                        int val = 0;
+                        int hauteurMin = 0;
                         if (isPassagePieton)
-                            val = 3;
-                        while (HPl > val)
+                            hauteurMin = 3;
+                        while (HPl > hauteurMin)
                         {
                             HPl -= 2;
                             boucle--;
