@@ -290,9 +290,9 @@ namespace Noemi.Metier
                     {
                         if (unNiveau is NiveauPassagePietonSuperieur)
                         {
-                            NiveauPassagePietonSuperieur tmp = (NiveauPassagePietonSuperieur)unNiveau;
-                            tmp.rmPlancher();
-                            tmp.addPlancherPassagePieton();
+                            NiveauPassagePietonSuperieur niveauPP = (NiveauPassagePietonSuperieur)unNiveau;
+                            niveauPP.rmPlancher();
+                            niveauPP.addPlancherPassagePieton();
                         }
                     }
                 }
