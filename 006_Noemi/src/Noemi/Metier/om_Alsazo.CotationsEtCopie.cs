@@ -44,7 +44,7 @@ namespace Noemi.Metier
             {
                 retour = new DXF.Block("SC_BlocPlancherHaut " + longueur.ToString() + " " + largeur.ToString() + " " + direction + " " + System.DateTime.Now.Millisecond.ToString());
                 string plan;
-                float t = 0;
+                float decalageY = 0;
                 int rot = 90;
                 string code_designation = "";
                 string code_GAE = "";
@@ -57,10 +57,10 @@ namespace Noemi.Metier
                 if (direction == "inverse")
                 {
                     rot = 270;
-                    t = 0.7f;
+                    decalageY = 0.7f;
                 }
                 ecrireDxf.CopierFichier("ti" + largeur.ToString(), false);
-                retour.AddEntity(new Insert("ti" + largeur.ToString(), 1, t, 0, rot));
+                retour.AddEntity(new Insert("ti" + largeur.ToString(), 1, decalageY, 0, rot));
 
                 // Length 150 uses a fixed plank drawing; other lengths map to "pl" + (length -
                 // 100) + "70". Example: length 300 gives pl20070.
