@@ -30,7 +30,7 @@ namespace Noemi.Presentation
             {
                 return;
             }
-            if ((object)MaListe.MesStructures[index] is om_Sync)
+            if (MaListe.MesStructures[index] is om_Sync)
             {
                 return;
             }
@@ -177,89 +177,89 @@ namespace Noemi.Presentation
             }
             else
             {
-                if ((object)MaListe.MesStructures[index] is om_AlsazoV2)
+                if (MaListe.MesStructures[index] is om_AlsazoV2)
                 {
                     ((om_AlsazoV2)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openCrabv2(button, index, (om_AlsazoV2)(object)MaListe.MesStructures[index]);
+                    openCrabv2(button, index, (om_AlsazoV2)MaListe.MesStructures[index]);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_Alsazo)
+                else if (MaListe.MesStructures[index] is om_Alsazo)
                 {
                     ((om_Alsazo)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openCrab(button, index, (om_Alsazo)(object)MaListe.MesStructures[index]);
+                    openCrab(button, index, (om_Alsazo)MaListe.MesStructures[index]);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_Volume)
+                else if (MaListe.MesStructures[index] is om_Volume)
                 {
                     ((om_Volume)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openVolume(button, index, (om_Volume)(object)MaListe.MesStructures[index]);
+                    openVolume(button, index, (om_Volume)MaListe.MesStructures[index]);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_Tourechaf)
+                else if (MaListe.MesStructures[index] is om_Tourechaf)
                 {
                     ((om_Tourechaf)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openTec(button, index, (om_Tourechaf)(object)MaListe.MesStructures[index]);
+                    openTec(button, index, (om_Tourechaf)MaListe.MesStructures[index]);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_TaldaNorCalcul)
+                else if (MaListe.MesStructures[index] is om_TaldaNorCalcul)
                 {
                     ((om_TaldaNorCalcul)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openTecVolCalcul(button, index, (om_TaldaNorCalcul)(object)MaListe.MesStructures[index], false);
+                    openTecVolCalcul(button, index, (om_TaldaNorCalcul)MaListe.MesStructures[index], false);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_TaldaNorPRE)
+                else if (MaListe.MesStructures[index] is om_TaldaNorPRE)
                 {
                     ((om_TaldaNorPRE)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openTecVolPRE(button, index, (om_TaldaNorPRE)(object)MaListe.MesStructures[index], false);
+                    openTecVolPRE(button, index, (om_TaldaNorPRE)MaListe.MesStructures[index], false);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_TaldaNorCLA)
+                else if (MaListe.MesStructures[index] is om_TaldaNorCLA)
                 {
                     ((om_TaldaNorCLA)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openTecVolCLA(button, index, (om_TaldaNorCLA)(object)MaListe.MesStructures[index]);
+                    openTecVolCLA(button, index, (om_TaldaNorCLA)MaListe.MesStructures[index]);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_TaldaNor)
+                else if (MaListe.MesStructures[index] is om_TaldaNor)
                 {
                     ((om_TaldaNor)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openTecVol(button, index, (om_TaldaNor)(object)MaListe.MesStructures[index], false);
+                    openTecVol(button, index, (om_TaldaNor)MaListe.MesStructures[index], false);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_Talsavik)
+                else if (MaListe.MesStructures[index] is om_Talsavik)
                 {
                     ((om_Talsavik)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openElib(button, index, (om_Talsavik)(object)MaListe.MesStructures[index]);
+                    openElib(button, index, (om_Talsavik)MaListe.MesStructures[index]);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_Helicrab)
+                else if (MaListe.MesStructures[index] is om_Helicrab)
                 {
                     ((om_Helicrab)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openHelicrab(button, index, (om_Helicrab)(object)MaListe.MesStructures[index]);
+                    openHelicrab(button, index, (om_Helicrab)MaListe.MesStructures[index]);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_BelrirelVolume)
+                else if (MaListe.MesStructures[index] is om_BelrirelVolume)
                 {
                     ((om_BelrirelVolume)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openBelrirelVolume(button, index, (om_BelrirelVolume)(object)MaListe.MesStructures[index]);
+                    openBelrirelVolume(button, index, (om_BelrirelVolume)MaListe.MesStructures[index]);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_Facadier)
+                else if (MaListe.MesStructures[index] is om_Facadier)
                 {
                     ((om_Facadier)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openFacadier(button, index, (om_Facadier)(object)MaListe.MesStructures[index]);
+                    openFacadier(button, index, (om_Facadier)MaListe.MesStructures[index]);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_CalculStructure)
+                else if (MaListe.MesStructures[index] is om_CalculStructure)
                 {
                     ((om_CalculStructure)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openCalculStructure(button, index, (om_CalculStructure)(object)MaListe.MesStructures[index]);
+                    openCalculStructure(button, index, (om_CalculStructure)MaListe.MesStructures[index]);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_Circulaire)
+                else if (MaListe.MesStructures[index] is om_Circulaire)
                 {
                     ((om_Circulaire)MaListe.MesStructures[index]).ecrireDxf.blocksImb = new Liste_Imbrik();
-                    openCirculaire(button, index, (om_Circulaire)(object)MaListe.MesStructures[index]);
+                    openCirculaire(button, index, (om_Circulaire)MaListe.MesStructures[index]);
                 }
-                else if ((object)MaListe.MesStructures[index] is om_Colisage)
+                else if (MaListe.MesStructures[index] is om_Colisage)
                 {
                     // A packing structure opens the shared packing window rather than a
                     // per-structure editor.
                     openFenetreColisage();
                 }
-                else if ((object)MaListe.MesStructures[index] is om_TalsavikHexa)
+                else if (MaListe.MesStructures[index] is om_TalsavikHexa)
                 {
-                    openElibHexa(button, index, (om_TalsavikHexa)(object)MaListe.MesStructures[index]);
+                    openElibHexa(button, index, (om_TalsavikHexa)MaListe.MesStructures[index]);
                 }
-				else if ((object)MaListe.MesStructures[index] is om_Pylone)
+				else if (MaListe.MesStructures[index] is om_Pylone)
 				{
-					openPylone(button, index, (om_Pylone)(object)MaListe.MesStructures[index]);
+					openPylone(button, index, (om_Pylone)MaListe.MesStructures[index]);
 				}
 			}
         }
@@ -419,9 +419,9 @@ namespace Noemi.Presentation
                 // For packing, this button shows the transport window instead of a plan. The
                 // window is created once and reused; its visibility changes recolour the table
                 // rows.
-                if ((object)MaListe.MesStructures[index] is om_Colisage)
+                if (MaListe.MesStructures[index] is om_Colisage)
                 {
-                    om_Colisage structureColisage = (om_Colisage)(object)MaListe.MesStructures[index];
+                    om_Colisage structureColisage = (om_Colisage)MaListe.MesStructures[index];
                     structureColisage.chargerTransport();
                     if (fmTransport == null)
                     {
