@@ -73,7 +73,7 @@ namespace Noemi.Presentation.Talsavik
 
         private void InitialisationComboBox()
         {
-            this.cbb_NbModule.DataSource = (object)new int[8]
+            this.cbb_NbModule.DataSource = new int[8]
             {
         1,
         2,
@@ -84,14 +84,14 @@ namespace Noemi.Presentation.Talsavik
         7,
         8
             };
-            this.cbb_Face.DataSource = (object)this.omTalsavik.getListFace;
-            this.cbb_TypeCollier.DataSource = (object)new string[3]
+            this.cbb_Face.DataSource = this.omTalsavik.getListFace;
+            this.cbb_TypeCollier.DataSource = new string[3]
             {
         this.maRM.GetString("Aucun"),
         this.maRM.GetString("CollierFixe"),
         this.maRM.GetString("CollierTalsavik")
             };
-            this.cbb_TypeAmarrages.DataSource = (object)new string[4]
+            this.cbb_TypeAmarrages.DataSource = new string[4]
             {
         this.maRM.GetString("Aucun"),
         "0,40 m",
@@ -287,7 +287,7 @@ namespace Noemi.Presentation.Talsavik
             this.num_NbTour.BeginInit();
             this.gb_TypeAmarrages.SuspendLayout();
             this.SuspendLayout();
-            resources.ApplyResources((object)this.gb_Hauteurs, "gb_Hauteurs");
+            resources.ApplyResources(this.gb_Hauteurs, "gb_Hauteurs");
             this.gb_Hauteurs.BackColor = Color.Transparent;
             this.gb_Hauteurs.Controls.Add((Control)this.lb_Max);
             this.gb_Hauteurs.Controls.Add((Control)this.lb_Min);
@@ -301,80 +301,80 @@ namespace Noemi.Presentation.Talsavik
             this.gb_Hauteurs.Controls.Add((Control)this.labelNbModule);
             this.gb_Hauteurs.Name = "gb_Hauteurs";
             this.gb_Hauteurs.TabStop = false;
-            resources.ApplyResources((object)this.lb_Max, "lb_Max");
+            resources.ApplyResources(this.lb_Max, "lb_Max");
             this.lb_Max.Name = "lb_Max";
-            resources.ApplyResources((object)this.lb_Min, "lb_Min");
+            resources.ApplyResources(this.lb_Min, "lb_Min");
             this.lb_Min.Name = "lb_Min";
-            resources.ApplyResources((object)this.labelHtMax, "labelHtMax");
+            resources.ApplyResources(this.labelHtMax, "labelHtMax");
             this.labelHtMax.Name = "labelHtMax";
-            resources.ApplyResources((object)this.labelHtMin, "labelHtMin");
+            resources.ApplyResources(this.labelHtMin, "labelHtMin");
             this.labelHtMin.Name = "labelHtMin";
             // 
             // cbb_Face
             // 
             this.cbb_Face.BackColor = Color.White;
             this.cbb_Face.DropDownStyle = ComboBoxStyle.DropDownList;
-            resources.ApplyResources((object)this.cbb_Face, "cbb_Face");
+            resources.ApplyResources(this.cbb_Face, "cbb_Face");
             this.cbb_Face.FormattingEnabled = true;
             this.cbb_Face.Name = "cbb_Face";
             this.cbb_Face.SelectedIndexChanged += new EventHandler(this.cbb_Face_SelectedIndexChanged);
-            resources.ApplyResources((object)this.labelFace, "labelFace");
+            resources.ApplyResources(this.labelFace, "labelFace");
             this.labelFace.Name = "labelFace";
-            resources.ApplyResources((object)this.bt_RentrerHauteur, "bt_RentrerHauteur");
+            resources.ApplyResources(this.bt_RentrerHauteur, "bt_RentrerHauteur");
             this.bt_RentrerHauteur.BackColor = Color.White;
             this.bt_RentrerHauteur.Name = "bt_RentrerHauteur";
             this.bt_RentrerHauteur.UseVisualStyleBackColor = false;
             this.bt_RentrerHauteur.Click += new EventHandler(this.bt_RentrerHauteurClick);
-            resources.ApplyResources((object)this.bt_TabHauteur, "bt_TabHauteur");
+            resources.ApplyResources(this.bt_TabHauteur, "bt_TabHauteur");
             this.bt_TabHauteur.BackColor = Color.White;
             this.bt_TabHauteur.Name = "bt_TabHauteur";
             this.bt_TabHauteur.UseVisualStyleBackColor = false;
             this.bt_TabHauteur.Click += new EventHandler(this.bt_TabHauteur_Click);
             this.cbb_NbModule.BackColor = Color.White;
             this.cbb_NbModule.DropDownStyle = ComboBoxStyle.DropDownList;
-            resources.ApplyResources((object)this.cbb_NbModule, "cbb_NbModule");
+            resources.ApplyResources(this.cbb_NbModule, "cbb_NbModule");
             this.cbb_NbModule.FormattingEnabled = true;
             this.cbb_NbModule.Name = "cbb_NbModule";
             this.cbb_NbModule.SelectedIndexChanged += new EventHandler(this.cbb_NbModule_SelectedIndexChanged);
-            resources.ApplyResources((object)this.labelNbModule, "labelNbModule");
+            resources.ApplyResources(this.labelNbModule, "labelNbModule");
             this.labelNbModule.Name = "labelNbModule";
-            resources.ApplyResources((object)this.lb_TypeAmarrages, "lb_TypeAmarrages");
+            resources.ApplyResources(this.lb_TypeAmarrages, "lb_TypeAmarrages");
             this.lb_TypeAmarrages.Name = "lb_TypeAmarrages";
             this.cbb_TypeAmarrages.BackColor = Color.White;
             this.cbb_TypeAmarrages.DropDownStyle = ComboBoxStyle.DropDownList;
-            resources.ApplyResources((object)this.cbb_TypeAmarrages, "cbb_TypeAmarrages");
+            resources.ApplyResources(this.cbb_TypeAmarrages, "cbb_TypeAmarrages");
             this.cbb_TypeAmarrages.FormattingEnabled = true;
             this.cbb_TypeAmarrages.Name = "cbb_TypeAmarrages";
             this.gb_Nombre.BackColor = Color.Transparent;
             this.gb_Nombre.Controls.Add((Control)this.num_NbTour);
-            resources.ApplyResources((object)this.gb_Nombre, "gb_Nombre");
+            resources.ApplyResources(this.gb_Nombre, "gb_Nombre");
             this.gb_Nombre.Name = "gb_Nombre";
             this.gb_Nombre.TabStop = false;
             this.num_NbTour.BackColor = Color.White;
-            resources.ApplyResources((object)this.num_NbTour, "num_NbTour");
+            resources.ApplyResources(this.num_NbTour, "num_NbTour");
             this.num_NbTour.Maximum = new Decimal(new int[4] { 1000, 0, 0, 0 });
             this.num_NbTour.Minimum = new Decimal(new int[4] { 1000, 0, 0, int.MinValue });
             this.num_NbTour.Name = "num_NbTour";
             this.num_NbTour.Value = new Decimal(new int[4] { 1, 0, 0, 0 });
-            resources.ApplyResources((object)this.bt_Ok, "bt_Ok");
+            resources.ApplyResources(this.bt_Ok, "bt_Ok");
             this.bt_Ok.BackColor = Color.White;
             this.bt_Ok.Image = (Image)Resources.ok_16;
             this.bt_Ok.Name = "bt_Ok";
             this.bt_Ok.UseVisualStyleBackColor = false;
             this.bt_Ok.Click += new EventHandler(this.bt_Ok_Click);
-            resources.ApplyResources((object)this.bt_Annule, "bt_Annule");
+            resources.ApplyResources(this.bt_Annule, "bt_Annule");
             this.bt_Annule.BackColor = Color.White;
             this.bt_Annule.DialogResult = DialogResult.Cancel;
             this.bt_Annule.Image = (Image)Resources.annuler_16;
             this.bt_Annule.Name = "bt_Annule";
             this.bt_Annule.UseVisualStyleBackColor = false;
             this.bt_Annule.Click += new EventHandler(this.bt_Annule_Click);
-            resources.ApplyResources((object)this.lb_Responsabilite, "lb_Responsabilite");
+            resources.ApplyResources(this.lb_Responsabilite, "lb_Responsabilite");
             this.lb_Responsabilite.BackColor = Color.FromArgb(239, 77, 63);
             this.lb_Responsabilite.BorderStyle = BorderStyle.FixedSingle;
             this.lb_Responsabilite.ForeColor = Color.White;
             this.lb_Responsabilite.Name = "lb_Responsabilite";
-            resources.ApplyResources((object)this.gb_TypeAmarrages, "gb_TypeAmarrages");
+            resources.ApplyResources(this.gb_TypeAmarrages, "gb_TypeAmarrages");
             this.gb_TypeAmarrages.BackColor = Color.Transparent;
             this.gb_TypeAmarrages.Controls.Add((Control)this.cbb_TypeCollier);
             this.gb_TypeAmarrages.Controls.Add((Control)this.lb_TypeCollier);
@@ -384,14 +384,14 @@ namespace Noemi.Presentation.Talsavik
             this.gb_TypeAmarrages.TabStop = false;
             this.cbb_TypeCollier.BackColor = Color.White;
             this.cbb_TypeCollier.DropDownStyle = ComboBoxStyle.DropDownList;
-            resources.ApplyResources((object)this.cbb_TypeCollier, "cbb_TypeCollier");
+            resources.ApplyResources(this.cbb_TypeCollier, "cbb_TypeCollier");
             this.cbb_TypeCollier.FormattingEnabled = true;
             this.cbb_TypeCollier.Name = "cbb_TypeCollier";
             this.cbb_TypeCollier.SelectedIndexChanged += new EventHandler(this.cbb_TypeCollier_SelectedIndexChanged);
-            resources.ApplyResources((object)this.lb_TypeCollier, "lb_TypeCollier");
+            resources.ApplyResources(this.lb_TypeCollier, "lb_TypeCollier");
             this.lb_TypeCollier.Name = "lb_TypeCollier";
             this.AcceptButton = (IButtonControl)this.bt_Ok;
-            resources.ApplyResources((object)this, "$this");
+            resources.ApplyResources(this, "$this");
             this.AutoScaleMode = AutoScaleMode.Font;
             this.CancelButton = (IButtonControl)this.bt_Annule;
             this.Controls.Add((Control)this.lb_Responsabilite);
