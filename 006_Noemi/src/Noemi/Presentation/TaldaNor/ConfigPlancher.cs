@@ -170,22 +170,22 @@ namespace Noemi.Presentation.TaldaNor
 					{
 						continue;
 					}
-					bool flag = true;
+					bool rotation = true;
 					if (infoMaille.isTec)
 					{
 						// An entry on the top or bottom side takes priority over one on the left
 						// or right.
 						if (infoMaille.iSideTop.IsEntreeBas || infoMaille.iSideBottom.IsEntreeBas)
 						{
-							flag = false;
+							rotation = false;
 						}
 						else if (infoMaille.iSideLeft.IsEntreeBas || infoMaille.iSideRight.IsEntreeBas)
 						{
-							flag = true;
+							rotation = true;
 						}
 						else if (InfoMaille.MailleIsTec(infoMaille.tMaille[0]) && InfoMaille.MailleIsTec(infoMaille.tMaille[1]) && InfoMaille.MailleIsTec(infoMaille.tMaille[7]) && InfoMaille.MailleIsNotTec(infoMaille.tMaille[3]))
 						{
-							flag = false;
+							rotation = false;
 						}
 						else
 						{
@@ -195,19 +195,19 @@ namespace Noemi.Presentation.TaldaNor
 							// neighbour is absent or not IsMDLeft.
 							if (infoMaille.rWidth.cmDimension == 100 && infoMaille.rHeight.cmDimension == 150 && InfoMaille.MailleIsNotTec(infoMaille.tMaille[7]) && (infoMaille2 == null || !infoMaille2.IsMDLeft))
 							{
-								flag = false;
+								rotation = false;
 							}
 							else if (infoMaille3 != null && infoMaille3.IsMDBottom)
 							{
-								flag = false;
+								rotation = false;
 							}
 						}
 					}
 					else if (infoMaille.isExtension && infoMaille.rHeight.isExtension)
 					{
-						flag = false;
+						rotation = false;
 					}
-					infoMaille.isRotationPlancher = flag;
+					infoMaille.isRotationPlancher = rotation;
 					infoMaille.majGraphPlancher();
 				}
 			}
@@ -320,10 +320,10 @@ namespace Noemi.Presentation.TaldaNor
 		/// </summary>
 		public void majRotationPlancherConsole()
 		{
-			List<List<InfoMaille>> list = findAdjacentGroups(findConsole: true);
-			if (list.Count > 0)
+			List<List<InfoMaille>> groupes = findAdjacentGroups(findConsole: true);
+			if (groupes.Count > 0)
 			{
-				majRotationPlancherConsoleLiaison(list, mailleConsole: true);
+				majRotationPlancherConsoleLiaison(groupes, mailleConsole: true);
 			}
 		}
 
@@ -332,10 +332,10 @@ namespace Noemi.Presentation.TaldaNor
 		/// </summary>
 		public void majRotationPlancherLiaison()
 		{
-			List<List<InfoMaille>> list = findAdjacentGroups(findConsole: false);
-			if (list.Count > 0)
+			List<List<InfoMaille>> groupes = findAdjacentGroups(findConsole: false);
+			if (groupes.Count > 0)
 			{
-				majRotationPlancherConsoleLiaison(list, mailleConsole: false);
+				majRotationPlancherConsoleLiaison(groupes, mailleConsole: false);
 			}
 		}
 
@@ -347,145 +347,145 @@ namespace Noemi.Presentation.TaldaNor
 		/// </summary>
 		private void majRotationPlancherConsoleLiaison(List<List<InfoMaille>> listeListesMaillesAdjacentes, bool mailleConsole)
 		{
-			List<InfoMaille> list = new List<InfoMaille>();
-			foreach (List<InfoMaille> item in listeListesMaillesAdjacentes)
+			List<InfoMaille> maillesReglees = new List<InfoMaille>();
+			foreach (List<InfoMaille> groupe in listeListesMaillesAdjacentes)
 			{
-				list.Clear();
-				List<InfoMaille> list2 = new List<InfoMaille>();
-				foreach (InfoMaille item2 in item)
+				maillesReglees.Clear();
+				List<InfoMaille> maillesNonReglees = new List<InfoMaille>();
+				foreach (InfoMaille maille in groupe)
 				{
 					// A group of one bracket only faces away from a tower above or below it.
-					if (item.Count == 1 && item2.isConsole)
+					if (groupe.Count == 1 && maille.isConsole)
 					{
-						if (InfoMaille.MailleIsTec(item2.tMaille[1]) || InfoMaille.MailleIsTec(item2.tMaille[5]))
+						if (InfoMaille.MailleIsTec(maille.tMaille[1]) || InfoMaille.MailleIsTec(maille.tMaille[5]))
 						{
-							item2.isRotationPlancher = false;
-							list.Add(item2);
-							item2.majGraphPlancher();
+							maille.isRotationPlancher = false;
+							maillesReglees.Add(maille);
+							maille.majGraphPlancher();
 						}
 						else
 						{
-							item2.isRotationPlancher = true;
-							list.Add(item2);
-							item2.majGraphPlancher();
+							maille.isRotationPlancher = true;
+							maillesReglees.Add(maille);
+							maille.majGraphPlancher();
 						}
 					}
-					else if (item2.isRotationPlancherValidée)
+					else if (maille.isRotationPlancherValidée)
 					{
-						list.Add(item2);
+						maillesReglees.Add(maille);
 					}
-					else if (item2.isLiaison && item2.rHeight.cmDimension == 300 && item2.rWidth.cmDimension == 300)
+					else if (maille.isLiaison && maille.rHeight.cmDimension == 300 && maille.rWidth.cmDimension == 300)
 					{
-						list.Add(item2);
+						maillesReglees.Add(maille);
 					}
-					else if (InfoMaille.MailleIsTec(item2.tMaille[7]) && !item2.tMaille[7].isRotationPlancher)
+					else if (InfoMaille.MailleIsTec(maille.tMaille[7]) && !maille.tMaille[7].isRotationPlancher)
 					{
-						item2.isRotationPlancher = true;
-						list.Add(item2);
-						item2.majGraphPlancher();
+						maille.isRotationPlancher = true;
+						maillesReglees.Add(maille);
+						maille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsTec(item2.tMaille[3]) && !item2.tMaille[3].isRotationPlancher)
+					else if (InfoMaille.MailleIsTec(maille.tMaille[3]) && !maille.tMaille[3].isRotationPlancher)
 					{
-						item2.isRotationPlancher = true;
-						list.Add(item2);
-						item2.majGraphPlancher();
+						maille.isRotationPlancher = true;
+						maillesReglees.Add(maille);
+						maille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsTec(item2.tMaille[1]) && item2.tMaille[1].isRotationPlancher)
+					else if (InfoMaille.MailleIsTec(maille.tMaille[1]) && maille.tMaille[1].isRotationPlancher)
 					{
-						item2.isRotationPlancher = false;
-						list.Add(item2);
-						item2.majGraphPlancher();
+						maille.isRotationPlancher = false;
+						maillesReglees.Add(maille);
+						maille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsTec(item2.tMaille[5]) && item2.tMaille[5].isRotationPlancher)
+					else if (InfoMaille.MailleIsTec(maille.tMaille[5]) && maille.tMaille[5].isRotationPlancher)
 					{
-						item2.isRotationPlancher = false;
-						list.Add(item2);
-						item2.majGraphPlancher();
+						maille.isRotationPlancher = false;
+						maillesReglees.Add(maille);
+						maille.majGraphPlancher();
 					}
 					else
 					{
-						list2.Add(item2);
+						maillesNonReglees.Add(maille);
 					}
 				}
 				// With no fixed source, the group's first cell is rotated and becomes the seed.
-				if (list.Count == 0)
+				if (maillesReglees.Count == 0)
 				{
-					item[0].isRotationPlancher = true;
-					list.Add(item[0]);
-					list2.Remove(item[0]);
-					item[0].majGraphPlancher();
+					groupe[0].isRotationPlancher = true;
+					maillesReglees.Add(groupe[0]);
+					maillesNonReglees.Remove(groupe[0]);
+					groupe[0].majGraphPlancher();
 				}
 				// Round-robin over the cells still unsettled. Each one takes the opposite of a
 				// settled neighbour of the same kind, checking left, right, top, then bottom. The
 				// loop ends only when every cell is settled, so it relies on each group being
 				// 4-connected through cells of that kind, which findAdjacentGroups builds.
-				int num = 0;
-				while (list2.Count > 0)
+				int indexMaille = 0;
+				while (maillesNonReglees.Count > 0)
 				{
-					InfoMaille infoMaille = list2[num];
+					InfoMaille infoMaille = maillesNonReglees[indexMaille];
 					if (mailleConsole)
 					{
-						if (InfoMaille.MailleIsConsole(infoMaille.tMaille[7]) && list.Contains(infoMaille.tMaille[7]))
+						if (InfoMaille.MailleIsConsole(infoMaille.tMaille[7]) && maillesReglees.Contains(infoMaille.tMaille[7]))
 						{
 							infoMaille.isRotationPlancher = !infoMaille.tMaille[7].isRotationPlancher;
-							list.Add(infoMaille);
-							list2.Remove(infoMaille);
+							maillesReglees.Add(infoMaille);
+							maillesNonReglees.Remove(infoMaille);
 							infoMaille.majGraphPlancher();
 						}
-						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[3]) && list.Contains(infoMaille.tMaille[3]))
+						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[3]) && maillesReglees.Contains(infoMaille.tMaille[3]))
 						{
 							infoMaille.isRotationPlancher = !infoMaille.tMaille[3].isRotationPlancher;
-							list.Add(infoMaille);
-							list2.Remove(infoMaille);
+							maillesReglees.Add(infoMaille);
+							maillesNonReglees.Remove(infoMaille);
 							infoMaille.majGraphPlancher();
 						}
-						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[1]) && list.Contains(infoMaille.tMaille[1]))
+						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[1]) && maillesReglees.Contains(infoMaille.tMaille[1]))
 						{
 							infoMaille.isRotationPlancher = !infoMaille.tMaille[1].isRotationPlancher;
-							list.Add(infoMaille);
-							list2.Remove(infoMaille);
+							maillesReglees.Add(infoMaille);
+							maillesNonReglees.Remove(infoMaille);
 							infoMaille.majGraphPlancher();
 						}
-						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[5]) && list.Contains(infoMaille.tMaille[5]))
+						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[5]) && maillesReglees.Contains(infoMaille.tMaille[5]))
 						{
 							infoMaille.isRotationPlancher = !infoMaille.tMaille[5].isRotationPlancher;
-							list.Add(infoMaille);
-							list2.Remove(infoMaille);
+							maillesReglees.Add(infoMaille);
+							maillesNonReglees.Remove(infoMaille);
 							infoMaille.majGraphPlancher();
 						}
 					}
-					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[7]) && list.Contains(infoMaille.tMaille[7]))
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[7]) && maillesReglees.Contains(infoMaille.tMaille[7]))
 					{
 						infoMaille.isRotationPlancher = !infoMaille.tMaille[7].isRotationPlancher;
-						list.Add(infoMaille);
-						list2.Remove(infoMaille);
+						maillesReglees.Add(infoMaille);
+						maillesNonReglees.Remove(infoMaille);
 						infoMaille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[3]) && list.Contains(infoMaille.tMaille[3]))
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[3]) && maillesReglees.Contains(infoMaille.tMaille[3]))
 					{
 						infoMaille.isRotationPlancher = !infoMaille.tMaille[3].isRotationPlancher;
-						list.Add(infoMaille);
-						list2.Remove(infoMaille);
+						maillesReglees.Add(infoMaille);
+						maillesNonReglees.Remove(infoMaille);
 						infoMaille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[1]) && list.Contains(infoMaille.tMaille[1]))
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[1]) && maillesReglees.Contains(infoMaille.tMaille[1]))
 					{
 						infoMaille.isRotationPlancher = !infoMaille.tMaille[1].isRotationPlancher;
-						list.Add(infoMaille);
-						list2.Remove(infoMaille);
+						maillesReglees.Add(infoMaille);
+						maillesNonReglees.Remove(infoMaille);
 						infoMaille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[5]) && list.Contains(infoMaille.tMaille[5]))
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[5]) && maillesReglees.Contains(infoMaille.tMaille[5]))
 					{
 						infoMaille.isRotationPlancher = !infoMaille.tMaille[5].isRotationPlancher;
-						list.Add(infoMaille);
-						list2.Remove(infoMaille);
+						maillesReglees.Add(infoMaille);
+						maillesNonReglees.Remove(infoMaille);
 						infoMaille.majGraphPlancher();
 					}
-					num++;
-					if (num >= list2.Count)
+					indexMaille++;
+					if (indexMaille >= maillesNonReglees.Count)
 					{
-						num = 0;
+						indexMaille = 0;
 					}
 				}
 			}
@@ -535,33 +535,33 @@ namespace Noemi.Presentation.TaldaNor
 						// cannot clash with them.
 						if ((!InfoMaille.MailleIsTec(infoMaille5) || infoMaille5.isRotationPlancher) && (!InfoMaille.MailleIsTec(infoMaille3) || infoMaille3.isRotationPlancher))
 						{
-							int num = 0;
-							bool flag = true;
+							int ajoutMoises = 0;
+							bool chargesValides = true;
 							if (infoMaille2 == null || infoMaille2.isVide || infoMaille2.isLiaison)
 							{
-								num += ajoutMoiseRenforcee(infoMaille, infoMaille2, isMaillesVerticales: true);
+								ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille2, isMaillesVerticales: true);
 							}
 							if (infoMaille3 == null || infoMaille3.isVide || infoMaille3.isLiaison)
 							{
-								num += ajoutMoiseRenforcee(infoMaille, infoMaille3, isMaillesVerticales: false);
+								ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille3, isMaillesVerticales: false);
 								if (infoMaille3 != null && infoMaille3.isLiaison && infoMaille3.isPlancher && !isChargeValide(infoMaille, infoMaille3, maillesVerticales: false, changerMaille: true))
 								{
-									flag = false;
+									chargesValides = false;
 								}
 							}
 							if (infoMaille4 == null || infoMaille4.isVide || infoMaille4.isLiaison)
 							{
-								num += ajoutMoiseRenforcee(infoMaille, infoMaille4, isMaillesVerticales: true);
+								ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille4, isMaillesVerticales: true);
 							}
 							if (infoMaille5 == null || infoMaille5.isVide || infoMaille5.isLiaison)
 							{
-								num += ajoutMoiseRenforcee(infoMaille, infoMaille5, isMaillesVerticales: false);
+								ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille5, isMaillesVerticales: false);
 								if (infoMaille5 != null && infoMaille5.isLiaison && infoMaille5.isPlancher && !isChargeValide(infoMaille, infoMaille5, maillesVerticales: false, changerMaille: true))
 								{
-									flag = false;
+									chargesValides = false;
 								}
 							}
-							if (flag && num <= 0)
+							if (chargesValides && ajoutMoises <= 0)
 							{
 								// In this branch the result is always non-rotated.
 								infoMaille.isRotationPlancher = false;
@@ -571,33 +571,33 @@ namespace Noemi.Presentation.TaldaNor
 					}
 					else if (infoMaille.rWidth.cmDimension < infoMaille.rHeight.cmDimension && !infoMaille.isRotationPlancher && (!InfoMaille.MailleIsTec(infoMaille.tMaille[1]) || !infoMaille.tMaille[1].isRotationPlancher) && (!InfoMaille.MailleIsTec(infoMaille.tMaille[5]) || !infoMaille.tMaille[5].isRotationPlancher))
 					{
-						int num2 = 0;
-						bool flag2 = true;
+						int ajoutMoises = 0;
+						bool chargesValides = true;
 						if (infoMaille2 == null || infoMaille2.isVide || infoMaille2.isLiaison)
 						{
-							num2 += ajoutMoiseRenforcee(infoMaille, infoMaille2, isMaillesVerticales: true);
+							ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille2, isMaillesVerticales: true);
 							if (infoMaille2 != null && infoMaille2.isLiaison && infoMaille2.isPlancher && !isChargeValide(infoMaille, infoMaille2, maillesVerticales: true, changerMaille: true))
 							{
-								flag2 = false;
+								chargesValides = false;
 							}
 						}
 						if (infoMaille3 == null || infoMaille3.isVide || infoMaille3.isLiaison)
 						{
-							num2 += ajoutMoiseRenforcee(infoMaille, infoMaille3, isMaillesVerticales: false);
+							ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille3, isMaillesVerticales: false);
 						}
 						if (infoMaille4 == null || infoMaille4.isVide || infoMaille4.isLiaison)
 						{
-							num2 += ajoutMoiseRenforcee(infoMaille, infoMaille4, isMaillesVerticales: true);
+							ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille4, isMaillesVerticales: true);
 							if (infoMaille4 != null && infoMaille4.isLiaison && infoMaille4.isPlancher && !isChargeValide(infoMaille, infoMaille4, maillesVerticales: true, changerMaille: true))
 							{
-								flag2 = false;
+								chargesValides = false;
 							}
 						}
 						if (infoMaille5 == null || infoMaille5.isVide || infoMaille5.isLiaison)
 						{
-							num2 += ajoutMoiseRenforcee(infoMaille, infoMaille5, isMaillesVerticales: false);
+							ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille5, isMaillesVerticales: false);
 						}
-						if (flag2 && num2 <= 0)
+						if (chargesValides && ajoutMoises <= 0)
 						{
 							infoMaille.isRotationPlancher = true;
 							infoMaille.majGraphPlancher();
@@ -1044,8 +1044,8 @@ namespace Noemi.Presentation.TaldaNor
 		/// </summary>
 		private List<List<InfoMaille>> findAdjacentGroups(bool findConsole)
 		{
-			bool[,] array = new bool[heightRangeeList.Count, widthRangeeList.Count];
-			List<List<InfoMaille>> list = new List<List<InfoMaille>>();
+			bool[,] visited = new bool[heightRangeeList.Count, widthRangeeList.Count];
+			List<List<InfoMaille>> groups = new List<List<InfoMaille>>();
 			int[] dr = new int[4] { -1, 1, 0, 0 };
 			int[] dc = new int[4] { 0, 0, -1, 1 };
 			for (int i = 0; i < heightRangeeList.Count; i++)
@@ -1054,28 +1054,28 @@ namespace Noemi.Presentation.TaldaNor
 				{
 					if (findConsole)
 					{
-						if (listInfoMaille[i][j].isConsole && listInfoMaille[i][j].isPlancherPossible() && !array[i, j])
+						if (listInfoMaille[i][j].isConsole && listInfoMaille[i][j].isPlancherPossible() && !visited[i, j])
 						{
-							List<InfoMaille> list2 = new List<InfoMaille>();
-							exploreGroup(i, j, array, dr, dc, list2, findConsole);
-							list.Add(list2);
+							List<InfoMaille> group = new List<InfoMaille>();
+							exploreGroup(i, j, visited, dr, dc, group, findConsole);
+							groups.Add(group);
 						}
 					}
-					else if (listInfoMaille[i][j].isLiaison && !array[i, j])
+					else if (listInfoMaille[i][j].isLiaison && !visited[i, j])
 					{
-						List<InfoMaille> list3 = new List<InfoMaille>();
-						exploreGroup(i, j, array, dr, dc, list3, findConsole);
-						list.Add(list3);
+						List<InfoMaille> group = new List<InfoMaille>();
+						exploreGroup(i, j, visited, dr, dc, group, findConsole);
+						groups.Add(group);
 					}
 				}
 			}
-			return list;
+			return groups;
 		}
 
 		private void exploreGroup(int row, int col, bool[,] visited, int[] dr, int[] dc, List<InfoMaille> group, bool findConsole)
 		{
-			int count = heightRangeeList.Count;
-			int count2 = widthRangeeList.Count;
+			int rowCount = heightRangeeList.Count;
+			int colCount = widthRangeeList.Count;
 			Queue<(int, int)> queue = new Queue<(int, int)>();
 			queue.Enqueue((row, col));
 			// Cells are marked visited when queued rather than when taken out, so no cell is
@@ -1084,25 +1084,25 @@ namespace Noemi.Presentation.TaldaNor
 			while (queue.Count > 0)
 			{
 				(int, int) tuple = queue.Dequeue();
-				int item = tuple.Item1;
-				int item2 = tuple.Item2;
-				group.Add(listInfoMaille[item][item2]);
+				int currentRow = tuple.Item1;
+				int currentCol = tuple.Item2;
+				group.Add(listInfoMaille[currentRow][currentCol]);
 				for (int i = 0; i < 4; i++)
 				{
-					int item3 = item + dr[i];
-					int num = item2 + dc[i];
+					int nextRow = currentRow + dr[i];
+					int nextCol = currentCol + dc[i];
 					if (findConsole)
 					{
-						if (item3 >= 0 && item3 < count && num >= 0 && num < count2 && !visited[item3, num] && listInfoMaille[item3][num].isConsole && listInfoMaille[item3][num].isPlancherPossible())
+						if (nextRow >= 0 && nextRow < rowCount && nextCol >= 0 && nextCol < colCount && !visited[nextRow, nextCol] && listInfoMaille[nextRow][nextCol].isConsole && listInfoMaille[nextRow][nextCol].isPlancherPossible())
 						{
-							queue.Enqueue((item3, num));
-							visited[item3, num] = true;
+							queue.Enqueue((nextRow, nextCol));
+							visited[nextRow, nextCol] = true;
 						}
 					}
-					else if (item3 >= 0 && item3 < count && num >= 0 && num < count2 && !visited[item3, num] && listInfoMaille[item3][num].isLiaison)
+					else if (nextRow >= 0 && nextRow < rowCount && nextCol >= 0 && nextCol < colCount && !visited[nextRow, nextCol] && listInfoMaille[nextRow][nextCol].isLiaison)
 					{
-						queue.Enqueue((item3, num));
-						visited[item3, num] = true;
+						queue.Enqueue((nextRow, nextCol));
+						visited[nextRow, nextCol] = true;
 					}
 				}
 			}
