@@ -223,8 +223,8 @@ namespace Noemi.Presentation.Calcul
 		private void parseTextBoxPrc(TextBox tb, out double value)
 		{
 			string s = tb.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator);
-			double num = 0.0;
-			if (double.TryParse(s, out num))
+			double pourcentage = 0.0;
+			if (double.TryParse(s, out pourcentage))
 			{
 				tb.ForeColor = SystemColors.WindowText;
 			}
@@ -232,7 +232,7 @@ namespace Noemi.Presentation.Calcul
 			{
 				tb.ForeColor = Color.IndianRed;
 			}
-			value = num / 100.0;
+			value = pourcentage / 100.0;
 		}
 
 		protected override void Dispose(bool disposing)
