@@ -189,15 +189,15 @@ namespace Noemi.Presentation.TaldaNor
 						}
 						else
 						{
-							InfoMaille infoMaille2 = infoMaille.tMaille[3];
-							InfoMaille infoMaille3 = infoMaille.tMaille[1];
+							InfoMaille mailleDroite = infoMaille.tMaille[3];
+							InfoMaille mailleHaut = infoMaille.tMaille[1];
 							// A 100 cm by 150 cm cell with no tower on its left, where the right
 							// neighbour is absent or not IsMDLeft.
-							if (infoMaille.rWidth.cmDimension == 100 && infoMaille.rHeight.cmDimension == 150 && InfoMaille.MailleIsNotTec(infoMaille.tMaille[7]) && (infoMaille2 == null || !infoMaille2.IsMDLeft))
+							if (infoMaille.rWidth.cmDimension == 100 && infoMaille.rHeight.cmDimension == 150 && InfoMaille.MailleIsNotTec(infoMaille.tMaille[7]) && (mailleDroite == null || !mailleDroite.IsMDLeft))
 							{
 								rotation = false;
 							}
-							else if (infoMaille3 != null && infoMaille3.IsMDBottom)
+							else if (mailleHaut != null && mailleHaut.IsMDBottom)
 							{
 								rotation = false;
 							}
@@ -232,70 +232,70 @@ namespace Noemi.Presentation.TaldaNor
 						infoMaille.setRotationPlancherDamier(i, j);
 						if (infoMaille.tMaille[0] != null)
 						{
-							InfoMaille infoMaille2 = infoMaille.tMaille[0];
-							infoMaille2.setRotationPlancherDamier(i - 1, j - 1);
-							if (infoMaille2.tMaille[0] != null)
+							InfoMaille mailleHautGauche = infoMaille.tMaille[0];
+							mailleHautGauche.setRotationPlancherDamier(i - 1, j - 1);
+							if (mailleHautGauche.tMaille[0] != null)
 							{
-								infoMaille2.tMaille[0].setRotationPlancherDamier(i - 2, j - 2);
+								mailleHautGauche.tMaille[0].setRotationPlancherDamier(i - 2, j - 2);
 							}
-							if (infoMaille2.tMaille[1] != null)
+							if (mailleHautGauche.tMaille[1] != null)
 							{
-								infoMaille2.tMaille[1].setRotationPlancherDamier(i - 2, j - 1);
+								mailleHautGauche.tMaille[1].setRotationPlancherDamier(i - 2, j - 1);
 							}
-							if (infoMaille2.tMaille[7] != null)
+							if (mailleHautGauche.tMaille[7] != null)
 							{
-								infoMaille2.tMaille[7].setRotationPlancherDamier(i - 1, j - 2);
+								mailleHautGauche.tMaille[7].setRotationPlancherDamier(i - 1, j - 2);
 							}
 						}
 						if (infoMaille.tMaille[2] != null)
 						{
-							InfoMaille infoMaille4 = infoMaille.tMaille[2];
-							infoMaille4.setRotationPlancherDamier(i - 1, j + 1);
-							if (infoMaille4.tMaille[1] != null)
+							InfoMaille mailleHautDroite = infoMaille.tMaille[2];
+							mailleHautDroite.setRotationPlancherDamier(i - 1, j + 1);
+							if (mailleHautDroite.tMaille[1] != null)
 							{
-								infoMaille4.tMaille[1].setRotationPlancherDamier(i - 2, j + 1);
+								mailleHautDroite.tMaille[1].setRotationPlancherDamier(i - 2, j + 1);
 							}
-							if (infoMaille4.tMaille[2] != null)
+							if (mailleHautDroite.tMaille[2] != null)
 							{
-								infoMaille4.tMaille[2].setRotationPlancherDamier(i - 2, j + 2);
+								mailleHautDroite.tMaille[2].setRotationPlancherDamier(i - 2, j + 2);
 							}
-							if (infoMaille4.tMaille[3] != null)
+							if (mailleHautDroite.tMaille[3] != null)
 							{
-								infoMaille4.tMaille[3].setRotationPlancherDamier(i - 1, j + 2);
+								mailleHautDroite.tMaille[3].setRotationPlancherDamier(i - 1, j + 2);
 							}
 						}
 						if (infoMaille.tMaille[4] != null)
 						{
-							InfoMaille infoMaille6 = infoMaille.tMaille[4];
-							infoMaille6.setRotationPlancherDamier(i + 1, j + 1);
-							if (infoMaille6.tMaille[3] != null)
+							InfoMaille mailleBasDroite = infoMaille.tMaille[4];
+							mailleBasDroite.setRotationPlancherDamier(i + 1, j + 1);
+							if (mailleBasDroite.tMaille[3] != null)
 							{
-								infoMaille6.tMaille[3].setRotationPlancherDamier(i + 1, j + 2);
+								mailleBasDroite.tMaille[3].setRotationPlancherDamier(i + 1, j + 2);
 							}
-							if (infoMaille6.tMaille[4] != null)
+							if (mailleBasDroite.tMaille[4] != null)
 							{
-								infoMaille6.tMaille[4].setRotationPlancherDamier(i + 2, j + 2);
+								mailleBasDroite.tMaille[4].setRotationPlancherDamier(i + 2, j + 2);
 							}
-							if (infoMaille6.tMaille[5] != null)
+							if (mailleBasDroite.tMaille[5] != null)
 							{
-								infoMaille6.tMaille[5].setRotationPlancherDamier(i + 2, j + 1);
+								mailleBasDroite.tMaille[5].setRotationPlancherDamier(i + 2, j + 1);
 							}
 						}
 						if (infoMaille.tMaille[6] != null)
 						{
-							InfoMaille infoMaille8 = infoMaille.tMaille[6];
-							infoMaille8.setRotationPlancherDamier(i + 1, j - 1);
-							if (infoMaille8.tMaille[5] != null)
+							InfoMaille mailleBasGauche = infoMaille.tMaille[6];
+							mailleBasGauche.setRotationPlancherDamier(i + 1, j - 1);
+							if (mailleBasGauche.tMaille[5] != null)
 							{
-								infoMaille8.tMaille[5].setRotationPlancherDamier(i + 2, j - 1);
+								mailleBasGauche.tMaille[5].setRotationPlancherDamier(i + 2, j - 1);
 							}
-							if (infoMaille8.tMaille[6] != null)
+							if (mailleBasGauche.tMaille[6] != null)
 							{
-								infoMaille8.tMaille[6].setRotationPlancherDamier(i + 2, j - 2);
+								mailleBasGauche.tMaille[6].setRotationPlancherDamier(i + 2, j - 2);
 							}
-							if (infoMaille8.tMaille[7] != null)
+							if (mailleBasGauche.tMaille[7] != null)
 							{
-								infoMaille8.tMaille[7].setRotationPlancherDamier(i + 1, j - 2);
+								mailleBasGauche.tMaille[7].setRotationPlancherDamier(i + 1, j - 2);
 							}
 						}
 					}
@@ -521,10 +521,10 @@ namespace Noemi.Presentation.TaldaNor
 				for (int j = 0; j < listInfoMaille[i].Count; j++)
 				{
 					InfoMaille infoMaille = listInfoMaille[i][j];
-					InfoMaille infoMaille2 = infoMaille.tMaille[1];
-					InfoMaille infoMaille3 = infoMaille.tMaille[3];
-					InfoMaille infoMaille4 = infoMaille.tMaille[5];
-					InfoMaille infoMaille5 = infoMaille.tMaille[7];
+					InfoMaille mailleHaut = infoMaille.tMaille[1];
+					InfoMaille mailleDroite = infoMaille.tMaille[3];
+					InfoMaille mailleBas = infoMaille.tMaille[5];
+					InfoMaille mailleGauche = infoMaille.tMaille[7];
 					if (!infoMaille.isLiaison || !infoMaille.isPlancher)
 					{
 						continue;
@@ -533,30 +533,30 @@ namespace Noemi.Presentation.TaldaNor
 					{
 						// Left and right tower neighbours must be rotated already, so the change
 						// cannot clash with them.
-						if ((!InfoMaille.MailleIsTec(infoMaille5) || infoMaille5.isRotationPlancher) && (!InfoMaille.MailleIsTec(infoMaille3) || infoMaille3.isRotationPlancher))
+						if ((!InfoMaille.MailleIsTec(mailleGauche) || mailleGauche.isRotationPlancher) && (!InfoMaille.MailleIsTec(mailleDroite) || mailleDroite.isRotationPlancher))
 						{
 							int ajoutMoises = 0;
 							bool chargesValides = true;
-							if (infoMaille2 == null || infoMaille2.isVide || infoMaille2.isLiaison)
+							if (mailleHaut == null || mailleHaut.isVide || mailleHaut.isLiaison)
 							{
-								ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille2, isMaillesVerticales: true);
+								ajoutMoises += ajoutMoiseRenforcee(infoMaille, mailleHaut, isMaillesVerticales: true);
 							}
-							if (infoMaille3 == null || infoMaille3.isVide || infoMaille3.isLiaison)
+							if (mailleDroite == null || mailleDroite.isVide || mailleDroite.isLiaison)
 							{
-								ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille3, isMaillesVerticales: false);
-								if (infoMaille3 != null && infoMaille3.isLiaison && infoMaille3.isPlancher && !isChargeValide(infoMaille, infoMaille3, maillesVerticales: false, changerMaille: true))
+								ajoutMoises += ajoutMoiseRenforcee(infoMaille, mailleDroite, isMaillesVerticales: false);
+								if (mailleDroite != null && mailleDroite.isLiaison && mailleDroite.isPlancher && !isChargeValide(infoMaille, mailleDroite, maillesVerticales: false, changerMaille: true))
 								{
 									chargesValides = false;
 								}
 							}
-							if (infoMaille4 == null || infoMaille4.isVide || infoMaille4.isLiaison)
+							if (mailleBas == null || mailleBas.isVide || mailleBas.isLiaison)
 							{
-								ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille4, isMaillesVerticales: true);
+								ajoutMoises += ajoutMoiseRenforcee(infoMaille, mailleBas, isMaillesVerticales: true);
 							}
-							if (infoMaille5 == null || infoMaille5.isVide || infoMaille5.isLiaison)
+							if (mailleGauche == null || mailleGauche.isVide || mailleGauche.isLiaison)
 							{
-								ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille5, isMaillesVerticales: false);
-								if (infoMaille5 != null && infoMaille5.isLiaison && infoMaille5.isPlancher && !isChargeValide(infoMaille, infoMaille5, maillesVerticales: false, changerMaille: true))
+								ajoutMoises += ajoutMoiseRenforcee(infoMaille, mailleGauche, isMaillesVerticales: false);
+								if (mailleGauche != null && mailleGauche.isLiaison && mailleGauche.isPlancher && !isChargeValide(infoMaille, mailleGauche, maillesVerticales: false, changerMaille: true))
 								{
 									chargesValides = false;
 								}
@@ -573,29 +573,29 @@ namespace Noemi.Presentation.TaldaNor
 					{
 						int ajoutMoises = 0;
 						bool chargesValides = true;
-						if (infoMaille2 == null || infoMaille2.isVide || infoMaille2.isLiaison)
+						if (mailleHaut == null || mailleHaut.isVide || mailleHaut.isLiaison)
 						{
-							ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille2, isMaillesVerticales: true);
-							if (infoMaille2 != null && infoMaille2.isLiaison && infoMaille2.isPlancher && !isChargeValide(infoMaille, infoMaille2, maillesVerticales: true, changerMaille: true))
+							ajoutMoises += ajoutMoiseRenforcee(infoMaille, mailleHaut, isMaillesVerticales: true);
+							if (mailleHaut != null && mailleHaut.isLiaison && mailleHaut.isPlancher && !isChargeValide(infoMaille, mailleHaut, maillesVerticales: true, changerMaille: true))
 							{
 								chargesValides = false;
 							}
 						}
-						if (infoMaille3 == null || infoMaille3.isVide || infoMaille3.isLiaison)
+						if (mailleDroite == null || mailleDroite.isVide || mailleDroite.isLiaison)
 						{
-							ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille3, isMaillesVerticales: false);
+							ajoutMoises += ajoutMoiseRenforcee(infoMaille, mailleDroite, isMaillesVerticales: false);
 						}
-						if (infoMaille4 == null || infoMaille4.isVide || infoMaille4.isLiaison)
+						if (mailleBas == null || mailleBas.isVide || mailleBas.isLiaison)
 						{
-							ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille4, isMaillesVerticales: true);
-							if (infoMaille4 != null && infoMaille4.isLiaison && infoMaille4.isPlancher && !isChargeValide(infoMaille, infoMaille4, maillesVerticales: true, changerMaille: true))
+							ajoutMoises += ajoutMoiseRenforcee(infoMaille, mailleBas, isMaillesVerticales: true);
+							if (mailleBas != null && mailleBas.isLiaison && mailleBas.isPlancher && !isChargeValide(infoMaille, mailleBas, maillesVerticales: true, changerMaille: true))
 							{
 								chargesValides = false;
 							}
 						}
-						if (infoMaille5 == null || infoMaille5.isVide || infoMaille5.isLiaison)
+						if (mailleGauche == null || mailleGauche.isVide || mailleGauche.isLiaison)
 						{
-							ajoutMoises += ajoutMoiseRenforcee(infoMaille, infoMaille5, isMaillesVerticales: false);
+							ajoutMoises += ajoutMoiseRenforcee(infoMaille, mailleGauche, isMaillesVerticales: false);
 						}
 						if (chargesValides && ajoutMoises <= 0)
 						{
@@ -668,63 +668,63 @@ namespace Noemi.Presentation.TaldaNor
 					{
 						continue;
 					}
-					InfoMaille infoMaille2 = infoMaille.tMaille[1];
-					InfoMaille infoMaille3 = infoMaille.tMaille[5];
-					InfoMaille infoMaille4 = infoMaille.tMaille[7];
-					InfoMaille infoMaille5 = infoMaille.tMaille[3];
+					InfoMaille mailleHaut = infoMaille.tMaille[1];
+					InfoMaille mailleBas = infoMaille.tMaille[5];
+					InfoMaille mailleGauche = infoMaille.tMaille[7];
+					InfoMaille mailleDroite = infoMaille.tMaille[3];
 					if (infoMaille.isTec)
 					{
-						if ((InfoMaille.MailleIsConsole(infoMaille2) || InfoMaille.MailleIsLiaison(infoMaille2)) && infoMaille2.isPlancher && infoMaille.isRotationPlancher && infoMaille2.isRotationPlancher)
+						if ((InfoMaille.MailleIsConsole(mailleHaut) || InfoMaille.MailleIsLiaison(mailleHaut)) && mailleHaut.isPlancher && infoMaille.isRotationPlancher && mailleHaut.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
-						else if ((InfoMaille.MailleIsConsole(infoMaille3) || InfoMaille.MailleIsLiaison(infoMaille3)) && infoMaille3.isPlancher && infoMaille.isRotationPlancher && infoMaille3.isRotationPlancher)
+						else if ((InfoMaille.MailleIsConsole(mailleBas) || InfoMaille.MailleIsLiaison(mailleBas)) && mailleBas.isPlancher && infoMaille.isRotationPlancher && mailleBas.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
-						else if ((InfoMaille.MailleIsConsole(infoMaille4) || InfoMaille.MailleIsLiaison(infoMaille4)) && infoMaille4.isPlancher && !infoMaille.isRotationPlancher && !infoMaille4.isRotationPlancher)
+						else if ((InfoMaille.MailleIsConsole(mailleGauche) || InfoMaille.MailleIsLiaison(mailleGauche)) && mailleGauche.isPlancher && !infoMaille.isRotationPlancher && !mailleGauche.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
-						else if ((InfoMaille.MailleIsConsole(infoMaille5) || InfoMaille.MailleIsLiaison(infoMaille5)) && infoMaille5.isPlancher && !infoMaille.isRotationPlancher && !infoMaille5.isRotationPlancher)
+						else if ((InfoMaille.MailleIsConsole(mailleDroite) || InfoMaille.MailleIsLiaison(mailleDroite)) && mailleDroite.isPlancher && !infoMaille.isRotationPlancher && !mailleDroite.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
 					}
 					else if (infoMaille.isConsole)
 					{
-						if ((InfoMaille.MailleIsConsole(infoMaille2) || InfoMaille.MailleIsTec(infoMaille2)) && infoMaille2.isPlancher && infoMaille.isRotationPlancher && infoMaille2.isRotationPlancher)
+						if ((InfoMaille.MailleIsConsole(mailleHaut) || InfoMaille.MailleIsTec(mailleHaut)) && mailleHaut.isPlancher && infoMaille.isRotationPlancher && mailleHaut.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
-						else if ((InfoMaille.MailleIsConsole(infoMaille3) || InfoMaille.MailleIsTec(infoMaille3)) && infoMaille3.isPlancher && infoMaille.isRotationPlancher && infoMaille3.isRotationPlancher)
+						else if ((InfoMaille.MailleIsConsole(mailleBas) || InfoMaille.MailleIsTec(mailleBas)) && mailleBas.isPlancher && infoMaille.isRotationPlancher && mailleBas.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
-						else if ((InfoMaille.MailleIsConsole(infoMaille4) || InfoMaille.MailleIsTec(infoMaille4)) && infoMaille4.isPlancher && !infoMaille.isRotationPlancher && !infoMaille4.isRotationPlancher)
+						else if ((InfoMaille.MailleIsConsole(mailleGauche) || InfoMaille.MailleIsTec(mailleGauche)) && mailleGauche.isPlancher && !infoMaille.isRotationPlancher && !mailleGauche.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
-						else if ((InfoMaille.MailleIsConsole(infoMaille5) || InfoMaille.MailleIsTec(infoMaille5)) && infoMaille5.isPlancher && !infoMaille.isRotationPlancher && !infoMaille5.isRotationPlancher)
+						else if ((InfoMaille.MailleIsConsole(mailleDroite) || InfoMaille.MailleIsTec(mailleDroite)) && mailleDroite.isPlancher && !infoMaille.isRotationPlancher && !mailleDroite.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
 					}
 					else if (infoMaille.isLiaison)
 					{
-						if (InfoMaille.MailleIsTec(infoMaille2) && infoMaille2.isPlancher && infoMaille.isRotationPlancher && infoMaille2.isRotationPlancher)
+						if (InfoMaille.MailleIsTec(mailleHaut) && mailleHaut.isPlancher && infoMaille.isRotationPlancher && mailleHaut.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
-						else if (InfoMaille.MailleIsTec(infoMaille3) && infoMaille3.isPlancher && infoMaille.isRotationPlancher && infoMaille3.isRotationPlancher)
+						else if (InfoMaille.MailleIsTec(mailleBas) && mailleBas.isPlancher && infoMaille.isRotationPlancher && mailleBas.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
-						else if (InfoMaille.MailleIsTec(infoMaille4) && infoMaille4.isPlancher && !infoMaille.isRotationPlancher && !infoMaille4.isRotationPlancher)
+						else if (InfoMaille.MailleIsTec(mailleGauche) && mailleGauche.isPlancher && !infoMaille.isRotationPlancher && !mailleGauche.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
-						else if (InfoMaille.MailleIsTec(infoMaille5) && infoMaille5.isPlancher && !infoMaille.isRotationPlancher && !infoMaille5.isRotationPlancher)
+						else if (InfoMaille.MailleIsTec(mailleDroite) && mailleDroite.isPlancher && !infoMaille.isRotationPlancher && !mailleDroite.isRotationPlancher)
 						{
 							infoMaille.isErreurPlancher = true;
 						}
