@@ -320,10 +320,10 @@ namespace Noemi.Presentation.TaldaNor
 		/// </summary>
 		public void majRotationPlancherConsole()
 		{
-			List<List<InfoMaille>> groupes = findAdjacentGroups(findConsole: true);
-			if (groupes.Count > 0)
+			List<List<InfoMaille>> listeListesMaillesAdjacentes = findAdjacentGroups(findConsole: true);
+			if (listeListesMaillesAdjacentes.Count > 0)
 			{
-				majRotationPlancherConsoleLiaison(groupes, mailleConsole: true);
+				majRotationPlancherConsoleLiaison(listeListesMaillesAdjacentes, mailleConsole: true);
 			}
 		}
 
@@ -332,10 +332,10 @@ namespace Noemi.Presentation.TaldaNor
 		/// </summary>
 		public void majRotationPlancherLiaison()
 		{
-			List<List<InfoMaille>> groupes = findAdjacentGroups(findConsole: false);
-			if (groupes.Count > 0)
+			List<List<InfoMaille>> listeListesMaillesAdjacentes = findAdjacentGroups(findConsole: false);
+			if (listeListesMaillesAdjacentes.Count > 0)
 			{
-				majRotationPlancherConsoleLiaison(groupes, mailleConsole: false);
+				majRotationPlancherConsoleLiaison(listeListesMaillesAdjacentes, mailleConsole: false);
 			}
 		}
 
@@ -347,145 +347,145 @@ namespace Noemi.Presentation.TaldaNor
 		/// </summary>
 		private void majRotationPlancherConsoleLiaison(List<List<InfoMaille>> listeListesMaillesAdjacentes, bool mailleConsole)
 		{
-			List<InfoMaille> maillesReglees = new List<InfoMaille>();
-			foreach (List<InfoMaille> groupe in listeListesMaillesAdjacentes)
+			List<InfoMaille> bonneRotation = new List<InfoMaille>();
+			foreach (List<InfoMaille> listeMaillesAdjacentes in listeListesMaillesAdjacentes)
 			{
-				maillesReglees.Clear();
-				List<InfoMaille> maillesNonReglees = new List<InfoMaille>();
-				foreach (InfoMaille maille in groupe)
+				bonneRotation.Clear();
+				List<InfoMaille> mauvaiseRotation = new List<InfoMaille>();
+				foreach (InfoMaille iMaille in listeMaillesAdjacentes)
 				{
 					// A group of one bracket only faces away from a tower above or below it.
-					if (groupe.Count == 1 && maille.isConsole)
+					if (listeMaillesAdjacentes.Count == 1 && iMaille.isConsole)
 					{
-						if (InfoMaille.MailleIsTec(maille.tMaille[1]) || InfoMaille.MailleIsTec(maille.tMaille[5]))
+						if (InfoMaille.MailleIsTec(iMaille.tMaille[1]) || InfoMaille.MailleIsTec(iMaille.tMaille[5]))
 						{
-							maille.isRotationPlancher = false;
-							maillesReglees.Add(maille);
-							maille.majGraphPlancher();
+							iMaille.isRotationPlancher = false;
+							bonneRotation.Add(iMaille);
+							iMaille.majGraphPlancher();
 						}
 						else
 						{
-							maille.isRotationPlancher = true;
-							maillesReglees.Add(maille);
-							maille.majGraphPlancher();
+							iMaille.isRotationPlancher = true;
+							bonneRotation.Add(iMaille);
+							iMaille.majGraphPlancher();
 						}
 					}
-					else if (maille.isRotationPlancherValidée)
+					else if (iMaille.isRotationPlancherValidée)
 					{
-						maillesReglees.Add(maille);
+						bonneRotation.Add(iMaille);
 					}
-					else if (maille.isLiaison && maille.rHeight.cmDimension == 300 && maille.rWidth.cmDimension == 300)
+					else if (iMaille.isLiaison && iMaille.rHeight.cmDimension == 300 && iMaille.rWidth.cmDimension == 300)
 					{
-						maillesReglees.Add(maille);
+						bonneRotation.Add(iMaille);
 					}
-					else if (InfoMaille.MailleIsTec(maille.tMaille[7]) && !maille.tMaille[7].isRotationPlancher)
+					else if (InfoMaille.MailleIsTec(iMaille.tMaille[7]) && !iMaille.tMaille[7].isRotationPlancher)
 					{
-						maille.isRotationPlancher = true;
-						maillesReglees.Add(maille);
-						maille.majGraphPlancher();
+						iMaille.isRotationPlancher = true;
+						bonneRotation.Add(iMaille);
+						iMaille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsTec(maille.tMaille[3]) && !maille.tMaille[3].isRotationPlancher)
+					else if (InfoMaille.MailleIsTec(iMaille.tMaille[3]) && !iMaille.tMaille[3].isRotationPlancher)
 					{
-						maille.isRotationPlancher = true;
-						maillesReglees.Add(maille);
-						maille.majGraphPlancher();
+						iMaille.isRotationPlancher = true;
+						bonneRotation.Add(iMaille);
+						iMaille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsTec(maille.tMaille[1]) && maille.tMaille[1].isRotationPlancher)
+					else if (InfoMaille.MailleIsTec(iMaille.tMaille[1]) && iMaille.tMaille[1].isRotationPlancher)
 					{
-						maille.isRotationPlancher = false;
-						maillesReglees.Add(maille);
-						maille.majGraphPlancher();
+						iMaille.isRotationPlancher = false;
+						bonneRotation.Add(iMaille);
+						iMaille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsTec(maille.tMaille[5]) && maille.tMaille[5].isRotationPlancher)
+					else if (InfoMaille.MailleIsTec(iMaille.tMaille[5]) && iMaille.tMaille[5].isRotationPlancher)
 					{
-						maille.isRotationPlancher = false;
-						maillesReglees.Add(maille);
-						maille.majGraphPlancher();
+						iMaille.isRotationPlancher = false;
+						bonneRotation.Add(iMaille);
+						iMaille.majGraphPlancher();
 					}
 					else
 					{
-						maillesNonReglees.Add(maille);
+						mauvaiseRotation.Add(iMaille);
 					}
 				}
 				// With no fixed source, the group's first cell is rotated and becomes the seed.
-				if (maillesReglees.Count == 0)
+				if (bonneRotation.Count == 0)
 				{
-					groupe[0].isRotationPlancher = true;
-					maillesReglees.Add(groupe[0]);
-					maillesNonReglees.Remove(groupe[0]);
-					groupe[0].majGraphPlancher();
+					listeMaillesAdjacentes[0].isRotationPlancher = true;
+					bonneRotation.Add(listeMaillesAdjacentes[0]);
+					mauvaiseRotation.Remove(listeMaillesAdjacentes[0]);
+					listeMaillesAdjacentes[0].majGraphPlancher();
 				}
 				// Round-robin over the cells still unsettled. Each one takes the opposite of a
 				// settled neighbour of the same kind, checking left, right, top, then bottom. The
 				// loop ends only when every cell is settled, so it relies on each group being
 				// 4-connected through cells of that kind, which findAdjacentGroups builds.
-				int indexMaille = 0;
-				while (maillesNonReglees.Count > 0)
+				int indexMauvaise = 0;
+				while (mauvaiseRotation.Count > 0)
 				{
-					InfoMaille infoMaille = maillesNonReglees[indexMaille];
+					InfoMaille infoMaille = mauvaiseRotation[indexMauvaise];
 					if (mailleConsole)
 					{
-						if (InfoMaille.MailleIsConsole(infoMaille.tMaille[7]) && maillesReglees.Contains(infoMaille.tMaille[7]))
+						if (InfoMaille.MailleIsConsole(infoMaille.tMaille[7]) && bonneRotation.Contains(infoMaille.tMaille[7]))
 						{
 							infoMaille.isRotationPlancher = !infoMaille.tMaille[7].isRotationPlancher;
-							maillesReglees.Add(infoMaille);
-							maillesNonReglees.Remove(infoMaille);
+							bonneRotation.Add(infoMaille);
+							mauvaiseRotation.Remove(infoMaille);
 							infoMaille.majGraphPlancher();
 						}
-						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[3]) && maillesReglees.Contains(infoMaille.tMaille[3]))
+						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[3]) && bonneRotation.Contains(infoMaille.tMaille[3]))
 						{
 							infoMaille.isRotationPlancher = !infoMaille.tMaille[3].isRotationPlancher;
-							maillesReglees.Add(infoMaille);
-							maillesNonReglees.Remove(infoMaille);
+							bonneRotation.Add(infoMaille);
+							mauvaiseRotation.Remove(infoMaille);
 							infoMaille.majGraphPlancher();
 						}
-						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[1]) && maillesReglees.Contains(infoMaille.tMaille[1]))
+						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[1]) && bonneRotation.Contains(infoMaille.tMaille[1]))
 						{
 							infoMaille.isRotationPlancher = !infoMaille.tMaille[1].isRotationPlancher;
-							maillesReglees.Add(infoMaille);
-							maillesNonReglees.Remove(infoMaille);
+							bonneRotation.Add(infoMaille);
+							mauvaiseRotation.Remove(infoMaille);
 							infoMaille.majGraphPlancher();
 						}
-						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[5]) && maillesReglees.Contains(infoMaille.tMaille[5]))
+						else if (InfoMaille.MailleIsConsole(infoMaille.tMaille[5]) && bonneRotation.Contains(infoMaille.tMaille[5]))
 						{
 							infoMaille.isRotationPlancher = !infoMaille.tMaille[5].isRotationPlancher;
-							maillesReglees.Add(infoMaille);
-							maillesNonReglees.Remove(infoMaille);
+							bonneRotation.Add(infoMaille);
+							mauvaiseRotation.Remove(infoMaille);
 							infoMaille.majGraphPlancher();
 						}
 					}
-					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[7]) && maillesReglees.Contains(infoMaille.tMaille[7]))
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[7]) && bonneRotation.Contains(infoMaille.tMaille[7]))
 					{
 						infoMaille.isRotationPlancher = !infoMaille.tMaille[7].isRotationPlancher;
-						maillesReglees.Add(infoMaille);
-						maillesNonReglees.Remove(infoMaille);
+						bonneRotation.Add(infoMaille);
+						mauvaiseRotation.Remove(infoMaille);
 						infoMaille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[3]) && maillesReglees.Contains(infoMaille.tMaille[3]))
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[3]) && bonneRotation.Contains(infoMaille.tMaille[3]))
 					{
 						infoMaille.isRotationPlancher = !infoMaille.tMaille[3].isRotationPlancher;
-						maillesReglees.Add(infoMaille);
-						maillesNonReglees.Remove(infoMaille);
+						bonneRotation.Add(infoMaille);
+						mauvaiseRotation.Remove(infoMaille);
 						infoMaille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[1]) && maillesReglees.Contains(infoMaille.tMaille[1]))
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[1]) && bonneRotation.Contains(infoMaille.tMaille[1]))
 					{
 						infoMaille.isRotationPlancher = !infoMaille.tMaille[1].isRotationPlancher;
-						maillesReglees.Add(infoMaille);
-						maillesNonReglees.Remove(infoMaille);
+						bonneRotation.Add(infoMaille);
+						mauvaiseRotation.Remove(infoMaille);
 						infoMaille.majGraphPlancher();
 					}
-					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[5]) && maillesReglees.Contains(infoMaille.tMaille[5]))
+					else if (InfoMaille.MailleIsLiaison(infoMaille.tMaille[5]) && bonneRotation.Contains(infoMaille.tMaille[5]))
 					{
 						infoMaille.isRotationPlancher = !infoMaille.tMaille[5].isRotationPlancher;
-						maillesReglees.Add(infoMaille);
-						maillesNonReglees.Remove(infoMaille);
+						bonneRotation.Add(infoMaille);
+						mauvaiseRotation.Remove(infoMaille);
 						infoMaille.majGraphPlancher();
 					}
-					indexMaille++;
-					if (indexMaille >= maillesNonReglees.Count)
+					indexMauvaise++;
+					if (indexMauvaise >= mauvaiseRotation.Count)
 					{
-						indexMaille = 0;
+						indexMauvaise = 0;
 					}
 				}
 			}
@@ -1045,7 +1045,7 @@ namespace Noemi.Presentation.TaldaNor
 		private List<List<InfoMaille>> findAdjacentGroups(bool findConsole)
 		{
 			bool[,] visited = new bool[heightRangeeList.Count, widthRangeeList.Count];
-			List<List<InfoMaille>> groups = new List<List<InfoMaille>>();
+			List<List<InfoMaille>> result = new List<List<InfoMaille>>();
 			int[] dr = new int[4] { -1, 1, 0, 0 };
 			int[] dc = new int[4] { 0, 0, -1, 1 };
 			for (int i = 0; i < heightRangeeList.Count; i++)
@@ -1058,24 +1058,24 @@ namespace Noemi.Presentation.TaldaNor
 						{
 							List<InfoMaille> group = new List<InfoMaille>();
 							exploreGroup(i, j, visited, dr, dc, group, findConsole);
-							groups.Add(group);
+							result.Add(group);
 						}
 					}
 					else if (listInfoMaille[i][j].isLiaison && !visited[i, j])
 					{
 						List<InfoMaille> group = new List<InfoMaille>();
 						exploreGroup(i, j, visited, dr, dc, group, findConsole);
-						groups.Add(group);
+						result.Add(group);
 					}
 				}
 			}
-			return groups;
+			return result;
 		}
 
 		private void exploreGroup(int row, int col, bool[,] visited, int[] dr, int[] dc, List<InfoMaille> group, bool findConsole)
 		{
-			int rowCount = heightRangeeList.Count;
-			int colCount = widthRangeeList.Count;
+			int numRows = heightRangeeList.Count;
+			int numCols = widthRangeeList.Count;
 			Queue<(int, int)> queue = new Queue<(int, int)>();
 			queue.Enqueue((row, col));
 			// Cells are marked visited when queued rather than when taken out, so no cell is
@@ -1084,25 +1084,25 @@ namespace Noemi.Presentation.TaldaNor
 			while (queue.Count > 0)
 			{
 				(int, int) tuple = queue.Dequeue();
-				int currentRow = tuple.Item1;
-				int currentCol = tuple.Item2;
-				group.Add(listInfoMaille[currentRow][currentCol]);
+				int r = tuple.Item1;
+				int c = tuple.Item2;
+				group.Add(listInfoMaille[r][c]);
 				for (int i = 0; i < 4; i++)
 				{
-					int nextRow = currentRow + dr[i];
-					int nextCol = currentCol + dc[i];
+					int newR = r + dr[i];
+					int newC = c + dc[i];
 					if (findConsole)
 					{
-						if (nextRow >= 0 && nextRow < rowCount && nextCol >= 0 && nextCol < colCount && !visited[nextRow, nextCol] && listInfoMaille[nextRow][nextCol].isConsole && listInfoMaille[nextRow][nextCol].isPlancherPossible())
+						if (newR >= 0 && newR < numRows && newC >= 0 && newC < numCols && !visited[newR, newC] && listInfoMaille[newR][newC].isConsole && listInfoMaille[newR][newC].isPlancherPossible())
 						{
-							queue.Enqueue((nextRow, nextCol));
-							visited[nextRow, nextCol] = true;
+							queue.Enqueue((newR, newC));
+							visited[newR, newC] = true;
 						}
 					}
-					else if (nextRow >= 0 && nextRow < rowCount && nextCol >= 0 && nextCol < colCount && !visited[nextRow, nextCol] && listInfoMaille[nextRow][nextCol].isLiaison)
+					else if (newR >= 0 && newR < numRows && newC >= 0 && newC < numCols && !visited[newR, newC] && listInfoMaille[newR][newC].isLiaison)
 					{
-						queue.Enqueue((nextRow, nextCol));
-						visited[nextRow, nextCol] = true;
+						queue.Enqueue((newR, newC));
+						visited[newR, newC] = true;
 					}
 				}
 			}
