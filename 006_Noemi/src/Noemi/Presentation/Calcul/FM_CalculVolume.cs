@@ -2022,11 +2022,11 @@ namespace Noemi.Presentation.Calcul
         {
             // Forces init on while the liaison control is updated, so any afficherCEP it triggers
             // returns early. Only the single call below then runs.
-            bool temp = init;
+            bool oldInit = init;
             init = true;
             uC_Liaison1.majDecHautLiaison(uC_Planchers1.isPlatelage);
             cep.isPlatelage = uC_Planchers1.isPlatelage;
-            init = temp;
+            init = oldInit;
             // Tells majMaille to reset the floor flag of every liaison cell to the new decking
             // setting on the next redraw.
             changementPlancher = true;
