@@ -777,14 +777,14 @@ namespace Noemi.Presentation
             om_Liste maListe = null;
             try
             {
-                using (FileStream tmp = new FileStream(filePath, FileMode.Open, FileAccess.Read))
-                using (GZipStream zip = new GZipStream(tmp, CompressionMode.Decompress))
-                using (FileStream h = new FileStream(cheminTemp, FileMode.Create))
+                using (FileStream fileIn = new FileStream(filePath, FileMode.Open, FileAccess.Read))
+                using (GZipStream zip = new GZipStream(fileIn, CompressionMode.Decompress))
+                using (FileStream fileOut = new FileStream(cheminTemp, FileMode.Create))
                 {
                     // The gzip content is written to a temp file; a file that is not gzip throws
                     // InvalidDataException and is reported as an Excel-era list.
-                    zip.CopyTo(h);
-                    h.Flush();
+                    zip.CopyTo(fileOut);
+                    fileOut.Flush();
                 }
 
                 String version = null;
