@@ -1178,10 +1178,10 @@ namespace Noemi.Metier
 
             // Coupe Face
             Viewport Coupe_Face = new Viewport(milieuY, milieuX, hauteurZ, 26);
-            Coupe_Face.AddReplace(40, (object)(float)(ViewSizeX));
-            Coupe_Face.AddReplace(41, (object)(float)(ViewSizeY));
-            Coupe_Face.AddReplace(10, (object)(float)(ViewSizeX / 2 + 0.5f));
-            Coupe_Face.AddReplace(20, (object)(float)(ViewSizeY / 2 + HauteurVueFace + margeDimension + 0.5f));
+            Coupe_Face.AddReplace(40, (float)(ViewSizeX));
+            Coupe_Face.AddReplace(41, (float)(ViewSizeY));
+            Coupe_Face.AddReplace(10, (float)(ViewSizeX / 2 + 0.5f));
+            Coupe_Face.AddReplace(20, (float)(ViewSizeY / 2 + HauteurVueFace + margeDimension + 0.5f));
             Coupe_Face.AddReplace(43, 6.117521f);
             Coupe_Face.AddReplace(44, 0.45f);
             // pour le recul dans l'ecran !
@@ -1192,8 +1192,8 @@ namespace Noemi.Metier
 
             // Coupe Derriere
             Viewport Coupe_Derriere = new Viewport(milieuY, milieuX, hauteurZ, 16);
-            Coupe_Derriere.AddReplace(40, (object)(float)(HauteurVueFace));
-            Coupe_Derriere.AddReplace(41, (object)(float)(ViewSizeY));
+            Coupe_Derriere.AddReplace(40, (float)(HauteurVueFace));
+            Coupe_Derriere.AddReplace(41, (float)(ViewSizeY));
             Coupe_Derriere.AddReplace(45, (float)(ViewSizeY * coefViewScalePerim));
             Coupe_Derriere.AddReplace(44, (float)(centreVueDerriere));
             Coupe_Derriere.AddReplace(10, (float)(ViewSizeX + HauteurVueFace / 2 + 0.5f));
@@ -1203,8 +1203,8 @@ namespace Noemi.Metier
 
             // Coupe de Gauche
             Viewport Coupe_Gauche = new Viewport(milieuY, milieuX, hauteurZ, 36);
-            Coupe_Gauche.AddReplace(40, (object)(float)(ViewSizeX));
-            Coupe_Gauche.AddReplace(41, (object)(float)(HauteurVueGauche));
+            Coupe_Gauche.AddReplace(40, (float)(ViewSizeX));
+            Coupe_Gauche.AddReplace(41, (float)(HauteurVueGauche));
             Coupe_Gauche.AddReplace(45, (float)(HauteurVueGauche * coefViewScalePerim));
             Coupe_Gauche.AddReplace(10, (float)(ViewSizeX / 2 + 0.5f));
             Coupe_Gauche.AddReplace(20, (float)(HauteurVueFace / 2 + margeDimension + 0.5f));
