@@ -915,7 +915,7 @@ namespace Noemi.Metier
                 // must match the template.
                 foreach (Element entity in ecrireDxf.documentDxf.tables.elements[0].elements)
                 {
-                    object nomElement = (object)entity.GetDataFor(2).value;
+                    object nomElement = entity.GetDataFor(2).value;
                     if ((string)nomElement == "YTexteMR")
                     {
                         // recup du calque dans the block record
