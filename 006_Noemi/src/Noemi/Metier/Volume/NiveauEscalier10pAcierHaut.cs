@@ -13,15 +13,15 @@ namespace Noemi.Metier.Volume
 		{
 			get
 			{
-				bool flag = false;
+				bool sortie = false;
 				// A left exit needs the bay to be longer than the file is wide, and depends on how
 				// the span direction and the parity of nbNiveaux combine. Left and right use the
 				// same length test with opposite parity pairs, so at most one of the two holds.
 				if (myMaille.longueur > myMaille.myFile.largeur && ((!myMaille.isPorteeX && isPair(myMaille.nbNiveaux)) || (myMaille.isPorteeX && !isPair(myMaille.nbNiveaux))))
 				{
-					flag = true;
+					sortie = true;
 				}
-				return flag;
+				return sortie;
 			}
 		}
 
@@ -29,12 +29,12 @@ namespace Noemi.Metier.Volume
 		{
 			get
 			{
-				bool flag = false;
+				bool sortie = false;
 				if (myMaille.longueur > myMaille.myFile.largeur && ((myMaille.isPorteeX && isPair(myMaille.nbNiveaux)) || (!myMaille.isPorteeX && !isPair(myMaille.nbNiveaux))))
 				{
-					flag = true;
+					sortie = true;
 				}
-				return flag;
+				return sortie;
 			}
 		}
 
@@ -42,15 +42,15 @@ namespace Noemi.Metier.Volume
 		{
 			get
 			{
-				bool flag = false;
+				bool sortie = false;
 				// The rear and front exits mirror the left and right ones, but they apply when the
 				// bay is shorter than the file is wide. When longueur equals largeur, none of the
 				// four exits is true and the post methods add no pieces.
 				if (myMaille.longueur < myMaille.myFile.largeur && ((!myMaille.isPorteeX && isPair(myMaille.nbNiveaux)) || (myMaille.isPorteeX && !isPair(myMaille.nbNiveaux))))
 				{
-					flag = true;
+					sortie = true;
 				}
-				return flag;
+				return sortie;
 			}
 		}
 
@@ -58,12 +58,12 @@ namespace Noemi.Metier.Volume
 		{
 			get
 			{
-				bool flag = false;
+				bool sortie = false;
 				if (myMaille.longueur < myMaille.myFile.largeur && ((myMaille.isPorteeX && isPair(myMaille.nbNiveaux)) || (!myMaille.isPorteeX && !isPair(myMaille.nbNiveaux))))
 				{
-					flag = true;
+					sortie = true;
 				}
-				return flag;
+				return sortie;
 			}
 		}
 
@@ -78,22 +78,22 @@ namespace Noemi.Metier.Volume
 			INiveau beforeNiveau = myMaille.getBeforeNiveau(this);
 			INiveau prevNiveau = myMaille.getPrevNiveau(this);
 			INiveau nextNiveau = myMaille.getNextNiveau(this);
-			bool flag = afterNiveau != null && afterNiveau.isPlancher;
-			bool flag2 = beforeNiveau != null && beforeNiveau.isPlancher;
-			bool flag3 = prevNiveau != null && prevNiveau.isPlancher;
-			bool flag4 = nextNiveau != null && nextNiveau.isPlancher;
-			// flag5 and flag6 perform the same test and flag7 is its negation, so each guardrail
+			bool plancherApres = afterNiveau != null && afterNiveau.isPlancher;
+			bool plancherAvant = beforeNiveau != null && beforeNiveau.isPlancher;
+			bool plancherPrec = prevNiveau != null && prevNiveau.isPlancher;
+			bool plancherSuiv = nextNiveau != null && nextNiveau.isPlancher;
+			// gcIntPossible and gcExtPossible perform the same test and gcCotesPossible is its negation, so each guardrail
 			// pair depends only on the bay orientation and on the neighbour having a deck.
-			bool flag5 = myMaille.longueur > myMaille.myFile.largeur;
-			bool flag6 = myMaille.longueur > myMaille.myFile.largeur;
-			bool flag7 = !(myMaille.longueur > myMaille.myFile.largeur);
+			bool gcIntPossible = myMaille.longueur > myMaille.myFile.largeur;
+			bool gcExtPossible = myMaille.longueur > myMaille.myFile.largeur;
+			bool gcCotesPossible = !(myMaille.longueur > myMaille.myFile.largeur);
 			PointInsert plus = new PointInsert
 			{
 				X = myMaille.X1,
 				Y = myMaille.myFile.Y1,
 				Z = Z1
 			};
-			if (flag && flag6 && afterNiveau != null && afterNiveau.isPlancher)
+			if (plancherApres && gcExtPossible && afterNiveau != null && afterNiveau.isPlancher)
 				gardeCorpsExt = new GardeCorps(plus, myMaille.BlocMoise_X, myMaille.BlocPlinthe_X);
 			PointInsert plus2 = new PointInsert
 			{
@@ -102,7 +102,7 @@ namespace Noemi.Metier.Volume
 				Z = Z1,
 				angle = 180f
 			};
-			if (flag2 && flag5 && beforeNiveau != null && beforeNiveau.isPlancher)
+			if (plancherAvant && gcIntPossible && beforeNiveau != null && beforeNiveau.isPlancher)
 				gardeCorpsInt = new GardeCorps(plus2, myMaille.BlocMoise_X, myMaille.BlocPlinthe_X);
 			PointInsert plus3 = new PointInsert
 			{
@@ -111,7 +111,7 @@ namespace Noemi.Metier.Volume
 				Z = Z1,
 				angle = 270f
 			};
-			if (flag3 && flag7 && prevNiveau != null && prevNiveau.isPlancher)
+			if (plancherPrec && gcCotesPossible && prevNiveau != null && prevNiveau.isPlancher)
 			{
 				// This assignment is replaced straight away by the next line, so only the
 				// three-argument GardeCorps is kept.
@@ -125,7 +125,7 @@ namespace Noemi.Metier.Volume
 				Z = Z1,
 				angle = 90f
 			};
-			if (flag4 && flag7 && nextNiveau != null && nextNiveau.isPlancher)
+			if (plancherSuiv && gcCotesPossible && nextNiveau != null && nextNiveau.isPlancher)
 			{
 				gardeCorpsD = new GardeCorps(plus4, myMaille.myFile.BlocGardeCorps_Y, myMaille.myFile.BlocMoise_Y, myMaille.myFile.BlocPlinthe_Y, 1f, 1f, true);
 				gardeCorpsD = new GardeCorps(plus4, myMaille.myFile.BlocMoise_Y, myMaille.myFile.BlocPlinthe_Y);
@@ -139,18 +139,18 @@ namespace Noemi.Metier.Volume
 		/// </summary>
 		public override void majPoteau(int index)
 		{
-            float num = ((myMaille.configurationPoteau.typeDepart == "Poteau classique") ? (-0.25f) : 0.25f);
-            float num2 = num;
-            float num3 = num;
-            float num4 = num;
-            float num5 = num;
+            float decalageDepart = ((myMaille.configurationPoteau.typeDepart == "Poteau classique") ? (-0.25f) : 0.25f);
+            float decalageBasAvG = decalageDepart;
+            float decalageBasAvD = decalageDepart;
+            float decalageBasArG = decalageDepart;
+            float decalageBasArD = decalageDepart;
             INiveau lowerNiveau = myMaille.getLowerNiveau(this);
 			if (lowerNiveau != null)
 			{
-				num2 = lowerNiveau.decalageArG;
-				num3 = lowerNiveau.decalageArD;
-				num4 = lowerNiveau.decalageArG;
-				num5 = lowerNiveau.decalageArD;
+				decalageBasAvG = lowerNiveau.decalageArG;
+				decalageBasAvD = lowerNiveau.decalageArD;
+				decalageBasArG = lowerNiveau.decalageArG;
+				decalageBasArD = lowerNiveau.decalageArD;
 			}
 			// Above a start level, each corner list is cleared before it is rebuilt, so calling
 			// this again does not stack duplicate pieces. Directly above a NiveauDepartCrab no
@@ -158,21 +158,21 @@ namespace Noemi.Metier.Volume
 			if (!(myMaille.getLowerNiveau(this) is NiveauDepartCrab))
 			{
 				listePetitsPoteauxAvantGauche.Clear();
-				decalageAvG = addPoteauAvantGauche(myMaille.embase, num2, myMaille.departAvG, myMaille.futurDecalageAvG);
+				decalageAvG = addPoteauAvantGauche(myMaille.embase, decalageBasAvG, myMaille.departAvG, myMaille.futurDecalageAvG);
 				listePetitsPoteauxAvantDroit.Clear();
-				decalageAvD = addPoteauAvantDroit(myMaille.embase, num3, myMaille.departAvD, myMaille.futurDecalageAvD);
+				decalageAvD = addPoteauAvantDroit(myMaille.embase, decalageBasAvD, myMaille.departAvD, myMaille.futurDecalageAvD);
 				listePetitsPoteauxArriereGauche.Clear();
-				decalageArG = addPoteauArriereGauche(myMaille.embase, num4, myMaille.departArG, myMaille.futurDecalageArG);
+				decalageArG = addPoteauArriereGauche(myMaille.embase, decalageBasArG, myMaille.departArG, myMaille.futurDecalageArG);
 				listePetitsPoteauxArriereDroit.Clear();
-				decalageArD = addPoteauArriereDroit(myMaille.embase, num5, myMaille.departArD, myMaille.futurDecalageArD);
+				decalageArD = addPoteauArriereDroit(myMaille.embase, decalageBasArD, myMaille.departArD, myMaille.futurDecalageArD);
 			}
 			else
 			{
-				// Example: with num2 = -0.25 and hauteur = 2, decalageAvG becomes -2.25.
-				decalageAvG = num2 - hauteur;
-				decalageAvD = num3 - hauteur;
-				decalageArG = num4 - hauteur;
-				decalageArD = num5 - hauteur;
+				// Example: with decalageBasAvG = -0.25 and hauteur = 2, decalageAvG becomes -2.25.
+				decalageAvG = decalageBasAvG - hauteur;
+				decalageAvD = decalageBasAvD - hauteur;
+				decalageArG = decalageBasArG - hauteur;
+				decalageArD = decalageBasArD - hauteur;
 			}
 		}
 
@@ -687,16 +687,16 @@ namespace Noemi.Metier.Volume
 				if (niveauPoutreCrab.decalagePoutreX == 2f)
 					return;
 			}
-			bool flag = false;
+			bool isMoiseRenforcee = false;
 			INiveau afterNiveau = myMaille.getAfterNiveau(this);
 			if (myMaille.longueur >= 2f && myMaille.myFile.largeur >= 2f && isPorteeX && isPlancher)
 			{
-				flag = true;
+				isMoiseRenforcee = true;
 				isRenforcee = true;
 			}
 			else if (afterNiveau != null && afterNiveau.isRenforcee && afterNiveau.isPorteeX)
 			{
-				flag = true;
+				isMoiseRenforcee = true;
 				if (isPorteeX)
 				{
 					isRenforcee = false;
@@ -704,7 +704,7 @@ namespace Noemi.Metier.Volume
 			}
 			else
 			{
-				flag = false;
+				isMoiseRenforcee = false;
 				if (isPorteeX)
 				{
 					isRenforcee = false;
@@ -712,25 +712,25 @@ namespace Noemi.Metier.Volume
 			}
 			// In a bay shorter than it is wide, the ledgers are split into halves. The index of
 			// this level in niveaux, together with isPorteeX, picks which half is raised by 0.5 so
-			// that it follows the stair flight. If this level is not in the list, num equals the
+			// that it follows the stair flight. If this level is not in the list, index equals the
 			// count.
 			if (myMaille.longueur < myMaille.myFile.largeur)
 			{
-				int num = 0;
+				int index = 0;
 				foreach (INiveau niveau in myMaille.niveaux)
 				{
 					if (niveau == this)
 					{
 						break;
 					}
-					num++;
+					index++;
 				}
-				bool flag2 = myMaille.isPorteeX;
-				if (num % 2 == 0)
+				bool isPorteeXPlancher = myMaille.isPorteeX;
+				if (index % 2 == 0)
 				{
-					flag2 = !flag2;
+					isPorteeXPlancher = !isPorteeXPlancher;
 				}
-				if (!flag2)
+				if (!isPorteeXPlancher)
 				{
 					myPlan.AddEntity(myMaille.BlocMoiseDemi_X, myMaille.X1, myMaille.myFile.Y1, Z1 + 0.5f, 0f);
 				}
@@ -740,18 +740,18 @@ namespace Noemi.Metier.Volume
 				}
 				myPlan.AddEntity(myMaille.BlocMoiseDemi_X, myMaille.X2 - myMaille.longueur / 2f, myMaille.myFile.Y1, Z1, 0f);
 				myPlan.AddEntity(myMaille.BlocMoiseDemi_X, myMaille.X1, myMaille.myFile.Y2, Z1, 0f);
-				if (flag2)
+				if (isPorteeXPlancher)
 				{
 					myPlan.AddEntity(myMaille.BlocMoiseDemi_X, myMaille.X2 - myMaille.longueur / 2f, myMaille.myFile.Y2, Z1 + 0.5f, 0f);
 				}
 				else
 				{
-                    myPlan.AddEntity(flag ? myMaille.BlocMoiseDemiR_X : myMaille.BlocMoiseDemi_X, myMaille.X2 - myMaille.longueur / 2f, myMaille.myFile.Y2, Z1, 0f);
+                    myPlan.AddEntity(isMoiseRenforcee ? myMaille.BlocMoiseDemiR_X : myMaille.BlocMoiseDemi_X, myMaille.X2 - myMaille.longueur / 2f, myMaille.myFile.Y2, Z1, 0f);
 				}
 			}
 			else
 			{
-				myPlan.AddEntity(flag ? myMaille.BlocMoiseR_X : myMaille.BlocMoise_X, myMaille.X1, myMaille.myFile.Y1, Z1, 0f);
+				myPlan.AddEntity(isMoiseRenforcee ? myMaille.BlocMoiseR_X : myMaille.BlocMoise_X, myMaille.X1, myMaille.myFile.Y1, Z1, 0f);
                 // The Y2 side gets the reinforced ledger only when this level is itself reinforced
                 // and spans in X.
                 myPlan.AddEntity(isRenforcee && isPorteeX ? myMaille.BlocMoiseR_X : myMaille.BlocMoise_X, myMaille.X1, myMaille.myFile.Y2, Z1, 0f);
@@ -771,16 +771,16 @@ namespace Noemi.Metier.Volume
 				if (niveauPoutreCrab.decalagePoutreY == 2f)
 					return;
 			}
-			bool flag = false;
+			bool isMoiseRenforcee = false;
 			INiveau prevNiveau = myMaille.getPrevNiveau(this);
 			if (myMaille.longueur >= 2f && myMaille.myFile.largeur >= 2f && !isPorteeX && isPlancher)
 			{
-				flag = true;
+				isMoiseRenforcee = true;
 				isRenforcee = true;
 			}
 			else if (prevNiveau != null && prevNiveau.isRenforcee && !prevNiveau.isPorteeX)
 			{
-				flag = true;
+				isMoiseRenforcee = true;
 				if (!isPorteeX)
 				{
 					isRenforcee = false;
@@ -788,7 +788,7 @@ namespace Noemi.Metier.Volume
 			}
 			else
 			{
-				flag = false;
+				isMoiseRenforcee = false;
 				if (!isPorteeX)
 				{
 					isRenforcee = false;
@@ -799,42 +799,42 @@ namespace Noemi.Metier.Volume
 			// one level to the next.
 			if (myMaille.longueur > myMaille.myFile.largeur)
 			{
-				int num = 0;
+				int index = 0;
 				foreach (INiveau niveau in myMaille.niveaux)
 				{
 					if (niveau == this)
 					{
 						break;
 					}
-					num++;
+					index++;
 				}
-				bool flag2 = myMaille.isPorteeX;
-				if (num % 2 == 0)
+				bool isPorteeXPlancher = myMaille.isPorteeX;
+				if (index % 2 == 0)
 				{
-					flag2 = !flag2;
+					isPorteeXPlancher = !isPorteeXPlancher;
 				}
-				myPlan.AddEntity(flag ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X1, myMaille.myFile.Y1, Z1, 90f);
-				if (flag2)
+				myPlan.AddEntity(isMoiseRenforcee ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X1, myMaille.myFile.Y1, Z1, 90f);
+				if (isPorteeXPlancher)
 				{
-					myPlan.AddEntity(flag ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X1, myMaille.myFile.Y2 - myMaille.myFile.largeur / 2f, Z1 + 0.5f, 90f);
-				}
-				else
-				{
-                    myPlan.AddEntity(flag ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X1, myMaille.myFile.Y2 - myMaille.myFile.largeur / 2f, Z1, 90f);
-                }
-				if (!flag2)
-				{
-					myPlan.AddEntity(flag ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X2, myMaille.myFile.Y1, Z1 + 0.5f, 90f);
+					myPlan.AddEntity(isMoiseRenforcee ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X1, myMaille.myFile.Y2 - myMaille.myFile.largeur / 2f, Z1 + 0.5f, 90f);
 				}
 				else
 				{
-                    myPlan.AddEntity(flag ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X2, myMaille.myFile.Y1, Z1, 90f);
+                    myPlan.AddEntity(isMoiseRenforcee ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X1, myMaille.myFile.Y2 - myMaille.myFile.largeur / 2f, Z1, 90f);
                 }
-                myPlan.AddEntity(flag ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X2, myMaille.myFile.Y2 - myMaille.myFile.largeur / 2f, Z1, 90f);
+				if (!isPorteeXPlancher)
+				{
+					myPlan.AddEntity(isMoiseRenforcee ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X2, myMaille.myFile.Y1, Z1 + 0.5f, 90f);
+				}
+				else
+				{
+                    myPlan.AddEntity(isMoiseRenforcee ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X2, myMaille.myFile.Y1, Z1, 90f);
+                }
+                myPlan.AddEntity(isMoiseRenforcee ? myMaille.myFile.BlocMoiseDemiR_Y : myMaille.myFile.BlocMoiseDemi_Y, myMaille.X2, myMaille.myFile.Y2 - myMaille.myFile.largeur / 2f, Z1, 90f);
 			}
 			else
 			{
-                myPlan.AddEntity(flag ? myMaille.myFile.BlocMoiseR_Y : myMaille.myFile.BlocMoise_Y, myMaille.X1, myMaille.myFile.Y1, Z1, 90f);
+                myPlan.AddEntity(isMoiseRenforcee ? myMaille.myFile.BlocMoiseR_Y : myMaille.myFile.BlocMoise_Y, myMaille.X1, myMaille.myFile.Y1, Z1, 90f);
                 myPlan.AddEntity(isRenforcee && !isPorteeX ? myMaille.myFile.BlocMoiseR_Y : myMaille.myFile.BlocMoise_Y, myMaille.X2, myMaille.myFile.Y1, Z1, 90f);
             }
 		}
