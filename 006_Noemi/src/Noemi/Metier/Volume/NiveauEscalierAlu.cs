@@ -257,22 +257,22 @@ namespace Noemi.Metier.Volume
             int result = 0;
             // Counts the 2-unit steps strictly above 2. Example: Z1 = 6 gives 6 and 4, so result =
             // 2. Z1 = 2 gives result = 0.
-            for (float num = this.Z1; num > 2f; num -= 2f)
+            for (float z = this.Z1; z > 2f; z -= 2f)
             {
                 result++;
             }
-            bool flag = this.myMaille.isPorteeX;
+            bool isPorteeXPlancher = this.myMaille.isPorteeX;
             // Even step counts flip the orientation so that successive levels alternate sides. The
             // level whose count equals the last index is left unflipped.
             if (result % 2 == 0 && result != this.myMaille.niveaux.Count() - 1)
             {
-                flag = !flag;
+                isPorteeXPlancher = !isPorteeXPlancher;
             }
             // Only one of the four lengths becomes 1.5. The side chosen follows the cell shape (G
-            // or D when longueur > largeur, Int or Ext otherwise) and the flipped flag.
+            // or D when longueur > largeur, Int or Ext otherwise) and the flipped isPorteeXPlancher.
             if (this.myMaille.longueur > this.myMaille.myFile.largeur)
             {
-                if (!flag)
+                if (!isPorteeXPlancher)
                 {
                     longueurGardeCorpsG = 1.5f;
                 }
@@ -281,7 +281,7 @@ namespace Noemi.Metier.Volume
                     longueurGardeCorpsD = 1.5f;
                 }
             }
-            else if (!flag)
+            else if (!isPorteeXPlancher)
             {
                 longueurGardeCorpsInt = 1.5f;
             }
@@ -299,8 +299,8 @@ namespace Noemi.Metier.Volume
                 // A floor on the neighbouring cell at the back means the side is shared. In that
                 // case only a short guardrail is added, built from the ledger only (isGCNonMDS =
                 // true).
-                bool flag2 = this.myMaille.getBeforeNiveau(this) != null && this.myMaille.getBeforeNiveau(this).isPlancher;
-                if (!flag2)
+                bool plancherAvant = this.myMaille.getBeforeNiveau(this) != null && this.myMaille.getBeforeNiveau(this).isPlancher;
+                if (!plancherAvant)
                 {
                     // A guardrail is built when a frame block exists for this direction, or when
                     // the side is the 1.5 m one. Without a frame block, a loose ledger is also
@@ -317,7 +317,7 @@ namespace Noemi.Metier.Volume
                         }
                     }
                 }
-                else if (flag2 && longueurGardeCorpsInt < 1.5f)
+                else if (plancherAvant && longueurGardeCorpsInt < 1.5f)
                 {
                     this.addGardeCorpsInt(longueurGardeCorpsInt, true);
                 }
@@ -329,8 +329,8 @@ namespace Noemi.Metier.Volume
                 p.angle = 90;
                 // Same rule for the front side, tested against the neighbour returned by
                 // getAfterNiveau.
-                bool flag3 = this.myMaille.getAfterNiveau(this) != null && this.myMaille.getAfterNiveau(this).isPlancher;
-                if (!flag3)
+                bool plancherApres = this.myMaille.getAfterNiveau(this) != null && this.myMaille.getAfterNiveau(this).isPlancher;
+                if (!plancherApres)
                 {
                     if (
                         !string.IsNullOrEmpty(this.myMaille.BlocGardeCorps_X)
@@ -344,7 +344,7 @@ namespace Noemi.Metier.Volume
                         }
                     }
                 }
-                else if (flag3 && longueurGardeCorpsExt < 1.5f)
+                else if (plancherApres && longueurGardeCorpsExt < 1.5f)
                 {
                     this.addGardeCorpsExt(longueurGardeCorpsExt, true);
                 }
@@ -356,8 +356,8 @@ namespace Noemi.Metier.Volume
                 p.angle = 0;
                 // Same rule for the left side. This side uses the Y-direction blocks stored on the
                 // file.
-                bool flag4 = this.myMaille.getPrevNiveau(this) != null && this.myMaille.getPrevNiveau(this).isPlancher;
-                if (!flag4)
+                bool plancherPrec = this.myMaille.getPrevNiveau(this) != null && this.myMaille.getPrevNiveau(this).isPlancher;
+                if (!plancherPrec)
                 {
                     if (
                         !string.IsNullOrEmpty(this.myMaille.myFile.BlocGardeCorps_Y)
@@ -371,7 +371,7 @@ namespace Noemi.Metier.Volume
                         }
                     }
                 }
-                else if (flag4 && longueurGardeCorpsG < 1.5f)
+                else if (plancherPrec && longueurGardeCorpsG < 1.5f)
                 {
                     this.addGardeCorpsG(longueurGardeCorpsG, true);
                 }
@@ -383,8 +383,8 @@ namespace Noemi.Metier.Volume
                 p.angle = 180;
                 // Same rule for the right side, tested against the neighbour returned by
                 // getNextNiveau.
-                bool flag5 = this.myMaille.getNextNiveau(this) != null && this.myMaille.getNextNiveau(this).isPlancher;
-                if (!flag5)
+                bool plancherSuiv = this.myMaille.getNextNiveau(this) != null && this.myMaille.getNextNiveau(this).isPlancher;
+                if (!plancherSuiv)
                 {
                     if (
                         !string.IsNullOrEmpty(this.myMaille.myFile.BlocGardeCorps_Y)
@@ -398,7 +398,7 @@ namespace Noemi.Metier.Volume
                         }
                     }
                 }
-                else if (flag5 && longueurGardeCorpsD < 1.5f)
+                else if (plancherSuiv && longueurGardeCorpsD < 1.5f)
                 {
                     this.addGardeCorpsD(longueurGardeCorpsD, true);
                 }
@@ -501,11 +501,9 @@ namespace Noemi.Metier.Volume
         /// </summary>
         public void addDiagoHorizontal(float decalageZ)
         {
-            float num = this.myMaille.longueur;
-            float num2 = this.myMaille.myFile.largeur;
-            bool flag = num < num2;
+            bool plusLargeQueLong = this.myMaille.longueur < this.myMaille.myFile.largeur;
             PointInsert p = new PointInsert();
-            if (!flag)
+            if (!plusLargeQueLong)
             {
                 p.X = myMaille.X1; p.Y = this.myMaille.myFile.Y1; p.Z = this.Z1 + decalageZ;
                 p.mirror = Mirror.Y;
@@ -817,19 +815,19 @@ namespace Noemi.Metier.Volume
             int result = 0;
             // This loop counts from 0.5, unlike addGCEscAlu. Example: Z1 = 6 gives 6, 4 and 2, so
             // result = 3. Z1 = 0 gives result = 0, which is even, so the orientation is flipped.
-            for (float num = this.Z1; num > 0.5; num -= 2f)
+            for (float z = this.Z1; z > 0.5; z -= 2f)
             {
                 result++;
             }
-            bool flag = this.myMaille.isPorteeX;
+            bool isPorteeXPlancher = this.myMaille.isPorteeX;
             if (result % 2 == 0)
             {
-                flag = !flag;
+                isPorteeXPlancher = !isPorteeXPlancher;
             }
 
             if (this.myMaille.longueur > this.myMaille.myFile.largeur)
             {
-                if (!flag)
+                if (!isPorteeXPlancher)
                 {
                     longueurGardeCorpsG = 1.5f;
                     if (hauteurLimiteAtteinte)
@@ -846,7 +844,7 @@ namespace Noemi.Metier.Volume
                     }
                 }
             }
-            else if (!flag)
+            else if (!isPorteeXPlancher)
             {
                 longueurGardeCorpsInt = 1.5f;
                 if (hauteurLimiteAtteinte)
@@ -1055,9 +1053,9 @@ namespace Noemi.Metier.Volume
                     this.addGardeCorpsD(longueurGardeCorpsD, false, true);
                 }
             }
-            // The flight direction is the orientation flag after the parity flip. Its top-level
+            // The flight direction is isPorteeXPlancher, the orientation after the parity flip. Its top-level
             // checks read the exits that were set just above.
-            this.addVoleemarche(flag);
+            this.addVoleemarche(isPorteeXPlancher);
         }
 
         /// <summary>
