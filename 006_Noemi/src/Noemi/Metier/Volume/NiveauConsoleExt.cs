@@ -522,8 +522,8 @@ namespace Noemi.Metier.Volume
 
             // Only the last bay of the file draws the second console at X2. The other bays rely on
             // their neighbour's X1 console, so no console is drawn twice.
-            int num = myMaille.myFile.mailles.IndexOf(myMaille);
-            if (myMaille != null && num == myMaille.myFile.mailles.Count - 1)
+            int indexMaille = myMaille.myFile.mailles.IndexOf(myMaille);
+            if (myMaille != null && indexMaille == myMaille.myFile.mailles.Count - 1)
             {
                 myPlan.AddEntity(getBlocConsole_Y(), myMaille.X2, myMaille.myFile.Y2, Z1, 270f);
             }
