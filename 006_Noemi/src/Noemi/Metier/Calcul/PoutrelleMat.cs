@@ -101,17 +101,17 @@ namespace Noemi.Metier.Calcul
                 string str = "";
                 for (int i = 0; i < Coordonnees.Count(); i++)
                 {
-                    int num = 0;
+                    int indexAppui = 0;
                     // Reaction labels keep the support's index in the full layout, so after
                     // removals the numbering can skip, for example R1, R3.
                     for (int j = 0; j < _d._coordonnees.Length; j++)
                     {
                         if (Coordonnees[i] == _d._coordonnees[j])
                         {
-                            num = j; break;
+                            indexAppui = j; break;
                         }
                     }
-                    string strIndice = (num + 1).ToString();
+                    string strIndice = (indexAppui + 1).ToString();
                     strIndice = ToolBox.getIndice(strIndice);
                     // Guards against fewer reactions than coordinates.
                     if (_ValRed.Count() > i)
