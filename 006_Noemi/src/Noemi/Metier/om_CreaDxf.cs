@@ -631,7 +631,7 @@ namespace Noemi.Metier
             string nomPiece = "";
 
             int pieceSimple = 0;
-            int num = 0;
+            int nbBlocs = 0;
             List<string> sousPieces = new List<string>();
 
             // Row 0 holds the designation, row 1 the part code and row 2 the block name. With 40
@@ -674,10 +674,10 @@ namespace Noemi.Metier
                 ligne1 = sr.ReadLine();
                 block.SetName(ligne1);
                 block.setCodesFinaux(ligne1);
-                // num counts every block, while pieceSimple below counts only blocks that have
+                // nbBlocs counts every block, while pieceSimple below counts only blocks that have
                 // entities. All three rows are indexed by pieceSimple.
                 stemp.SetValue(ligne1, 2, pieceSimple);
-                num++;
+                nbBlocs++;
 
                 // On lit jusqu'au prochain bloc, enfin, on s'arrête à la première entité du bloc 
                 while ((ligne1 != "" || sr.Peek().ToString() != "48") && ligne1 != "ENDBLK" && !sr.EndOfStream)
@@ -1135,11 +1135,11 @@ namespace Noemi.Metier
             // On passe l'ancien code.
             srGabarit.ReadLine();
             // On donne le bon code.
-            int temp2 = Constante.LastCodeDXF + 300000;
+            int codeHandSeed = Constante.LastCodeDXF + 300000;
             // The new $HANDSEED is the hex start value read by DefinirCodeCinq plus 300000. "X4"
             // pads to at least four hex digits. For example, a LastCodeDXF of 0x1000 (4096) gives
             // 304096, which is written as "4A3E0".
-            temp = temp2.ToString("X4");
+            temp = codeHandSeed.ToString("X4");
             while (temp != "$TILEMODE")
             {
                 sw.WriteLine(temp);
@@ -1735,22 +1735,22 @@ namespace Noemi.Metier
                                                     switch (ste)
                                                     {
                                                         case "champ_adresse":
-                                                            string temp1 = "";
+                                                            string adresse = "";
                                                             string adr1 = registres.getParamReg("Adresse1");
                                                             string adr2 = registres.getParamReg("Adresse2");
                                                             // The fixed line is used when either registry part
                                                             // is missing.
                                                             if (string.IsNullOrEmpty(adr1) || string.IsNullOrEmpty(adr2))
                                                             {
-                                                                temp1 = "10 rue de l'Exemple - 00000 VILLE";
+                                                                adresse = "10 rue de l'Exemple - 00000 VILLE";
                                                             }
                                                             else
                                                             {
-                                                                temp1 = adr1 + " - " + adr2;
+                                                                adresse = adr1 + " - " + adr2;
                                                             }
-                                                            s = s.Replace("champ_adresse",temp1);
+                                                            s = s.Replace("champ_adresse",adresse);
                                                             // truc ajoute le 10032010
-                                                            texte = centrage(temp1, texte, 7.2f, taille);
+                                                            texte = centrage(adresse, texte, 7.2f, taille);
                                                             break;
                                                     }
                                                     break;
@@ -1759,39 +1759,39 @@ namespace Noemi.Metier
                                                     switch (ste)
                                                     {
                                                         case "champ_tel-fax":
-                                                            string temp3 = registres.getParamReg("Telephone");
-                                                            string temp5;
+                                                            string telephone = registres.getParamReg("Telephone");
+                                                            string courriel;
                                                             // The contact line differs by company setting, and
                                                             // the centring width changes with it.
                                                             if (Constante.societe == "EE")
                                                             {
-                                                                temp5 = "info@contact-a.example";
+                                                                courriel = "info@contact-a.example";
                                                             }
                                                             else
                                                             {
 
-                                                                temp5 = "info@contact-b.example";
+                                                                courriel = "info@contact-b.example";
                                                             }
 
-                                                            if (string.IsNullOrEmpty(temp3))
+                                                            if (string.IsNullOrEmpty(telephone))
                                                             {
-                                                                temp3 = "TEL : 01 00 00 00 00";
+                                                                telephone = "TEL : 01 00 00 00 00";
                                                             }
                                                             else
                                                             {
-                                                                temp3 = "TEL : " + temp3;
+                                                                telephone = "TEL : " + telephone;
                                                             }
-                                                            string temp6 = temp3 + " - " + temp5;
-                                                            s = s.Replace("champ_tel-fax", temp6);
+                                                            string ligneContact = telephone + " - " + courriel;
+                                                            s = s.Replace("champ_tel-fax", ligneContact);
 
                                                             // truc ajouter le: 10032010
                                                             if (Constante.societe == "EE")
                                                             {
-                                                                texte = centrage(temp6, texte, 7.6f, taille);
+                                                                texte = centrage(ligneContact, texte, 7.6f, taille);
                                                             }
                                                             else
                                                             {
-                                                                texte = centrage(temp6, texte, 7.8f, taille);
+                                                                texte = centrage(ligneContact, texte, 7.8f, taille);
                                                             }
                                                             break;
                                                     }
