@@ -216,19 +216,19 @@ namespace Noemi.Metier
 
         public void calculIntensiteTurbulence()
         {
-            // For z0 = 0.05, log10(z0)+3 ≈ 1.70, and its sixth power ≈ 24.1, so num1 ≈ 0.995.
-            float num1 = (float)(1 * (1 - 0.0002 * ToolBox.Pow(Math.Log10(z0)+3, 6)));
+            // For z0 = 0.05, log10(z0)+3 ≈ 1.70, and its sixth power ≈ 24.1, so coefTurbulence ≈ 0.995.
+            float coefTurbulence = (float)(1 * (1 - 0.0002 * ToolBox.Pow(Math.Log10(z0)+3, 6)));
             // Same clamping to zmin as the roughness coefficient, so both use the same effective
             // height.
             if (hauteur < zmin) {
                 intensiteTurbulence = (zmin) / (z0);
                 intensiteTurbulence = (float)Math.Log(intensiteTurbulence);
-                intensiteTurbulence = num1 / intensiteTurbulence;
+                intensiteTurbulence = coefTurbulence / intensiteTurbulence;
             }
             else { 
                 intensiteTurbulence = (hauteur) / (z0);
                 intensiteTurbulence = (float)Math.Log(intensiteTurbulence);
-                intensiteTurbulence = num1 / intensiteTurbulence;
+                intensiteTurbulence = coefTurbulence / intensiteTurbulence;
             }
         }
 
@@ -299,8 +299,7 @@ namespace Noemi.Metier
             pressionDynamiquePointe += 1;
             pressionDynamiquePointe *= 0.5f;
             pressionDynamiquePointe *= 1.225f;
-            var num = (float)Math.Pow(vitesseMoyenne, 2);
-            pressionDynamiquePointe *= num;
+            pressionDynamiquePointe *= (float)Math.Pow(vitesseMoyenne, 2);
             pressionDynamiquePointe /= 10;
             maStruct.pressionDynamique = pressionDynamiquePointe;
                 }
