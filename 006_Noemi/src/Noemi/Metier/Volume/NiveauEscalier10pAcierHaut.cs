@@ -87,15 +87,15 @@ namespace Noemi.Metier.Volume
 			bool gcIntPossible = myMaille.longueur > myMaille.myFile.largeur;
 			bool gcExtPossible = myMaille.longueur > myMaille.myFile.largeur;
 			bool gcCotesPossible = !(myMaille.longueur > myMaille.myFile.largeur);
-			PointInsert plus = new PointInsert
+			PointInsert pointGCExt = new PointInsert
 			{
 				X = myMaille.X1,
 				Y = myMaille.myFile.Y1,
 				Z = Z1
 			};
 			if (plancherApres && gcExtPossible && afterNiveau != null && afterNiveau.isPlancher)
-				gardeCorpsExt = new GardeCorps(plus, myMaille.BlocMoise_X, myMaille.BlocPlinthe_X);
-			PointInsert plus2 = new PointInsert
+				gardeCorpsExt = new GardeCorps(pointGCExt, myMaille.BlocMoise_X, myMaille.BlocPlinthe_X);
+			PointInsert pointGCInt = new PointInsert
 			{
 				X = myMaille.X2,
 				Y = myMaille.myFile.Y2,
@@ -103,8 +103,8 @@ namespace Noemi.Metier.Volume
 				angle = 180f
 			};
 			if (plancherAvant && gcIntPossible && beforeNiveau != null && beforeNiveau.isPlancher)
-				gardeCorpsInt = new GardeCorps(plus2, myMaille.BlocMoise_X, myMaille.BlocPlinthe_X);
-			PointInsert plus3 = new PointInsert
+				gardeCorpsInt = new GardeCorps(pointGCInt, myMaille.BlocMoise_X, myMaille.BlocPlinthe_X);
+			PointInsert pointGCG = new PointInsert
 			{
 				X = myMaille.X1,
 				Y = myMaille.myFile.Y2,
@@ -115,10 +115,10 @@ namespace Noemi.Metier.Volume
 			{
 				// This assignment is replaced straight away by the next line, so only the
 				// three-argument GardeCorps is kept.
-				gardeCorpsG = new GardeCorps(plus3, myMaille.myFile.BlocGardeCorps_Y, myMaille.myFile.BlocMoise_Y, myMaille.myFile.BlocPlinthe_Y, 1f, 1f, true);
-				gardeCorpsG = new GardeCorps(plus3, myMaille.myFile.BlocMoise_Y, myMaille.myFile.BlocPlinthe_Y);
+				gardeCorpsG = new GardeCorps(pointGCG, myMaille.myFile.BlocGardeCorps_Y, myMaille.myFile.BlocMoise_Y, myMaille.myFile.BlocPlinthe_Y, 1f, 1f, true);
+				gardeCorpsG = new GardeCorps(pointGCG, myMaille.myFile.BlocMoise_Y, myMaille.myFile.BlocPlinthe_Y);
 			}
-			PointInsert plus4 = new PointInsert
+			PointInsert pointGCD = new PointInsert
 			{
 				X = myMaille.X2,
 				Y = myMaille.myFile.Y1,
@@ -127,8 +127,8 @@ namespace Noemi.Metier.Volume
 			};
 			if (plancherSuiv && gcCotesPossible && nextNiveau != null && nextNiveau.isPlancher)
 			{
-				gardeCorpsD = new GardeCorps(plus4, myMaille.myFile.BlocGardeCorps_Y, myMaille.myFile.BlocMoise_Y, myMaille.myFile.BlocPlinthe_Y, 1f, 1f, true);
-				gardeCorpsD = new GardeCorps(plus4, myMaille.myFile.BlocMoise_Y, myMaille.myFile.BlocPlinthe_Y);
+				gardeCorpsD = new GardeCorps(pointGCD, myMaille.myFile.BlocGardeCorps_Y, myMaille.myFile.BlocMoise_Y, myMaille.myFile.BlocPlinthe_Y, 1f, 1f, true);
+				gardeCorpsD = new GardeCorps(pointGCD, myMaille.myFile.BlocMoise_Y, myMaille.myFile.BlocPlinthe_Y);
 			}
 		}
 
