@@ -184,7 +184,7 @@ namespace Noemi.Metier.Volume
 		/// </summary>
 		public override float addPoteauAvantDroit(string embase, float decalage, MontantDepart premierMontantListe, float decalageFutur)
 		{
-			string text = "25e27";
+			string blocPoteauHaut = "25e27";
 			if (isSortieArriere)
 			{
 				// getAfterNiveau is called again for every test, and so is getPrevNiveau,
@@ -194,7 +194,7 @@ namespace Noemi.Metier.Volume
 				{
 					if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 					{
-						addPoteauListe(text, listePetitsPoteauxAvantDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
+						addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 						addPoteauListe("25m100", listePetitsPoteauxAvantDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 						addPoteauListe("25m50", listePetitsPoteauxAvantDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 					}
@@ -205,7 +205,7 @@ namespace Noemi.Metier.Volume
 				}
 				else if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxAvantDroit, Z1 + decalage + 0.5f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantDroit, Z1 + decalage + 0.5f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxAvantDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 				}
 				else
@@ -219,10 +219,10 @@ namespace Noemi.Metier.Volume
 			{
 				if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxAvantDroit, Z1 + decalage + 2.5f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantDroit, Z1 + decalage + 2.5f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m200", listePetitsPoteauxAvantDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxAvantDroit, Z1 + decalage + 2f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
-					addPoteauListe(text, listePetitsPoteauxAvantDroit, Z1 + decalage + 2.5f, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y1, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantDroit, Z1 + decalage + 2.5f, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m200", listePetitsPoteauxAvantDroit, Z1 + decalage, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxAvantDroit, Z1 + decalage + 2f, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y1, Mirror.none);
 				}
@@ -238,7 +238,7 @@ namespace Noemi.Metier.Volume
 			{
 				if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxAvantDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m100", listePetitsPoteauxAvantDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxAvantDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 				}
@@ -253,7 +253,7 @@ namespace Noemi.Metier.Volume
 				{
 					if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 					{
-						addPoteauListe(text, listePetitsPoteauxAvantDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
+						addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 						addPoteauListe("25m50", listePetitsPoteauxAvantDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 						addPoteauListe("25m100", listePetitsPoteauxAvantDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 					}
@@ -264,7 +264,7 @@ namespace Noemi.Metier.Volume
 				}
 				else if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxAvantDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m100", listePetitsPoteauxAvantDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y1, Mirror.none);
 				}
 				else
@@ -274,7 +274,7 @@ namespace Noemi.Metier.Volume
 				}
 				// The extra mid-width post at Y1 + largeur/2 carries the central stair ledger
 				// drawn by tracerMoiseEscalierCentre.
-				addPoteauListe(text, listePetitsPoteauxAvantDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
+				addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
 				addPoteauListe("25m100", listePetitsPoteauxAvantDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
 			}
 			setPetitsPoteauxMaillesAdjacentes("poteauAvantDroit");
@@ -288,14 +288,14 @@ namespace Noemi.Metier.Volume
 		/// </summary>
 		public override float addPoteauAvantGauche(string embase, float decalage, MontantDepart premierMontantListe, float decalageFutur)
 		{
-			string text = "25e27";
+			string blocPoteauHaut = "25e27";
 			if (isSortieArriere)
 			{
 				if (myMaille.getPrevNiveau(this) != null && !myMaille.getPrevNiveau(this).myMaille.isVide && !myMaille.getPrevNiveau(this).myMaille.isStabilisateur)
 				{
 					if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 					{
-						addPoteauListe(text, listePetitsPoteauxAvantGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
+						addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 						addPoteauListe("25m100", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 						addPoteauListe("25m50", listePetitsPoteauxAvantGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 					}
@@ -306,7 +306,7 @@ namespace Noemi.Metier.Volume
 				}
 				else if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxAvantGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m100", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 				}
 				else
@@ -314,14 +314,14 @@ namespace Noemi.Metier.Volume
 					addPoteauListe("25m100", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxAvantGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 				}
-				addPoteauListe(text, listePetitsPoteauxAvantGauche, Z1 + decalage + 1f, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y1, Mirror.none);
+				addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantGauche, Z1 + decalage + 1f, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y1, Mirror.none);
 				addPoteauListe("25m100", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y1, Mirror.none);
 			}
 			if (isSortieAvant)
 			{
 				if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxAvantGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m100", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxAvantGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 				}
@@ -334,7 +334,7 @@ namespace Noemi.Metier.Volume
 			{
 				if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxAvantGauche, Z1 + decalage + 2.5f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantGauche, Z1 + decalage + 2.5f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m200", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxAvantGauche, Z1 + decalage + 2f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 				}
@@ -343,7 +343,7 @@ namespace Noemi.Metier.Volume
 					addPoteauListe("25m200", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m100", listePetitsPoteauxAvantGauche, Z1 + decalage + 2f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 				}
-				addPoteauListe(text, listePetitsPoteauxAvantGauche, Z1 + decalage + 2.5f, myMaille.X1, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
+				addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantGauche, Z1 + decalage + 2.5f, myMaille.X1, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
 				addPoteauListe("25m200", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
 				addPoteauListe("25m50", listePetitsPoteauxAvantGauche, Z1 + decalage + 2f, myMaille.X1, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
 			}
@@ -353,7 +353,7 @@ namespace Noemi.Metier.Volume
 				{
 					if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 					{
-						addPoteauListe(text, listePetitsPoteauxAvantGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
+						addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 						addPoteauListe("25m100", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 						addPoteauListe("25m50", listePetitsPoteauxAvantGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 					}
@@ -364,7 +364,7 @@ namespace Noemi.Metier.Volume
 				}
 				else if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxAvantGauche, Z1 + decalage + 0.5f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxAvantGauche, Z1 + decalage + 0.5f, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxAvantGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y1, Mirror.none);
 				}
 				else
@@ -383,15 +383,15 @@ namespace Noemi.Metier.Volume
 		/// </summary>
 		public override float addPoteauArriereGauche(string embase, float decalage, MontantDepart premierMontantListe, float decalageFutur)
 		{
-			string text = "25e27";
+			string blocPoteauHaut = "25e27";
 			if (isSortieArriere)
 			{
 				if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxArriereGauche, Z1 + decalage + 2.5f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereGauche, Z1 + decalage + 2.5f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m200", listePetitsPoteauxArriereGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxArriereGauche, Z1 + decalage + 2f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
-					addPoteauListe(text, listePetitsPoteauxArriereGauche, Z1 + decalage + 2.5f, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y2, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereGauche, Z1 + decalage + 2.5f, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m200", listePetitsPoteauxArriereGauche, Z1 + decalage, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxArriereGauche, Z1 + decalage + 2f, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y2, Mirror.none);
 				}
@@ -409,7 +409,7 @@ namespace Noemi.Metier.Volume
 				{
 					if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 					{
-						addPoteauListe(text, listePetitsPoteauxArriereGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
+						addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 						addPoteauListe("25m100", listePetitsPoteauxArriereGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 						addPoteauListe("25m50", listePetitsPoteauxArriereGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 					}
@@ -420,7 +420,7 @@ namespace Noemi.Metier.Volume
 				}
 				else if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxArriereGauche, Z1 + decalage + 0.5f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereGauche, Z1 + decalage + 0.5f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxArriereGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 				}
 				else
@@ -432,7 +432,7 @@ namespace Noemi.Metier.Volume
 			{
 				if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxArriereGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m100", listePetitsPoteauxArriereGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxArriereGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 				}
@@ -447,7 +447,7 @@ namespace Noemi.Metier.Volume
 				{
 					if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 					{
-						addPoteauListe(text, listePetitsPoteauxArriereGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
+						addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereGauche, Z1 + decalage + 1.5f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 						addPoteauListe("25m100", listePetitsPoteauxArriereGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 						addPoteauListe("25m50", listePetitsPoteauxArriereGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 					}
@@ -458,7 +458,7 @@ namespace Noemi.Metier.Volume
 				}
 				else if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxArriereGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m100", listePetitsPoteauxArriereGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 				}
 				else
@@ -466,7 +466,7 @@ namespace Noemi.Metier.Volume
 					addPoteauListe("25m100", listePetitsPoteauxArriereGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxArriereGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y2, Mirror.none);
 				}
-				addPoteauListe(text, listePetitsPoteauxArriereGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
+				addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereGauche, Z1 + decalage + 1f, myMaille.X1, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
 				addPoteauListe("25m100", listePetitsPoteauxArriereGauche, Z1 + decalage, myMaille.X1, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
 			}
 			setPetitsPoteauxMaillesAdjacentes("poteauArriereGauche");
@@ -481,12 +481,12 @@ namespace Noemi.Metier.Volume
 		/// </summary>
 		public override float addPoteauArriereDroit(string embase, float decalage, MontantDepart premierMontantListe, float decalageFutur)
 		{
-			string text = "25e27";
+			string blocPoteauHaut = "25e27";
 			if (isSortieArriere)
 			{
 				if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxArriereDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 				}
@@ -501,7 +501,7 @@ namespace Noemi.Metier.Volume
 				{
 					if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 					{
-						addPoteauListe(text, listePetitsPoteauxArriereDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+						addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 						addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 						addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 					}
@@ -512,7 +512,7 @@ namespace Noemi.Metier.Volume
 				}
 				else if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxArriereDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 				}
 				else
@@ -520,7 +520,7 @@ namespace Noemi.Metier.Volume
 					addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 				}
-				addPoteauListe(text, listePetitsPoteauxArriereDroit, Z1 + decalage + 1f, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y2, Mirror.none);
+				addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereDroit, Z1 + decalage + 1f, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y2, Mirror.none);
 				addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X1 + myMaille.longueur / 2f, myMaille.myFile.Y2, Mirror.none);
 			}
 			if (isSortieGauche)
@@ -529,7 +529,7 @@ namespace Noemi.Metier.Volume
 				{
 					if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 					{
-						addPoteauListe(text, listePetitsPoteauxArriereDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+						addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereDroit, Z1 + decalage + 1.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 						addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 						addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage + 1f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 					}
@@ -540,7 +540,7 @@ namespace Noemi.Metier.Volume
 				}
 				else if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxArriereDroit, Z1 + decalage + 0.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereDroit, Z1 + decalage + 0.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 				}
 				else
@@ -552,7 +552,7 @@ namespace Noemi.Metier.Volume
 			{
 				if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)
 				{
-					addPoteauListe(text, listePetitsPoteauxArriereDroit, Z1 + decalage + 2.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
+					addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereDroit, Z1 + decalage + 2.5f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m200", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage + 2f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 				}
@@ -561,7 +561,7 @@ namespace Noemi.Metier.Volume
 					addPoteauListe("25m200", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 					addPoteauListe("25m100", listePetitsPoteauxArriereDroit, Z1 + decalage + 2f, myMaille.X2, myMaille.myFile.Y2, Mirror.none);
 				}
-				addPoteauListe(text, listePetitsPoteauxArriereDroit, Z1 + decalage + 2.5f, myMaille.X2, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
+				addPoteauListe(blocPoteauHaut, listePetitsPoteauxArriereDroit, Z1 + decalage + 2.5f, myMaille.X2, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
 				addPoteauListe("25m200", listePetitsPoteauxArriereDroit, Z1 + decalage, myMaille.X2, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
 				addPoteauListe("25m50", listePetitsPoteauxArriereDroit, Z1 + decalage + 2f, myMaille.X2, myMaille.myFile.Y1 + myMaille.myFile.largeur / 2f, Mirror.none);
 			}
