@@ -759,12 +759,12 @@ namespace Noemi.Metier.Volume
             tracerMoisePlancherY(myPlan);
             // Braces are drawn only when the bay is at least 2 high; the deck, horizontal brace
             // and posts are drawn whatever the height.
-            bool b = myMaille.getHauteurMaille() >= 2f;
+            bool hauteurSuffisante = myMaille.getHauteurMaille() >= 2f;
             if (isPlancher) plancher.tracer(myPlan);
-            if (isDiagoExt && b) diagoExt.tracer(myPlan);
-            if (isDiagoInt && b) diagoInt.tracer(myPlan);
-            if (isDiagoG && b) diagoG.tracer(myPlan);
-            if (isDiagoD && b) diagoD.tracer(myPlan);
+            if (isDiagoExt && hauteurSuffisante) diagoExt.tracer(myPlan);
+            if (isDiagoInt && hauteurSuffisante) diagoInt.tracer(myPlan);
+            if (isDiagoG && hauteurSuffisante) diagoG.tracer(myPlan);
+            if (isDiagoD && hauteurSuffisante) diagoD.tracer(myPlan);
             if (isDiagoHorizontal) diagoHorizontal.tracer(myPlan);
             tracerPoteau(myPlan);
         }
