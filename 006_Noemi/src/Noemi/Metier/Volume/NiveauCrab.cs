@@ -141,8 +141,6 @@ namespace Noemi.Metier.Volume
         /// </summary>
         protected string getBlocDiag_X(int hauteurDiag = 200)
         {
-            string funcResult = null;
-
             if (longueurNiv == 300)
             {
                 switch (hauteurDiag)
@@ -162,9 +160,7 @@ namespace Noemi.Metier.Volume
                 }
             }
 
-            funcResult = "d" + longueurNiv.ToString() + hauteurDiag.ToString();
-
-            return funcResult;
+            return "d" + longueurNiv.ToString() + hauteurDiag.ToString();
         }
 
 
@@ -174,8 +170,6 @@ namespace Noemi.Metier.Volume
         /// </summary>
         protected string getBlocDiag_Y(int hauteurDiag = 200)
         {
-            string funcResult = null;
-
             if (largeurNiv == 300)
             {
                 switch (hauteurDiag)
@@ -193,9 +187,7 @@ namespace Noemi.Metier.Volume
                 }
             }
 
-            funcResult = "d" + largeurNiv.ToString() + hauteurDiag.ToString();
-
-            return funcResult;
+            return "d" + largeurNiv.ToString() + hauteurDiag.ToString();
         }
 
 
