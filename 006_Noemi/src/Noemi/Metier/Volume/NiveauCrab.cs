@@ -1706,10 +1706,10 @@ namespace Noemi.Metier.Volume
             }
 
             // si protection couvreur
-            bool n = myMaille.getUpperNiveau(this) == null || myMaille.niveaux.Last() == this;
-            if (n && hauteur >= 1.5f || this is NiveauConsole & n)
+            bool isDernierNiveau = myMaille.getUpperNiveau(this) == null || myMaille.niveaux.Last() == this;
+            if (isDernierNiveau && hauteur >= 1.5f || this is NiveauConsole & isDernierNiveau)
             {
-                niv2Df.createProtectionCOuvreur((float)hauteur - 1f);
+                niv2Df.createProtectionCOuvreur(hauteur - 1f);
             }
         }
 
@@ -1741,7 +1741,7 @@ namespace Noemi.Metier.Volume
             }
 
 
-            bool n = myMaille.getUpperNiveau(this) == null || myMaille.niveaux.Last() == this;
+            bool isDernierNiveau = myMaille.getUpperNiveau(this) == null || myMaille.niveaux.Last() == this;
             if (isConsoleInt)
             {
                 niv2Dc.createConsole(true);
@@ -1752,9 +1752,9 @@ namespace Noemi.Metier.Volume
             }
 
             // si protection couvreur
-            if (n && hauteur >= 1.5f)
+            if (isDernierNiveau && hauteur >= 1.5f)
             {
-                niv2Dc.createProtectionCOuvreur((float)hauteur - 1f);
+                niv2Dc.createProtectionCOuvreur(hauteur - 1f);
             }
 
             if (isDiagoD | isDiagoG)
@@ -1770,7 +1770,7 @@ namespace Noemi.Metier.Volume
         public override void ParamNiveau2DDessus(IParamNiveau2D niv2Dd)
         {
             // si protection couvreur
-            bool n = myMaille.getUpperNiveau(this) == null || myMaille.niveaux.Last() == this;
+            bool isDernierNiveau = myMaille.getUpperNiveau(this) == null || myMaille.niveaux.Last() == this;
             if (isConsoleInt)
             {
                 niv2Dd.createConsole(true);
@@ -1779,9 +1779,9 @@ namespace Noemi.Metier.Volume
             {
                 niv2Dd.createConsole(false);
             }
-            if (n && hauteur >= 1.5f)
+            if (isDernierNiveau && hauteur >= 1.5f)
             {
-                niv2Dd.createProtectionCOuvreur((float)hauteur - 1f);
+                niv2Dd.createProtectionCOuvreur(hauteur - 1f);
             }
 
             niv2Dd.createPlancher();
