@@ -535,7 +535,7 @@ namespace Noemi.Metier.Volume
             // Height allowed for the first upright, in metres: the bay height less 1 plus the
             // coming offset. Example: a bay of 3 with an offset of 0.5 gives 2.5, so uprights up
             // to 250 cm fit.
-            float hMaxAutorisee = (float)myMaille.getHauteurMaille() - 1f + decalageFutur;
+            float hMaxAutorisee = myMaille.getHauteurMaille() - 1f + decalageFutur;
             #region Bas Premier montant
             // hauteurMontant is in centimetres, so the limit is scaled by 100 to compare.
             if (premierMontantListe.hauteurMontant <= (hMaxAutorisee * 100f))
@@ -596,7 +596,7 @@ namespace Noemi.Metier.Volume
 
         public override float addPoteauAvantDroit(string embase, float decalage, MontantDepart premierMontantListe, float decalageFutur)
         {
-            float hMaxAutorisee = (float)myMaille.getHauteurMaille() - 1f + decalageFutur;
+            float hMaxAutorisee = myMaille.getHauteurMaille() - 1f + decalageFutur;
             #region Bas Premier montant
             if (premierMontantListe.hauteurMontant <= (hMaxAutorisee * 100f))
             {
@@ -647,7 +647,7 @@ namespace Noemi.Metier.Volume
 
         public override float addPoteauArriereGauche(string embase, float decalage, MontantDepart premierMontantListe, float decalageFutur)
         {
-            float hMaxAutorisee = (float)myMaille.getHauteurMaille() - 1f + decalageFutur;
+            float hMaxAutorisee = myMaille.getHauteurMaille() - 1f + decalageFutur;
             #region Bas Premier montant
             if (premierMontantListe.hauteurMontant <= (hMaxAutorisee * 100f))
             {
@@ -699,7 +699,7 @@ namespace Noemi.Metier.Volume
 
         public override float addPoteauArriereDroit(string embase, float decalage, MontantDepart premierMontantListe, float decalageFutur)
         {
-            float hMaxAutorisee = (float)myMaille.getHauteurMaille() - 1f + decalageFutur;
+            float hMaxAutorisee = myMaille.getHauteurMaille() - 1f + decalageFutur;
             // niveauSuivant is read here but never used; the checks below ask for the upper level
             // again.
             INiveau niveauSuivant = myMaille.getUpperNiveau(this);            
