@@ -311,7 +311,7 @@ namespace Noemi.Metier.Volume
         public virtual float reequilibragePoteau(float montantActuel, List<PetitPoteau> listeCourante, float decalage, float decalageFutur, float X, float Y)
         {
             float arrondi = 0;
-            float hauteurMailleCrab = (float)myMaille.getHauteurMaille();
+            float hauteurMailleCrab = myMaille.getHauteurMaille();
             float hauteurNivBelrirel = myMaille.getLastNiveau().hauteur;
             float modo = hauteurMailleCrab - myMaille.getLastNiveau().hauteur;
             // Brings modo down in steps of 2 until it is no more than Z1 + 2. Example: bay height
