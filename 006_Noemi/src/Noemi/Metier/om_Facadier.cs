@@ -884,15 +884,15 @@ namespace Noemi.Metier
         /// <param name="Y2"></param>
         private void AjouterBlockCotationBas(Noemi.DXF.Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
         {
-            Block b = new Block(blockName);
+            Block cotationBloc = new Block(blockName);
 
-            b.AddElement(new Line("1Cotation", X1, Y1 - 0.15f, X1, Y2 - 0.1f));
-            b.AddElement(new Line("1Cotation", X2, Y1 - 0.15f, X2, Y2 - 0.1f));
-            b.AddElement(new Line("1Cotation", X1, Y2, X2, Y2));
+            cotationBloc.AddElement(new Line("1Cotation", X1, Y1 - 0.15f, X1, Y2 - 0.1f));
+            cotationBloc.AddElement(new Line("1Cotation", X2, Y1 - 0.15f, X2, Y2 - 0.1f));
+            cotationBloc.AddElement(new Line("1Cotation", X1, Y2, X2, Y2));
 
             // These two solids are the arrowheads, 0.15 long and 0.08 wide, pointing at each end.
-            b.AddElement(new Solid(X1 + 0.15f, Y2 + 0.04f, X1 + 0.15f, Y2 - 0.04f, X1, Y2));
-            b.AddElement(new Solid(X2 - 0.15f, Y2 + 0.04f, X2 - 0.15f, Y2 - 0.04f, X2, Y2));
+            cotationBloc.AddElement(new Solid(X1 + 0.15f, Y2 + 0.04f, X1 + 0.15f, Y2 - 0.04f, X1, Y2));
+            cotationBloc.AddElement(new Solid(X2 - 0.15f, Y2 + 0.04f, X2 - 0.15f, Y2 - 0.04f, X2, Y2));
 
             float x3 = X1 + ((X2 - X1) / 2);
 
@@ -902,9 +902,9 @@ namespace Noemi.Metier
             if (longueur <= 0.5f)
                 t.AddReplace(40, 0.12f);
 
-            b.AddElement(t);
+            cotationBloc.AddElement(t);
 
-            MonPlanDxf.blocks.addBlock(b);
+            MonPlanDxf.blocks.addBlock(cotationBloc);
             MonPlanDxf.entities.AddEntity(new Dimension(blockName, X2, Y2, x3, Y2 + 0.1f, X1, Y1));
         }
 
@@ -920,16 +920,15 @@ namespace Noemi.Metier
         /// <param name="Y2"></param>
         private void AjouterBlockCotationGauche(Noemi.DXF.Document MonPlanDxf, string blockName, float longueur, float X1, float Y1, float X2, float Y2)
         {
-            Block b = new Block(blockName);
-            float y1_1 = Y1;
+            Block cotationBloc = new Block(blockName);
             //Lignes
-            b.AddElement(new Line("1Cotation", X1 + 0.15f, Y2, X2 + 0.1f, Y2));
-            b.AddElement(new Line("1Cotation", X1 + 0.15f, Y1, X2 + 0.1f, y1_1));
-            b.AddElement(new Line("1Cotation", X2, Y1, X2, Y2));
+            cotationBloc.AddElement(new Line("1Cotation", X1 + 0.15f, Y2, X2 + 0.1f, Y2));
+            cotationBloc.AddElement(new Line("1Cotation", X1 + 0.15f, Y1, X2 + 0.1f, Y1));
+            cotationBloc.AddElement(new Line("1Cotation", X2, Y1, X2, Y2));
 
             //flèches
-            b.AddElement(new Solid(X2 - 0.04f, y1_1 + 0.15f, X2 + 0.04f, y1_1 + 0.15f, X2, y1_1));
-            b.AddElement(new Solid(X2 - 0.04f, Y2 - 0.15f, X2 + 0.04f, Y2 - 0.15f, X2, Y2));
+            cotationBloc.AddElement(new Solid(X2 - 0.04f, Y1 + 0.15f, X2 + 0.04f, Y1 + 0.15f, X2, Y1));
+            cotationBloc.AddElement(new Solid(X2 - 0.04f, Y2 - 0.15f, X2 + 0.04f, Y2 - 0.15f, X2, Y2));
 
             float y3 = Y1 + (Y2 - Y1) / 2;
             MText t = new MText(Math.Round(100 * longueur, 0) + "", X2 - 0.15f, y3, false);
@@ -938,10 +937,10 @@ namespace Noemi.Metier
                 t.AddReplace(40, 0.12f);
             }
 
-            b.AddElement(t);
-            MonPlanDxf.blocks.addBlock(b);
+            cotationBloc.AddElement(t);
+            MonPlanDxf.blocks.addBlock(cotationBloc);
             // The rotation of 90 turns the dimension vertical, so the text sits left of the line.
-            MonPlanDxf.entities.AddEntity(new Dimension(blockName, X2, y1_1, X2 - 0.1f, y3, X1, Y2, 90));
+            MonPlanDxf.entities.AddEntity(new Dimension(blockName, X2, Y1, X2 - 0.1f, y3, X1, Y2, 90));
         }
 
         /// <summary>
