@@ -923,10 +923,10 @@ namespace Noemi.Metier.Volume
 			float i;
 			// The loop body is empty; the loop itself reduces i to the remainder, which is below
 			// 2.
-			for (i = nombre; (double)i >= 2.0; i -= 2f)
+			for (i = nombre; i >= 2.0; i -= 2f)
 			{
 			}
-			if ((double)i >= 0.0 && (double)i < 1.0)
+			if (i >= 0.0 && i < 1.0)
 			{
 				result = true;
 			}
