@@ -684,7 +684,7 @@ namespace Noemi.Metier.Volume
             if (isAccesHaut & porteeX)
             {
                 // si longueur niveau inférieur 50cm
-                if ((double)myMaille.longueur <= 0.5)
+                if (myMaille.longueur <= 0.5)
                 {
                     pantePlancher.X = myMaille.X2;
                     pantePlancher.Y = myMaille.myFile.Y2;
@@ -701,7 +701,7 @@ namespace Noemi.Metier.Volume
             else if (isAccesHaut)
             {
                 // si longueur niveau inférieur 50cm
-                if ((double)myMaille.longueur <= 0.5)
+                if (myMaille.longueur <= 0.5)
                 {
                     pantePlancher.X = myMaille.X1;
                     pantePlancher.Y = myMaille.myFile.Y2;
@@ -726,7 +726,7 @@ namespace Noemi.Metier.Volume
             else
             {
                 // si longueur niveau inférieur 50cm
-                if ((double)myMaille.longueur <= 0.5)
+                if (myMaille.longueur <= 0.5)
                 {
                     pantePlancher.X = myMaille.X2;
                     pantePlancher.Y = myMaille.myFile.Y1;
