@@ -1554,7 +1554,7 @@ namespace Noemi.Metier
 			// The label is the length in centimetres, rounded. Example: 1.5 m shows as "150".
 			// Lengths of 0.5 m or less use a smaller text height so the label fits between the
 			// arrows.
-			var text = new MText(Math.Round((double)(100 * longueur), 0).ToString(), x, Y2 + 0.15f, true);
+			var text = new MText(Math.Round(100 * longueur, 0).ToString(), x, Y2 + 0.15f, true);
 			if (longueur <= 0.5f)
 			{
 				text.AddReplace(40, 0.12f);
@@ -1575,7 +1575,7 @@ namespace Noemi.Metier
 			block.AddElement(new Solid(X2 - 0.04f, Y2 - 0.15f, X2 + 0.04f, Y2 - 0.15f, X2, Y2));
 
 			float y = Y1 + (Y2 - Y1) / 2;
-			var text = new MText(Math.Round((double)(100 * longueur), 0).ToString(), X2 - 0.15f, y, false);
+			var text = new MText(Math.Round(100 * longueur, 0).ToString(), X2 - 0.15f, y, false);
 			if (longueur <= 0.5f)
 			{
 				text.AddReplace(40, 0.12f);
