@@ -1376,19 +1376,19 @@ namespace Noemi.Metier.Volume
 
                 this.plancher.calculDescenteDeCharge.surfaceInfluenceTotal = this.getSurfaceExploitation();
 
-                float poidsImb2 = 0;
+                float poidsPropre = 0;
                 // Own weight of the floor is the sum of the catalogue weights of its DXF parts.
                 // Parts not found in the catalogue add nothing.
                 foreach (string item in calculListePlanch)
                 {
-                    om_Piece ici = catalogue.TrouverDXF(item);
-                    if (ici != null)
+                    om_Piece piece = catalogue.TrouverDXF(item);
+                    if (piece != null)
                     {
-                        poidsImb2 += (float)ici.Poids;
+                        poidsPropre += (float)piece.Poids;
                     }
                 }
 
-                this.plancher.calculDescenteDeCharge.poidsPropre = poidsImb2;
+                this.plancher.calculDescenteDeCharge.poidsPropre = poidsPropre;
 
             }
 
