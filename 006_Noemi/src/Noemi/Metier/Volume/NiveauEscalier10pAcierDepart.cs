@@ -219,22 +219,22 @@ namespace Noemi.Metier.Volume
         {
             // With no lower level, posts start 0.25 above Z1, or 0.25 below it for a "Poteau
             // classique" start.
-            float plus = 0.25f;
+            float decalageDepart = 0.25f;
             if (myMaille.configurationPoteau.typeDepart == "Poteau classique")
             {
-                plus = -0.25f;
+                decalageDepart = -0.25f;
             }
-            float decalage0 = plus;
-            float decalage2 = plus;
-            float decalage3 = plus;
-            float decalage4 = plus;
+            float decalageBasAvG = decalageDepart;
+            float decalageBasAvD = decalageDepart;
+            float decalageBasArG = decalageDepart;
+            float decalageBasArD = decalageDepart;
             // With a lower level, each post takes the offset that level left at the same corner.
             if (myMaille.getLowerNiveau(this) != null)
             {
-                decalage0 = myMaille.getLowerNiveau(this).decalageAvG;
-                decalage2 = myMaille.getLowerNiveau(this).decalageAvD;
-                decalage3 = myMaille.getLowerNiveau(this).decalageArG;
-                decalage4 = myMaille.getLowerNiveau(this).decalageArD;
+                decalageBasAvG = myMaille.getLowerNiveau(this).decalageAvG;
+                decalageBasAvD = myMaille.getLowerNiveau(this).decalageAvD;
+                decalageBasArG = myMaille.getLowerNiveau(this).decalageArG;
+                decalageBasArD = myMaille.getLowerNiveau(this).decalageArD;
             }
 
             // Index 1 adds no posts. It only carries the offsets down by this level's height, so a
@@ -252,25 +252,25 @@ namespace Noemi.Metier.Volume
                 //AVANT GAUCHE
 
                 listePetitsPoteauxAvantGauche.Clear();
-                decalageAvG = addPoteauAvantGauche(myMaille.embase, decalage0, myMaille.departAvG, decalageFutur);
+                decalageAvG = addPoteauAvantGauche(myMaille.embase, decalageBasAvG, myMaille.departAvG, decalageFutur);
 
                 //AVANT DROIT
                 listePetitsPoteauxAvantDroit.Clear();
-                decalageAvD = addPoteauAvantDroit(myMaille.embase, decalage2, myMaille.departAvD, decalageFutur);
+                decalageAvD = addPoteauAvantDroit(myMaille.embase, decalageBasAvD, myMaille.departAvD, decalageFutur);
                 //ARRIERE GAUCHE
                 listePetitsPoteauxArriereGauche.Clear();
-                decalageArG = addPoteauArriereGauche(myMaille.embase, decalage3, myMaille.departArG, decalageFutur);
+                decalageArG = addPoteauArriereGauche(myMaille.embase, decalageBasArG, myMaille.departArG, decalageFutur);
                 //ARRIERE DROIT
                 listePetitsPoteauxArriereDroit.Clear();
-                decalageArD = addPoteauArriereDroit(myMaille.embase, decalage4, myMaille.departArD, decalageFutur);
+                decalageArD = addPoteauArriereDroit(myMaille.embase, decalageBasArD, myMaille.departArD, decalageFutur);
             }
 
             else
             {
-                decalageAvG = decalage0 - hauteur;
-                decalageAvD = decalage2 - hauteur;
-                decalageArG = decalage3 - hauteur;
-                decalageArD = decalage4 - hauteur;
+                decalageAvG = decalageBasAvG - hauteur;
+                decalageAvD = decalageBasAvD - hauteur;
+                decalageArG = decalageBasArG - hauteur;
+                decalageArD = decalageBasArD - hauteur;
             }
         }
 
