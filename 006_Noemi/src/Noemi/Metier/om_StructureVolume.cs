@@ -1987,55 +1987,55 @@ namespace Noemi.Metier
         /// </summary>
         public void trouverMoisePlusCharge()
         {
-            PoidsDetails t1 = new PoidsDetails();
-            PoidsDetails t2 = new PoidsDetails();
-            PoidsDetails t3 = new PoidsDetails();
-            PoidsDetails t4 = new PoidsDetails();
-            PoidsDetails t5 = new PoidsDetails();
+            PoidsDetails moiseMax = new PoidsDetails();
+            PoidsDetails poteauMax = new PoidsDetails();
+            PoidsDetails poutreMax = new PoidsDetails();
+            PoidsDetails plancherMax = new PoidsDetails();
+            PoidsDetails trappeMax = new PoidsDetails();
             int counter = 0;
             foreach (var row in this.structure.rows)
             {
                 foreach (var niv in row.mailles)
                 {
-                    PoidsDetails tp1 = new PoidsDetails();
-                    PoidsDetails tp2 = new PoidsDetails();
-                    PoidsDetails tp3 = new PoidsDetails();
-                    PoidsDetails tp4 = new PoidsDetails();
+                    PoidsDetails poteauAvD = new PoidsDetails();
+                    PoidsDetails poteauAvG = new PoidsDetails();
+                    PoidsDetails poteauArD = new PoidsDetails();
+                    PoidsDetails poteauArG = new PoidsDetails();
                     PoidsDetails tTrappe = new PoidsDetails();
                     PoidsDetails tPoutre = new PoidsDetails();
 
                     foreach (var n in niv.niveaux)
                     {
-                        // t1 holds the largest ledger across all four sides. A level only replaces
-                        // t1 when its ledger is strictly heavier.
-                        if (n.moiseD.calculTotal > t1.calculTotal)
+                        // moiseMax holds the largest ledger across all four sides. A level only replaces
+                        // moiseMax when its ledger is strictly heavier.
+                        if (n.moiseD.calculTotal > moiseMax.calculTotal)
                         {
-                            t1 = n.moiseD;
+                            moiseMax = n.moiseD;
                         }
-                        if (n.moiseG.calculTotal > t1.calculTotal)
+                        if (n.moiseG.calculTotal > moiseMax.calculTotal)
                         {
-                            t1 = n.moiseG;
+                            moiseMax = n.moiseG;
                         }
-                        if (!n.isAcces && n.poidsPlancher().calculTotal > t4.calculTotal)
+                        if (!n.isAcces && n.poidsPlancher().calculTotal > plancherMax.calculTotal)
                         {
-                            t4 = n.poidsPlancher();
+                            plancherMax = n.poidsPlancher();
                         }
-                        if (n.moiseInt.calculTotal > t1.calculTotal)
+                        if (n.moiseInt.calculTotal > moiseMax.calculTotal)
                         {
-                            t1 = n.moiseInt;
+                            moiseMax = n.moiseInt;
                         }
-                        if (n.moiseExt.calculTotal > t1.calculTotal)
+                        if (n.moiseExt.calculTotal > moiseMax.calculTotal)
                         {
-                            t1 = n.moiseExt;
+                            moiseMax = n.moiseExt;
                         }
-                        if (n.isAcces && n.poidsPlancher().calculTotal > t5.calculTotal)
+                        if (n.isAcces && n.poidsPlancher().calculTotal > trappeMax.calculTotal)
                         {
-                            t5 = n.poidsPlancher();
+                            trappeMax = n.poidsPlancher();
                         }
-                        tp1.AddPoids(n.listePetitsPoteauxAvantDroit.descenteDeCharge.chargeTotal());
-                        tp2.AddPoids(n.listePetitsPoteauxAvantGauche.descenteDeCharge.chargeTotal());
-                        tp3.AddPoids(n.listePetitsPoteauxArriereDroit.descenteDeCharge.chargeTotal());
-                        tp4.AddPoids(n.listePetitsPoteauxArriereGauche.descenteDeCharge.chargeTotal());
+                        poteauAvD.AddPoids(n.listePetitsPoteauxAvantDroit.descenteDeCharge.chargeTotal());
+                        poteauAvG.AddPoids(n.listePetitsPoteauxAvantGauche.descenteDeCharge.chargeTotal());
+                        poteauArD.AddPoids(n.listePetitsPoteauxArriereDroit.descenteDeCharge.chargeTotal());
+                        poteauArG.AddPoids(n.listePetitsPoteauxArriereGauche.descenteDeCharge.chargeTotal());
 
                         MailleVolume mDPrecedent = niv.myFile.getPrevMaille(niv);
                         MailleVolume mDSuivant = niv.myFile.getNextMaille(niv);
@@ -2061,29 +2061,29 @@ namespace Noemi.Metier
                             }
                         }
                     }
-                    if (tp3.calculTotal > t2.calculTotal)
+                    if (poteauArD.calculTotal > poteauMax.calculTotal)
                     {
-                        t2 = tp3;
+                        poteauMax = poteauArD;
                     }
-                    if (tp4.calculTotal > t2.calculTotal)
+                    if (poteauArG.calculTotal > poteauMax.calculTotal)
                     {
-                        t2 = tp4;
+                        poteauMax = poteauArG;
                     }
-                    if (tp1.calculTotal > t2.calculTotal)
+                    if (poteauAvD.calculTotal > poteauMax.calculTotal)
                     {
-                        t2 = tp1;
+                        poteauMax = poteauAvD;
                     }
-                    if (tp2.calculTotal > t2.calculTotal)
+                    if (poteauAvG.calculTotal > poteauMax.calculTotal)
                     {
-                        t2 = tp2;
+                        poteauMax = poteauAvG;
                     }
-                    if (t3.calculTotal < tTrappe.calculTotal)
+                    if (poutreMax.calculTotal < tTrappe.calculTotal)
                     {
-                        t3 = tTrappe;
+                        poutreMax = tTrappe;
                     }
-                    if (t3.calculTotal < tPoutre.calculTotal)
+                    if (poutreMax.calculTotal < tPoutre.calculTotal)
                     {
-                        t3 = tPoutre;
+                        poutreMax = tPoutre;
                     }
 
 
@@ -2093,15 +2093,15 @@ namespace Noemi.Metier
                     // not reset between rows.
                     if (counter == row.mailles.Count() - 1)
                     {
-                        tp1.index = counter + 2;
-                        tp3.index = counter + 2;
+                        poteauAvD.index = counter + 2;
+                        poteauArD.index = counter + 2;
                     }
-                    tp2.index = counter + 1;
-                    tp4.index = counter + 1;
+                    poteauAvG.index = counter + 1;
+                    poteauArG.index = counter + 1;
                     counter++;
                 }
             }
-            poidsMoise = t1;
+            poidsMoise = moiseMax;
             float longueurMoise = poidsMoise.longueur;
             // The ledger ratio uses the larger of its length and width, in cm turned to metres.
             if (longueurMoise < poidsMoise.largeur)
@@ -2109,10 +2109,10 @@ namespace Noemi.Metier
                 longueurMoise = poidsMoise.largeur;
             }
             poidsMoise.appliquerRatio(longueurMoise / 100f);
-            poidsPlancher = t4;
-            poidsPoteau = t2;
-            poidsTrappe = t5;
-            poidsPoutre = t3;
+            poidsPlancher = plancherMax;
+            poidsPoteau = poteauMax;
+            poidsTrappe = trappeMax;
+            poidsPoutre = poutreMax;
         }
 
         protected void CalculerPoteau()
