@@ -403,14 +403,14 @@ namespace Noemi.Metier
 
                     // The top wall segment fills the space from the accumulated height up to the
                     // full wall height h.
-                    float hutura = h - hauteur;
+                    float hauteurMurHaut = h - hauteur;
 
                     // Needs listLargeur to be non-empty. That holds only when ConsoleI_cm has at
                     // least three entries; otherwise indexing at Count - 1 throws.
                     if (listLargeur[listLargeur.Count - 1] != 0)
                     {
-                        mesPlans.AddMur("BlockMur", x, y - 0.2f, hauteur, z, listLargeur[listLargeur.Count - 1], hutura);
-                        mesPlans.AddMur("BlockMurEO", x, y - 0.2f, hauteur, z, listLargeur[listLargeur.Count - 1], hutura);
+                        mesPlans.AddMur("BlockMur", x, y - 0.2f, hauteur, z, listLargeur[listLargeur.Count - 1], hauteurMurHaut);
+                        mesPlans.AddMur("BlockMurEO", x, y - 0.2f, hauteur, z, listLargeur[listLargeur.Count - 1], hauteurMurHaut);
                     }
                 }
                 else
