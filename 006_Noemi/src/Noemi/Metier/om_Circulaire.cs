@@ -806,18 +806,18 @@ namespace Noemi.Metier
         /// </summary>
         private string getBlocAcces(float L, float l, typePlancher idPanatrappe)
         {
-            String plancherMiseDeNiveau222;
+            String nomBlocPlancher;
             if (idPanatrappe == typePlancher.panatrappe)
             {
                 if (l < 100)
                 {
                     if (L == 100)
                     {
-                        plancherMiseDeNiveau222 = "panta" + L + "60e";
+                        nomBlocPlancher = "panta" + L + "60e";
                     }
                     else
                     {
-                        plancherMiseDeNiveau222 = "pantb" + L + "60e";
+                        nomBlocPlancher = "pantb" + L + "60e";
                     }
 
                 }
@@ -825,11 +825,11 @@ namespace Noemi.Metier
                 {
                     if (L == 100)
                     {
-                        plancherMiseDeNiveau222 = "pl" + L + l + "t";
+                        nomBlocPlancher = "pl" + L + l + "t";
                     }
                     else
                     {
-                        plancherMiseDeNiveau222 = "pl" + L + l + "a";
+                        nomBlocPlancher = "pl" + L + l + "a";
                     }
                 }
             }
@@ -837,18 +837,18 @@ namespace Noemi.Metier
             {
                 if (L == 100 && l < 100)
                 {
-                    plancherMiseDeNiveau222 = "panta" + L + "60e";
+                    nomBlocPlancher = "panta" + L + "60e";
                 }
                 else
                 {
-                    plancherMiseDeNiveau222 = "pl" + L + l + "t";
+                    nomBlocPlancher = "pl" + L + l + "t";
                 }
             }
             else
             {
-                plancherMiseDeNiveau222 = "pl" + L + l;
+                nomBlocPlancher = "pl" + L + l;
             }
-            return plancherMiseDeNiveau222;
+            return nomBlocPlancher;
         }
         protected override void initDimensionPlan()
         {
