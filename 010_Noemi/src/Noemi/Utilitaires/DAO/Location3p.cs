@@ -31,9 +31,9 @@ namespace Noemi.Utilitaires.DAO
             // This length is from p1 to p2, the hypotenuse of the right triangle.
             double distP1P2Reel = p1.DistanceTo(p2);
             double distP1ProjectionReel = p1.DistanceTo(projectionReel);
-            double distProjectionP3 = Math.Sqrt(Math.Pow(distP1P2Reel, 2) - Math.Pow(distP1ProjectionReel, 2));
+            double distProjectionP2 = Math.Sqrt(Math.Pow(distP1P2Reel, 2) - Math.Pow(distP1ProjectionReel, 2));
 
-            Rec rec = new Rec(distP1ProjectionReel, distProjectionP3);
+            Rec rec = new Rec(distP1ProjectionReel, distProjectionP2);
 
             rec.Angle = calculerAngle(projection);
 
@@ -44,7 +44,7 @@ namespace Noemi.Utilitaires.DAO
             if (angleP1 > 0)
             {
                 double angleDeCalcul = rec.Angle - (Math.PI / 2);
-                rec.point = new Point(p1.X + distProjectionP3 * Math.Cos(angleDeCalcul), p1.Y + distProjectionP3 * Math.Sin(angleDeCalcul));
+                rec.point = new Point(p1.X + distProjectionP2 * Math.Cos(angleDeCalcul), p1.Y + distProjectionP2 * Math.Sin(angleDeCalcul));
                 
             }
 
