@@ -159,8 +159,6 @@ Public Class MAJ
             s.Close()
 
             System.IO.File.Delete(iFichierSource) 'Suppression du fichier ZIP
-        Catch ex As Exception
-            Throw
         Finally
             If streamWriter IsNot Nothing Then streamWriter.Close()
             If s IsNot Nothing Then s.Close()
@@ -214,8 +212,6 @@ Public Class MAJ
             System.IO.File.SetLastWriteTimeUtc(sourceWithoutMSI, iLastModified)
 
             System.IO.File.Delete(iFichierSource) 'Suppression du fichier GZ
-        Catch ex As Exception
-            Throw
         Finally
             If stream IsNot Nothing Then stream.Close()
             If gZip IsNot Nothing Then gZip.Close()
