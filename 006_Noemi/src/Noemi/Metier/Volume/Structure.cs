@@ -137,22 +137,7 @@ namespace Noemi.Metier.Volume
         {
             foreach (INiveau n in m.niveaux)
             {
-                foreach (PetitPoteau pp in n.listePetitsPoteauxArriereDroit)
-                {
-                    pp.dejaTrace = false;
-                }
-                foreach (PetitPoteau pp in n.listePetitsPoteauxArriereGauche)
-                {
-                    pp.dejaTrace = false;
-                }
-                foreach (PetitPoteau pp in n.listePetitsPoteauxAvantDroit)
-                {
-                    pp.dejaTrace = false;
-                }
-                foreach (PetitPoteau pp in n.listePetitsPoteauxAvantGauche)
-                {
-                    pp.dejaTrace = false;
-                }
+                n.reinitTracerPoteauPoteau();
             }
         }
 
