@@ -631,7 +631,6 @@ namespace Noemi.Metier
             string nomPiece = "";
 
             int pieceSimple = 0;
-            int nbBlocs = 0;
             List<string> sousPieces = new List<string>();
 
             // Row 0 holds the designation, row 1 the part code and row 2 the block name. With 40
@@ -674,10 +673,9 @@ namespace Noemi.Metier
                 ligne1 = sr.ReadLine();
                 block.SetName(ligne1);
                 block.setCodesFinaux(ligne1);
-                // nbBlocs counts every block, while pieceSimple below counts only blocks that have
-                // entities. All three rows are indexed by pieceSimple.
+                // All three rows are indexed by pieceSimple, which counts only blocks that have
+                // entities.
                 stemp.SetValue(ligne1, 2, pieceSimple);
-                nbBlocs++;
 
                 // On lit jusqu'au prochain bloc, enfin, on s'arrête à la première entité du bloc 
                 while ((ligne1 != "" || sr.Peek().ToString() != "48") && ligne1 != "ENDBLK" && !sr.EndOfStream)
