@@ -462,32 +462,17 @@ namespace Noemi.Metier.Calcul
             tableRow6.Append(tableCell14);
             tableRow6.Append(tableCell15);
 
-            TableCellProperties tableCellProperties16 = new TableCellProperties();
             // The header cells are given a light grey fill (E7E6E6). Each cell gets its own
             // instance because an element can have only one parent.
             Shading shading14 = new Shading() { Fill = "E7E6E6" };
-
-            tableCellProperties16.Append(shading14);
-
-            TableCellProperties tableCellProperties17 = new TableCellProperties();
             Shading shading15 = new Shading() { Fill = "E7E6E6" };
-
-            tableCellProperties17.Append(shading15);
-
-            TableCellProperties tableCellProperties18 = new TableCellProperties();
             Shading shading16 = new Shading() { Fill = "E7E6E6" };
-
-            tableCellProperties18.Append(shading16);
-
-            TableCellProperties tableCellProperties19 = new TableCellProperties();
             Shading shading17 = new Shading() { Fill = "E7E6E6" };
 
-            tableCellProperties19.Append(shading17);
-
-            tableCellProperties7.Shading = (Shading)shading14.CloneNode(true);
-            tableCellProperties8.Shading = (Shading)shading15.CloneNode(true);
-            tableCellProperties9.Shading = (Shading)shading16.CloneNode(true);
-            tableCellProperties10.Shading = (Shading)shading17.CloneNode(true);
+            tableCellProperties7.Shading = shading14;
+            tableCellProperties8.Shading = shading15;
+            tableCellProperties9.Shading = shading16;
+            tableCellProperties10.Shading = shading17;
 
             tableRow3.Append(tableCell7);
             tableRow3.Append(tableCell8);
