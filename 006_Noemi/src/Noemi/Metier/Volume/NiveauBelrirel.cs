@@ -1118,10 +1118,9 @@ namespace Noemi.Metier.Volume
             }
 
             // The front ledger is skipped next to a 10p steel stair.
-            INiveau nivAfter2 = myMaille.getAfterNiveau(this);
-            if (nivAfter2 == null || !(nivAfter2 is NiveauEscalier10pAcier) || !(myMaille.longueur < myMaille.myFile.largeur))
+            if (nivAfter == null || !(nivAfter is NiveauEscalier10pAcier) || !(myMaille.longueur < myMaille.myFile.largeur))
             {
-                if (!(nivAfter2 is NiveauEscalier10pAcier) && !(nivAfter2 is NiveauEscalier10pAcierHaut))
+                if (!(nivAfter is NiveauEscalier10pAcier) && !(nivAfter is NiveauEscalier10pAcierHaut))
                 {
                     myPlan.AddEntity(isRenforcement ? myMaille.BlocMoiseR_X : myMaille.BlocMoise_X, myMaille.X1, myMaille.myFile.Y1, Z1, 0);
                 }

@@ -1649,7 +1649,7 @@ namespace Noemi.Metier.Volume
             niv2Df.createMoise();
             niv2Df.createVerinPieds();
 
-            INiveau prevNiveau = myMaille.getBeforeNiveau(this);
+            INiveau beforeNiveau = myMaille.getBeforeNiveau(this);
 
             bool isAmarrageDroit = isAmarrageD;
             bool isAmarrageGauche = isAmarrageG;
@@ -1690,7 +1690,7 @@ namespace Noemi.Metier.Volume
             {
                 niv2Df.createGardeCorps(gardeCorpsInt.isGCMoise);
             }
-            else if (prevNiveau is object && prevNiveau is NiveauConsole)
+            else if (beforeNiveau is object && beforeNiveau is NiveauConsole)
             {
                 niv2Df.createGardeCorps(true);
             }

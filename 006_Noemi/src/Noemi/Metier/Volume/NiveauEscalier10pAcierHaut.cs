@@ -187,9 +187,9 @@ namespace Noemi.Metier.Volume
 			string blocPoteauHaut = "25e27";
 			if (isSortieArriere)
 			{
-				// getAfterNiveau is called again for every test, and so is getPrevNiveau,
-				// getNextNiveau and getBeforeNiveau in the sibling methods. A non-null check is
-				// done before each member access.
+				// getNextNiveau is called again for every test, and so are the other neighbour
+				// lookups in this method and its siblings. A non-null check is done before each
+				// member access.
 				if (myMaille.getNextNiveau(this) != null && !myMaille.getNextNiveau(this).myMaille.isVide && !myMaille.getNextNiveau(this).myMaille.isStabilisateur)
 				{
 					if (myMaille.myFile.myStructure.configPoteau.finitionMontantExt.idMontant == 1f)

@@ -501,9 +501,9 @@ namespace Noemi.Metier.Volume
         /// </summary>
         public void addDiagoHorizontal(float decalageZ)
         {
-            bool plusLargeQueLong = this.myMaille.longueur < this.myMaille.myFile.largeur;
+            bool isLargBiggerThanLong = this.myMaille.longueur < this.myMaille.myFile.largeur;
             PointInsert p = new PointInsert();
-            if (!plusLargeQueLong)
+            if (!isLargBiggerThanLong)
             {
                 p.X = myMaille.X1; p.Y = this.myMaille.myFile.Y1; p.Z = this.Z1 + decalageZ;
                 p.mirror = Mirror.Y;
