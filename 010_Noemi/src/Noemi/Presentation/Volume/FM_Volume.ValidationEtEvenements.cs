@@ -317,13 +317,11 @@ namespace Noemi.Presentation.Volume
             HashSet<InfoMaille> comptees = new HashSet<InfoMaille>();
             while (nbStab > 0)
             {
-                bool isMaille;
                 bool isPasse = false;
                 for (int iLigne = 0; iLigne < this.listInfoMaille.Count; iLigne++)
                 {
                     for (int iColonne = 0; iColonne < this.listInfoMaille[iLigne].Count; iColonne++)
                     {
-                        isMaille = false;
                         // A stabiliser next to a floor or stair bay in directions 1, 3, 5 or 7
                         // goes one level below the full structure.
                         if (this.listInfoMaille[iLigne][iColonne].isStabilisateur)
@@ -341,7 +339,6 @@ namespace Noemi.Presentation.Volume
                                     nbStab--;
                                     isPasse = true;
                                 }
-                                isMaille = true;
                             }
                             else if ((this.listInfoMaille[iLigne][iColonne].tMaille[1] != null && this.listInfoMaille[iLigne][iColonne].tMaille[1].isEscalier)
                                 || (this.listInfoMaille[iLigne][iColonne].tMaille[3] != null && this.listInfoMaille[iLigne][iColonne].tMaille[3].isEscalier)
@@ -354,7 +351,6 @@ namespace Noemi.Presentation.Volume
                                     nbStab--;
                                     isPasse = true;
                                 }
-                                isMaille = true;
                             }
                             else
                             {
@@ -370,7 +366,7 @@ namespace Noemi.Presentation.Volume
                                     // when several neighbours or passes raise it.
                                     if (comptees.Add(this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
-                                    isMaille = isPasse = true;
+                                    isPasse = true;
                                 }
                                 if (this.listInfoMaille[iLigne][iColonne].tMaille[3] != null && this.listInfoMaille[iLigne][iColonne].tMaille[3].isStabilisateur
                                     && this.listInfoMaille[iLigne][iColonne].tMaille[3].nbNiveaux > this.listInfoMaille[iLigne][iColonne].nbNiveaux + 1)
@@ -378,7 +374,7 @@ namespace Noemi.Presentation.Volume
                                     this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.listInfoMaille[iLigne][iColonne].tMaille[3].nbNiveaux - 1;
                                     if (comptees.Add(this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
-                                    isMaille = isPasse = true;
+                                    isPasse = true;
                                 }
                                 if (this.listInfoMaille[iLigne][iColonne].tMaille[5] != null && this.listInfoMaille[iLigne][iColonne].tMaille[5].isStabilisateur
                                     && this.listInfoMaille[iLigne][iColonne].tMaille[5].nbNiveaux > this.listInfoMaille[iLigne][iColonne].nbNiveaux + 1)
@@ -386,7 +382,7 @@ namespace Noemi.Presentation.Volume
                                     this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.listInfoMaille[iLigne][iColonne].tMaille[5].nbNiveaux - 1;
                                     if (comptees.Add(this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
-                                    isMaille = isPasse = true;
+                                    isPasse = true;
                                 }
                                 if (this.listInfoMaille[iLigne][iColonne].tMaille[7] != null && this.listInfoMaille[iLigne][iColonne].tMaille[7].isStabilisateur
                                     && this.listInfoMaille[iLigne][iColonne].tMaille[7].nbNiveaux > this.listInfoMaille[iLigne][iColonne].nbNiveaux + 1)
@@ -394,7 +390,7 @@ namespace Noemi.Presentation.Volume
                                     this.listInfoMaille[iLigne][iColonne].nbNiveaux = this.listInfoMaille[iLigne][iColonne].tMaille[7].nbNiveaux - 1;
                                     if (comptees.Add(this.listInfoMaille[iLigne][iColonne]))
                                         nbStab--;
-                                    isMaille = isPasse = true;
+                                    isPasse = true;
                                 }
                             }
                         }
