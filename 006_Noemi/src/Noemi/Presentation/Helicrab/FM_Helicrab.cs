@@ -371,11 +371,9 @@ namespace Noemi.Presentation.Helicrab
         }
         private void textBoxHauteur_TextChanged(object sender, EventArgs e)
         {
-            // Text that does not parse, such as empty text or a lone separator, is skipped
-            // because Convert.ToDecimal throws on it.
-            decimal hauteurSaisie;
-            if (decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out hauteurSaisie))
-                setAffichageAvertissement();
+            // setAffichageAvertissement skips text that does not parse, such as empty text or a
+            // lone separator.
+            setAffichageAvertissement();
         }
     }
 }

@@ -495,13 +495,9 @@ namespace Noemi.Presentation.Helicrab
 
         private void textBoxHauteur_TextChanged(object sender, EventArgs e)
         {
-            // A field that does not parse, such as an empty one or a lone separator, is skipped;
-            // bt_Ok_Click turns empty into "0", which then fails the 3 m minimum.
-            decimal hauteurSaisie;
-            if (decimal.TryParse(textBoxHauteur.Text.Replace(".", Separateur).Replace(",", Separateur), out hauteurSaisie))
-            {
-                setAffichageAvertissement();
-            }
+            // setAffichageAvertissement skips a field that does not parse, such as an empty one or
+            // a lone separator; bt_Ok_Click turns empty into "0", which then fails the 3 m minimum.
+            setAffichageAvertissement();
         }
 
         protected override void Dispose(bool disposing)
