@@ -150,7 +150,6 @@ namespace Noemi.Presentation
                     && float.TryParse(tb_RemiseVente.Text, out float remiseSaisieVente) && remiseSaisieVente > 0
                     && printParameters.isTarifRemise)
                 {
-                    float remiseVl = float.Parse(tb_RemiseVente.Text);
                     remVenteStr = $"Remise de {tb_RemiseVente.Text}%";
                 }
 
@@ -196,7 +195,6 @@ namespace Noemi.Presentation
                     && float.TryParse(tb_RemiseLoc.Text, out float remiseSaisieLoc) && remiseSaisieLoc > 0
                     && printParameters.isTarifRemise)
                 {
-                    float remiseLoc = float.Parse(tb_RemiseLoc.Text);
                     remLocStr = $"Remise de {tb_RemiseLoc.Text}%";
                 }
 
