@@ -45,14 +45,6 @@ namespace Noemi.Presentation
                     // character, leaving the mesh size as text.
                     str = str.Substring(test, str.Length - (test + 1)); // enlever les parentheses
 
-                    if (!str.Contains(",") && !str.Contains("."))
-                    {
-                        // float.Parse below reads the comma as the decimal separator, so a whole size
-                        // gets a comma decimal part, e.g. "2" becomes "2,0"; a size written with a dot
-                        // (dot-decimal culture) is left as it is.
-                        str += ",0"; // ex: (2) -> (2,0)
-                    }
-
                     //Recherche de l'indice dans mailleSizes
                     foreach (float maille in mailleSizes)
                     {
