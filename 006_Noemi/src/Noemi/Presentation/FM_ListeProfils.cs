@@ -88,25 +88,19 @@ namespace Noemi.Presentation
             this.pathXMLDataFileBase = cheminBddProfil;
             this.pathXMLDataFileUser = Constante.noemiAppDataPath + "\\user_profil_parameters.xml";
             this.listeProfilsBase = ListeProfil.lireProfils(pathXMLDataFileBase);
-            // Starts as the built-in list alone. It is then replaced by the union with the user
-            // list, so later additions to listeProfils do not reach listeProfilsBase.
-            this.listeProfils = listeProfilsBase;
             if (System.IO.File.Exists(pathXMLDataFileUser))
             {
                 this.listeProfilsUser = ListeProfil.lireProfils(pathXMLDataFileUser);
             }
-            if (listeProfilsUser != null)
-            {
-                this.listeProfils = listeProfilsBase.union(listeProfilsUser);
-
-            }
-            else
+            if (listeProfilsUser == null)
             {
                 // With no user file, an empty list is used, so saveProfils always has a list to
                 // write and the Add and delete calls never see null.
                 listeProfilsUser = new ListeProfil();
-                this.listeProfils = listeProfilsBase.union(listeProfilsUser);
             }
+            // The union is a new list, so later additions to listeProfils do not reach
+            // listeProfilsBase.
+            this.listeProfils = listeProfilsBase.union(listeProfilsUser);
 
             // The tiles are built before the first selection is assigned, because the profilSelect
             // setter recolours existing tiles.
