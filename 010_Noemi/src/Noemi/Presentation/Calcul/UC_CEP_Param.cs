@@ -308,7 +308,7 @@ namespace Noemi.Presentation.Calcul
             timerLongueur.Stop();
             // Length and width raise ParamLongueurLargeurChanged instead of ParamChanged, so
             // listeners can treat a change in size apart from other parameters.
-            parseTextBox((TextBoxNum)textBoxLongueur, out _cep.width, 1, 90, true);
+            parseTextBox(textBoxLongueur, out _cep.width, 1, 90, true);
 
         }
 
@@ -338,7 +338,7 @@ namespace Noemi.Presentation.Calcul
             textBoxLongueur.TextChanged -= textBoxLongueur_TextChanged;
             textBoxLongueur.Text = textBoxLargeur.Text;
             textBoxLongueur.TextChanged += textBoxLongueur_TextChanged;
-            parseTextBox((TextBoxNum)textBoxLongueur, out _cep.width, 1, 90, true);
+            parseTextBox(textBoxLongueur, out _cep.width, 1, 90, true);
 
             textBoxLargeur.Text = tampon;
         }
