@@ -26,36 +26,34 @@ namespace ALRERIA.Views.TourechafIsolee
         #region Dependency Properties
 
         /// <summary>
-        /// The registered name is Altimetrie, not Altitude. Bindings must use the name Altimetrie,
+        /// The registered name is Altimetrie. Bindings must use the name Altimetrie,
         /// and the CLR wrapper must keep the same name.
         /// </summary>
-        public static readonly DependencyProperty AltitudeProperty = DependencyProperty.Register(
+        public static readonly DependencyProperty AltimetrieProperty = DependencyProperty.Register(
             nameof(Altimetrie),
             typeof(double),
             typeof(UC_ReglageVerinAltimetrie)
         );
-        public static readonly DependencyProperty AltimetrieProperty = AltitudeProperty;
 
         public double Altimetrie
         {
-            get { return (double)GetValue(AltitudeProperty); }
-            set { SetValue(AltitudeProperty, value); }
+            get { return (double)GetValue(AltimetrieProperty); }
+            set { SetValue(AltimetrieProperty, value); }
         }
 
         /// <summary>
         /// Registered under the name Decalage. No default value is given, so it starts at 0.0.
         /// </summary>
-        public static readonly DependencyProperty ReglageProperty = DependencyProperty.Register(
+        public static readonly DependencyProperty DecalageProperty = DependencyProperty.Register(
         nameof(Decalage),
         typeof(double),
         typeof(UC_ReglageVerinAltimetrie)
         );
-        public static readonly DependencyProperty DecalageProperty = ReglageProperty;
 
         public double Decalage
         {
-            get { return (double)GetValue(ReglageProperty); }
-            set { SetValue(ReglageProperty, value); }
+            get { return (double)GetValue(DecalageProperty); }
+            set { SetValue(DecalageProperty, value); }
         }
 
         #endregion

@@ -29,33 +29,31 @@ namespace ALRERIA.Views.TourechafIsolee
         /// The registered name is Altimetrie. The owner type keeps it separate from the same name
         /// on the height control.
         /// </summary>
-        public static readonly DependencyProperty AltitudeProperty = DependencyProperty.Register(
+        public static readonly DependencyProperty AltimetrieProperty = DependencyProperty.Register(
             nameof(Altimetrie),
             typeof(double),
             typeof(UC_ReglageVerinDecalage)
         );
-        public static readonly DependencyProperty AltimetrieProperty = AltitudeProperty;
 
         public double Altimetrie
         {
-            get { return (double)GetValue(AltitudeProperty); }
-            set { SetValue(AltitudeProperty, value); }
+            get { return (double)GetValue(AltimetrieProperty); }
+            set { SetValue(AltimetrieProperty, value); }
         }
 
         /// <summary>
         /// Registered under the name Decalage, with no default value, so it starts at 0.0.
         /// </summary>
-        public static readonly DependencyProperty ReglageProperty = DependencyProperty.Register(
+        public static readonly DependencyProperty DecalageProperty = DependencyProperty.Register(
         nameof(Decalage),
         typeof(double),
         typeof(UC_ReglageVerinDecalage)
         );
-        public static readonly DependencyProperty DecalageProperty = ReglageProperty;
 
         public double Decalage
         {
-            get { return (double)GetValue(ReglageProperty); }
-            set { SetValue(ReglageProperty, value); }
+            get { return (double)GetValue(DecalageProperty); }
+            set { SetValue(DecalageProperty, value); }
         }
 
         #endregion
