@@ -512,8 +512,6 @@ namespace ALRERIA.ViewModels.TourechafIsolee
                 new RelayCommand(ClickNiveauAvantDroiteCadreDroitePied);
             ClickNiveauAvantGaucheCadreAvantPiedCommand =
                 new RelayCommand(ClickNiveauAvantGaucheCadreAvantPied);
-            // The handler name is spelled differently from the command name. Rename both together
-            // if either one changes.
             ClickNiveauAvantDroiteCadreAvantPiedCommand =
                 new RelayCommand(ClickNiveauAvantDroiteCadreAvantPied);
 
