@@ -64,10 +64,6 @@ namespace VALRATIA
                 XYZ pointC = new XYZ(pointA.X, pointA.Y, pointA.Z + 1);
                 Plane plane = Plane.CreateByThreePoints(pointA, pointB, pointC);
 
-                // Line AB is written as y = m·x + b. MirrorCadre receives it but measures the
-                // distance from a frame's hook point to the line from A, B and lgAB.
-                double m = (pointB.Y - pointA.Y) / (pointB.X - pointA.X);
-                double b = (pointA.Y) - (m * pointA.X);
                 XYZ vecteurAB = (pointB - pointA);
                 // This is the plan direction of AB in radians, in (-π, π]. Z is ignored.
                 double angleAB = System.Math.Atan2(vecteurAB.Y, vecteurAB.X);
@@ -87,7 +83,7 @@ namespace VALRATIA
                         }
                         foreach (ElementId id in CadreIDs)
                         {
-                            MirrorCadre(id, pointA, pointB, m, b, angleAB, lgAB);
+                            MirrorCadre(id, pointA, pointB, angleAB, lgAB);
                         }
                     }
                     else { throw new TransactionGroupCannotStartException(); }
@@ -127,7 +123,7 @@ namespace VALRATIA
         /// hook, and the copy is then turned about a vertical axis at its new insertion point. The
         /// original stays in place.
         /// </summary>
-        protected void MirrorCadre(ElementId elementId, XYZ pointA, XYZ pointB, double m, double b, double angleAB, double lgAB)
+        protected void MirrorCadre(ElementId elementId, XYZ pointA, XYZ pointB, double angleAB, double lgAB)
         {
             Element element = document.GetElement(elementId);
             Location locDep = element.Location;
