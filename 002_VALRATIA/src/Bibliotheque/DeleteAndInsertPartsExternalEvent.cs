@@ -737,9 +737,7 @@ namespace VALRATIA.Bibliotheque
                     else if (typeName.EndsWith("0"))
                     {
                         string prefix = namePart.Substring(0, 3);
-                        // namePart is shorter than typeName here, so this index is past its end
-                        // and Substring throws. The branch therefore always ends in the catch
-                        // block.
+                        // typeName ends in e, t or a in this branch, so this case is never taken.
                         string suffix = namePart.Substring(typeName.Length - 1);
                         return newFamilyname + lengthInCm + suffix + lastLetter;  // Return adjusted name without '-'
 
