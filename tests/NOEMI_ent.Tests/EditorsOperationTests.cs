@@ -43,6 +43,15 @@ namespace NOEMI_ent.Tests
                 // The operands leave the list's total.
                 Assert.False(e.Tableau.MaListe.MesStructures[0].isOnTotalStruct);
 
+                // Reopened, then cancelled: the column keeps A-B, on the parts as the grid reads them.
+                e.Quand<FM_CalculStructure>(f => Clic(f, "bt_Annuler_Click"));
+                e.Colonne(2);
+                c = Assert.IsType<om_CalculStructure>(e.Tableau.MaListe.MesStructures[2]);
+                Assert.Equal("A-B", c.Commentaire);
+                Assert.Equal(new[] { "023699-2=8", "023705-7=-1" }, e.Tableau.MaListe.MonDecompte
+                    .SelectMany(p => p.mesCompteurs).Where(k => k.structure.indexStruct == 2 && k.nombre != 0)
+                    .Select(k => k.piece.Reference + "=" + k.nombre).OrderBy(x => x));
+
                 // Reopened: the same difference keeping only what is positive.
                 e.Quand<FM_CalculStructure>(f =>
                 {
@@ -65,32 +74,6 @@ namespace NOEMI_ent.Tests
                 e.Colonne(2);
                 Assert.Equal(new[] { "023699-2=11", "023705-7=3" }, Pieces(c).Select(p => p.Key + "=" + p.Value).OrderBy(x => x));
                 Assert.Equal("Max(A,B)", c.Commentaire);
-            }
-        }
-
-        [Fact]
-        public void Operation_rouverte_puis_annulee_garde_ses_quantites_dans_sa_colonne()
-        {
-            using (var e = new EditeursJeu())
-            {
-                e.Volume(0, 7.5m, 5m);
-                e.Volume(1, 2.5m, 2.5m);
-                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "OPERATION"));
-                e.Quand<FM_CalculStructure>(f =>
-                {
-                    Champ<TextBox>(f, "tb_Operation").Text = "A-B";
-                    Clic(f, "bt_Valider_Click");
-                });
-                e.Colonne(2);
-
-                // Reopened, then cancelled: the column keeps A-B, on the parts as the grid reads them.
-                e.Quand<FM_CalculStructure>(f => Clic(f, "bt_Annuler_Click"));
-                e.Colonne(2);
-                var c = e.Tableau.MaListe.MesStructures[2];
-                Assert.Equal("A-B", c.Commentaire);
-                Assert.Equal(new[] { "023699-2=8", "023705-7=-1" }, e.Tableau.MaListe.MonDecompte
-                    .SelectMany(p => p.mesCompteurs).Where(k => k.structure.indexStruct == 2 && k.nombre != 0)
-                    .Select(k => k.piece.Reference + "=" + k.nombre).OrderBy(x => x));
             }
         }
     }

@@ -55,6 +55,12 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(4, revit.Count(b => b == "TOEC-VT2E"));
                 Assert.True(blocs.Count(b => b == "TOEC-C150") > 0);
                 Assert.Equal(blocs.Count(b => b == "TOEC-C150"), revit.Count(b => b == "TOEC-C150"));
+                // The plan made again on the same tower, as the list does for a loaded structure,
+                // holds no doubled levels.
+                s.CreerDocumentDxf();
+                blocs = Inserts(e.Dxf(s));
+                Assert.Equal(4, blocs.Count(b => b.StartsWith("TOEC_Embase")));
+                Assert.Equal(4, blocs.Count(b => b.StartsWith("TOEC_Fourche")));
             }
         }
 
@@ -89,32 +95,6 @@ namespace NOEMI_ent.Tests
                 Assert.Empty(e.Exceptions);
                 Assert.Equal(new[] { 0, 1, 2, 3, 4, 5, 6 }, apresDouble);
                 Assert.Equal(new[] { 0, 1, 2, 3, 4, 5, 6 }, apresPerte);
-            }
-        }
-
-        [Fact]
-        public void TaldaNor_plan_refait_ne_double_pas_les_niveaux()
-        {
-            using (var e = new EditeursJeu())
-            {
-                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "TOURECHAF"));
-                e.Quand<FM_TaldaNor>(f =>
-                {
-                    Clic(f, "panelImgAuto4p_Click");
-                    Champ<TextBox>(Champ<UC_Hauteur>(f, "uC_HauteurFF"), "tb_HauteurFF").Text = "5";
-                    Clic(f, "timerHauteur_Tick");
-                    Clic(f, "bt_Valider_Click");
-                });
-                e.SansColisage();
-                e.Colonne(0);
-
-                var s = Assert.IsType<om_TaldaNor>(e.Tableau.MaListe.MesStructures[0]);
-                // The plan is made again on the same tower, as the list does for a loaded structure.
-                s.CreerDocumentDxf();
-                var blocs = Inserts(e.Dxf(s));
-                Assert.Empty(e.Exceptions);
-                Assert.Equal(4, blocs.Count(b => b.StartsWith("TOEC_Embase")));
-                Assert.Equal(4, blocs.Count(b => b.StartsWith("TOEC_Fourche")));
             }
         }
     }
