@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using Noemi.Metier;
@@ -97,19 +98,19 @@ namespace NOEMI_ent.Tests
                 e.Quand<FM_Volume>(f =>
                 {
                     Clic(f, "bt_start_Click");
-                    var colonnes = Champ<System.Collections.Generic.List<InfoRangee>>(f, "widthRangeeList");
+                    var colonnes = Champ<List<InfoRangee>>(f, "widthRangeeList");
                     foreach (InfoRangee r in colonnes.ToList())
                         Appel(f, "bt_lessPanelWidth_Click", new PictureBox { Tag = r }, EventArgs.Empty);
-                    Appel(f, "bt_morePanelWidth_Click", Champ<System.Collections.Generic.List<PictureBox>>(f, "widthPbMore")[0], EventArgs.Empty);
+                    Appel(f, "bt_morePanelWidth_Click", Champ<List<PictureBox>>(f, "widthPbMore")[0], EventArgs.Empty);
                     Assert.Single(colonnes);
-                    Assert.All(Champ<System.Collections.Generic.List<System.Collections.Generic.List<InfoMaille>>>(f, "listInfoMaille"), l => Assert.Single(l));
-                    var rangees = Champ<System.Collections.Generic.List<InfoRangee>>(f, "heightRangeeList");
+                    Assert.All(Champ<List<List<InfoMaille>>>(f, "listInfoMaille"), l => Assert.Single(l));
+                    var rangees = Champ<List<InfoRangee>>(f, "heightRangeeList");
                     foreach (InfoRangee r in rangees.ToList())
                         Appel(f, "bt_lessPanelHeight_Click", new PictureBox { Tag = r }, EventArgs.Empty);
-                    Appel(f, "bt_morePanelHeight_Click", Champ<System.Collections.Generic.List<PictureBox>>(f, "heightPbMore")[0], EventArgs.Empty);
+                    Appel(f, "bt_morePanelHeight_Click", Champ<List<PictureBox>>(f, "heightPbMore")[0], EventArgs.Empty);
                     Assert.Single(rangees);
                     Assert.Equal(colonnes.Count,
-                        Assert.Single(Champ<System.Collections.Generic.List<System.Collections.Generic.List<InfoMaille>>>(f, "listInfoMaille")).Count);
+                        Assert.Single(Champ<List<List<InfoMaille>>>(f, "listInfoMaille")).Count);
                     f.DialogResult = DialogResult.Cancel;
                 });
                 e.Colonne(0);
@@ -132,7 +133,7 @@ namespace NOEMI_ent.Tests
                     Champ<NumericUpDown>(f, "numericHeight").Value = 10;
                     Clic(f, "bt_start_Click");
                     // One column of four bays: three stabilisers above the floor of the last one.
-                    var mailles = Champ<System.Collections.Generic.List<System.Collections.Generic.List<InfoMaille>>>(f, "listInfoMaille").Select(l => Assert.Single(l)).ToList();
+                    var mailles = Champ<List<List<InfoMaille>>>(f, "listInfoMaille").Select(l => Assert.Single(l)).ToList();
                     Assert.True(mailles[3].isPlancher);
                     for (int i = 0; i < 3; i++) mailles[i].isStabilisateur = true;
                     f.nombreNiveaux = 5;

@@ -178,7 +178,7 @@ namespace NOEMI_ent.Tests
         public void note_image_plus_haute_que_large_garde_ses_proportions()
         {
             string fichier = Path.Combine(Path.GetTempPath(), "NC-image-" + Guid.NewGuid().ToString("N") + ".docx");
-            Constante.initConstante(AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\'), "EE");
+            Constante.initConstante(Editors.Dossier, "EE");
             var g = new GNoteCalculDocx();
             g.AddSignetBitmap("VueDuDessus", new ImageParam { Name = "VueDuDessus", bitmap = new System.Drawing.Bitmap(600, 800), Width = 600, Height = 800 });
             using (new Modales())
