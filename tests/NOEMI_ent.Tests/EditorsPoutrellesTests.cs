@@ -54,6 +54,11 @@ namespace NOEMI_ent.Tests
             reference.Text = "NCUTIL390";
             Clic(f, "bt_Ajouter_Click");
             Assert.Equal(2, Champ<DataGridView>(f, "dataGridViewDimensions").Rows.Count);
+            // An empty weight: shown, and the form stays open until it is typed.
+            Champ<TextBox>(uc, "textBoxValPoids").Text = "";
+            Clic(f, "bt_Valider_Click");
+            Assert.Equal(DialogResult.None, f.DialogResult);
+            Champ<TextBox>(uc, "textBoxValPoids").Text = "6";
             Clic(f, "bt_Valider_Click");
             Assert.Equal(DialogResult.OK, f.DialogResult);
         }
@@ -106,7 +111,7 @@ namespace NOEMI_ent.Tests
                 e.SansColisage();
                 e.Colonne(0);
 
-                Assert.Equal(new[] { "Dimension poutrelle manquante: Ajouter dimension poutrelle", ": Text box nom vide", ": Référence dimension existante" }, e.Boites);
+                Assert.Equal(new[] { "Dimension poutrelle manquante: Ajouter dimension poutrelle", ": Text box nom vide", ": Référence dimension existante", ": Input string was not in a correct format." }, e.Boites);
                 var s = Assert.IsType<Noemi.Metier.om_TaldaNorCalcul>(e.Tableau.MaListe.MesStructures[0]);
                 Assert.Equal("UTIL 24", s.cep.typePoutrellePrimaire.Nom);
                 // The library's beam (placeholder strengths, Vrd 1100 daN) fails in shear at 101 %;

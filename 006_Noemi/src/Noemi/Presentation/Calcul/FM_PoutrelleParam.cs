@@ -86,9 +86,21 @@ namespace Noemi.Presentation.Calcul
                 return;
             }
             // Only the control's fields are saved here; length changes were already applied by
-            // bt_Ajouter and bt_Suppr, and Cancel does not reverse them.
-            uC_Poutrelle_Param1.savePoutrelle();
-            DialogResult = DialogResult.OK;
+            // bt_Ajouter and bt_Suppr, and Cancel does not reverse them. An unreadable figure is
+            // shown and keeps the form open.
+            try
+            {
+                uC_Poutrelle_Param1.savePoutrelle();
+                DialogResult = DialogResult.OK;
+            }
+            catch (FormatException ex)
+            {
+                MessageBox.Show(ex.Message);
+            }
+            catch (OverflowException ex)
+            {
+                MessageBox.Show(ex.Message);
+            }
         }
         
         private void bt_Annuler_Click(object sender, System.EventArgs e)

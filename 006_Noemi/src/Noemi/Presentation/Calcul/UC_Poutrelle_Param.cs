@@ -76,25 +76,18 @@ namespace Noemi.Presentation.Calcul
         public void savePoutrelle()
         {
             // If any field fails to parse, the fields set before it keep their new values and the
-            // rest keep their old ones; the exception is swallowed.
-            try
-            {
-                // The name also becomes the Id, so renaming the beam changes its identifier.
-                this.poutrelle.Id = this.textBoxValNom.Text;
-                this.poutrelle.Nom = this.textBoxValNom.Text;
-                this.poutrelle.Mrd = parseText(this.textBoxValMrd.Text);
-                this.poutrelle.Vrd = parseText(this.textBoxValVrd.Text);
-                this.poutrelle.Rrd = parseText(this.textBoxValRrd.Text);
-                this.poutrelle.E = parseText(this.textBoxValE.Text);
-                this.poutrelle.I = parseText(this.textBoxValI.Text) * 10000;
-                this.poutrelle.Hauteur = parseText(this.textBoxValHauteur.Text);
-                this.poutrelle.Largeur = parseText(this.textBoxValLargeur.Text);
-                this.poutrelle.Poids = parseText(this.textBoxValPoids.Text);
-            }
-            catch (Exception)
-            {
-
-            }
+            // rest keep their old ones; the exception reaches the caller, which shows it.
+            // The name also becomes the Id, so renaming the beam changes its identifier.
+            this.poutrelle.Id = this.textBoxValNom.Text;
+            this.poutrelle.Nom = this.textBoxValNom.Text;
+            this.poutrelle.Mrd = parseText(this.textBoxValMrd.Text);
+            this.poutrelle.Vrd = parseText(this.textBoxValVrd.Text);
+            this.poutrelle.Rrd = parseText(this.textBoxValRrd.Text);
+            this.poutrelle.E = parseText(this.textBoxValE.Text);
+            this.poutrelle.I = parseText(this.textBoxValI.Text) * 10000;
+            this.poutrelle.Hauteur = parseText(this.textBoxValHauteur.Text);
+            this.poutrelle.Largeur = parseText(this.textBoxValLargeur.Text);
+            this.poutrelle.Poids = parseText(this.textBoxValPoids.Text);
         }
 
         public string getPoids()
@@ -160,7 +153,7 @@ namespace Noemi.Presentation.Calcul
 
         private double parseText(string text)
         {
-            // Throws on empty or invalid text, and savePoutrelle catches it.
+            // Throws on empty or invalid text; the caller of savePoutrelle shows the error.
             return Double.Parse(text.Replace(".", CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator));
         }
         

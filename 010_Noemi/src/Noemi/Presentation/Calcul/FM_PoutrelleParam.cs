@@ -63,8 +63,19 @@ namespace Noemi.Presentation.Calcul
                 MessageBox.Show(maRM.GetString("AjouterDimensionPoutrelle"), maRM.GetString("DimensionPoutrelleManquante"), MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
-            uC_Poutrelle_Param1.savePoutrelle();
-            this.DialogResult = System.Windows.Forms.DialogResult.OK;
+            try
+            {
+                uC_Poutrelle_Param1.savePoutrelle();
+                this.DialogResult = System.Windows.Forms.DialogResult.OK;
+            }
+            catch (FormatException ex)
+            {
+                MessageBox.Show(ex.Message);
+            }
+            catch (OverflowException ex)
+            {
+                MessageBox.Show(ex.Message);
+            }
         }
 
         private void bt_Annuler_Click(object sender, EventArgs e)

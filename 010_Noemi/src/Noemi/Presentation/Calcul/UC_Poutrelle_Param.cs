@@ -97,33 +97,25 @@ namespace Noemi.Presentation.Calcul
         /// </summary>
         public void savePoutrelle()
         {
-            // Fields are written one by one. When a parse fails, the exception is swallowed:
-            // fields before it keep their new values, fields after it keep their old ones, and the
-            // caller is not told. If savePoutrelle runs before initPoutrelle, the null poutrelle
-            // throws on the first line and nothing is saved.
-            try
-            {
-                // The Id is always overwritten with the name, so renaming the beam also changes
-                // its Id.
-                this.poutrelle.Id = textBoxValNom.Text;
-                this.poutrelle.Nom = textBoxValNom.Text;
-                this.poutrelle.Mrd = parseText(textBoxValMrd.Text);
-                this.poutrelle.Vrd = parseText(textBoxValVrd.Text);
-                this.poutrelle.Rrd = parseText(textBoxValRrd.Text);
-                this.poutrelle.E = parseText(textBoxValE.Text);
-                // The box shows Icm4, but the value typed there is multiplied by 10000 and stored
-                // in I, so 850 typed becomes 8 500 000. Changing either side alone breaks the
-                // round trip between initPoutrelle and savePoutrelle.
-                this.poutrelle.I = (parseText(textBoxValI.Text) * 10000);
-                this.poutrelle.Hauteur = parseText(textBoxValHauteur.Text);
-                this.poutrelle.Largeur = parseText(textBoxValLargeur.Text);
-                this.poutrelle.Poids = parseText(textBoxValPoids.Text);
-            }
-            catch (Exception)
-            {
-
-            }
-
+            // Fields are written one by one. When a parse fails, the exception reaches the caller,
+            // which shows it: fields before it keep their new values, fields after it keep their
+            // old ones. If savePoutrelle runs before initPoutrelle, the null poutrelle throws on
+            // the first line and nothing is saved.
+            // The Id is always overwritten with the name, so renaming the beam also changes
+            // its Id.
+            this.poutrelle.Id = textBoxValNom.Text;
+            this.poutrelle.Nom = textBoxValNom.Text;
+            this.poutrelle.Mrd = parseText(textBoxValMrd.Text);
+            this.poutrelle.Vrd = parseText(textBoxValVrd.Text);
+            this.poutrelle.Rrd = parseText(textBoxValRrd.Text);
+            this.poutrelle.E = parseText(textBoxValE.Text);
+            // The box shows Icm4, but the value typed there is multiplied by 10000 and stored
+            // in I, so 850 typed becomes 8 500 000. Changing either side alone breaks the
+            // round trip between initPoutrelle and savePoutrelle.
+            this.poutrelle.I = (parseText(textBoxValI.Text) * 10000);
+            this.poutrelle.Hauteur = parseText(textBoxValHauteur.Text);
+            this.poutrelle.Largeur = parseText(textBoxValLargeur.Text);
+            this.poutrelle.Poids = parseText(textBoxValPoids.Text);
         }
 
 
@@ -251,8 +243,8 @@ namespace Noemi.Presentation.Calcul
         private double parseText(string text)
         {
             // Dots become the current culture's decimal separator so that both separators typed by
-            // the user go to the same parse. Empty or non-numeric text throws here; savePoutrelle
-            // catches it.
+            // the user go to the same parse. Empty or non-numeric text throws here; the caller of
+            // savePoutrelle shows it.
             string newText = text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator);
             return double.Parse(newText);
         }
