@@ -1,5 +1,6 @@
 using System;
 using System.Globalization;
+using System.Windows;
 using System.Windows.Data;
 
 namespace ALRERIA.Convertor
@@ -16,7 +17,8 @@ namespace ALRERIA.Convertor
 
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
-            // Text without " daN", such as a bare number, falls through and returns 0.
+            // Text without " daN", such as a bare number, falls through and returns UnsetValue, so
+            // the bound force keeps its value.
             if (value is string str && str.Contains(" daN"))
             {
                 str = str.Replace(" daN", "").Trim();
@@ -25,7 +27,7 @@ namespace ALRERIA.Convertor
                     return result;
                 }
             }
-            return 0f;
+            return DependencyProperty.UnsetValue;
         }
     }
 }

@@ -1,5 +1,6 @@
 using System;
 using System.Globalization;
+using System.Windows;
 using System.Windows.Data;
 
 namespace ALRERIA.Convertor
@@ -47,8 +48,8 @@ namespace ALRERIA.Convertor
                     }
                 }
             }
-            // Text that does not parse gives 0 kg.
-            return 0f;
+            // Text that does not parse gives UnsetValue, so the bound mass keeps its value.
+            return DependencyProperty.UnsetValue;
         }
     }
 }
