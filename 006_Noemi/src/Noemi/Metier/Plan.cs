@@ -252,19 +252,19 @@ namespace Noemi.Metier
             {
                 pi.mirrorX = !pi.mirrorX;
                 pi.Z += 1.5f;
-                bloc = "ESCACHAN-ESC150VOLEE150";
+                bloc = "ESCACHAN-ESC200VOLEE150";
             }
             else if (bloc.Contains("esc200nvol100"))
             {
                 pi.mirrorX = !pi.mirrorX;
                 pi.Z += 1f;
-                bloc = "ESCACHAN-ESC150VOLEE100";
+                bloc = "ESCACHAN-ESC200VOLEE100";
             }
             else if (bloc.Contains("esc200nvol050"))
             {
                 pi.mirrorX = !pi.mirrorX;
                 pi.Z += 0.5f;
-                bloc = "ESCACHAN-ESC150VOLEE050";
+                bloc = "ESCACHAN-ESC200VOLEE050";
             }
 
             //////////////////////// Embases ///////////////////
