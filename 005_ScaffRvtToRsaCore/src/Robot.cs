@@ -805,7 +805,7 @@ namespace ScaffRvtToRsa.Core
                 else
                 {
                     // Vérification d'une correspondance souple : le type doit contenir l'une des sections (IndexOf, insensible à la casse)
-                    var secMatch = _sectionsValides.FirstOrDefault(sec => type.IndexOf(sec, StringComparison.OrdinalIgnoreCase) >= 0);
+                    var secMatch = _sectionsValides.Where(sec => type.IndexOf(sec, StringComparison.OrdinalIgnoreCase) >= 0).OrderByDescending(sec => sec.Length).FirstOrDefault();
                     if (secMatch != null)
                     {
                         var secValide = secMatch;

@@ -133,6 +133,18 @@ namespace ScaffRvtToRsa.Core.Tests
         }
 
         [Fact]
+        public void Section_IsTheLongestListedNameInTheType()
+        {
+            // 25srf and esccpiqd hold the shorter listed names 25sr and esccpiq.
+            var s = Exporter(
+                Ligne(1, "25srf 0.50", 0, 0, 0, 0, 0, 0.5),
+                Ligne(2, "esccpiqd 2.00", 0, 0, 0.5, 2, 0, 0.5));
+
+            Assert.Equal("25srf", Section(Barre(s, Noeud(s, 0, 0, 0), Noeud(s, 0, 0, 0.5))));
+            Assert.Equal("esccpiqd", Section(Barre(s, Noeud(s, 0, 0, 0.5), Noeud(s, 2, 0, 0.5))));
+        }
+
+        [Fact]
         public void MdsRow_MakesTwoPinnedBarsAToBAndCToD()
         {
             var s = Exporter(Ligne(7, "MDS 1.00", 0, 0, 0, 0, 0, 1, 1, 0, 0, 1, 0, 1));
