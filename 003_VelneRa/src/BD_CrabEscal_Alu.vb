@@ -33,8 +33,9 @@ Public Class BD_CrabEscal_Alu
         ' Kept before PtI_1 is reassigned, so its old position can still be handed on.
         Dim TabLocation = PtI_1.Location
 
-        ' RotateFlip changes the bitmap in place, so Refresh is needed to repaint it.
-        Pic_Escalu.Image.RotateFlip(RotateFlipType.Rotate90FlipNone)
+        ' RotateFlip changes the bitmap in place, so Refresh is needed to repaint it. From the
+        ' designer position the picture turns a quarter; otherwise it turns back with the buttons.
+        Pic_Escalu.Image.RotateFlip(If(PtI_1.Location.X = 14 And PtI_1.Location.Y = 220, RotateFlipType.Rotate90FlipNone, RotateFlipType.Rotate270FlipNone))
         Pic_Escalu.Refresh()
 
 

@@ -69,7 +69,8 @@ Public Class BD_CrabEscal_Cht
       PtI_3.Location = PtI_2.Location
       PtI_2.Location = pos_PtI_1
     End If
-    Pic_Esc.Image.RotateFlip(System.Drawing.RotateFlipType.Rotate90FlipNone)
+    ' The markers are now either turned (PtI_1's X is 340) or back at the start: the picture follows.
+    Pic_Esc.Image.RotateFlip(If(PtI_1.Location.X = 340, System.Drawing.RotateFlipType.Rotate90FlipNone, System.Drawing.RotateFlipType.Rotate270FlipNone))
     Pic_Esc.Refresh()
   End Sub
 

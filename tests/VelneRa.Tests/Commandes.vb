@@ -1,5 +1,7 @@
 Imports System.Windows.Forms
+Imports System.Drawing
 Imports System.Threading
+Imports AcadRunner
 Imports AcadStandIn
 
 ''' <summary>
@@ -137,6 +139,14 @@ Public Class Commandes
     End Sub
 
     <Fact>
+    Public Sub crabescal_l_image_suit_les_points_d_insertion()
+        ' Pictures marked in their top left corner: a second click brings the picture back with the points.
+        Marquer_images("CrabEscalAcier100_10POT", "CrabEscalAcier070", "CrabEscalAlu")
+        Assert.Equal("haut gauche", Coin_marque(Dialogue("-crabescal_cht", "click Pic_Esc", "click Pic_Esc"), "Pic_Esc"))
+        Assert.Equal("haut gauche", Coin_marque(Dialogue("-crabescalu", "click Pic_Escalu", "click Pic_Escalu"), "Pic_Escalu"))
+    End Sub
+
+    <Fact>
     Public Sub crabescalu_hauteur_paire_seulement()
         Dim envoye = Lancer("-crabescalu", "set CB_Hauteur 5", "click OK_Button", "answer OK", "show CB_Hauteur", "set CB_Hauteur 6", "click OK_Button", "3,2,1")
         Assert.Contains("CB_Hauteur = 2", Journal_hote)
@@ -227,5 +237,51 @@ Public Class Commandes
         Assert.Equal("(lancer_Excel ""MILLS"" nil)", envoye.Last())
         Assert.Equal("False", Valeur("DEC_Stockage"))
     End Sub
+
+    ''' <summary>The installed pictures of these names, grey with a black top left corner.</summary>
+    Private Sub Marquer_images(ParamArray noms() As String)
+        For Each nom In noms
+            Using b As New Bitmap(200, 200), g = Graphics.FromImage(b)
+                g.Clear(Color.LightGray)
+                g.FillRectangle(Brushes.Black, 0, 0, 60, 60)
+                For Each f In {"Ico/" & nom & ".gif", "Ico\" & nom & ".gif"}
+                    b.Save(Path.Combine(Dossier_installation, "Path", f), Imaging.ImageFormat.Gif)
+                Next
+            End Using
+        Next
+    End Sub
+
+    ''' <summary>Runs the command as Lancer does; returns its dialog as the lines left it.</summary>
+    Private Function Dialogue(commande As String, ParamArray lignes() As String) As Form
+        Dim lecteur As New Lecteur(String.Join(vbLf, lignes))
+        Session.Reset(lecteur)
+        Session.Out = TextWriter.Null
+        Host.Run(VelneRa, commande, lecteur)
+        Return lecteur.Vue
+    End Function
+
+    ''' <summary>Input lines that note the window each line is read for.</summary>
+    Private Class Lecteur
+        Inherits StringReader
+        Public Vue As Form
+
+        Public Sub New(texte As String)
+            MyBase.New(texte)
+        End Sub
+
+        Public Overrides Function ReadLine() As String
+            Vue = If(Driver.TopForm(), Vue)
+            Return MyBase.ReadLine()
+        End Function
+    End Class
+
+    ''' <summary>The corner where a dialog shows the black mark of its picture.</summary>
+    Private Function Coin_marque(f As Form, image As String) As String
+        Dim b = CType(CType(f.Controls.Find(image, True)(0), PictureBox).Image, Bitmap)
+        Dim noir = Function(x As Integer, y As Integer) b.GetPixel(x, y).R < 128
+        If noir(10, 10) Then Return "haut gauche"
+        If noir(b.Width - 10, 10) Then Return "haut droite"
+        Return If(noir(b.Width - 10, b.Height - 10), "bas droite", "bas gauche")
+    End Function
 
 End Class
