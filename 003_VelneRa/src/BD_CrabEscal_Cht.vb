@@ -37,9 +37,10 @@ Public Class BD_CrabEscal_Cht
     End If
 
     If RB_Larg070.Checked Then
-      Pic_Esc.Image = New Bitmap(CStr(Registre.GetKeyValueSC("Path") & "Ico\CrabEscalAcier070.gif"))
-      ' A 0.70 m width allows only 8 posts.
+      ' A 0.70 m width allows only 8 posts. Checked before the picture is loaded: the change
+      ' handler runs this routine again, and the picture loaded after it is turned here once.
       RB_8Poteaux.Checked = True
+      Pic_Esc.Image = New Bitmap(CStr(Registre.GetKeyValueSC("Path") & "Ico\CrabEscalAcier070.gif"))
       RB_10poteaux.Enabled = False
     Else
       RB_10poteaux.Enabled = True

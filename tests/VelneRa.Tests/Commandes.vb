@@ -144,6 +144,8 @@ Public Class Commandes
         Marquer_images("CrabEscalAcier100_10POT", "CrabEscalAcier070", "CrabEscalAlu")
         Assert.Equal("haut gauche", Coin_marque(Dialogue("-crabescal_cht", "click Pic_Esc", "click Pic_Esc"), "Pic_Esc"))
         Assert.Equal("haut gauche", Coin_marque(Dialogue("-crabescalu", "click Pic_Escalu", "click Pic_Escalu"), "Pic_Escalu"))
+        ' Turned with 10 posts, then 0.70 m (8 posts only): the new picture is turned a quarter, once.
+        Assert.Equal("haut droite", Coin_marque(Dialogue("-crabescal_cht", "click Pic_Esc", "check RB_Larg070 on"), "Pic_Esc"))
     End Sub
 
     <Fact>
