@@ -452,22 +452,22 @@ namespace ScaffRvtToRsa.Core
             if (dx > 0 && dy < 0)
             {
                 angleRad = Math.Atan(dy / dx);
-                angleDeg = 180 + Math.Atan(dy / dx) * 180.0 / Math.PI;
+                angleDeg = 360 + Math.Atan(dy / dx) * 180.0 / Math.PI;
             }
             else if (dx < 0 && dy < 0)
             {
                 angleRad = Math.PI + Math.Atan(dy / dx);
-                angleDeg = Math.Atan(dy / dx) * 180.0 / Math.PI;
+                angleDeg = 180 + Math.Atan(dy / dx) * 180.0 / Math.PI;
             }
             else if (dx > 0 && dy > 0)
             {
                 angleRad = Math.Atan(dy / dx);
-                angleDeg = 180 + Math.Atan(dy / dx) * 180.0 / Math.PI;
+                angleDeg = Math.Atan(dy / dx) * 180.0 / Math.PI;
             }
             else if (dx < 0 && dy > 0)
             {
                 angleRad = Math.PI + Math.Atan(dy / dx);
-                angleDeg = 360 + Math.Atan(dy / dx) * 180.0 / Math.PI;
+                angleDeg = 180 + Math.Atan(dy / dx) * 180.0 / Math.PI;
             }
             else if (dx == 0)
             {

@@ -180,6 +180,25 @@ namespace ScaffRvtToRsa.Core.Tests
         }
 
         [Fact]
+        public void OrientedSupport_IsNamedForTheDirectionItsAlphaGives()
+        {
+            var s = Exporter(
+                Ligne(1, "AMLONG 1.00", 0, 0, 0, 10, 0.01, 0),
+                Ligne(2, "AMLONG 1.40", 0, 9, 0, 1, 10, 0),
+                Ligne(3, "AMCOURT 2.00", 3, 5, 0, 5, 5, 0));
+
+            // Just above +X, 45°, and -X: each its own label, with its own Alpha.
+            foreach (var (noeud, nom, alpha) in new[] {
+                (Noeud(s, 0, 0, 0), "Appui simple 0°/X", 0.001),
+                (Noeud(s, 0, 9, 0), "Appui simple 45°/X", Math.PI / 4),
+                (Noeud(s, 5, 5, 0), "Appui simple 180°/X", Math.PI) })
+            {
+                Assert.Equal(nom, noeud.GetLabelName(IRobotLabelType.I_LT_NODE_SUPPORT));
+                Assert.Equal(alpha, ((IRobotNodeSupportData)s.Labels.Get(IRobotLabelType.I_LT_NODE_SUPPORT, nom).Data).Alpha, 6);
+            }
+        }
+
+        [Fact]
         public void Templates_JoinTheRowsPointsByIndex_AndDropPairsPastThePointsRead()
         {
             var s = Exporter(
