@@ -255,13 +255,15 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(nbPoteaux, revit.Count(b => b == "VP"));
             }
         }
-
         /// <summary>
-        /// MI steel stair 4p widened to 2.00 from its row's size menu: every flight, the short
-        /// bottom ones included, is sent to Revit in the 2.00 stair family.
+        /// The MI steel stair 4p on a bay turned a quarter (1.50 long, 3.00 deep) with a deck bay on
+        /// its right or its left: each level's flight lands on that deck by a side exit, kept as
+        /// the exit of that side, so that it is drawn there in place of that edge's guard-rail.
         /// </summary>
-        [Fact]
-        public void escalier_acier4p_de_2m_exporte_ses_volees_de_2m()
+        [Theory]
+        [InlineData(false, 4)]
+        [InlineData(true, 3)]
+        public void escalier_acier_4p_tourne_sort_sur_le_plancher_voisin(bool aGauche, int plinthes300)
         {
             using (var e = new EditeursJeu("MILLS"))
             {
@@ -269,11 +271,21 @@ namespace NOEMI_ent.Tests
                 e.Toujours<ENT_Hauteur_Roues>(f => Clic(f, "lb_hauteurInf_Click"));
                 e.Quand<FM_BelrirelVolume>(f =>
                 {
-                    InfoRangee r = Champ<List<InfoRangee>>(f, "heightRangeeList").Single(x => x.cmDimension == 150);
-                    Appel(f, "labelMailleHeight_Click", new Label { Tag = r }, new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0));
-                    Appel(f, "dimensionToolStripMenuItem_Click", Champ<ContextMenuStrip>(f, "contextMenuStripRangee").Items.Cast<ToolStripItem>().Single(i => Equals(i.Tag, 5)), EventArgs.Empty);
-                    Hauteur(f, "4,5");
-                    Clic(f, "bt_hauteurUp_Click");
+                    var clicDroit = new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0);
+                    InfoMaille escalier = Champ<List<List<InfoMaille>>>(f, "listInfoMaille")[0][0];
+                    // The stair taken off, its bay turned (column 1.50, row 3.00), a column added
+                    // on one side (a deck) and the stair put back.
+                    Appel(f, "panel_Click", escalier.controlMaille, clicDroit);
+                    Champ<ToolStripMenuItem>(f, "escalierToolStripMenuItem").PerformClick();
+                    Appel(f, "labelMailleWidth_Click", Champ<List<InfoRangee>>(f, "widthRangeeList")[0].labelRangee, clicDroit);
+                    Champ<ContextMenuStrip>(f, "contextMenuStripRangee").Items.Cast<ToolStripItem>().First(i => Equals(i.Tag, 4)).PerformClick();
+                    Appel(f, "labelMailleHeight_Click", Champ<List<InfoRangee>>(f, "heightRangeeList")[0].labelRangee, clicDroit);
+                    Champ<ContextMenuStrip>(f, "contextMenuStripRangee").Items.Cast<ToolStripItem>().First(i => Equals(i.Tag, 7)).PerformClick();
+                    Appel(f, "bt_morePanelWidth_Click", Champ<List<PictureBox>>(f, "widthPbMore")[aGauche ? 0 : 1], EventArgs.Empty);
+                    Appel(f, "panel_Click", escalier.controlMaille, clicDroit);
+                    Champ<ToolStripMenuItem>(f, "escalierToolStripMenuItem").PerformClick();
+                    Assert.True(escalier.isEscalier);
+                    Hauteur(f, "6");
                     DepartVert(f);
                     Clic(f, "bt_Valider_Click");
                 });
@@ -281,9 +293,16 @@ namespace NOEMI_ent.Tests
                 e.Colonne(0);
 
                 var s = Assert.IsType<om_BelrirelVolume>(e.Tableau.MaListe.MesStructures[0]);
-                // At 4.30 the stair takes a 1.50 flight under a 2.00 one, both 2.00 wide.
-                Assert.Equal(new[] { "esc200nvol150", "esc200nvol200" }, Inserts(e.Dxf(s)).Where(b => b.StartsWith("esc")).OrderBy(b => b));
-                Assert.Equal(new[] { "ESCACHAN-ESC200VOLEE150", "ESCACHAN-ESC200VOLEE200" }, RevitBlocs(e.Entr(s)).Where(b => b.StartsWith("ESCACHAN")).OrderBy(b => b));
+                Assert.Empty(e.Boites);
+                var blocs = Inserts(e.Dxf(s));
+                MailleVolume maille = s.structure.rows[0].mailles[aGauche ? 1 : 0];
+                var niveaux = maille.niveaux.Where(n => n.GetType() == typeof(NiveauEscalier4pAcierMI)).Cast<NiveauEscalier4pAcierMI>().ToList();
+                Assert.Equal(2, niveaux.Count);
+                Assert.All(niveaux, n => Assert.Null(aGauche ? n.sortieDroite : n.sortieGauche));
+                Assert.All(niveaux, n => Assert.Equal(aGauche ? maille.X1 : maille.X2, (aGauche ? n.sortieGauche : n.sortieDroite).PDepart.X));
+                // The 3.00 m toe boards: the deck's outer edge at its three floors, and none on the
+                // stair's edge under an exit (the top level's own rules add one on the right).
+                Assert.Equal(plinthes300, blocs.Count(b => b == "pla300"));
             }
         }
     }

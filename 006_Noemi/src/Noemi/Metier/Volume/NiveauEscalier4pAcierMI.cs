@@ -410,7 +410,7 @@ namespace Noemi.Metier.Volume
                         pointEsc.Y = myMaille.myFile.Y2 - 1;
                         pointEsc.Z = Z1;
                         pointEsc.angle = 270;
-                        sortieGauche = new SortieEscalierAcierCote(pointEsc);
+                        sortieDroite = new SortieEscalierAcierCote(pointEsc);
                     }
                     else
                         myPlan.AddEntity(blocGCEsc150_CoteBas, myMaille.X2, myMaille.myFile.Y2, Z1, 90, true, false, false);
@@ -465,7 +465,7 @@ namespace Noemi.Metier.Volume
                         pointEsc.Y = myMaille.myFile.Y1 + 1;
                         pointEsc.Z = Z1;
                         pointEsc.angle = 90;
-                        sortieDroite = new SortieEscalierAcierCote(pointEsc);
+                        sortieGauche = new SortieEscalierAcierCote(pointEsc);
                     }
                     else
                         myPlan.AddEntity(blocGCEsc150_CoteBas, myMaille.X1, myMaille.myFile.Y1, Z1, 270, true, false, false);
