@@ -305,5 +305,49 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(plinthes300, blocs.Count(b => b == "pla300"));
             }
         }
+        /// <summary>
+        /// The aluminium access 4p in a 1.50 x 2.50 bay between two deck bays, decks on every
+        /// level: each level's flight lands on both decks, one side exit on each side, each drawn
+        /// in place of that side's guard-rail.
+        /// </summary>
+        [Fact]
+        public void acces_alu_4p_entre_deux_planchers_sort_des_deux_cotes()
+        {
+            using (var e = new EditeursJeu())
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
+                e.Toujours<ENT_Hauteur_Roues>(f => Clic(f, "lb_hauteurInf_Click"));
+                e.Quand<FM_Volume>(f =>
+                {
+                    // 4.00 m gives a 2.50 and a 1.50 bay; a second 1.50 added after them.
+                    Champ<NumericUpDown>(f, "numericWidth").Value = 4;
+                    Champ<NumericUpDown>(f, "numericHeight").Value = 2.5m;
+                    Clic(f, "bt_start_Click");
+                    Appel(f, "bt_morePanelWidth_Click", Champ<List<PictureBox>>(f, "widthPbMore").Last(), EventArgs.Empty);
+                    Hauteur(f, "8");
+                    Champ<ComboBox>(f, "cbb_NiveauPlancher").SelectedIndex = 0;
+                    Champ<RadioButton>(f, "radioButtonIsEscalu4p").Checked = true;
+                    InfoMaille escalier = Champ<List<List<InfoMaille>>>(f, "listInfoMaille")[0][1];
+                    Appel(f, "panel_Click", escalier.controlMaille, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
+                    Champ<ToolStripMenuItem>(f, "escallierToolStripMenuItem").PerformClick();
+                    Assert.True(escalier.isEscalier);
+                    DepartVert(f);
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.SansColisage();
+                e.Colonne(0);
+
+                var s = Assert.IsType<om_Volume>(e.Tableau.MaListe.MesStructures[0]);
+                Assert.Empty(e.Boites);
+                var blocs = Inserts(e.Dxf(s));
+                MailleVolume maille = s.structure.rows[0].mailles[1];
+                var niveaux = maille.niveaux.Where(n => n.GetType() == typeof(NiveauEscalierAlu)).Cast<NiveauEscalierAlu>().ToList();
+                Assert.Equal(2, niveaux.Count);
+                Assert.All(niveaux, n => Assert.Equal(maille.X1, n.sortieGauche.PDepart.X));
+                Assert.All(niveaux, n => Assert.Equal(maille.X2, n.sortieDroite.PDepart.X));
+                // Four side exits and the top one, each with its post.
+                Assert.Equal(5, blocs.Count(b => b == "25piqm"));
+            }
+        }
     }
 }

@@ -891,7 +891,7 @@ namespace Noemi.Metier.Volume
                     {
                         PointInsert p2 = new PointInsert();
                         p2.X = myMaille.X2; p2.Y = myMaille.myFile.Y2 - 0.5f; p2.Z = Z1; p2.angle = 270;
-                        this.sortieGauche = new SortieEscalierAlu4PCote(p2);
+                        this.sortieDroite = new SortieEscalierAlu4PCote(p2);
                     }
                 }
                 else if (plancherBeforeVar)
@@ -936,7 +936,7 @@ namespace Noemi.Metier.Volume
                     {
                         PointInsert p2 = new PointInsert();
                         p2.X = myMaille.X1; p2.Y = myMaille.myFile.Y1 + 0.5f; p2.Z = Z1; p2.angle = 90;
-                        this.sortieDroite = new SortieEscalierAlu4PCote(p2);
+                        this.sortieGauche = new SortieEscalierAlu4PCote(p2);
                     }
                 }
                 else if (plancherLeftVar)
