@@ -349,5 +349,49 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(5, blocs.Count(b => b == "25piqm"));
             }
         }
+        /// <summary>
+        /// A beam clearance across two rows (Y) of a one-column volume, at 3.50 m: the short posts
+        /// at the column's edge corners start just above that beam (2 m above the level) and are
+        /// sized from its height (1 m), not from an X beam the bays do not have.
+        /// </summary>
+        [Fact]
+        public void degagement_poutre_en_y_pose_les_poteaux_du_bord_sur_sa_poutre()
+        {
+            using (var e = new EditeursJeu())
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
+                e.Quand<FM_Volume>(f =>
+                {
+                    Champ<NumericUpDown>(f, "numericWidth").Value = 2.5m;
+                    Champ<NumericUpDown>(f, "numericHeight").Value = 10;
+                    Clic(f, "bt_start_Click");
+                    Hauteur(f, "6");
+                    // The second row's menu: clearance with the next row, beam, 3.50 m.
+                    var rangees = Champ<List<InfoRangee>>(f, "heightRangeeList");
+                    Appel(f, "labelMailleHeight_Click", rangees[1].labelRangee, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
+                    var menu = Champ<ToolStripMenuDegagement>(f, "menuDeg");
+                    menu.majToolStripMenuDegagement(rangees[1], rangees, 6m);
+                    Appel(menu, "deg2mailleLastToolStripMenuItem_MouseEnter", null, EventArgs.Empty);
+                    Appel(menu, "degPoutreToolStripMenuItem_MouseEnter", null, EventArgs.Empty);
+                    Champ<ToolStripMenuItem>(menu, "degPoutreToolStripMenuItem").DropDownItems.Cast<ToolStripItem>()
+                        .First(i => 3.5m.Equals(i.Tag)).PerformClick();
+                    Assert.True(rangees[2].isDegagement);
+                    DepartVert(f);
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.SansColisage();
+                e.Colonne(0);
+
+                var s = Assert.IsType<om_Volume>(e.Tableau.MaListe.MesStructures[0]);
+                var blocs = Inserts(e.Dxf(s));
+                var poutres = s.structure.rows.SelectMany(r => r.mailles).SelectMany(m => m.niveaux).OfType<NiveauPoutreCrab>().ToList();
+                Assert.Equal(2, poutres.Count);
+                var poteaux = poutres.SelectMany(n => n.listePetitsPoteauxAvantGauche.Concat(n.listePetitsPoteauxAvantDroit)
+                    .Concat(n.listePetitsPoteauxArriereGauche).Concat(n.listePetitsPoteauxArriereDroit)).ToList();
+                Assert.Equal(4, poteaux.Count);
+                Assert.All(poteaux, p => Assert.Equal("25m100", p.blocPoteau));
+                Assert.DoesNotContain("25m300", blocs);
+            }
+        }
     }
 }

@@ -187,7 +187,7 @@ namespace Noemi.Metier.Volume
                     if (isFirst || isLast)
                     {
                         tempDecalage = 1.25f;
-                        nPoteau2 = "25m" + (((Z1 + 2.0f) - ZPoutreX + 1f + myMaille.myFile.myStructure.hauteurCouvreur) * 100.0f).ToString();
+                        nPoteau2 = "25m" + (((Z1 + 2.0f) - ZPoutreY + 1f + myMaille.myFile.myStructure.hauteurCouvreur) * 100.0f).ToString();
                     }
                     if (nPoteau2 == "25m150")
                     {
@@ -256,7 +256,7 @@ namespace Noemi.Metier.Volume
                         if (isFirst || isLast)
                         {
                             tempDecalage = 1.25f;
-                            nPoteau2 = "25m" + (((Z1 + 2.0f) - ZPoutreX + 1f + myMaille.myFile.myStructure.hauteurCouvreur) * 100.0f).ToString();
+                            nPoteau2 = "25m" + (((Z1 + 2.0f) - ZPoutreY + 1f + myMaille.myFile.myStructure.hauteurCouvreur) * 100.0f).ToString();
                         }
                         if (nPoteau2 == "25m150")
                         {
@@ -322,7 +322,7 @@ namespace Noemi.Metier.Volume
                         if (isFirst || isLast)
                         {
                             tempDecalage = 1.25f;
-                            nPoteau2 = "25m" + (((Z1 + 2.0f) - ZPoutreX + 1f) * 100.0f).ToString();
+                            nPoteau2 = "25m" + (((Z1 + 2.0f) - ZPoutreY + 1f) * 100.0f).ToString();
                         }
                         if (nPoteau2 == "25m150")
                         {
@@ -378,7 +378,7 @@ namespace Noemi.Metier.Volume
                         if (isFirst || isLast)
                         {
                             tempDecalage = 1.25f;
-                            nPoteau2 = "25m" + (((Z1 + 2.0f) - ZPoutreX + 1f) * 100.0f).ToString();
+                            nPoteau2 = "25m" + (((Z1 + 2.0f) - ZPoutreY + 1f) * 100.0f).ToString();
                         }
                         if (nPoteau2 == "25m150")
                         {
