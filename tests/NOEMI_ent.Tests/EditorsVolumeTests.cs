@@ -238,6 +238,9 @@ namespace NOEMI_ent.Tests
                     Clic(f, "bt_hauteurUp_Click");
                     // The stair keeps to the heights its flights reach.
                     Assert.Equal((decimal)hauteur, Champ<decimal>(f, "hauteur"));
+                    // The first column's menu, opened by a click on its label, offers its clearances.
+                    Appel(f, "labelMailleWidth_Click", Champ<List<InfoRangee>>(f, "widthRangeeList")[0].labelRangee, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
+                    Assert.NotEmpty(Champ<ToolStripMenuItem>(f, "degagementToolStripMenuItem").DropDownItems);
                     DepartVert(f);
                     Clic(f, "bt_Valider_Click");
                 });
@@ -366,15 +369,19 @@ namespace NOEMI_ent.Tests
                     Champ<NumericUpDown>(f, "numericHeight").Value = 10;
                     Clic(f, "bt_start_Click");
                     Hauteur(f, "6");
-                    // The second row's menu: clearance with the next row, beam, 3.50 m.
+                    // The second row's menu, opened by a click on its label: the pointer goes to
+                    // clearance with the next row, then beam, and 3.50 m is clicked.
                     var rangees = Champ<List<InfoRangee>>(f, "heightRangeeList");
                     Appel(f, "labelMailleHeight_Click", rangees[1].labelRangee, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
                     var menu = Champ<ToolStripMenuDegagement>(f, "menuDeg");
-                    menu.majToolStripMenuDegagement(rangees[1], rangees, 6m);
-                    Appel(menu, "deg2mailleLastToolStripMenuItem_MouseEnter", null, EventArgs.Empty);
-                    Appel(menu, "degPoutreToolStripMenuItem_MouseEnter", null, EventArgs.Empty);
-                    Champ<ToolStripMenuItem>(menu, "degPoutreToolStripMenuItem").DropDownItems.Cast<ToolStripItem>()
-                        .First(i => 3.5m.Equals(i.Tag)).PerformClick();
+                    ToolStripMenuItem item = Champ<ToolStripMenuItem>(f, "degagementToolStripMenuItem");
+                    foreach (string nom in new[] { "deg2mailleLastToolStripMenuItem", "degPoutreToolStripMenuItem" })
+                    {
+                        var suivant = Champ<ToolStripMenuItem>(menu, nom);
+                        Assert.Contains(suivant, item.DropDownItems.Cast<ToolStripItem>());
+                        Appel(item = suivant, "OnMouseEnter", EventArgs.Empty);
+                    }
+                    item.DropDownItems.Cast<ToolStripItem>().First(i => 3.5m.Equals(i.Tag)).PerformClick();
                     Assert.True(rangees[2].isDegagement);
                     DepartVert(f);
                     Clic(f, "bt_Valider_Click");

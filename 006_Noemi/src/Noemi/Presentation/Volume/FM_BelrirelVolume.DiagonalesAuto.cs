@@ -787,6 +787,7 @@ namespace Noemi.Presentation.Volume
         {
             currentRangee = iRangee;
             currentRangeeIsWidth = true;
+            menuDeg.majToolStripMenuDegagement(iRangee, widthRangeeList, hauteur);
             contextMenuStripRangee.Show(Control.MousePosition.X, Control.MousePosition.Y);
         }
 
@@ -794,6 +795,7 @@ namespace Noemi.Presentation.Volume
         {
             currentRangee = iRangee;
             currentRangeeIsWidth = false;
+            menuDeg.majToolStripMenuDegagement(iRangee, heightRangeeList, hauteur);
             contextMenuStripRangee.Show(Control.MousePosition.X, Control.MousePosition.Y);
         }
 

@@ -36,6 +36,7 @@ namespace Noemi.Presentation.Volume
                     menuItem.Checked = (int)menuItem.Tag == iRangee.idDimension;
                 }
             }
+            menuDeg.majToolStripMenuDegagement(iRangee, isWidth ? widthRangeeList : heightRangeeList, hauteur);
             contextMenuStripRangee.Show(Control.MousePosition.X, Control.MousePosition.Y);
         }
 
