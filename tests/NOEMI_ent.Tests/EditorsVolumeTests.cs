@@ -400,5 +400,38 @@ namespace NOEMI_ent.Tests
                 Assert.DoesNotContain("25m300", blocs);
             }
         }
+        /// <summary>
+        /// A row given a one-bay clearance, then made the first row by removing the row before it:
+        /// its menu still opens, and its "none" item removes that clearance.
+        /// </summary>
+        [Fact]
+        public void degagement_de_la_rangee_devenue_la_premiere_s_ouvre_et_s_enleve()
+        {
+            using (var e = new EditeursJeu())
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
+                e.Quand<FM_Volume>(f =>
+                {
+                    Champ<NumericUpDown>(f, "numericWidth").Value = 2.5m;
+                    Champ<NumericUpDown>(f, "numericHeight").Value = 10;
+                    Clic(f, "bt_start_Click");
+                    Hauteur(f, "6");
+                    var clicDroit = new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0);
+                    var rangees = Champ<List<InfoRangee>>(f, "heightRangeeList");
+                    InfoRangee rangee = rangees[1];
+                    Appel(f, "labelMailleHeight_Click", rangee.labelRangee, clicDroit);
+                    var uneMaille = Champ<ToolStripMenuItem>(Champ<ToolStripMenuDegagement>(f, "menuDeg"), "deg1mailleToolStripMenuItem");
+                    Appel(uneMaille, "OnMouseEnter", EventArgs.Empty);
+                    uneMaille.DropDownItems.Cast<ToolStripItem>().First(i => 3.5m.Equals(i.Tag)).PerformClick();
+                    Appel(f, "bt_lessPanelHeight_Click", rangees[0].pbLess, EventArgs.Empty);
+                    Assert.Same(rangee, rangees[0]);
+                    Appel(f, "labelMailleHeight_Click", rangee.labelRangee, clicDroit);
+                    Champ<ToolStripMenuItem>(f, "degagementToolStripMenuItem").DropDownItems.Cast<ToolStripItem>().Single().PerformClick();
+                    Assert.False(rangee.isDegagement);
+                    Champ<Button>(f, "bt_Annuler").PerformClick();
+                });
+                e.Colonne(0);
+            }
+        }
     }
 }

@@ -90,8 +90,8 @@ namespace Noemi.Presentation.Volume {
                 iRangeeSuivant = listRangee[pos + 1];
             }
 
-            // The title reads neighbour flags, so it relies on both neighbours being set when the
-            // row has a clearance.
+            // The title reads neighbour flags, so the neighbours are set first; an end row still
+            // holding a clearance (the row beside it removed) has none.
             degagementToolStripMenuItem.Text = getStrDeg();
 
             //Initialisation des menu
@@ -221,7 +221,7 @@ namespace Noemi.Presentation.Volume {
             // When neither neighbour holds a clearance the text shows a single-bay one, then
             // always appends the height.
             if (iRangee.isDegagement) {
-                if (iRangeePrecedent.isDegagement) {
+                if (iRangeePrecedent != null && iRangeePrecedent.isDegagement) {
                     str.Append(maRM.GetString("MaillePrev"));
                     str.Append(" ");
                     if (iRangee.idTypeDegagement == 0) {
@@ -231,7 +231,7 @@ namespace Noemi.Presentation.Volume {
                     }
 
                     str.Append(" ");
-                } else if (iRangeeSuivant.isDegagement) {
+                } else if (iRangeeSuivant != null && iRangeeSuivant.isDegagement) {
                     str.Append(maRM.GetString("MailleNext"));
                     str.Append(" ");
                     if (iRangee.idTypeDegagement == 0) {

@@ -265,11 +265,11 @@ namespace Noemi.Presentation.Volume
             strMaille.Append(maRM.GetString("Degagement"));
             strMaille.Append(" (");
             
-            // The label describes the previous-side opening first. A current bay with a clearance
-            // relies on both neighbours being non-null here.
+            // The label describes the previous-side opening first. An end bay still holding a
+            // clearance (the bay beside it removed) has no neighbours here: one-bay is shown.
             if (iRangee.isDegagement)
             {
-                if (iRangeePrecedent.isDegagement)
+                if (iRangeePrecedent != null && iRangeePrecedent.isDegagement)
                 {
                     strMaille.Append(maRM.GetString("MaillePrev"));
                     strMaille.Append(" ");
@@ -281,7 +281,7 @@ namespace Noemi.Presentation.Volume
                         strMaille.Append(maRM.GetString("Poutre"));
                     strMaille.Append(" ");
                 }
-                else if (iRangeeSuivant.isDegagement)
+                else if (iRangeeSuivant != null && iRangeeSuivant.isDegagement)
                 {
                     strMaille.Append(maRM.GetString("MailleNext"));
                     strMaille.Append(" ");
