@@ -433,5 +433,36 @@ namespace NOEMI_ent.Tests
                 e.Colonne(0);
             }
         }
+
+        /// <summary>
+        /// MI steel stair 4p widened to 2.00 from its row's size menu: every flight, the short
+        /// bottom ones included, is sent to Revit in the 2.00 stair family.
+        /// </summary>
+        [Fact]
+        public void escalier_acier4p_de_2m_exporte_ses_volees_de_2m()
+        {
+            using (var e = new EditeursJeu("MILLS"))
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, om_Structure.typeStructure.escalier_acier4p_mills));
+                e.Toujours<ENT_Hauteur_Roues>(f => Clic(f, "lb_hauteurInf_Click"));
+                e.Quand<FM_BelrirelVolume>(f =>
+                {
+                    InfoRangee r = Champ<List<InfoRangee>>(f, "heightRangeeList").Single(x => x.cmDimension == 150);
+                    Appel(f, "labelMailleHeight_Click", new Label { Tag = r }, new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0));
+                    Appel(f, "dimensionToolStripMenuItem_Click", Champ<ContextMenuStrip>(f, "contextMenuStripRangee").Items.Cast<ToolStripItem>().Single(i => Equals(i.Tag, 5)), EventArgs.Empty);
+                    Hauteur(f, "4,5");
+                    Clic(f, "bt_hauteurUp_Click");
+                    DepartVert(f);
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.SansColisage();
+                e.Colonne(0);
+
+                var s = Assert.IsType<om_BelrirelVolume>(e.Tableau.MaListe.MesStructures[0]);
+                // At 4.30 the stair takes a 1.50 flight under a 2.00 one, both 2.00 wide.
+                Assert.Equal(new[] { "esc200nvol150", "esc200nvol200" }, Inserts(e.Dxf(s)).Where(b => b.StartsWith("esc")).OrderBy(b => b));
+                Assert.Equal(new[] { "ESCACHAN-ESC200VOLEE150", "ESCACHAN-ESC200VOLEE200" }, RevitBlocs(e.Entr(s)).Where(b => b.StartsWith("ESCACHAN")).OrderBy(b => b));
+            }
+        }
     }
 }
