@@ -247,5 +247,40 @@ namespace NOEMI_ent.Tests
                 Assert.False(cla.GlobalVerif);
             }
         }
+
+        [Fact]
+        public void CLA_rouverte_puis_annulee_reste_dans_sa_colonne()
+        {
+            using (var e = new EditeursJeu("MILLS", "CALCUL"))
+            {
+                Bibliotheques();
+                foreach (int colonne in new[] { 0, 1 })
+                {
+                    e.Quand<FM_ChoixMateriel>(f => Choisir(f, om_Structure.typeStructure.volumeTecCLA));
+                    e.Quand<FM_CalculCLA>(f =>
+                    {
+                        var g = Champ<DataGridView>(f, "dgv_Poutres");
+                        foreach (int i in new[] { 0, 2 })
+                        {
+                            g.Rows[i].Cells[2].Value = 300d;
+                            g.Rows[i].Cells[4].Value = 50d;
+                        }
+                        Champ<TextBox>(f, "tb_AltPoutres").Text = "4";
+                        Clic(f, "bt_Valider_Click");
+                    });
+                    if (colonne == 0) e.SansColisage();
+                    e.Colonne(colonne);
+                }
+                var pieces = Pieces(e.Tableau.MaListe.MesStructures[1]);
+
+                // Reopened, then cancelled: the column keeps its calculation, in its own column of the parts grid.
+                e.Quand<FM_CalculCLA>(f => f.DialogResult = DialogResult.Cancel);
+                e.Colonne(1);
+                var s = Assert.IsType<om_TaldaNorCLA>(e.Tableau.MaListe.MesStructures[1]);
+                Assert.Equal(pieces, Pieces(s));
+                Assert.NotEmpty(pieces);
+                Assert.Equal(1, s.indexStruct);
+            }
+        }
     }
 }

@@ -80,6 +80,18 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(10.0, s.diametreImplentation);
                 Assert.Equal(90.5, s.angleRotation);
                 Assert.Equal(0.07915f, s.distancePlancherFacade, 5);
+
+                // Reopened, then cancelled: the column keeps its tower, in its own column of the parts grid.
+                var pieces = Pieces(s);
+                using (var annule = new Modales(f => f.DialogResult = DialogResult.Cancel))
+                {
+                    Bouton(t, 1).PerformClick();
+                    annule.Verifier();
+                }
+                var r = Assert.IsType<om_Circulaire>(t.MaListe.MesStructures[1]);
+                Assert.Equal(10.0, r.diametreImplentation);
+                Assert.Equal(pieces, Pieces(r));
+                Assert.Equal(1, r.indexStruct);
             }
         }
     }

@@ -110,6 +110,17 @@ namespace NOEMI_ent.Tests
                 // bays (12 m) cover the wall with 0.10 m to spare on each side.
                 Assert.Equal(new[] { 300, 300, 300, 300 }, s.structure.mailles.Select(x => x.cmLongeurMaille).ToArray());
                 Assert.Equal(0.1f, s.ecartMurFacadier, 3);
+
+                // Reopened, then cancelled: the column keeps its Facadier, in its own column of the parts grid.
+                var pieces = Pieces(s);
+                using (var annule = new Modales(f => f.DialogResult = DialogResult.Cancel))
+                {
+                    Bouton(t, 1).PerformClick();
+                    annule.Verifier();
+                }
+                var r = Assert.IsType<om_Facadier>(t.MaListe.MesStructures[1]);
+                Assert.Equal(pieces, Pieces(r));
+                Assert.Equal(1, r.indexStruct);
             }
         }
     }

@@ -356,10 +356,12 @@ namespace Noemi.Presentation
                      // si la structure avait été créée on la remplace on rajoute ses compteurs
                     if (myStructure.loaded )
                     {
-                        // On cancel an existing structure gets its copy back, its counters rebuilt
+                        // On cancel an existing structure gets its copy back, on its column
+                        // (indexStruct, which copier does not carry), its counters rebuilt
                         // with majCompteur and its plan redrawn; the edited instance then has its
                         // counters removed and cleanCompteur clears the leftovers, so the pieces
                         // only count the restored version.
+                        OldStructure.indexStruct = idStructure;
                         MaListe.MesStructures[idStructure] = OldStructure;
                         MaListe.MesStructures[idStructure].majCompteur();
                         MaListe.MesStructures[idStructure].CreerDocumentDxf();
@@ -491,6 +493,8 @@ namespace Noemi.Presentation
                     // si la structure avait été créée on la remplace on rajoute ses compteurs
                     if (myStructure.loaded)
                     {
+                        // The copy keeps the column (indexStruct), which copier does not carry.
+                        OldStructure.indexStruct = idStructure;
                         MaListe.MesStructures[idStructure] = OldStructure;
                         MaListe.MesStructures[idStructure].majCompteur();
                         MaListe.MesStructures[idStructure].CreerDocumentDxf();
@@ -675,9 +679,10 @@ namespace Noemi.Presentation
                     // si la structure avait été créée on la remplace on rajoute ses compteurs
                     if (myStructure.loaded)
                     {
-                        // Restores the pre-edit copy, then rebuilds its counters and plan; the
-                        // edited instance's counters are removed next so the two do not add
-                        // together.
+                        // Restores the pre-edit copy, on its column (indexStruct, which copier
+                        // does not carry), then rebuilds its counters and plan; the edited
+                        // instance's counters are removed next so the two do not add together.
+                        tecForm.indexStruct = idStructure;
                         MaListe.MesStructures[idStructure] = tecForm;
                         MaListe.MesStructures[idStructure].majCompteur();
                         MaListe.MesStructures[idStructure].CreerDocumentDxf();
@@ -752,6 +757,8 @@ namespace Noemi.Presentation
                     // si la structure avait été créée on la remplace on rajoute ses compteurs
                     if (myStructure.loaded)
                     {
+                        // The copy keeps the column (indexStruct), which copier does not carry.
+                        tecForm.indexStruct = idStructure;
                         MaListe.MesStructures[idStructure] = tecForm;
                         MaListe.MesStructures[idStructure].majCompteur();
                         MaListe.MesStructures[idStructure].CreerDocumentDxf();
@@ -826,6 +833,8 @@ namespace Noemi.Presentation
                     // si la structure avait été créée on la remplace on rajoute ses compteurs
                     if (myStructure.loaded)
                     {
+                        // The copy keeps the column (indexStruct), which copier does not carry.
+                        tecForm.indexStruct = idStructure;
                         MaListe.MesStructures[idStructure] = tecForm;
                         MaListe.MesStructures[idStructure].majCompteur();
                         MaListe.MesStructures[idStructure].CreerDocumentDxf();
