@@ -25,7 +25,12 @@ namespace NOEMI_ent.Tests
         private readonly string ancienneConnexion;
         public readonly string Connexion;
 
-        public Gae2Serveur()
+        public Gae2Serveur() : this(null)
+        {
+        }
+
+        /// <summary>A stand-in of its own on other rows (a data file in the stand-in's format).</summary>
+        internal Gae2Serveur(string donnees)
         {
             string dossier = AppDomain.CurrentDomain.BaseDirectory;
             while (!Directory.Exists(Path.Combine(dossier, "stubs", "GAE2"))) dossier = Path.GetDirectoryName(dossier);
@@ -36,7 +41,7 @@ namespace NOEMI_ent.Tests
             int port = ((IPEndPoint)libre.LocalEndpoint).Port;
             libre.Stop();
 
-            process = Process.Start(new ProcessStartInfo("mono", "\"" + exe + "\" " + port)
+            process = Process.Start(new ProcessStartInfo("mono", "\"" + exe + "\" " + port + (donnees == null ? "" : " \"" + donnees + "\""))
             {
                 UseShellExecute = false,
                 RedirectStandardOutput = true,
@@ -563,6 +568,24 @@ namespace NOEMI_ent.Tests
             Assert.Equal("5.00/5.00", s["002540-3"]);
             Assert.Equal("30.00/30.00", s["011102-1"]);
             Assert.Equal("3.10/3.10", s["250203-7"]);
+        }
+
+        [Fact]
+        public void MajTarif_special_sans_cout_du_tube_de_reference_met_les_tubes_a_zero()
+        {
+            // The reference tube has no average cost of company E: its value is NULL.
+            string donnees = Path.Combine(Path.GetTempPath(), "gae2-sans-prmp-tube.txt");
+            File.WriteAllLines(donnees, File.ReadAllLines(ServiceNoemiLocal.Racine("stubs", "GAE2", "gae2-data.txt"))
+                .Where(l => l != "1 | E | PRMP | 2025-01-01 | 2.00"));
+            using (new Gae2Serveur(donnees))
+            {
+                var tarifs = new TarifsGAE2();
+                tarifs.init();
+                var s = Prix((string)Appel(tarifs, "telechargerTarifsPrpm"));
+                Assert.Equal("0/0", s["000040-6"]);
+                Assert.Equal("0.00/0.00", s["002540-3"]);
+                Assert.Equal("3.10/3.10", s["250203-7"]);
+            }
         }
     }
 }

@@ -496,14 +496,14 @@ namespace Noemi.Utilitaires
                             // Le '000040-6' sert de prix de base pour les tubes.
                             tarif = lecture[5].ToString();
 
-                            if (cle == "000040-6")
-                            {
-                                tarifTube = decimal.Parse(tarif);
-                            }
-
                             if (tarif == string.Empty)
                             {
                                 tarif = "0";
+                            }
+
+                            if (cle == "000040-6")
+                            {
+                                tarifTube = decimal.Parse(tarif);
                             }
                         }
                         else
