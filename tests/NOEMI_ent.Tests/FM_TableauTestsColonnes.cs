@@ -63,6 +63,9 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(0, Nb(j.F.MaListe.MesStructures[0], "023641-4"));
                 Assert.Equal(7, Nb(j.F.MaListe.MesStructures[0], "023705-7"));
                 Assert.Equal(2, Champ<CollectionPiece>(j.F, "Piece_collec_All").Cast<om_Piece>().First(p => p.Reference == "023699-2").total);
+                // The parts grid's columns keep a name each, that of their place.
+                var g = Champ<DataGridView>(j.F, "dgv_Pieces");
+                Assert.Equal(new[] { "PiecesU1", "PiecesT1", "PiecesU2", "PiecesT2" }, g.Columns.Cast<DataGridViewColumn>().Skip(g.Columns["Total"].Index + 1).Select(c => c.Name));
             }
         }
 

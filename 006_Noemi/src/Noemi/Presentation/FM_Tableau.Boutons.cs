@@ -376,11 +376,13 @@ namespace Noemi.Presentation
                     // second column slides into place after the first is removed.
                     dgv_Pieces.Columns.RemoveAt(index * 2 + premiereColonne);
                     dgv_Pieces.Columns.RemoveAt(index * 2 + premiereColonne);
+                    // The columns left are renamed by place, as AjoutColonnesDecpte names them:
+                    // PiecesU1, PiecesT1, PiecesU2, ...
                     foreach (DataGridViewColumn column in dgv_Pieces.Columns)
                     {
                         if (column.Index >= premiereColonne)
                         {
-                            column.Name = "Col" + index.ToString();
+                            column.Name = ((column.Index - premiereColonne) % 2 == 0 ? "PiecesU" : "PiecesT") + ((column.Index - premiereColonne) / 2 + 1);
                         }
                     }
                     int numero = MaListe.MesStructures.Count;
