@@ -358,6 +358,8 @@ namespace Noemi.Presentation
                     // je suis dans la situation ou je viens d'ouvrir FM_Alsazo depuis le tableau
                     if (structure.loaded)
                     {
+                        // The copy keeps the column (indexStruct), which copier does not carry.
+                        myClone.indexStruct = idStructure;
                         MaListe.MesStructures[idStructure] = myClone;
                         MaListe.MesStructures[idStructure].majCompteur();
                         MaListe.MesStructures[idStructure].CreerDocumentDxf();
