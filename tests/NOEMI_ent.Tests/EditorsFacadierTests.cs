@@ -121,6 +121,10 @@ namespace NOEMI_ent.Tests
                 var r = Assert.IsType<om_Facadier>(t.MaListe.MesStructures[1]);
                 Assert.Equal(pieces, Pieces(r));
                 Assert.Equal(1, r.indexStruct);
+                // The restored Facadier opens again in its editor, with no error box.
+                var encore = new Modales(f => f.DialogResult = DialogResult.Cancel);
+                using (encore) Bouton(t, 1).PerformClick();
+                Assert.Equal(new[] { "FM_Facadier" }, encore.Fenetres.Concat(encore.Textes).ToArray());
             }
         }
     }

@@ -1326,7 +1326,8 @@ namespace Noemi.Metier
             {
                 unAutre.ListeStructure[0] = item.copier();
             }
-            unAutre.configFacadier = this.configFacadier.copier();
+            // The copy takes the entry of its own list with the same id, as the editor selects it in that list.
+            unAutre.configFacadier = unAutre.listeConfigF.Find(x => x.idConfig == this.configFacadier.idConfig);
             unAutre.isDiagContrePale = this.isDiagContrePale;
             unAutre.pasDiagoEnsemble = this.pasDiagoEnsemble;
             unAutre.pasMonteeEnsemble = this.pasMonteeEnsemble;
