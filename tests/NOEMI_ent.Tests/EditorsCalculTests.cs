@@ -59,6 +59,19 @@ namespace NOEMI_ent.Tests
             BibTour.ecrireBibTour(Path.Combine(calcul, "BibTour.xml"), tours);
         }
 
+        /// <summary>Beams A and C, 3.00 m long and 0.50 m high, at 4 m; then Valider.</summary>
+        internal static void DeuxPoutresA4m(FM_CalculCLA f)
+        {
+            var g = Champ<DataGridView>(f, "dgv_Poutres");
+            foreach (int i in new[] { 0, 2 })
+            {
+                g.Rows[i].Cells[2].Value = 300d;
+                g.Rows[i].Cells[4].Value = 50d;
+            }
+            Champ<TextBox>(f, "tb_AltPoutres").Text = "4";
+            Clic(f, "bt_Valider_Click");
+        }
+
         [Fact]
         public void CEP_dalle_6x4_50_a_3m()
         {
@@ -208,17 +221,10 @@ namespace NOEMI_ent.Tests
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, om_Structure.typeStructure.volumeTecCLA));
                 e.Quand<FM_CalculCLA>(f =>
                 {
-                    var g = Champ<DataGridView>(f, "dgv_Poutres");
                     // A new calculation opens with the beams' lengths and heights to enter.
                     Clic(f, "bt_Valider_Click");
                     Assert.Equal(DialogResult.None, f.DialogResult);
-                    foreach (int i in new[] { 0, 2 })
-                    {
-                        g.Rows[i].Cells[2].Value = 300d;
-                        g.Rows[i].Cells[4].Value = 50d;
-                    }
-                    Champ<TextBox>(f, "tb_AltPoutres").Text = "4";
-                    Clic(f, "bt_Valider_Click");
+                    DeuxPoutresA4m(f);
                 });
                 e.SansColisage();
                 e.Colonne(0);
@@ -257,17 +263,7 @@ namespace NOEMI_ent.Tests
                 foreach (int colonne in new[] { 0, 1 })
                 {
                     e.Quand<FM_ChoixMateriel>(f => Choisir(f, om_Structure.typeStructure.volumeTecCLA));
-                    e.Quand<FM_CalculCLA>(f =>
-                    {
-                        var g = Champ<DataGridView>(f, "dgv_Poutres");
-                        foreach (int i in new[] { 0, 2 })
-                        {
-                            g.Rows[i].Cells[2].Value = 300d;
-                            g.Rows[i].Cells[4].Value = 50d;
-                        }
-                        Champ<TextBox>(f, "tb_AltPoutres").Text = "4";
-                        Clic(f, "bt_Valider_Click");
-                    });
+                    e.Quand<FM_CalculCLA>(DeuxPoutresA4m);
                     if (colonne == 0) e.SansColisage();
                     e.Colonne(colonne);
                 }

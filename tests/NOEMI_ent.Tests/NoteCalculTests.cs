@@ -131,17 +131,7 @@ namespace NOEMI_ent.Tests
             using (var e = new EditeursJeu("MILLS", "CALCUL"))
             {
                 e.Quand<FM_ChoixMateriel>(f => Choisir(f, om_Structure.typeStructure.volumeTecCLA));
-                e.Quand<FM_CalculCLA>(f =>
-                {
-                    var g = Champ<DataGridView>(f, "dgv_Poutres");
-                    foreach (int i in new[] { 0, 2 })
-                    {
-                        g.Rows[i].Cells[2].Value = 300d;
-                        g.Rows[i].Cells[4].Value = 50d;
-                    }
-                    Champ<TextBox>(f, "tb_AltPoutres").Text = "4";
-                    Clic(f, "bt_Valider_Click");
-                });
+                e.Quand<FM_CalculCLA>(EditorsCalculTests.DeuxPoutresA4m);
                 e.SansColisage();
                 e.Colonne(0);
                 CLA cla = Assert.IsType<om_TaldaNorCLA>(e.Tableau.MaListe.MesStructures[0]).cla;
