@@ -262,11 +262,13 @@ namespace NOEMI_ent.Tests
         /// The MI steel stair 4p on a bay turned a quarter (1.50 long, 3.00 deep) with a deck bay on
         /// its right or its left: each level's flight lands on that deck by a side exit, kept as
         /// the exit of that side, so that it is drawn there in place of that edge's guard-rail.
+        /// At 8 m the top level lands on the front edge, its side exit on the right deck too.
         /// </summary>
         [Theory]
-        [InlineData(false, 4)]
-        [InlineData(true, 3)]
-        public void escalier_acier_4p_tourne_sort_sur_le_plancher_voisin(bool aGauche, int plinthes300)
+        [InlineData(false, 6, 4)]
+        [InlineData(true, 6, 3)]
+        [InlineData(false, 8, 4)]
+        public void escalier_acier_4p_tourne_sort_sur_le_plancher_voisin(bool aGauche, int hauteur, int plinthes300)
         {
             using (var e = new EditeursJeu("MILLS"))
             {
@@ -288,7 +290,7 @@ namespace NOEMI_ent.Tests
                     Appel(f, "panel_Click", escalier.controlMaille, clicDroit);
                     Champ<ToolStripMenuItem>(f, "escalierToolStripMenuItem").PerformClick();
                     Assert.True(escalier.isEscalier);
-                    Hauteur(f, "6");
+                    Hauteur(f, hauteur.ToString());
                     DepartVert(f);
                     Clic(f, "bt_Valider_Click");
                 });
@@ -300,21 +302,26 @@ namespace NOEMI_ent.Tests
                 var blocs = Inserts(e.Dxf(s));
                 MailleVolume maille = s.structure.rows[0].mailles[aGauche ? 1 : 0];
                 var niveaux = maille.niveaux.Where(n => n.GetType() == typeof(NiveauEscalier4pAcierMI)).Cast<NiveauEscalier4pAcierMI>().ToList();
-                Assert.Equal(2, niveaux.Count);
+                Assert.Equal(hauteur / 2 - 1, niveaux.Count);
                 Assert.All(niveaux, n => Assert.Null(aGauche ? n.sortieDroite : n.sortieGauche));
                 Assert.All(niveaux, n => Assert.Equal(aGauche ? maille.X1 : maille.X2, (aGauche ? n.sortieGauche : n.sortieDroite).PDepart.X));
-                // The 3.00 m toe boards: the deck's outer edge at its three floors, and none on the
-                // stair's edge under an exit (the top level's own rules add one on the right).
+                var haut = maille.niveaux.OfType<NiveauEscalier4pAcierMIHaut>().Single();
+                Assert.All(new[] { haut.sortieGauche, haut.sortieDroite }.OfType<SortieEscalierAcierCote>(), x => Assert.Equal(aGauche ? maille.X1 : maille.X2, x.PDepart.X));
+                // The 3.00 m toe boards: the deck's outer edge at each of its floors, and none on the
+                // stair's edge under an exit (at 6 m the top level's own rules add one on the right).
                 Assert.Equal(plinthes300, blocs.Count(b => b == "pla300"));
             }
         }
         /// <summary>
         /// The aluminium access 4p in a 1.50 x 2.50 bay between two deck bays, decks on every
         /// level: each level's flight lands on both decks, one side exit on each side, each drawn
-        /// in place of that side's guard-rail.
+        /// in place of that side's guard-rail. The top level's one side exit is on the left at 8 m
+        /// and, landing on the front edge, on the right at 6 m.
         /// </summary>
-        [Fact]
-        public void acces_alu_4p_entre_deux_planchers_sort_des_deux_cotes()
+        [Theory]
+        [InlineData(8, 5)]
+        [InlineData(6, 3)]
+        public void acces_alu_4p_entre_deux_planchers_sort_des_deux_cotes(int hauteur, int piquets)
         {
             using (var e = new EditeursJeu())
             {
@@ -327,7 +334,7 @@ namespace NOEMI_ent.Tests
                     Champ<NumericUpDown>(f, "numericHeight").Value = 2.5m;
                     Clic(f, "bt_start_Click");
                     Appel(f, "bt_morePanelWidth_Click", Champ<List<PictureBox>>(f, "widthPbMore").Last(), EventArgs.Empty);
-                    Hauteur(f, "8");
+                    Hauteur(f, hauteur.ToString());
                     Champ<ComboBox>(f, "cbb_NiveauPlancher").SelectedIndex = 0;
                     Champ<RadioButton>(f, "radioButtonIsEscalu4p").Checked = true;
                     InfoMaille escalier = Champ<List<List<InfoMaille>>>(f, "listInfoMaille")[0][1];
@@ -345,11 +352,13 @@ namespace NOEMI_ent.Tests
                 var blocs = Inserts(e.Dxf(s));
                 MailleVolume maille = s.structure.rows[0].mailles[1];
                 var niveaux = maille.niveaux.Where(n => n.GetType() == typeof(NiveauEscalierAlu)).Cast<NiveauEscalierAlu>().ToList();
-                Assert.Equal(2, niveaux.Count);
+                Assert.Equal(hauteur / 2 - 2, niveaux.Count);
                 Assert.All(niveaux, n => Assert.Equal(maille.X1, n.sortieGauche.PDepart.X));
                 Assert.All(niveaux, n => Assert.Equal(maille.X2, n.sortieDroite.PDepart.X));
-                // Four side exits and the top one, each with its post.
-                Assert.Equal(5, blocs.Count(b => b == "25piqm"));
+                var haut = maille.niveaux.OfType<NiveauEscalierAluHaut>().Single();
+                Assert.Equal(hauteur == 8 ? maille.X1 : maille.X2, (hauteur == 8 ? haut.sortieGauche : haut.sortieDroite).PDepart.X);
+                // The side exits of the levels below and the top one, each with its post.
+                Assert.Equal(piquets, blocs.Count(b => b == "25piqm"));
             }
         }
         /// <summary>

@@ -535,7 +535,7 @@ namespace Noemi.Metier.Volume
                     else if (isNivPrecDroite)
                     {
                         PointInsert pescaV = new PointInsert();
-                        pescaV.X = myMaille.X1;
+                        pescaV.X = myMaille.X2;
                         pescaV.Y = myMaille.myFile.Y1 + 1;
                         pescaV.Z = Z1;
                         pescaV.angle = 90;

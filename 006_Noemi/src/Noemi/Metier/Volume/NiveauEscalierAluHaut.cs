@@ -546,7 +546,7 @@ namespace Noemi.Metier.Volume
                     if (plancherUp)
                     {
                         PointInsert pIraposeGardecorps = new PointInsert();
-                        pIraposeGardecorps.X = myMaille.X1;
+                        pIraposeGardecorps.X = myMaille.X2;
                         pIraposeGardecorps.Y = myMaille.myFile.Y1 + 0.5f;
                         pIraposeGardecorps.Z = Z1;
                         pIraposeGardecorps.angle = 90;
