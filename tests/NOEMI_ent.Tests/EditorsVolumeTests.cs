@@ -407,6 +407,9 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(4, poteaux.Count);
                 Assert.All(poteaux, p => Assert.Equal("25m100", p.blocPoteau));
                 Assert.DoesNotContain("25m300", blocs);
+                // A copy of the volume (a column's copy, the load calculation's) puts no deck on them.
+                s.copier();
+                Assert.All(poutres, n => Assert.False(n.isPlancher));
             }
         }
         /// <summary>
@@ -471,6 +474,50 @@ namespace NOEMI_ent.Tests
                 // At 4.30 the stair takes a 1.50 flight under a 2.00 one, both 2.00 wide.
                 Assert.Equal(new[] { "esc200nvol150", "esc200nvol200" }, Inserts(e.Dxf(s)).Where(b => b.StartsWith("esc")).OrderBy(b => b));
                 Assert.Equal(new[] { "ESCACHAN-ESC200VOLEE150", "ESCACHAN-ESC200VOLEE200" }, RevitBlocs(e.Entr(s)).Where(b => b.StartsWith("ESCACHAN")).OrderBy(b => b));
+            }
+        }
+        /// <summary>
+        /// A diagonal-brace clearance across two rows (Y) at 3.50 m: a copy of the volume (a
+        /// column's copy, the load calculation's) puts no deck on its levels, keeps the access
+        /// set on one, and the copy's deck is its own.
+        /// </summary>
+        [Fact]
+        public void degagement_moise_diagonale_copie_garde_les_planchers()
+        {
+            using (var e = new EditeursJeu())
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
+                e.Quand<FM_Volume>(f =>
+                {
+                    Champ<NumericUpDown>(f, "numericWidth").Value = 2.5m;
+                    Champ<NumericUpDown>(f, "numericHeight").Value = 10;
+                    Clic(f, "bt_start_Click");
+                    Hauteur(f, "6");
+                    var rangees = Champ<List<InfoRangee>>(f, "heightRangeeList");
+                    Appel(f, "labelMailleHeight_Click", rangees[1].labelRangee, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
+                    var menu = Champ<ToolStripMenuDegagement>(f, "menuDeg");
+                    ToolStripMenuItem item = null;
+                    foreach (string nom in new[] { "deg2mailleLastToolStripMenuItem", "degMDToolStripMenuItem" })
+                        Appel(item = Champ<ToolStripMenuItem>(menu, nom), "OnMouseEnter", EventArgs.Empty);
+                    item.DropDownItems.Cast<ToolStripItem>().First(i => 3.5m.Equals(i.Tag)).PerformClick();
+                    DepartVert(f);
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.SansColisage();
+                e.Colonne(0);
+
+                var s = Assert.IsType<om_Volume>(e.Tableau.MaListe.MesStructures[0]);
+                var niveaux = s.structure.rows.SelectMany(r => r.mailles).SelectMany(m => m.niveaux).OfType<NiveauDegagementMoiseDiagCrab>().ToList();
+                Assert.Equal(2, niveaux.Count);
+                s.copier();
+                Assert.All(niveaux, n => Assert.False(n.isPlancher));
+                niveaux[0].setAcces();
+                var copie = (om_Volume)s.copier();
+                var copies = copie.structure.rows.SelectMany(r => r.mailles).SelectMany(m => m.niveaux).OfType<NiveauDegagementMoiseDiagCrab>().ToList();
+                Assert.True(niveaux[0].isAcces);
+                Assert.True(copies[0].isAcces);
+                copies[0].plancher.isAcces = false;
+                Assert.True(niveaux[0].isAcces);
             }
         }
     }

@@ -335,20 +335,25 @@ namespace Noemi.Metier.Volume
         }
 
         /// <summary>
-        /// The copy shares this level's floor object. The floor is first removed and rebuilt on
-        /// this instance, then given to nivD, so afterwards both levels refer to the same plancher.
+        /// A floor, when this level has one, is first removed and rebuilt on this instance with
+        /// its access and span, then the copy gets its own copy of it.
         /// </summary>
         public override INiveau copier()
         {
             NiveauDegagementMoiseDiagCrab nivD = new NiveauDegagementMoiseDiagCrab();
             this.copierINiv(nivD);
 
+            bool acces = this.isAcces;
+            bool porteeX = this.isPorteeX;
             if (this.isPlancher)
             {
                 rmPlancher();
+                addPlancher(acces, porteeX);
             }
-            addPlancher(this.isAcces, this.isPorteeX);
-            nivD.plancher = this.plancher;
+            if (this.isPlancher)
+            {
+                nivD.plancher = this.plancher.copier();
+            }
 
             // Ties are rebuilt with copied insertion points, so moving a copied tie does not move
             // the original.

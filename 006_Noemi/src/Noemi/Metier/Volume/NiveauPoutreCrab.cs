@@ -520,15 +520,19 @@ namespace Noemi.Metier.Volume
         {
             NiveauPoutreCrab NouveauNiveauNav = new NiveauPoutreCrab();
             copierINiv(NouveauNiveauNav);
-            // The deck of this level is removed and added again from isAcces and isPorteeX before
-            // it is handed to the copy.
+            // A deck of this level is removed and added again with its access and span before a
+            // copy of it is handed to the copy.
+            bool acces = this.isAcces;
+            bool porteeX = this.isPorteeX;
             if (this.isPlancher)
             {
                 rmPlancher();
+                this.addPlancher(acces, porteeX);
             }
-            this.addPlancher(this.isAcces, isPorteeX);
-            // The copy gets the same plancher object, not a duplicate.
-            NouveauNiveauNav.plancher = this.plancher;
+            if (this.isPlancher)
+            {
+                NouveauNiveauNav.plancher = this.plancher.copier();
+            }
             if (this.isAmarrageG)
             {
                 // Each mooring gets a copied point, while the bloc is passed on as it is.
