@@ -74,6 +74,22 @@ namespace NOEMI_ent.Tests
                 e.Colonne(2);
                 Assert.Equal(new[] { "023699-2=11", "023705-7=3" }, Pieces(c).Select(p => p.Key + "=" + p.Value).OrderBy(x => x));
                 Assert.Equal("Max(A,B)", c.Commentaire);
+
+                // Column B deleted: the operation kept beside the maximum drops it too, so the
+                // operation chosen again is A alone (the column itself is now B).
+                e.Reponse = DialogResult.Yes;
+                Appel(e.Tableau, "bt_Suppr_Click", Champ<Panel>(e.Tableau, "pan_boutons").Controls.OfType<Button>().First(b => b.Name.StartsWith("bt_Suppr") && (int)b.Tag == 1), EventArgs.Empty);
+                e.Reponse = DialogResult.OK;
+                Assert.Same(c, e.Tableau.MaListe.MesStructures[1]);
+                e.Quand<FM_CalculStructure>(f =>
+                {
+                    Champ<RadioButton>(f, "rb_Operation").Checked = true;
+                    Assert.Equal("A", Champ<TextBox>(f, "tb_Operation").Text);
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.Colonne(1);
+                Assert.Equal("A", c.Commentaire);
+                Assert.Equal(new[] { "023699-2=11", "023705-7=2" }, Pieces(c).Select(p => p.Key + "=" + p.Value).OrderBy(x => x));
             }
         }
     }

@@ -26,7 +26,7 @@ namespace Noemi.Metier
 
         /// <summary>
         /// Selects which of the two operation lists is used; the other list is kept but ignored by
-        /// calculerOperation and majOperation.
+        /// calculerOperation, and majOperation only drops from it the structures removed from the list.
         /// </summary>
         public typeOperation operationChoisi = typeOperation.operation;
 
@@ -69,17 +69,20 @@ namespace Noemi.Metier
 
 
         /// <summary>
-        /// Applies the removal only to the list of the currently chosen operation.
+        /// The chosen operation's columns leave the total; the other list only drops the structures
+        /// that left MaListe, so it names none of them when the user switches to it.
         /// </summary>
         public void majOperation(om_Liste MaListe)
         {
             if (operationChoisi == typeOperation.max)
             {
                 maxCalcul.retirerStructTotal(MaListe);
+                operation.RemoveAll(eo => eo.structure != null && !MaListe.MesStructures.Contains(eo.structure));
             }
             else
             {
                 operation.retirerStructTotal(MaListe);
+                maxCalcul.RemoveAll(eo => eo.structure != null && !MaListe.MesStructures.Contains(eo.structure));
             }
         }
         public void calculerOperation()
