@@ -25,6 +25,10 @@ namespace NOEMI_ent.Tests
                     Champ<NumericUpDown>(f, "numericWidth").Value = 5;
                     Champ<NumericUpDown>(f, "numericHeight").Value = 2.5m;
                     Clic(f, "bt_start_Click");
+                    // At 2.60 m, as from 2.14 m up, the outside start is 75 cm (a float a hair over
+                    // 2 m is not taken down a second time).
+                    Hauteur(f, "2,6");
+                    Assert.Equal(3, Champ<ComboBox>(f, "cbb_DepartExt").SelectedIndex);
                     Hauteur(f, "4");
                     // The default start leaves no room for the screw jack at 4 m: refused.
                     Clic(f, "bt_Valider_Click");

@@ -578,7 +578,7 @@ namespace Noemi.Presentation.Volume
 
                     // The value is brought down into (0, 2] and is never reduced to 0; values at
                     // or below zero are left as they are.
-                    while (fractionnaire2 > 2)  // on ramène la valeur entre 0 et 2
+                    while (Math.Round(fractionnaire2, 5) > 2)  // on ramène la valeur entre 0 et 2
                     {
                         fractionnaire2 = fractionnaire2 - 2;
                     }

@@ -562,7 +562,7 @@ namespace Noemi.Presentation.Volume
 					float myHauteur3 = (float)hauteurText - uneStructure.configurationPoteau.hauteurPlancherBas - 0.0192f + ajoutHauteurDepartFacade;
 
 					// multiple de 2
-					while (myHauteur3 > 2)
+					while (System.Math.Round(myHauteur3, 5) > 2)
 					{
 						myHauteur3 -= 2;
 					}
