@@ -310,9 +310,10 @@ namespace Noemi.Presentation.Facadier.Graph
 			initPoints(x1, y1, x2, y2);
 		}
 
-		public DepartVerinCale(float x1, float y1, float x2, float y2, Pen pen)
+		public DepartVerinCale(float x1, float y1, float x2, float y2, Pen pen, float _ratio)
 		{
 			this._pen = pen;
+			this.ratio = _ratio;
 			initPoints(x1, y1, x2, y2);
 		}
 

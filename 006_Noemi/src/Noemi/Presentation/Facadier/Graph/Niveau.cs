@@ -31,8 +31,7 @@ namespace Noemi.Presentation.Facadier.Graph
 		private int _dec;
 		/// <summary>
 		/// Drawing scale: the add methods divide fixed lengths by it, so 100 / ratio with ratio 2
-		/// gives 50 pixels. Only the first constructor sets it; after the second it stays 0 and
-		/// those divisions give infinity.
+		/// gives 50 pixels. Both constructors set it.
 		/// </summary>
 		private float ratio;
 
@@ -82,12 +81,13 @@ namespace Noemi.Presentation.Facadier.Graph
 			this.ratio = _ratio;
         }
 
-		public Niveau(int x, int y, int width, int height, int dec)
+		public Niveau(int x, int y, int width, int height, int dec, float _ratio)
 		{
 			_dec = dec;
 			_pen = PENS.pMaille;
 			_rectangle = new Rectangle(x, y, width, height);
 			decalageEtoileMontant = height * 0.1;
+			this.ratio = _ratio;
 		}
 
 		#endregion Constructeur
