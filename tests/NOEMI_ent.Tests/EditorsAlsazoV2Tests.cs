@@ -34,6 +34,8 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(15, plan["pl250"]);
                 Assert.Equal(15, plan["GCMDS250"]);
                 Assert.Equal(3, plan["pantb25060e"]);
+                // The title block's surface: 12.50 m long by 7.30 m high, as the v1 shows it.
+                Assert.Equal("91,25 m²", s.ecrireDxf.cartouche.ch_Surface);
             }
         }
 

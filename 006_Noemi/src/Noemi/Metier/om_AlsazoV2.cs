@@ -530,6 +530,7 @@ namespace Noemi.Metier
             base.InitCartouche(nomPlan, date, nomClient, nomChantier);
             ecrireDxf.cartouche.ch_Materiel = getNomMateriel();
             ecrireDxf.cartouche.ch_TypeGC = structure.isGCInt ? "Ext. / Int." : maRM.GetString("Exterieurs");
+            this.surface = (float)Math.Round(LongueurStructure * HauteurTout, 2);
             ecrireDxf.cartouche.ch_Surface = this.surface + " m²";
             ecrireDxf.cartouche.ch_Longueur = LongueurStructure + " m";
             ecrireDxf.cartouche.ch_Largeur = LargeurStructure + " m";
