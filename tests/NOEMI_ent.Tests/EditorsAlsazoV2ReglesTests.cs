@@ -286,6 +286,12 @@ namespace NOEMI_ent.Tests
                 Assert.Equal(8, Amarrages(rendu));
                 Assert.Equal(8, Nb(rendu, "25m300"));
                 Assert.Equal(7f, copie.structure.getHauteurStructureFacade(), 3);
+                // The start deck of the access bay is the copy's own: the access toggled on the
+                // edited one does not come back with the copy.
+                var depart = (IMultidirectionnel)s.structure.rows[1].mailles[1].niveaux[0];
+                depart.setAcces();
+                Assert.True(depart.isAcces);
+                Assert.False(copie.structure.rows[1].mailles[1].niveaux[0].isAcces);
             }
         }
     }

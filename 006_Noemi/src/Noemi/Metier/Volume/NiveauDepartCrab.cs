@@ -1401,7 +1401,7 @@ namespace Noemi.Metier.Volume
 
 
         /// <summary>
-        /// The copy shares the same Plancher object as this level rather than a new one.
+        /// The copy gets its own copy of this level's Plancher.
         /// </summary>
         public override  INiveau copier()
         {
@@ -1409,7 +1409,7 @@ namespace Noemi.Metier.Volume
             copierINiv(nivCourant);
             if (plancher != null)
             {
-                nivCourant.plancher = plancher;
+                nivCourant.plancher = plancher.copier();
             }
             return nivCourant;
         }
