@@ -21,8 +21,8 @@ namespace Noemi.Metier.Volume
         }
 
         /// <summary>
-        /// The deck is shared by reference with the copy, so a change to one copy's deck object
-        /// shows in both.
+        /// The copy gets its own copy of the deck, so a change to one level's deck leaves the
+        /// other's.
         /// </summary>
         public override INiveau copier()
         {
@@ -33,7 +33,7 @@ namespace Noemi.Metier.Volume
             niveauCopié.largeurMaille = largeurMaille;
 
             //copie des plateaux si existants
-            if (isPlancher) niveauCopié.plancher = plancher;
+            if (isPlancher) niveauCopié.plancher = plancher.copier();
 
             //copie la structure du niveau copié avec celle du niveau original
             return niveauCopié;

@@ -31,8 +31,8 @@ namespace Noemi.Metier.Volume
 
         #region copier
         /// <summary>
-        /// The copy shares the same Plancher instance rather than building a new one. Anything that
-        /// changes the deck of the copy also changes this level's deck.
+        /// The copy gets its own copy of the Plancher. Anything that changes the deck of the copy
+        /// leaves this level's deck.
         /// </summary>
         public override INiveau copier()
         {
@@ -44,7 +44,7 @@ namespace Noemi.Metier.Volume
             // deck keeps whatever plancher the new instance starts with.
             if (isPlancher)
             {
-                conso.plancher = plancher;
+                conso.plancher = plancher.copier();
             }
 
             return conso;

@@ -29,7 +29,7 @@ namespace Noemi.Metier.Volume
 
         #region copier
         /// <summary>
-        /// The copy shares the same Plancher instance as the original.
+        /// The copy gets its own copy of the original's Plancher.
         /// </summary>
         public override INiveau copier()
         {
@@ -39,7 +39,7 @@ namespace Noemi.Metier.Volume
             conso.largeurMaille = this.largeurMaille;
             if (isPlancher)
             {
-                conso.plancher = plancher;
+                conso.plancher = plancher.copier();
             }
 
             return conso;
