@@ -328,11 +328,11 @@ namespace Noemi.Metier.Volume
 
             if (this.isPlancher)
                 this.rmPlancher();
-            // The floor is rebuilt on this level and then its reference is given to the copy, so
-            // both levels hold the same PlancherDouble object.
+            // The floor is rebuilt on this level and then a copy of it is given to the copy, so
+            // each level holds its own PlancherDouble object.
             this.addPlancherPassagePieton();
 
-            maille.plancher = this.plancher;
+            maille.plancher = this.plancher?.copier();
 
             /** G = gauche ; D = droite **/
             if (this.isAmarrageG == true)
