@@ -152,6 +152,40 @@ namespace NOEMI_ent.Tests
         }
 
         /// <summary>
+        /// A one-column volume 10 m deep, at 6 m, given a clearance of the kind named across its
+        /// second and third rows (Y) at 3.50 m, through the second row's menu; then validated.
+        /// </summary>
+        private static om_Volume DegagementEnY(EditeursJeu e, string genre)
+        {
+            e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
+            e.Quand<FM_Volume>(f =>
+            {
+                Champ<NumericUpDown>(f, "numericWidth").Value = 2.5m;
+                Champ<NumericUpDown>(f, "numericHeight").Value = 10;
+                Clic(f, "bt_start_Click");
+                Hauteur(f, "6");
+                // The second row's menu, opened by a click on its label: the pointer goes to
+                // clearance with the next row, then the kind, and 3.50 m is clicked.
+                var rangees = Champ<List<InfoRangee>>(f, "heightRangeeList");
+                Appel(f, "labelMailleHeight_Click", rangees[1].labelRangee, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
+                var menu = Champ<ToolStripMenuDegagement>(f, "menuDeg");
+                ToolStripMenuItem item = Champ<ToolStripMenuItem>(f, "degagementToolStripMenuItem");
+                foreach (string nom in new[] { "deg2mailleLastToolStripMenuItem", genre })
+                {
+                    var suivant = Champ<ToolStripMenuItem>(menu, nom);
+                    Assert.Contains(suivant, item.DropDownItems.Cast<ToolStripItem>());
+                    Appel(item = suivant, "OnMouseEnter", EventArgs.Empty);
+                }
+                item.DropDownItems.Cast<ToolStripItem>().First(i => 3.5m.Equals(i.Tag)).PerformClick();
+                Assert.True(rangees[2].isDegagement);
+                DepartVert(f);
+                Clic(f, "bt_Valider_Click");
+            });
+            e.SansColisage();
+            e.Colonne(0);
+            return Assert.IsType<om_Volume>(e.Tableau.MaListe.MesStructures[0]);
+        }
+        /// <summary>
         /// The load calculation button (FM_Volume.buttonDescenteDeCharge_Click) saves a copy and opens
         /// ENT_DescenteVolume on it, whose type holds the WPF host (not loadable here): its
         /// calculDescenteDeChargeVolume is followed step by step on the copy.
@@ -375,34 +409,7 @@ namespace NOEMI_ent.Tests
         {
             using (var e = new EditeursJeu())
             {
-                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
-                e.Quand<FM_Volume>(f =>
-                {
-                    Champ<NumericUpDown>(f, "numericWidth").Value = 2.5m;
-                    Champ<NumericUpDown>(f, "numericHeight").Value = 10;
-                    Clic(f, "bt_start_Click");
-                    Hauteur(f, "6");
-                    // The second row's menu, opened by a click on its label: the pointer goes to
-                    // clearance with the next row, then beam, and 3.50 m is clicked.
-                    var rangees = Champ<List<InfoRangee>>(f, "heightRangeeList");
-                    Appel(f, "labelMailleHeight_Click", rangees[1].labelRangee, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
-                    var menu = Champ<ToolStripMenuDegagement>(f, "menuDeg");
-                    ToolStripMenuItem item = Champ<ToolStripMenuItem>(f, "degagementToolStripMenuItem");
-                    foreach (string nom in new[] { "deg2mailleLastToolStripMenuItem", "degPoutreToolStripMenuItem" })
-                    {
-                        var suivant = Champ<ToolStripMenuItem>(menu, nom);
-                        Assert.Contains(suivant, item.DropDownItems.Cast<ToolStripItem>());
-                        Appel(item = suivant, "OnMouseEnter", EventArgs.Empty);
-                    }
-                    item.DropDownItems.Cast<ToolStripItem>().First(i => 3.5m.Equals(i.Tag)).PerformClick();
-                    Assert.True(rangees[2].isDegagement);
-                    DepartVert(f);
-                    Clic(f, "bt_Valider_Click");
-                });
-                e.SansColisage();
-                e.Colonne(0);
-
-                var s = Assert.IsType<om_Volume>(e.Tableau.MaListe.MesStructures[0]);
+                var s = DegagementEnY(e, "degPoutreToolStripMenuItem");
                 var blocs = Inserts(e.Dxf(s));
                 var poutres = s.structure.rows.SelectMany(r => r.mailles).SelectMany(m => m.niveaux).OfType<NiveauPoutreCrab>().ToList();
                 Assert.Equal(2, poutres.Count);
@@ -490,27 +497,7 @@ namespace NOEMI_ent.Tests
         {
             using (var e = new EditeursJeu())
             {
-                e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
-                e.Quand<FM_Volume>(f =>
-                {
-                    Champ<NumericUpDown>(f, "numericWidth").Value = 2.5m;
-                    Champ<NumericUpDown>(f, "numericHeight").Value = 10;
-                    Clic(f, "bt_start_Click");
-                    Hauteur(f, "6");
-                    var rangees = Champ<List<InfoRangee>>(f, "heightRangeeList");
-                    Appel(f, "labelMailleHeight_Click", rangees[1].labelRangee, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
-                    var menu = Champ<ToolStripMenuDegagement>(f, "menuDeg");
-                    ToolStripMenuItem item = null;
-                    foreach (string nom in new[] { "deg2mailleLastToolStripMenuItem", "degMDToolStripMenuItem" })
-                        Appel(item = Champ<ToolStripMenuItem>(menu, nom), "OnMouseEnter", EventArgs.Empty);
-                    item.DropDownItems.Cast<ToolStripItem>().First(i => 3.5m.Equals(i.Tag)).PerformClick();
-                    DepartVert(f);
-                    Clic(f, "bt_Valider_Click");
-                });
-                e.SansColisage();
-                e.Colonne(0);
-
-                var s = Assert.IsType<om_Volume>(e.Tableau.MaListe.MesStructures[0]);
+                var s = DegagementEnY(e, "degMDToolStripMenuItem");
                 var niveaux = s.structure.rows.SelectMany(r => r.mailles).SelectMany(m => m.niveaux).OfType<NiveauDegagementMoiseDiagCrab>().ToList();
                 Assert.Equal(2, niveaux.Count);
                 s.copier();
