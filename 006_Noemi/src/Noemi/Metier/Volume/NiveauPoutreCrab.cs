@@ -52,14 +52,14 @@ namespace Noemi.Metier.Volume
             int div_d = 1;
             int div_g = 1;
             // Prev and Next are the left and right neighbours, which halve the loads set by the Y
-            // beam.
+            // beam on the left and right posts they share.
             if (!(myMaille.getPrevNiveau(this) is NiveauVide))
             {
-                div_d = 2;
+                div_g = 2;
             }
             if (!(myMaille.getNextNiveau(this) is NiveauVide))
             {
-                div_g = 2;
+                div_d = 2;
             }
             // Before and After are the rear and front neighbours, which halve the loads set by the
             // X beam.
