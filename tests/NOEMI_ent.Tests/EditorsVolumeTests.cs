@@ -152,38 +152,45 @@ namespace NOEMI_ent.Tests
         }
 
         /// <summary>
-        /// A one-column volume 10 m deep, at 6 m, given a clearance of the kind named across its
-        /// second and third rows (Y) at 3.50 m, through the second row's menu; then validated.
+        /// A volume 10 m deep (one column unless a width is given), at 6 m, given a clearance of the
+        /// kind named across its second and third rows (Y) at 3.50 m unless another height is given,
+        /// and, when hauteurX is given, one across its second and third columns (X); then validated.
         /// </summary>
-        private static om_Volume DegagementEnY(EditeursJeu e, string genre)
+        private static om_Volume DegagementEnY(EditeursJeu e, string genre, decimal largeur = 2.5m, decimal hauteurY = 3.5m, decimal? hauteurX = null)
         {
             e.Quand<FM_ChoixMateriel>(f => Choisir(f, "VOLUME"));
             e.Quand<FM_Volume>(f =>
             {
-                Champ<NumericUpDown>(f, "numericWidth").Value = 2.5m;
+                Champ<NumericUpDown>(f, "numericWidth").Value = largeur;
                 Champ<NumericUpDown>(f, "numericHeight").Value = 10;
                 Clic(f, "bt_start_Click");
                 Hauteur(f, "6");
-                // The second row's menu, opened by a click on its label: the pointer goes to
-                // clearance with the next row, then the kind, and 3.50 m is clicked.
-                var rangees = Champ<List<InfoRangee>>(f, "heightRangeeList");
-                Appel(f, "labelMailleHeight_Click", rangees[1].labelRangee, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
-                var menu = Champ<ToolStripMenuDegagement>(f, "menuDeg");
-                ToolStripMenuItem item = Champ<ToolStripMenuItem>(f, "degagementToolStripMenuItem");
-                foreach (string nom in new[] { "deg2mailleLastToolStripMenuItem", genre })
-                {
-                    var suivant = Champ<ToolStripMenuItem>(menu, nom);
-                    Assert.Contains(suivant, item.DropDownItems.Cast<ToolStripItem>());
-                    Appel(item = suivant, "OnMouseEnter", EventArgs.Empty);
-                }
-                item.DropDownItems.Cast<ToolStripItem>().First(i => 3.5m.Equals(i.Tag)).PerformClick();
-                Assert.True(rangees[2].isDegagement);
+                Degager(f, "heightRangeeList", "labelMailleHeight_Click", genre, hauteurY);
+                Assert.True(Champ<List<InfoRangee>>(f, "heightRangeeList")[2].isDegagement);
+                if (hauteurX != null) Degager(f, "widthRangeeList", "labelMailleWidth_Click", genre, hauteurX.Value);
                 DepartVert(f);
                 Clic(f, "bt_Valider_Click");
             });
             e.SansColisage();
             e.Colonne(0);
             return Assert.IsType<om_Volume>(e.Tableau.MaListe.MesStructures[0]);
+        }
+        /// <summary>
+        /// The second row's (or column's) menu, opened by a click on its label: the pointer goes to
+        /// clearance with the next one, then the kind, and the height is clicked.
+        /// </summary>
+        private static void Degager(FM_Volume f, string rangees, string clic, string genre, decimal hauteur)
+        {
+            Appel(f, clic, Champ<List<InfoRangee>>(f, rangees)[1].labelRangee, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
+            var menu = Champ<ToolStripMenuDegagement>(f, "menuDeg");
+            ToolStripMenuItem item = Champ<ToolStripMenuItem>(f, "degagementToolStripMenuItem");
+            foreach (string nom in new[] { "deg2mailleLastToolStripMenuItem", genre })
+            {
+                var suivant = Champ<ToolStripMenuItem>(menu, nom);
+                Assert.Contains(suivant, item.DropDownItems.Cast<ToolStripItem>());
+                Appel(item = suivant, "OnMouseEnter", EventArgs.Empty);
+            }
+            item.DropDownItems.Cast<ToolStripItem>().First(i => hauteur.Equals(i.Tag)).PerformClick();
         }
         /// <summary>
         /// The load calculation button (FM_Volume.buttonDescenteDeCharge_Click) saves a copy and opens
@@ -421,6 +428,20 @@ namespace NOEMI_ent.Tests
                 // A copy of the volume (a column's copy, the load calculation's) puts no deck on them.
                 s.copier();
                 Assert.All(poutres, n => Assert.False(n.isPlancher));
+            }
+        }
+        /// <summary>
+        /// Four columns, a Y beam clearance across the middle rows at 3 m and a higher X one across
+        /// the middle columns at 3.50 m: at the level they share, those columns carry only the X
+        /// beam, so the first column draws the Y beam on its right edge too (4 Y beams, 5 X beams).
+        /// </summary>
+        [Fact]
+        public void degagement_poutre_en_y_contre_une_poutre_en_x_garde_ses_deux_poutres()
+        {
+            using (var e = new EditeursJeu())
+            {
+                var s = DegagementEnY(e, "degPoutreToolStripMenuItem", 10, 3, 3.5m);
+                Assert.Equal(9, Inserts(e.Dxf(s)).Count(b => b == "25p500"));
             }
         }
         /// <summary>

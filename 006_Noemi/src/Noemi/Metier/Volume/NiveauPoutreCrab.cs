@@ -473,9 +473,9 @@ namespace Noemi.Metier.Volume
             string nom_poutre = "25p" + (Long_poutre * 100.0f).ToString();
             myPlan.AddEntity(nom_poutre, myMaille.X1, myMaille.myFile.Y2, ZPoutreY, 270f);
 
-            // The beam at X2 is left out when the next level is a beam level, since that level
-            // draws the shared line from its own X1.
-            if (!(myMaille.getNextNiveau(this) is NiveauPoutreCrab))
+            // The beam at X2 is left out when the next level is a beam level with a Y code, since
+            // that level draws the shared line from its own X1.
+            if (!(myMaille.getNextNiveau(this) is NiveauPoutreCrab) || ((NiveauPoutreCrab)myMaille.getNextNiveau(this)).idPoutreY == 0)
             {
                 myPlan.AddEntity(nom_poutre, myMaille.X2, myMaille.myFile.Y2, ZPoutreY, 270f);
             }
