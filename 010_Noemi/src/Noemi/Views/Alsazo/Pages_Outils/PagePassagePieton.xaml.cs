@@ -120,16 +120,17 @@ namespace Noemi.Views.Alsazo.Pages_Outils
 
         #region cb_passagePieton
             /// <summary>
-            /// WPF has already toggled IsChecked when Click fires. Each refusal below sets it back
-            /// to false and returns before the structure is changed. The checks run in a fixed
-            /// order, and only the first one that fails shows its message.
+            /// WPF has already toggled IsChecked when Click fires. The checks below run only on
+            /// ticking: each refusal sets it back to false and returns before the structure is
+            /// changed. They run in a fixed order, and only the first one that fails shows its
+            /// message.
             /// </summary>
             private void cb_passagePieton_Click(object sender, RoutedEventArgs e)
             {
             // The passage is accepted only when the first level of the first mesh in row 1 is 70
             // or 100 wide, for example 70 passes and 50 is refused. This needs rows to hold at
             // least two entries.
-            if (this.controleur.structureMulti.structure.rows[1].mailles[0].niveaux[0].largeurNiv != 70 && this.controleur.structureMulti.structure.rows[1].mailles[0].niveaux[0].largeurNiv != 100)
+            if (this.cb_passagePieton.IsChecked == true && this.controleur.structureMulti.structure.rows[1].mailles[0].niveaux[0].largeurNiv != 70 && this.controleur.structureMulti.structure.rows[1].mailles[0].niveaux[0].largeurNiv != 100)
             {
                 this.cb_passagePieton.IsChecked = false;
                 MessageBoxResult resultat = System.Windows.MessageBox.Show(maRM.GetString("ErreurPassagePietonAlsazo"), "", System.Windows.MessageBoxButton.YesNo);
@@ -146,7 +147,7 @@ namespace Noemi.Views.Alsazo.Pages_Outils
             }
 
             // An existing crossing blocks the passage.
-            if (this.controleur.structureMulti.containFranchissement())
+            if (this.cb_passagePieton.IsChecked == true && this.controleur.structureMulti.containFranchissement())
             {
                 this.cb_passagePieton.IsChecked = false;
                 MessageBoxResult resultat = System.Windows.MessageBox.Show(maRM.GetString("AjoutPassagePietonImpossibleFranchissement"), "", System.Windows.MessageBoxButton.YesNo);
@@ -161,7 +162,7 @@ namespace Noemi.Views.Alsazo.Pages_Outils
             }
 
             // Existing stabilisers block the passage.
-            if (this.controleur.structureMulti.containStab())
+            if (this.cb_passagePieton.IsChecked == true && this.controleur.structureMulti.containStab())
             {
                 this.cb_passagePieton.IsChecked = false;
                 MessageBoxResult resultat = System.Windows.MessageBox.Show(maRM.GetString("AjoutPassagePietonImpossibleStab"), "", System.Windows.MessageBoxButton.YesNo);
@@ -175,7 +176,7 @@ namespace Noemi.Views.Alsazo.Pages_Outils
                 return;
             }
 
-            // Only reached when every check passes. Both ticking and unticking are stored, and
+            // Reached on unticking, or on ticking when every check passes. Both are stored, and
             // then the controller updates the passage and redraws.
             this.controleur.structureMulti.structure.isPassagePieton = cb_passagePieton.IsChecked.Value;
             this.controleur.majPassagePieton();
