@@ -222,5 +222,20 @@ namespace NOEMI_ent.Tests
             Assert.False(p.Verif);
             Assert.Equal(1.108, Math.Round(p.PrcMax, 3));
         }
+
+        /// <summary>
+        /// Spans of 3, 1 and 1 m under 1000 daN/m would lift the second inner support: the beam
+        /// rests on the other three, its right end taking 562.5 daN (1208.3 at the left); the mirror
+        /// beam, lifting the first inner support, likewise.
+        /// </summary>
+        [Fact]
+        public void Poutrelle_quatre_appuis_dont_un_appui_interieur_se_souleve()
+        {
+            var p = new Poutrelle4App(1000, Util24(), new DistanceDAppuis(new[] { 3, 1.0, 1 }), 300, 0);
+            var m = new Poutrelle4App(1000, Util24(), new DistanceDAppuis(new[] { 1, 1.0, 3 }), 300, 0);
+            p.calculer();
+            m.calculer();
+            Assert.Equal(new[] { 1208.3, 562.5, 562.5, 1208.3 }, new[] { p.RedLeft, p.RedRight, m.RedLeft, m.RedRight }.Select(r => Math.Round(r, 1)));
+        }
     }
 }

@@ -167,8 +167,8 @@ namespace Noemi.Metier.Calcul
         }
 
         /// <summary>
-        /// Supports 0, 2 and 3 remain with spans L1 and L3; ValRed[2] is written over, and index 3
-        /// keeps the continuous-beam value.
+        /// Supports 0, 2 and 3 remain with spans L1 and L3; index 1 keeps its negative value from
+        /// calculerRed.
         /// </summary>
         public void cR1(double L1, double L3)
         {
@@ -181,8 +181,8 @@ namespace Noemi.Metier.Calcul
             this._ValVed[3] = 0.5 * _q * L3 + mApp / L3;
 
             this._ValRed[0] = _ValVed[0];
-            this._ValRed[1] = _ValVed[1] - _ValVed[2];
-            this._ValRed[2] = _ValVed[3];
+            this._ValRed[2] = _ValVed[1] - _ValVed[2];
+            this._ValRed[3] = _ValVed[3];
 
             double x1 = 0.5 * (2 * mApp / (_q * L1) + L1);
             double x2 = 0.5 * (-2 * mApp / (_q * L3) + L3);
@@ -211,7 +211,7 @@ namespace Noemi.Metier.Calcul
 
             this._ValRed[0] = _ValVed[0];
             this._ValRed[1] = _ValVed[1] - _ValVed[2];
-            this._ValRed[2] = _ValVed[3];
+            this._ValRed[3] = _ValVed[3];
 
             double x1 = 0.5 * (2 * mApp / (_q * L1) + L1);
             double x2 = 0.5 * (-2 * mApp / (_q * L2) + L2);
