@@ -183,7 +183,8 @@ namespace Noemi.Metier
 
 		private string[] Bloc_GC = new string[9];
 
-		private List<bool[]> definitionConsole = new List<bool[]>();
+		// One row per bracket depth (30, 50, 70, 100), one slot per side (G, I, E, D).
+		private List<bool[]> definitionConsole = new List<bool[]> { new bool[4], new bool[4], new bool[4], new bool[4] };
 
 		public string Bloc_Couvreur = "";
 
