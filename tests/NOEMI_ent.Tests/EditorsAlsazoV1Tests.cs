@@ -229,6 +229,36 @@ namespace NOEMI_ent.Tests
         }
 
         [Fact]
+        public void Alsazo_v1_protection_couvreur_sans_console_interieure_garde_ses_blocs_malgre_les_consoles_de_30_a_gauche()
+        {
+            using (FM_Tableau t = Tableau())
+            {
+                var s0 = new om_Alsazo(1, Catalogue(t), t.MaListe.MonDecompte);
+                Modales m = null;
+                using (m = new Modales(f =>
+                {
+                    Champ<TextBox>(f, "tb_Hauteur").Text = "5,9";
+                    Champ<NumericUpDown>(f, "num_M250").Value = 3;
+                    Champ<NumericUpDown>(f, "num_M200").Value = 2;
+                    Champ<ComboBox>(f, "cbb_GardeCorps").SelectedIndex = 1;
+                    Champ<ComboBox>(f, "cbb_ProtecCouvreur").SelectedIndex = 1;
+                    Champ<CheckBox>(f, "cb_Consoles").Checked = true;
+                    Champ<NumericUpDown>(f, "num_Console30G").Value = 3;
+                    Clic(f, "bt_Valider_Click");
+                }))
+                {
+                    Ouvrir(t, "openCrab", s0);
+                    m.Verifier();
+                }
+                var s = Assert.IsType<om_Alsazo>(t.MaListe.MesStructures[1]);
+                Assert.Equal(new[] { 30f, 30f, 30f }, s.ConsoleG_cm.Take(3).ToArray());
+                // Roofer blocks (Bloc_Couvreur, unnamed): 6 along the inner face, whatever the left
+                // bottom bracket, 6 along the outer face, 2 at the right; none at the 30 cm left.
+                Assert.Equal(14, Inserts(PlanDxf(t, s))[""]);
+            }
+        }
+
+        [Fact]
         public void Alsazo_v1_degagement_poutre_garde_sa_hauteur_apres_l_ordre_des_mailles()
         {
             using (FM_Tableau t = Tableau())

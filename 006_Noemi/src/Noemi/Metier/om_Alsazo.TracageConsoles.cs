@@ -531,9 +531,8 @@ namespace Noemi.Metier
                             for (int j = 0; j < idProtecCouvreur; j++)
                             {
                                 hauteurGC = hauteurGC + 0.5f;
-                                // decalX here still holds the last value set by the left-side
-                                // pass. The offset itself uses the top inner depth, indice.
-                                if (decalX != 35)
+                                // The top inner depth, indice, gives both the test and the offset.
+                                if (indice != 35)
                                 {
                                     mesPlans.AddEntity(nomCorniere, indX, LargeurStructure + (indice / 100), hauteurGC, 0);
                                 }
@@ -542,7 +541,7 @@ namespace Noemi.Metier
                                     mesPlans.AddEntity(nomCorniere, indX, LargeurStructure, hauteurGC, 0);
                                 }
                             }
-                            if (decalX != 35)
+                            if (indice != 35)
                             {
                                 mesPlans.AddEntity(Bloc_Couvreur, indX, LargeurStructure + (indice / 100), Z0 + 1.25f, 0);
                             }
@@ -550,7 +549,7 @@ namespace Noemi.Metier
                             // the full length after the loop.
                             indX = indX + mailleSizes[OrdreMailles[i] - 1];
                         }
-                        if (decalX != 35)
+                        if (indice != 35)
                         {
                             mesPlans.AddEntity(Bloc_Couvreur, indX, LargeurStructure + (indice / 100), Z0 + 1.25f, 0);
                         }
