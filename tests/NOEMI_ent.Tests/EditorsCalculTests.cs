@@ -212,6 +212,30 @@ namespace NOEMI_ent.Tests
             }
         }
 
+        /// <summary>A PRE loaded with no rows opens on an empty plan: a resize or a wall toggle redraws it.</summary>
+        [Theory]
+        [InlineData("MILLS", om_Structure.typeStructure.volumeTecPRE, "uC_PRE_Param1")]
+        public void Calcul_sans_rangees_se_redessine(string societe, om_Structure.typeStructure type, string param)
+        {
+            using (var e = new EditeursJeu(societe, "CALCUL"))
+            {
+                e.Quand<FM_ChoixMateriel>(f => Choisir(f, type));
+                e.Quand<Form>(f =>
+                {
+                    var p = Champ<object>(f, param);
+                    Saisir(p, "textBoxHauteurDalle", "timerHauteur_Tick", "3");
+                    Saisir(p, "textEpDalle", "timerEpDalle_Tick", "20");
+                    Clic(f, "bt_Valider_Click");
+                });
+                e.SansColisage();
+                e.Colonne(0);
+                ((om_TaldaNor)e.Tableau.MaListe.MesStructures[0]).structure.rows.Clear();
+                e.Quand<Form>(f => { Clic(f, "timerResize_Tick"); Clic(f, "pictureBoxMurHaut_Click"); f.Close(); });
+                e.Colonne(0);
+                Assert.Empty(e.Exceptions);
+            }
+        }
+
         [Fact]
         public void CLA_deux_poutres_a_4m()
         {

@@ -31,9 +31,10 @@ namespace Noemi.Presentation.Calcul
         private PRE pre;
         /// <summary>
         /// Snapshot of isRotationPlancher per maille, taken in afficherPRE before the grid is
-        /// rebuilt. setOldRotation restores it when the grid size has not changed.
+        /// rebuilt. setOldRotation restores it when the grid size has not changed. It starts as the
+        /// empty grid's snapshot, since afficherPRE takes none while the grid is empty.
         /// </summary>
-        private bool[,] tabRotation;
+        private bool[,] tabRotation = new bool[0, 0];
         private ToolStripTextBox contextMenuUserDim;
         private InfoMaille currentMaille;
         private InfoRangee currentRangee;
@@ -3098,8 +3099,9 @@ namespace Noemi.Presentation.Calcul
         private void rmPoteau()
         {
             int i = 0, j = 0;
-            // Walks the whole (rows+1)×(columns+1) poteau grid, hence <= rather than <.
-            while ((i <= heightRangeeList.Count) && (j <= widthRangeeList.Count))
+            // Walks the whole (rows+1)×(columns+1) poteau grid, as it stands in listInfoPoteau: with
+            // no rows it is a single empty poteau row.
+            while ((i < listInfoPoteau.Count) && (j < listInfoPoteau[i].Count))
             {
                 listInfoPoteau[i][j].rmPoteau();
                 if (j < widthRangeeList.Count)

@@ -63,9 +63,10 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
 	/// <summary>
 	/// Snapshot of every cell's isRotationPlancher, taken in afficherPRE before the grid is
 	/// rebuilt. In auto mode, setOldRotation restores it when no re-optimisation is requested.
-	/// isNbMaillesDifferent compares its shape with the current grid.
+	/// isNbMaillesDifferent compares its shape with the current grid. It starts as the empty grid's
+	/// snapshot, since afficherPRE takes none while the grid is empty.
 	/// </summary>
-	private bool[,] tabRotation;
+	private bool[,] tabRotation = new bool[0, 0];
 	private List<ToolStripMenuItem> contextMenuDimension = new List<ToolStripMenuItem>();
 	/// <summary>
 	/// Free-entry size box in the row/column menu. Its TextChanged is debounced by timerUserDim.
@@ -3423,14 +3424,15 @@ public class FM_CalculPRE : global::System.Windows.Forms.Form
     }
 
     /// <summary>
-    /// Walks all (rows+1) x (cols+1) post nodes, hence the inclusive bounds.
+    /// Walks all (rows+1) x (cols+1) post nodes, as listInfoPoteau holds them: with no rows it is
+    /// a single empty post row.
     /// </summary>
     private void rmPoteau()
     {
         int i = 0;
         int j = 0;
 
-        while (i <= heightRangeeList.Count && j <= widthRangeeList.Count)
+        while (i < listInfoPoteau.Count && j < listInfoPoteau[i].Count)
         {
             listInfoPoteau[i][j].rmPoteau();
 
