@@ -212,9 +212,10 @@ namespace NOEMI_ent.Tests
             }
         }
 
-        /// <summary>A PRE loaded with no rows opens on an empty plan: a resize or a wall toggle redraws it.</summary>
+        /// <summary>A PRE or CEP loaded with no rows opens on an empty plan: a resize or a wall toggle redraws it.</summary>
         [Theory]
         [InlineData("MILLS", om_Structure.typeStructure.volumeTecPRE, "uC_PRE_Param1")]
+        [InlineData("EE", om_Structure.typeStructure.volumeTecCalcul, "uC_CEP_Param1")]
         public void Calcul_sans_rangees_se_redessine(string societe, om_Structure.typeStructure type, string param)
         {
             using (var e = new EditeursJeu(societe, "CALCUL"))

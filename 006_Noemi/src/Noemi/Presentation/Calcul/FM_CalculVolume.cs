@@ -56,9 +56,10 @@ namespace Noemi.Presentation.Calcul
 
         /// <summary>
         /// Snapshot of each cell's floor rotation, taken before a rebuild. In auto mode it is
-        /// restored when neither the grid size nor the floors changed.
+        /// restored when neither the grid size nor the floors changed. It starts as the empty grid's
+        /// snapshot, since afficherCEP takes none while the grid is empty.
         /// </summary>
-        private bool[,] tabRotation;
+        private bool[,] tabRotation = new bool[0, 0];
 
         /// <summary>
         /// While true, afficherCEP returns at once. This keeps partly built state from being
@@ -2510,8 +2511,9 @@ namespace Noemi.Presentation.Calcul
         {
             int i = 0;
             int j = 0;
-            // Inclusive bounds cover the (rows+1) × (cols+1) tower grid.
-            while (i <= heightRangeeList.Count && j <= widthRangeeList.Count)
+            // Covers the (rows+1) × (cols+1) tower grid as listInfoPoteau holds it: with no rows it
+            // is a single empty row.
+            while (i < listInfoPoteau.Count && j < listInfoPoteau[i].Count)
             {
                 InfoPoteau iPoteau = listInfoPoteau[i][j];
                 iPoteau.rmPoteau();

@@ -29,7 +29,7 @@ namespace Noemi.Presentation.Calcul
         private om_Liste omListe;
         public om_TaldaNorCalcul omTaldaNor;
         public CEP cep;
-        private bool[,] tabRotation;
+        private bool[,] tabRotation = new bool[0, 0];
 
         private List<InfoRangee> widthRangeeList = new List<InfoRangee>();
         private List<InfoRangee> heightRangeeList = new List<InfoRangee>();
@@ -810,8 +810,8 @@ namespace Noemi.Presentation.Calcul
 
         private bool isNbMaillesDifferent()
         {
-            // tabRotation is the snapshot taken at the start of afficherCEP, so this compares the
-            // grid size before and after the rebuild.
+            // tabRotation is the snapshot taken at the start of afficherCEP (empty until one is
+            // taken), so this compares the grid size before and after the rebuild.
             int height = tabRotation.GetLength(0); //nb_maill_height
             int width = tabRotation.GetLength(1); //nb_maill_width
 
@@ -2638,8 +2638,9 @@ namespace Noemi.Presentation.Calcul
         private void rmPoteau()
         {
             int i = 0, j = 0;
-            // Inclusive bounds: the pole grid is one row and one column larger than the cell grid.
-            while (i <= heightRangeeList.Count && j <= widthRangeeList.Count)
+            // The pole grid is one row and one column larger than the cell grid; with no rows it is a
+            // single empty row, so the bounds are those of listInfoPoteau.
+            while (i < listInfoPoteau.Count && j < listInfoPoteau[i].Count)
             {
                 InfoPoteau iPoteau = listInfoPoteau[i][j];
                 iPoteau.rmPoteau();
