@@ -475,7 +475,8 @@ namespace Noemi.Metier.Volume
 
             // The beam at X2 is left out when the next level is a beam level with a Y code, since
             // that level draws the shared line from its own X1.
-            if (!(myMaille.getNextNiveau(this) is NiveauPoutreCrab) || ((NiveauPoutreCrab)myMaille.getNextNiveau(this)).idPoutreY == 0)
+            var next = myMaille.getNextNiveau(this);
+            if (!(next is NiveauPoutreCrab) || ((NiveauPoutreCrab)next).idPoutreY == 0)
             {
                 myPlan.AddEntity(nom_poutre, myMaille.X2, myMaille.myFile.Y2, ZPoutreY, 270f);
             }
