@@ -165,9 +165,9 @@ namespace NOEMI_ent.Tests
                 Champ<NumericUpDown>(f, "numericHeight").Value = 10;
                 Clic(f, "bt_start_Click");
                 Hauteur(f, "6");
-                Degager(f, "heightRangeeList", "labelMailleHeight_Click", genre, hauteurY);
+                Degager(f, "heightRangeeList", "labelMailleHeight_Click", hauteurY, "deg2mailleLastToolStripMenuItem", genre);
                 Assert.True(Champ<List<InfoRangee>>(f, "heightRangeeList")[2].isDegagement);
-                if (hauteurX != null) Degager(f, "widthRangeeList", "labelMailleWidth_Click", genre, hauteurX.Value);
+                if (hauteurX != null) Degager(f, "widthRangeeList", "labelMailleWidth_Click", hauteurX.Value, "deg2mailleLastToolStripMenuItem", genre);
                 DepartVert(f);
                 Clic(f, "bt_Valider_Click");
             });
@@ -177,14 +177,15 @@ namespace NOEMI_ent.Tests
         }
         /// <summary>
         /// The second row's (or column's) menu, opened by a click on its label: the pointer goes to
-        /// clearance with the next one, then the kind, and the height is clicked.
+        /// clearance, then along the items named (with the next one, the kind), and the height is
+        /// clicked.
         /// </summary>
-        private static void Degager(FM_Volume f, string rangees, string clic, string genre, decimal hauteur)
+        private static void Degager(FM_Volume f, string rangees, string clic, decimal hauteur, params string[] chemin)
         {
             Appel(f, clic, Champ<List<InfoRangee>>(f, rangees)[1].labelRangee, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
             var menu = Champ<ToolStripMenuDegagement>(f, "menuDeg");
             ToolStripMenuItem item = Champ<ToolStripMenuItem>(f, "degagementToolStripMenuItem");
-            foreach (string nom in new[] { "deg2mailleLastToolStripMenuItem", genre })
+            foreach (string nom in chemin)
             {
                 var suivant = Champ<ToolStripMenuItem>(menu, nom);
                 Assert.Contains(suivant, item.DropDownItems.Cast<ToolStripItem>());
@@ -460,16 +461,12 @@ namespace NOEMI_ent.Tests
                     Champ<NumericUpDown>(f, "numericHeight").Value = 10;
                     Clic(f, "bt_start_Click");
                     Hauteur(f, "6");
-                    var clicDroit = new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0);
                     var rangees = Champ<List<InfoRangee>>(f, "heightRangeeList");
                     InfoRangee rangee = rangees[1];
-                    Appel(f, "labelMailleHeight_Click", rangee.labelRangee, clicDroit);
-                    var uneMaille = Champ<ToolStripMenuItem>(Champ<ToolStripMenuDegagement>(f, "menuDeg"), "deg1mailleToolStripMenuItem");
-                    Appel(uneMaille, "OnMouseEnter", EventArgs.Empty);
-                    uneMaille.DropDownItems.Cast<ToolStripItem>().First(i => 3.5m.Equals(i.Tag)).PerformClick();
+                    Degager(f, "heightRangeeList", "labelMailleHeight_Click", 3.5m, "deg1mailleToolStripMenuItem");
                     Appel(f, "bt_lessPanelHeight_Click", rangees[0].pbLess, EventArgs.Empty);
                     Assert.Same(rangee, rangees[0]);
-                    Appel(f, "labelMailleHeight_Click", rangee.labelRangee, clicDroit);
+                    Appel(f, "labelMailleHeight_Click", rangee.labelRangee, new MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0));
                     Champ<ToolStripMenuItem>(f, "degagementToolStripMenuItem").DropDownItems.Cast<ToolStripItem>().Single().PerformClick();
                     Assert.False(rangee.isDegagement);
                     Champ<Button>(f, "bt_Annuler").PerformClick();
